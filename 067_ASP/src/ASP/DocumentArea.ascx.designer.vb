@@ -1,0 +1,7 @@
+Option Strict On
+Option Explicit On
+
+Namespace ASP
+Partial Public Class DocumentArea
+End Class
+End Namespace

@@ -1,0 +1,9 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace ASP
+Partial Public Class MyData
+
+End Class
+End Namespace

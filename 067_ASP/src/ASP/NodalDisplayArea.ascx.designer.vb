@@ -1,0 +1,7 @@
+Option Strict On
+Option Explicit On
+
+Namespace ASP
+Partial Class NodalDisplayArea
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Partial Class testpage
+    Inherits System.Web.UI.Page
+
+End Class

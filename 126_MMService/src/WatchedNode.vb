@@ -1,0 +1,132 @@
+''' <summary>
+''' The tables, alert fields and command list live at module level and are overwritten on every row,
+''' so only one pass may run at a time.
+''' </summary>
+Module WatchedNode
+    Private DocumentDT As DataTable
+    Private WatchDT As DataTable
+    Private UserDT As DataTable
+    Private TableDefDT As DataTable
+    Private NodeStatusDT As DataTable
+    Private ALERT_TYPE As String
+    Private ALERT_REF As Integer
+    Private ALERT_VERSION As String = ""
+    Private ALERT_DESC As String
+    Private NODE_DESC As String
+    Private ExternailMail As String
+    Private MailMessage As String
+    Private MailSubject As String
+    Private objDocument As New MM_Document.Document(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
+    Private objCommonFunc As New MM_CommonFunctions.CommonFunctions(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
+    Dim TransForWatchNode As ArrayList
+    Dim retCode As Integer
+
+    ''' <summary>
+    ''' The passes run in this order: new documents, new tables, then new node statuses.
+    ''' </summary>
+    Public Sub WatchedNodes()
+        WatchNodeForDocument()
+        WatchNodeForTable()
+        WatchedNodesForNodeStatus()
+    End Sub
+
+    Private Sub WatchNodeForDocument()
+        DocumentDT = objDocument.SERVICE_WATCH_NODE_SEL_MMDOC
+        If Not DocumentDT Is Nothing Then
+
+            For Each DR0 As DataRow In DocumentDT.Rows
+                ' A new command list is made for each document row and passed to every insert,
+                ' update and execute call for that row's watchers.
+                TransForWatchNode = New ArrayList
+                ' "N" selects the users watching this node.
+                WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(DR0.Item("NODE_NUM"), Integer), "N")
+                If Not WatchDT Is Nothing Then
+                    For Each DR1 As DataRow In WatchDT.Rows
+                        UserDT = objDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CType(DR1.Item("USER_ID"), Integer))
+                        ' Any earlier "D" alert for this user and document is deleted before the
+                        ' active check. An inactive watcher therefore loses the old alert and gets
+                        ' no new one.
+                        If objCommonFunc.SERVICE_RECORD_EXISTS_IN_MMALERT(CType(DR1.Item("USER_ID"), Integer), "D", CType(DR0.Item("DOC_NO"), Integer)) Then
+                            objDocument.SERVICE_WATCH_DOC_DEL_MMALERT(CType(DR0.Item("DOC_NO"), Integer), CType(DR1.Item("USER_ID"), Integer), "D")
+                        End If
+                        ' UserDT.Rows(0) assumes the user lookup returned at least one row
+                        ' whenever it returned a table.
+                        If Not UserDT Is Nothing AndAlso UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
+                            ALERT_TYPE = "D"
+                            ALERT_REF = CType(DR0.Item("DOC_NO"), Integer)
+                            ALERT_VERSION = DR0.Item("VERSION")
+                            NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(DR0.Item("NODE_NUM"), Integer))
+                            ALERT_DESC = "New document created in " & NODE_DESC & ". Document is reference " & DR0.Item("DOC_REF") & " titled " & DR0.Item("DOC_DESC") & "."
+                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CType(DR1.Item("USER_ID"), Integer), CType(DR0.Item("DOC_NO"), Integer), ALERT_DESC, ALERT_VERSION, ALERT_TYPE)
+                            ' The document update joins the alert insert in the same command list,
+                            ' and both go to EXECUTE_TRANS together.
+                            objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForWatchNode, CType(DR0.Item("DOC_NO"), Integer))
+                            retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
+                        End If
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub WatchNodeForTable()
+        TableDefDT = objDocument.SERVICE_WATCH_NODE_SEL_TABDEF()
+        If Not TableDefDT Is Nothing AndAlso Not IsNothing(TableDefDT) Then
+            For Each DR0 As DataRow In TableDefDT.Rows
+                WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(DR0.Item("NODE_NO"), Integer), "N")
+                If Not IsNothing(WatchDT) Then
+                    For Each DR1 As DataRow In WatchDT.Rows
+                        UserDT = objDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CType(DR1.Item("USER_ID"), Integer))
+                        ' Table alerts use type "T" and are keyed by TABLENO, so each watcher
+                        ' keeps at most one alert per table.
+                        If objCommonFunc.SERVICE_RECORD_EXISTS_IN_MMALERT(CType(DR1.Item("USER_ID"), Integer), "T", CType(DR0.Item("TABLENO"), Integer)) Then
+                            If (objDocument.SERVICE_WATCH_DOC_DEL_MMALERT(CType(DR0.Item("TABLENO"), Integer), CType(DR1.Item("USER_ID"), Integer), "T")) = 1 Then
+
+                            End If
+                        End If
+                        If Not UserDT Is Nothing AndAlso UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
+                            ALERT_TYPE = "T"
+                            ALERT_REF = CType(DR0.Item("TABLENO"), Integer)
+                            NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(DR0.Item("NODE_NUM"), Integer))
+                            ALERT_DESC = "New table created in " & NODE_DESC & ". Table is reference " & DR0.Item("NODE_NUM").ToString & " titled " & DR0.Item("TABLE_NAME").ToString & "."
+                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CType(DR1.Item("USER_ID"), Integer), ALERT_REF, ALERT_DESC, ALERT_VERSION, "T")
+                            objDocument.SERVICE_WATCH_NODE_UPD_MMTABDEF(TransForWatchNode, CType(DR0.Item("TABLENO"), Integer))
+                            retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
+                        End If
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub WatchedNodesForNodeStatus()
+
+        NodeStatusDT = objDocument.SERVICE_WATCH_NODE_SEL_NODESTAT
+        If Not NodeStatusDT Is Nothing Then
+            For Each row1 As DataRow In NodeStatusDT.Rows
+                WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(row1.Item("NODE_NUM"), Integer), "N")
+                If Not WatchDT Is Nothing Then
+                    For Each row2 As DataRow In WatchDT.Rows
+                        ' Status alerts use type "N" and are keyed by the node number itself.
+                        If objCommonFunc.SERVICE_RECORD_EXISTS_IN_MMALERT(CType(row2.Item("USER_ID"), Integer), "N", CType(row1.Item("NODE_NUM"), Integer)) Then
+                            objDocument.SERVICE_WATCH_DOC_DEL_MMALERT(CType(row1.Item("NODE_NUM"), Integer), CType(row2.Item("USER_ID"), Integer), "N")
+                        End If
+                        If Not UserDT Is Nothing AndAlso UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
+                            ALERT_TYPE = "N"
+                            ALERT_REF = CType(row1.Item("NODE_NUM"), Integer)
+                            NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(row1.Item("NODE_NUM"), Integer))
+                            ALERT_DESC = "New Status has been entered for  " & row1.Item("NODE_NUM").ToString & " - " & NODE_DESC
+                            ' The alert is addressed to the owner returned by
+                            ' SERVICE_GET_PARENT_NODE_OWNER, not to the watcher, and one is
+                            ' inserted for each watcher row.
+                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, objCommonFunc.SERVICE_GET_PARENT_NODE_OWNER(CType(row1.Item("NODE_NUM"), Integer)), ALERT_REF, ALERT_DESC, ALERT_VERSION, "N")
+                            objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForWatchNode, CType(row1.Item("NODE_NUM"), Integer))
+                            retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
+                        End If
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+End Module
