@@ -6,7 +6,7 @@ Imports PrivaNor
 Imports MM_Mail
 
 Public Module Error_
-    Dim objmail As MM_Mail.Mail
+    Dim objmail As Object
     Public MailMsg As String = ""
     ''' <summary>
     ''' Writes one log file per call, stores its id in the session under "ERROR", then mails the log
@@ -86,7 +86,7 @@ Public Module Error_
                 MailBody = SReader.ReadToEnd()
                 ' Module-level, so this holds the last mailed text across all requests.
                 MailMsg = MailBody.ToString()
-                objmail = New MM_Mail.Mail()
+                objmail = CreateObject("MM_Mail.Mail")
                 objmail.SendMailToMultipleReceipent(mailserv, MailServerMailAddress, Recipients, Nothing, MailSubject, Environment.NewLine + MailMsg, Nothing, MailServerPort)
 
             Finally
