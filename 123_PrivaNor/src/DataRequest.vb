@@ -29,6 +29,15 @@ Public NotInheritable Class DataRequest
         _char
         _Date
         _nvarchar
+        ' Other names the callers use, each the same value as the kind it names.
+        Number = _Integer : num = _Integer : [Integer] = _Integer : Int = _Integer : int_ = _Integer : Int32 = _Integer : dint = _Integer : mmint = _Integer : sinteger = _Integer : snumber = _Integer : ctypenumber = _Integer : datatypeNumeric = _Integer : MMLong = _Integer : bool_ = _Integer
+        Str = _String : sstring = _String : MMString = _String : ctypestring = _String : datatypeString = _String : newstring1 = _String : name = _String : value = _String
+        Binary = _BLob_Image : _Binary = _BLob_Image : Blob = _BLob_Image : image = _BLob_Image : dImage = _BLob_Image : mmimage = _BLob_Image
+        Text = _Clob_Text : ntext = _Clob_Text : dText = _Clob_Text : MMText = _Clob_Text : LongText = _Clob_Text : memo = _Clob_Text : _memo = _Clob_Text : clob = _Clob_Text : [Long] = _Clob_Text : datatypeLongString = _Clob_Text
+        VarChar = _varchar : dVarChar = _varchar : vchar = _varchar : CharVar = _varchar : mmvarchar = _varchar : VarChar2 = _varchar : ctypevarchar2 = _varchar
+        [Char] = _char : chr = _char : CharFix = _char : schar = _char : mmchar = _char : ctypechar = _char : datatypeChar = _char : charboolean = _char : yes_no = _char
+        [Date] = _Date : date_ = _Date : dte = _Date : vdate = _Date : DateTime = _Date : _datetime = _Date : dDataTime = _Date : mmdatetime = _Date : ctypedate = _Date : datatypeDateTime = _Date : DateAndOrTime = _Date
+        NVarChar = _nvarchar : nvchar = _nvarchar : ctypestringN = _nvarchar
     End Enum
 
     ' Request Object Constructors
@@ -156,7 +165,7 @@ Public NotInheritable Class DataRequest
         End Set
     End Property
 
-    Public Sub AddParameter(ByVal name As String, ByVal value As Object, ByVal opt As datatype)
+    Public Sub AddParameter(ByVal name As String, ByVal value As Object, Optional ByVal opt As datatype = datatype._String)
         Dim newParameter As Parameter
         ' Matches only the exact strings "SqlServer" and "Oracle"; any other provider keeps the
         ' name unchanged.
