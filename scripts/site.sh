@@ -41,6 +41,7 @@ LIST
 
 start() {
   stop
+  [ -x /usr/bin/vbnc ] || install -m 755 stubs/vbnc/vbnc /usr/bin/vbnc
   mkdir -p "$run/nginx"
   sed "s#@RUN@#$run#g" scripts/nginx.conf > "$run/nginx/nginx.conf"
   nginx -c "$run/nginx/nginx.conf"
