@@ -5,8 +5,8 @@ Imports PrivaNor.DataRequest
 
 Imports PrivaNor
 Imports System.Data
-Imports MM_Oracle_DBConnection.DBConnection
-Imports ValtaNix.DBConnection
+Imports MM_Oracle_DBConnection
+Imports ValtaNix
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Partial Public NotInheritable Class Document
