@@ -5,6 +5,40 @@
 -- end E1
 
 -- E2: nodes, node types, node structure, node classes, grants
+CREATE TABLE MMNODES (
+  NODE_NUM int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  NODE_DESC varchar(255), NODE_TYPE varchar(20), NODE_STATUS varchar(1), SYNOPSIS varchar(4000),
+  CREATE_DATE datetime, CREATE_BY int, OWNED_BY int, ICON longblob, ICON_TYPE varchar(100),
+  KEY (OWNED_BY)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE MMNODETYPE (
+  TYPE_CODE varchar(20) NOT NULL PRIMARY KEY, TYPE_DESC varchar(100), TYPE_CLASS varchar(50),
+  ACTIVE varchar(1), CREATE_DATE datetime, CREATED_BY varchar(50)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- One row per direction of a link: (a,b,'P') a is parent of b, (b,a,'C') its partner, 'S' both ways.
+CREATE TABLE MMNODESTRUCTURE (
+  NODE_FROM int NOT NULL, NODE_TO int NOT NULL, LINK_TYPE varchar(1) NOT NULL,
+  CREATE_DATE datetime, CREATED_BY int,
+  PRIMARY KEY (NODE_FROM, NODE_TO, LINK_TYPE), KEY (NODE_TO)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- Status reports of a node, one per status date (Nodes/NodeStatusReporting); VIEWED is set by the service.
+CREATE TABLE MMNODESTATUS (
+  NODE_NUM int NOT NULL, STATUS_DATE datetime NOT NULL, STATUS longtext, STATUS_BY int,
+  ACTION varchar(1), CREATE_DATE datetime, VIEWED varchar(1) NOT NULL DEFAULT 'N',
+  PRIMARY KEY (NODE_NUM, STATUS_DATE)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE MMNODECLASS (
+  NODE_NUM int NOT NULL, DOC_CLASS varchar(20) NOT NULL, REF_FMT varchar(255),
+  CREATE_DATE datetime, CREATED_BY varchar(50), TEMPLATE_NAME varchar(255), TEMPLATE longblob,
+  PRIMARY KEY (NODE_NUM, DOC_CLASS)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- GRANT_SET 'U' user (GRANT_CODE = USER_CODE), 'D' department, 'A,U'/'A,D' everyone (GRANT_CODE 'ALL');
+-- GRANT_TYPE 'N' node, 'D' document, 'T' table; GRANT_LEVEL 'A','S','V','D' (no access); GRANT_DOWN 'Y'/'N'.
+CREATE TABLE MMGRANTS (
+  GRANT_SET varchar(10) NOT NULL, GRANT_CODE varchar(100) NOT NULL, GRANT_TYPE varchar(1) NOT NULL,
+  GRANT_REF varchar(50) NOT NULL, GRANT_LEVEL varchar(1), GRANT_DOWN varchar(1), CREATED_BY varchar(50),
+  PRIMARY KEY (GRANT_SET, GRANT_CODE, GRANT_TYPE, GRANT_REF), KEY (GRANT_TYPE, GRANT_REF)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 -- end E2
 
 -- E3: documents, document classes, blobs, text, history, reviews
@@ -46,4 +80,201 @@ CREATE TABLE MMDOCREVIEWCOMMENT (
 -- end E3
 
 -- E4: data tables, columns, layouts, table document classes, table data
+CREATE TABLE MMTABLEDEF (
+  TABLENO int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  TABLE_NAME varchar(255) NULL,
+  SYNOPSIS longtext NULL,
+  MULTI_REC varchar(1) NULL,
+  SHARABLE varchar(1) NULL,
+  NODE_NO int NULL,
+  EDIT_TYPE int NULL,
+  DATA_CONNECT_TYPE varchar(1) NULL,
+  DATA_CONNECT_PARAM longtext NULL,
+  DATA_CONNECT_SELECT longtext NULL,
+  DATA_CONNECT_REFRESH_TIME int NULL,
+  DATA_CONNECT_LAST_REFRESH datetime NULL,
+  DATA_CONNECT_REFRESH_TYPE int NULL,
+  TIME_PERIOD varchar(1) NULL,
+  TIME_PERIOD_YEAR_START int NULL,
+  ACTIVE varchar(1) NULL,
+  CREATE_DATE datetime NULL,
+  CREATED_BY int NULL,
+  TABLE_OWNER int NULL,
+  DEFAULT_REVIEW int NULL,
+  SERVICE_DONE datetime NULL,
+  RECALC_NEEDED varchar(1) NULL,
+  KEY IX_MMTABLEDEF_NODE (NODE_NO),
+  KEY IX_MMTABLEDEF_OWNER (TABLE_OWNER)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- COLUMN_NAME is the MMDATA column that holds the values; COLUMN_DESC/COLUMN_LABEL are what users see.
+CREATE TABLE MMCOLUMNDEF (
+  TABLENO int NOT NULL,
+  COLUMN_NAME varchar(50) NOT NULL,
+  COLUMN_DESC varchar(255) NULL,
+  COLUMN_LABEL varchar(255) NULL,
+  COLUMN_MAXLEN int NULL,
+  COLUMN_CALC longtext NULL,
+  META_NAME varchar(255) NULL,
+  META_DESC varchar(255) NULL,
+  META_GROUP int NULL,
+  META_SPREADABLE varchar(1) NULL,
+  META_LINK_UP varchar(255) NULL,
+  META_LINK_UP_ID varchar(50) NULL,
+  META_LINK_DOWN varchar(255) NULL,
+  META_LINK_DOWN_ID varchar(50) NULL,
+  VALID_FORMAT varchar(255) NULL,
+  VALIDATION_LIST longtext NULL,
+  LINK_COLUMN varchar(255) NULL,
+  VALID_TABLE int NULL,
+  VALID_COLUMN varchar(500) NULL,
+  VALID_DISPLAY varchar(500) NULL,
+  SHOW_TYPE int NULL,
+  SHOW_X varchar(50) NULL,
+  COLUMN_MANDATORY varchar(1) NULL,
+  COLUMN_FILTER varchar(1) NULL,
+  COLUMN_LIST varchar(1) NULL,
+  DEFAULT_REVIEW int NULL,
+  TABLE_OWNER int NULL,
+  PRIMARY KEY (TABLENO, COLUMN_NAME),
+  KEY IX_MMCOLUMNDEF_META (META_NAME)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MMTABLELAYOUT (
+  TABLENO int NOT NULL,
+  COLUMN_NAME varchar(50) NOT NULL,
+  GROUP_NAME varchar(255) NULL,
+  GROUP_ORDER int NULL,
+  PROMPT_ORDER int NULL,
+  PRIMARY KEY (TABLENO, COLUMN_NAME)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MMTABLEDOCCLASS (
+  TABLENO int NOT NULL,
+  DOC_CLASS varchar(50) NOT NULL,
+  CLASS_DESC varchar(255) NULL,
+  CLASS_ACTIVE varchar(1) NULL,
+  DOC_TYPE varchar(50) NULL,
+  CREATED_BY int NULL,
+  CREATE_DATE datetime NULL,
+  PRIMARY KEY (TABLENO, DOC_CLASS)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- One row per data-sheet record: TABLENO + ID + TIMEPERIOD; the other columns are slots that MMCOLUMNDEF names.
+CREATE TABLE MMDATA (
+  TABLENO int NOT NULL,
+  TIMEPERIOD varchar(50) NULL,
+  ID varchar(255) NULL,
+  NAME varchar(255) NULL,
+  ADDRESS1 varchar(255) NULL,
+  ADDRESS2 varchar(255) NULL,
+  ADDRESS3 varchar(255) NULL,
+  ADDRESS4 varchar(255) NULL,
+  ADDRESS5 varchar(255) NULL,
+  COUNTRY1 varchar(100) NULL,
+  COUNTRY2 varchar(100) NULL,
+  COUNTRY3 varchar(100) NULL,
+  URL1 varchar(500) NULL,
+  URL2 varchar(500) NULL,
+  URL3 varchar(500) NULL,
+  URL4 varchar(500) NULL,
+  EMAIL1 varchar(255) NULL,
+  EMAIL2 varchar(255) NULL,
+  EMAIL3 varchar(255) NULL,
+  EMAIL4 varchar(255) NULL,
+  FAX1 varchar(50) NULL,
+  FAX2 varchar(50) NULL,
+  PHONE1 varchar(50) NULL,
+  PHONE2 varchar(50) NULL,
+  PHONE3 varchar(50) NULL,
+  PHONE4 varchar(50) NULL,
+  PHONE5 varchar(50) NULL,
+  MOBILE1 varchar(50) NULL,
+  MOBILE2 varchar(50) NULL,
+  VERSION1 varchar(50) NULL,
+  VERSION2 varchar(50) NULL,
+  VERSION3 varchar(50) NULL,
+  VERSION4 varchar(50) NULL,
+  VERSION5 varchar(50) NULL,
+  STATUS1 varchar(255) NULL,
+  STATUS2 varchar(255) NULL,
+  STATUS3 varchar(255) NULL,
+  STATUS4 varchar(255) NULL,
+  STATUS5 varchar(255) NULL,
+  NOTES1 longtext NULL,
+  NOTES2 longtext NULL,
+  NOTES3 longtext NULL,
+  NOTES4 longtext NULL,
+  NOTES5 longtext NULL,
+  VALUE1 double NULL,
+  VALUE2 double NULL,
+  VALUE3 double NULL,
+  VALUE4 double NULL,
+  VALUE5 double NULL,
+  VALUE6 double NULL,
+  VALUE7 double NULL,
+  VALUE8 double NULL,
+  VALUE9 double NULL,
+  VALUE10 double NULL,
+  VALUE11 double NULL,
+  VALUE12 double NULL,
+  VALUE13 double NULL,
+  VALUE14 double NULL,
+  VALUE15 double NULL,
+  VALUE16 double NULL,
+  VALUE17 double NULL,
+  VALUE18 double NULL,
+  VALUE19 double NULL,
+  VALUE20 double NULL,
+  USER_ID1 int NULL,
+  USER_ID2 int NULL,
+  USER_ID3 int NULL,
+  USER_ID4 int NULL,
+  USER_ID5 int NULL,
+  USER_ID6 int NULL,
+  USER_ID7 int NULL,
+  USER_ID8 int NULL,
+  USER_ID9 int NULL,
+  USER_ID10 int NULL,
+  REF1 int NULL,
+  REF2 int NULL,
+  REF3 int NULL,
+  REF4 int NULL,
+  REF5 int NULL,
+  DATE1 datetime NULL,
+  DATE2 datetime NULL,
+  DATE3 datetime NULL,
+  DATE4 datetime NULL,
+  DATE5 datetime NULL,
+  DATE6 datetime NULL,
+  DATE7 datetime NULL,
+  DATE8 datetime NULL,
+  DATE9 datetime NULL,
+  DATE10 datetime NULL,
+  TIME1 datetime NULL,
+  TIME2 datetime NULL,
+  TIME3 datetime NULL,
+  TIME4 datetime NULL,
+  TIME5 datetime NULL,
+  NODE_NO int NULL,
+  FLAGS1 longtext NULL,
+  FLAGS2 longtext NULL,
+  FLAGS3 longtext NULL,
+  FLAGS4 longtext NULL,
+  FLAGS5 longtext NULL,
+  FLAGS6 longtext NULL,
+  FLAGS7 longtext NULL,
+  FLAGS8 longtext NULL,
+  FLAGS9 longtext NULL,
+  FLAGS10 longtext NULL,
+  LINE_NO int NULL,
+  ASSIGNED_USER_ID varchar(50) NULL,
+  VISIT_FREQ_DAYS int NULL,
+  NEXT_VISIT_DATE datetime NULL,
+  DONE_MARKER longtext NULL,
+  SCHEDULED_START datetime NULL,
+  SCHEDULED_FINISH datetime NULL,
+  KEY IX_MMDATA_ROW (TABLENO, ID, TIMEPERIOD),
+  KEY IX_MMDATA_NODE (NODE_NO)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 -- end E4
