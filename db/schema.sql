@@ -2,6 +2,47 @@
 -- Loaded first by scripts/start.sh; the procedures (db/procs_*.sql) and first rows (db/seed.sql) follow.
 
 -- E1: users, audit, alerts, watches, favourites, forum, release notes
+-- USER_TYPE 'A' administrator; USER_ACTIVE 'Y'/'N'; USER_PASSWORD as Encryption.EncodeEncryption gives it;
+-- FORWARD_USER_ID holds the USER_CODE that an out-of-office user hands work to.
+CREATE TABLE MMUSER (
+  USER_ID int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  USER_CODE varchar(50) NOT NULL, USER_NAME varchar(100), DEPARTMENT varchar(100), USER_PASSWORD varchar(255),
+  USER_ACTIVE varchar(1), CREATE_DATE datetime, CREATE_BY int, USER_TYPE varchar(1), EMAIL varchar(255),
+  LAST_LOGIN datetime, MMVIEW varchar(4000), FORWARD_USER_ID varchar(50), FORWARD_DESC longtext,
+  UNIQUE KEY (USER_CODE)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE MMAUDIT (
+  USER_ID int, DATETIME datetime, AUDIT_TYPE varchar(10), ITEM_REF varchar(255), DESCRIPTION longtext,
+  REC_ID varchar(50), TIMEPERIOD varchar(50), VERSION varchar(50), EVENT varchar(10),
+  KEY (DATETIME)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- ALERT_TYPE: D/N/T watched document/node/table, R/A/C review/approve/comments, P node links, S node status,
+-- I table changes, O/Q/E data items (ALERT_REF 'table^id^period'), X SMTP settings (ALERT_REF 'SMTP1'/'SMTP2').
+CREATE TABLE MMALERTS (
+  REFNUMBER int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  USER_ID int, ALERT_TYPE varchar(10), ALERT_REF varchar(255), ALERT_DESC varchar(4000),
+  CREATE_DATE datetime, VERSION varchar(255),
+  KEY (USER_ID, ALERT_TYPE), KEY (ALERT_REF)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- WATCH_TYPE 'D' document, 'N' node, 'T' table; STATUS_TO_SEND 'V' every version, 'A' approved only.
+CREATE TABLE MMWATCHES (
+  USER_ID int NOT NULL, WATCH_TYPE varchar(1) NOT NULL, ITEM_NO int NOT NULL,
+  STATUS_TO_SEND varchar(10), SEND_TYPE varchar(10), EXTERNAL_EMAIL varchar(255),
+  PRIMARY KEY (USER_ID, WATCH_TYPE, ITEM_NO), KEY (WATCH_TYPE, ITEM_NO)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE MMFAVORITES (
+  USER_ID int NOT NULL, NODE_NUM int NOT NULL, PRIMARY KEY (USER_ID, NODE_NUM)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+-- Threaded comments on an article: ROOT is the ID of the thread's first message.
+CREATE TABLE MMFORUM (
+  ID int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  PARENTID int, ARTICLEID int, TITLE varchar(255), USERID int, DESCRIPTION longtext,
+  INDENT int, COMMENTTYPE int, ROOT int,
+  KEY (ARTICLEID, ROOT)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE MMRELEASE (
+  RELEASE_NO varchar(50), USERID varchar(50), KEY (RELEASE_NO, USERID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 -- end E1
 
 -- E2: nodes, node types, node structure, node classes, grants
