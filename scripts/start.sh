@@ -8,8 +8,46 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 what=${1:-deps}
 
+# True once something answers on 127.0.0.1:$1, trying for up to $2 seconds.
+port_up() {
+  local i
+  for ((i = 0; i < ${2:-1}; i++)); do (echo > "/dev/tcp/127.0.0.1/$1") 2>/dev/null && return 0; sleep 1; done
+  return 1
+}
+
+# MariaDB with db/ loaded afresh, the SQL Server stand-in on 1433 and the SMTP stand-in on 2525; skips what runs.
 start_deps() {
-  : # filled by the database, SQL Server stand-in and SMTP stand-in parts
+  mkdir -p .run
+  [ -x /usr/sbin/mariadbd ] || apt-get install -y -qq mariadb-server >/dev/null || return 1
+  local cnf=/etc/mysql/mariadb.conf.d/99-lanmetec.cnf f u
+  [ -f $cnf ] || printf '[mysqld]\nlower_case_table_names=1\nbind-address=127.0.0.1\nport=3306\n' > $cnf
+  port_up 3306 || service mariadb start >/dev/null || return 1
+  [ "$(mysql -Nse 'SELECT @@lower_case_table_names')" = 1 ] || service mariadb restart >/dev/null || return 1
+  port_up 3306 30 || { echo "MariaDB does not answer" >&2; return 1; }
+  { echo "DROP DATABASE IF EXISTS lanmetec; CREATE DATABASE lanmetec CHARACTER SET utf8mb4;"
+    for u in "'lanmetec'@'localhost'" "'lanmetec'@'127.0.0.1'"; do
+      echo "CREATE USER IF NOT EXISTS $u IDENTIFIED BY 'lanmetec'; GRANT ALL ON lanmetec.* TO $u; GRANT SELECT ON master.* TO $u;"
+    done; } | mysql || return 1
+  mysql < stubs/SqlServer/master.sql || return 1
+  : > .run/db-load.log
+  for f in db/schema.sql db/procs_*.sql db/seed.sql; do
+    [ -f "$f" ] || continue
+    mysql --force lanmetec < "$f" >> .run/db-load.log 2>&1 || echo "db: errors loading $f (see .run/db-load.log)" >&2
+  done
+  # The stand-in is started again when its build is newer than the running one.
+  local dll=stubs/SqlServer/bin/Debug/SqlServerStandIn.dll pid
+  [ -f $dll ] || dotnet build stubs/SqlServer/SqlServerStandIn.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || return 1
+  pid=$(cat .run/sqlserver.pid 2>/dev/null)
+  if [ -n "$pid" ] && kill -0 "$pid" 2>/dev/null && [ $dll -nt .run/sqlserver.pid ]; then kill "$pid"; sleep 1; fi
+  if ! port_up 1433; then
+    setsid nohup dotnet $dll > .run/sqlserver.log 2>&1 &
+    echo $! > .run/sqlserver.pid
+    port_up 1433 30 || { echo "SQL Server stand-in does not answer (see .run/sqlserver.log)" >&2; return 1; }
+  fi
+  if ! port_up 2525; then
+    setsid nohup python3 -u -W ignore -m smtpd -n -c DebuggingServer 127.0.0.1:2525 >> .run/smtp.log 2>&1 &
+    port_up 2525 10 || { echo "SMTP stand-in does not answer" >&2; return 1; }
+  fi
 }
 
 case "$what" in
