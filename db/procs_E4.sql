@@ -2,7 +2,7 @@
 -- table document classes (MMTABLEDOCCLASS), table data (MMDATA) and the service's recalculation, for MariaDB.
 -- Parameters are named as the callers name them; a parameter a caller leaves out arrives as NULL.
 -- Columns are qualified with a table alias: a bare name inside a procedure is the parameter.
--- Procedures run through ExecuteNonQuery end with the statement whose row count the callers get.
+-- A CALL reports the rows that all its statements changed (MariaDB adds them up); SELECT ... INTO counts too, so none is used.
 DELIMITER $$
 
 -- ---------------------------------------------------------------- MMTABLEDEF
@@ -601,9 +601,10 @@ CREATE PROCEDURE UPD_SUBGRID_MMDATA(IN TABLENO int, IN ID varchar(255), IN TIMEP
 BEGIN
   DECLARE v_col varchar(64);
   DECLARE v_type varchar(64);
-  SELECT k.COLUMN_NAME, k.DATA_TYPE INTO v_col, v_type FROM information_schema.COLUMNS k
-  WHERE k.TABLE_SCHEMA = DATABASE() AND k.TABLE_NAME = 'mmdata' AND k.COLUMN_NAME = TRIM(COLNAME)
-    AND k.COLUMN_NAME NOT IN ('TABLENO', 'ID', 'TIMEPERIOD') LIMIT 1;
+  SET v_col = (SELECT k.COLUMN_NAME FROM information_schema.COLUMNS k WHERE k.TABLE_SCHEMA = DATABASE()
+    AND k.TABLE_NAME = 'mmdata' AND k.COLUMN_NAME = TRIM(COLNAME) AND k.COLUMN_NAME NOT IN ('TABLENO', 'ID', 'TIMEPERIOD'));
+  SET v_type = (SELECT k.DATA_TYPE FROM information_schema.COLUMNS k WHERE k.TABLE_SCHEMA = DATABASE()
+    AND k.TABLE_NAME = 'mmdata' AND k.COLUMN_NAME = v_col);
   IF v_col IS NULL THEN
     SIGNAL SQLSTATE '42S22' SET MESSAGE_TEXT = 'Invalid column name for UPD_SUBGRID_MMDATA.';
   END IF;
