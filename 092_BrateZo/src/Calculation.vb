@@ -774,8 +774,7 @@ Public NotInheritable Class Calculation
         ' "ABS(" at 3 with depth 2, ")" at 8 with depth 1 and ")" at 9 with depth 0. EndPos is 3,
         ' StartPos is 8, and Mid(Item, 4, 6) gives "ABS(3)". The position goes back as text in
         ' element 1.
-        SplitCollectionBraces(0) = Mid(Item, EndPos + 1, StartPos - EndPos + 1)
-        SplitCollectionBraces(1) = EndPos
+        SplitCollectionBraces = New String() {Mid(Item, EndPos + 1, StartPos - EndPos + 1), EndPos}
 
     End Function
 

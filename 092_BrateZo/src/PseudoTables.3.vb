@@ -24,7 +24,7 @@ Partial Public Class PseudoTables : Implements IDisposable
         End With
         _Helper.ExecuteNonQuery(objRequest)
     End Function
-    Public Function DELETE_MMTABLELAYOUT(ByRef TransactionList As ArrayList, ByVal TABLENO, ByVal COLUMN_NAME, ByVal blnEnd As Boolean) As Integer
+    Public Function DELETE_MMTABLELAYOUT(ByRef TransactionList As ArrayList, ByVal TABLENO As Object, ByVal COLUMN_NAME As Object, ByVal blnEnd As Boolean) As Integer
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         With objRequest
             .RequestCommand = "DEL_MMTABLELAYOUT"
@@ -92,8 +92,8 @@ Partial Public Class PseudoTables : Implements IDisposable
     ''' The parameters are untyped, so the datatype passed with each one tells the request how
     ''' to bind it.
     ''' </summary>
-    Public Function Insert_MMTABLELAYOUT(ByRef TransactionList As ArrayList, ByVal TABLENO, ByVal COLUMN_NAME, ByVal GROUP_NAME, ByVal GROUP_ORDER, _
-                                        ByVal PROMPT_ORDER, ByVal blnEnd As Boolean) As Integer
+    Public Function Insert_MMTABLELAYOUT(ByRef TransactionList As ArrayList, ByVal TABLENO As Object, ByVal COLUMN_NAME As Object, ByVal GROUP_NAME As Object, ByVal GROUP_ORDER As Object, _
+                                        ByVal PROMPT_ORDER As Object, ByVal blnEnd As Boolean) As Integer
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         With objRequest
             .RequestCommand = "INSERT_MMTABLELAYOUT"
