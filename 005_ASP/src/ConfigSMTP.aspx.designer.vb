@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Public Class Admin_ConfigSMTP
+Partial Public Class Admin_AuditEnq
 
     '''<summary>
     '''lblError control.

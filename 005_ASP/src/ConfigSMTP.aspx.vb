@@ -4,7 +4,7 @@ Imports MM_Nodes
 Imports MM_CommonFunctions
 Imports MM_AUDIT
 
-Partial Public Class Admin_ConfigSMTP
+Partial Public Class Admin_AuditEnq
     Inherits System.Web.UI.Page
 
     'Search Class
@@ -46,7 +46,7 @@ Partial Public Class Admin_ConfigSMTP
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        AjaxPro.Utility.RegisterTypeForAjax(GetType(Admin_ConfigSMTP))
+        AjaxPro.Utility.RegisterTypeForAjax(GetType(Admin_AuditEnq))
         con = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
         Provider = (System.Configuration.ConfigurationManager.AppSettings("Provider"))
         ObjUser = New User(Provider, con)

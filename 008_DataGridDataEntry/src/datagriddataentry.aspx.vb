@@ -429,7 +429,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         If ColumnList <> "" Then
             NodeNo = CInt(IIf(drpDataNode.SelectedValue = "", 0, drpDataNode.SelectedValue))
             'get data and computes hidden fields- no of data rows and columns etc
-            SharedValues.SharedDgDe = oDgDe.SelMMData(Table_No, ColumnList, txtTimePeriod.Text, NodeNo, IncludeCompleted)
+            SharedValues.SharedDgDe = oDgDe.SelMMData(Table_No, ColumnList, txtTimePeriod.Text, NodeNo, IncludeCompleted, "")
             hdnColumnCount.Value = SharedValues.SharedDgDe.Columns.Count - 3
 
             RowCount = SharedValues.SharedDgDe.Rows.Count
@@ -1105,7 +1105,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
 
         If ColumnList <> "" Then
             'get data and computes hidden fields- no of data rows and columns etc
-            SharedValues.SharedDgDe = oDgDe.SelMMData(Table_No, ColumnList, TimePeriod, NodeNo, IncludeComplete)
+            SharedValues.SharedDgDe = oDgDe.SelMMData(Table_No, ColumnList, TimePeriod, NodeNo, IncludeComplete, "")
             RowCount = SharedValues.SharedDgDe.Rows.Count
 
             If SharedValues.SharedDgDe.Rows.Count > 0 Then

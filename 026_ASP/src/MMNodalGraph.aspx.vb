@@ -17,7 +17,7 @@ Imports System.Globalization
 
 #End Region
 
-Partial Class Graph_MMNodalGraph
+Partial Public Class Graph_MMNodalGraph
     Inherits System.Web.UI.Page
 
 #Region "Declaration"

@@ -16,8 +16,8 @@ Public Class navigationbar
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        Dim strProv As String = Configuration.ConfigurationManager.AppSettings("Provider")
-        Dim StrConn As String = Configuration.ConfigurationManager.AppSettings("ConnectionString")
+        Dim strProv As String = ConfigurationManager.AppSettings("Provider")
+        Dim StrConn As String = ConfigurationManager.AppSettings("ConnectionString")
         oFunction = New MM_User.Authentication(strProv, StrConn)
 
         ' Without a session user type, the forms ticket is dropped too, so a leftover
@@ -101,7 +101,7 @@ Public Class navigationbar
 
     Protected Sub lnkMyViewHome_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lnkMyViewHome.Click
 
-        oUser = New MM_User.User(Configuration.ConfigurationManager.AppSettings("Provider"), Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oUser = New MM_User.User(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
 
         ' An empty stored view means no redirect, and the postback just renders the current page
         ' again.
@@ -123,7 +123,7 @@ Public Class navigationbar
     End Sub
 
     Protected Sub lnkMyViewNodal_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lnkMyViewNodal.Click
-        oUser = New MM_User.User(Configuration.ConfigurationManager.AppSettings("Provider"), Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oUser = New MM_User.User(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
 
         If oUser.GetMyView(UserID) <> "" Then
 

@@ -24,7 +24,7 @@ Partial Public Class Table_TestforDatasheet
 
     Dim Provider As String
     Dim Connection As String
-    Dim oTable As PseudoTables
+    Dim oTable As BrateZo.PseudoTables
     Dim UserId As Integer
     Dim tableno As Integer
 

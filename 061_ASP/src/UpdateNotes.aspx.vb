@@ -14,7 +14,7 @@ Imports System.Web.Security
 Imports System.Web.Profile
 Imports Microsoft.Win32
 
-Public Class Updater
+Public Class UpdateNotes
     Inherits System.Web.UI.Page
     Implements IRequiresSessionState
 
@@ -43,7 +43,7 @@ Public Class Updater
     End Property
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        AjaxPro.Utility.RegisterTypeForAjax(GetType(Updater))
+        AjaxPro.Utility.RegisterTypeForAjax(GetType(UpdateNotes))
         Dim Listing As System.IO.StreamReader
         Dim strLine As String
         Dim UpdatePath As String = ""

@@ -350,7 +350,7 @@ Partial Class Document_DocumentProperties
             Try
                 If (DOC_STATUS = "N" Or DOC_STATUS = "O") And Doc_Status_By = CStr(UserID) Then
                     Dim LastWriteDate As DateTime = System.IO.File.GetLastWriteTime(SubmissionURL)
-                    Dim DateDifference As Integer = DateDiff(DateInterval.Second, SubmissionDate, LastWriteDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                    Dim DateDifference As Integer = DateDiff(DateInterval.Second, SubmissionDate, LastWriteDate, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                     If DateDifference > 0 Then
                         pnlAlerts.Visible = True
                         FileUpd.Visible = True

@@ -5,7 +5,7 @@ Imports MM_CommonFunctions
 Imports System.Configuration
 Imports System.Web.Security
 
-Partial Class Admin_ConfigSMTP
+Partial Public Class Admin_ConfigSMTP
     Inherits System.Web.UI.Page
 
     Protected WithEvents lblMessage As System.Web.UI.WebControls.Label

@@ -1,6 +1,6 @@
 Imports System.Configuration.ConfigurationManager
 
-Partial Class footer
+Partial Public Class footer
     Inherits System.Web.UI.UserControl
     ''' <summary>
     ''' Protected so the markup's Version expression can read it; set in Page_Load, before

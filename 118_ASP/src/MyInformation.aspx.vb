@@ -1,4 +1,4 @@
-Partial Class FavouritesNodes_MyInformation
+Partial Public Class FavouritesNodes_MyInformation
     Inherits System.Web.UI.Page
 
 #Region " Web Form Designer Generated Code "

@@ -12,7 +12,7 @@ Namespace ASP
 
     <CompilerGlobalScope()>
     Public Class admin_auditenq_aspx
-        Inherits Global.Admin_ConfigSMTP
+        Inherits Global.Admin_AuditEnq
 
         Private Shared __initialized As Boolean
 

@@ -1,5 +1,5 @@
 <%@ Page Title="Lanmetec - Audit Enquiry...." Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPage.master"
-    CodeFile="AuditEnq.aspx.vb" Inherits="Admin_ConfigSMTP" EnableEventValidation="false" %>
+    CodeFile="AuditEnq.aspx.vb" Inherits="Admin_AuditEnq" EnableEventValidation="false" %>
 
 <asp:Content runat="Server" ContentPlaceHolderID="ContentPlaceHolder1">
     <table style="width: 100%" border="0">

@@ -143,13 +143,13 @@ Namespace ASP
             ctrl.TemplateControl = Me
             ' With type "button" the input does not submit the form by itself. The time-period
             ' step happens in the client functions named in onclick.
-            ctrl.SetAttribute("type", "button")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
             ctrl.ID = "btnless"
             ctrl.Name = "btnless"
             ctrl.Value = "<"
-            ctrl.SetAttribute("class", "gButton")
-            ctrl.SetAttribute("style", "height:17px;")
-            ctrl.SetAttribute("onclick", "SubstractValue();")
+            CType(ctrl, IAttributeAccessor).SetAttribute("class", "gButton")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "height:17px;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("onclick", "SubstractValue();")
             Return ctrl
         End Function
 
@@ -158,13 +158,13 @@ Namespace ASP
             Dim ctrl As New HtmlInputButton()
             Me.btngreater = ctrl
             ctrl.TemplateControl = Me
-            ctrl.SetAttribute("type", "button")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
             ctrl.ID = "btngreater"
-            ctrl.SetAttribute("style", "height:17px;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "height:17px;")
             ctrl.Name = "btngreater"
             ctrl.Value = ">"
-            ctrl.SetAttribute("class", "gButton")
-            ctrl.SetAttribute("onclick", "AddValue();")
+            CType(ctrl, IAttributeAccessor).SetAttribute("class", "gButton")
+            CType(ctrl, IAttributeAccessor).SetAttribute("onclick", "AddValue();")
             Return ctrl
         End Function
 
@@ -243,7 +243,7 @@ Namespace ASP
             Dim ctrl As New HtmlInputHidden()
             Me.hdnXmlString = ctrl
             ctrl.TemplateControl = Me
-            ctrl.SetAttribute("type", "hidden")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnXmlString"
             Return ctrl
         End Function
@@ -253,7 +253,7 @@ Namespace ASP
             Dim ctrl As New HtmlInputHidden()
             Me.hdnTimePeriod = ctrl
             ctrl.TemplateControl = Me
-            ctrl.SetAttribute("type", "hidden")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnTimePeriod"
             Return ctrl
         End Function
@@ -263,7 +263,7 @@ Namespace ASP
             Dim ctrl As New HtmlInputHidden()
             Me.hdnCurrentTPeriod = ctrl
             ctrl.TemplateControl = Me
-            ctrl.SetAttribute("type", "hidden")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnCurrentTPeriod"
             Return ctrl
         End Function

@@ -10,32 +10,6 @@ Public Class main_controls_header_ascx
     Private Shared initialized As Boolean
     Private Shared stringResource As Object
 
-    ''' <summary>
-    ''' These fields are assigned only by the BuildControl functions, so they are Nothing until
-    ''' FrameworkInitialize has run.
-    ''' </summary>
-    Protected WithEvents txtSearch As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents btnSubmit As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents ImgStoreMyView As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents ImgLogIssue As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents Logout As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents hndAlertStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpAlertType As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hndMyDocsStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpDocumentAccess As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpDocumentTypes As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hndMyDataStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpTableAccess As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpTableTypes As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hndNodesStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpNodesAccess As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpNodeTypes As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hnddrpNodeLevel As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hndMetricsStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnVersion As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents hdnVer As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents hdnUserId As Global.System.Web.UI.WebControls.HiddenField
-
     <System.Diagnostics.DebuggerNonUserCode()>
     Public Sub New()
         ' ImageButton ImageUrl values are resolved against this control's directory, so

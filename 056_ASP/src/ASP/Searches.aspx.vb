@@ -7,10 +7,6 @@ Namespace ASP
         Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
 
-        Protected WithEvents lblWindowTitle As Global.System.Web.UI.WebControls.Label
-        Protected WithEvents SearchResultdiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-        Protected WithEvents btnCancel As Global.System.Web.UI.WebControls.Button
-
         <Global.System.Diagnostics.DebuggerNonUserCode()>
         Public Sub New()
             MyBase.New()

@@ -8,7 +8,7 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class updatenotes_aspx
-        Inherits Global.Updater
+        Inherits Global.UpdateNotes
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
