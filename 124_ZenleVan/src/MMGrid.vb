@@ -723,6 +723,23 @@ Public Class MMGrid
             End Try
         End Sub
 
+        ' The MMGrid whose row holds the control: its events tell the page of a click or a tick.
+        Private Shared Function OwnerGrid(ByVal Ctrl As Control) As MMGrid
+            Do Until Ctrl Is Nothing OrElse TypeOf Ctrl Is MMGrid
+                Ctrl = Ctrl.Parent
+            Loop
+            Return Ctrl
+        End Function
+
+        Private Sub CheckBoxCheckChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+            OwnerGrid(sender).Check_Changed(sender, e)
+        End Sub
+
+        ' Bound in its row, the button is in the grid's tree, so its click can go to Image_Command.
+        Private Sub ImageDataBinding(ByVal sender As Object, ByVal e As System.EventArgs)
+            AddHandler CType(sender, ImageButton).Click, AddressOf OwnerGrid(sender).Image_Command
+        End Sub
+
     End Class
 #Region " Functions added"
     'Add Image Control Command
