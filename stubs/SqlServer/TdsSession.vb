@@ -1,6 +1,7 @@
 ' Stands in for Microsoft SQL Server: one client connection speaking TDS 7.4 (PRELOGIN without encryption, LOGIN7,
 ' SQL batches, RPC for stored procedures and sp_executesql, transaction-manager requests, attention), each request
 ' run on the connection's own MariaDB session.
+Imports System.Collections
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Numerics
@@ -18,6 +19,8 @@ Public Class TdsSession
     Private Db As MySqlConnection
     Private LoginDb As String = "", CurrentDb As String = ""
     Private TranId As Long
+    Private ReadOnly Inbox As New Concurrent.BlockingCollection(Of Object())
+    Private Running As MySqlCommand
     ' The DONE of the last statement, held back until it is known whether more follows.
     Private PendingDone As Byte(), PendingToken As Byte
 
@@ -28,29 +31,48 @@ Public Class TdsSession
     End Sub
 
     Public Sub Run()
+        Dim reader As New Threading.Thread(AddressOf Receive) With {.IsBackground = True}
+        reader.Start()
         Try
-            Dim type As Byte, status As Byte
-            Do
-                Dim msg = ReadMessage(type, status)
-                If msg Is Nothing Then Exit Do
+            For Each m In Inbox.GetConsumingEnumerable()
+                Dim type = CByte(m(0)), status = CByte(m(1)), msg = CType(m(2), Byte())
                 If (status And 8) <> 0 AndAlso Db IsNot Nothing Then ResetSession()
                 Select Case type
                     Case 18 : Prelogin()
-                    Case 16 : If Not Login(msg) Then Send() : Exit Do
+                    Case 16 : If Not Login(msg) Then Send() : Exit For
                     Case 1 : Request(Sub() RunBatch(Encoding.Unicode.GetString(msg, HeadersLength(msg), msg.Length - HeadersLength(msg)), Nothing, &HFD), &HFD)
                     Case 3 : Request(Sub() Rpc(msg), &HFE)
                     Case 14 : Request(Sub() TransactionRequest(msg), &HFD)
                     Case 6 : Done(&HFD, &H20, 0, 0)
-                    Case Else : Exit Do
+                    Case Else : Exit For
                 End Select
                 Send()
-            Loop
+            Next
         Catch ex As IOException
         Catch ex As Exception
             Console.WriteLine(ex)
         Finally
             If Db IsNot Nothing Then Db.Dispose()
             Client.Close()
+        End Try
+    End Sub
+
+    ' Reads the client's messages while a request runs, so that an attention cancels the running statement.
+    Private Sub Receive()
+        Try
+            Dim type As Byte, status As Byte
+            Do
+                Dim msg = ReadMessage(type, status)
+                If msg Is Nothing Then Exit Do
+                If type = 6 Then
+                    Dim c = Running
+                    If c IsNot Nothing Then c.Cancel()
+                End If
+                Inbox.Add({type, status, msg})
+            Loop
+        Catch ex As Exception
+        Finally
+            Inbox.CompleteAdding()
         End Try
     End Sub
 
@@ -282,12 +304,17 @@ Public Class TdsSession
     ' Writes every result set of the command and, for DML (curCmd C3 insert, C4 delete, C5 update), its row count.
     Private Sub RunCommand(cmd As MySqlCommand, doneToken As Byte, curCmd As Integer)
         Dim affected As Integer, sets = 0
-        Using r = cmd.ExecuteReader()
-            Do
-                If r.FieldCount > 0 Then WriteResultSet(r, doneToken) : sets += 1
-            Loop While r.NextResult()
-            affected = r.RecordsAffected
-        End Using
+        Running = cmd
+        Try
+            Using r = cmd.ExecuteReader()
+                Do
+                    If r.FieldCount > 0 Then WriteResultSet(r, doneToken) : sets += 1
+                Loop While r.NextResult()
+                affected = r.RecordsAffected
+            End Using
+        Finally
+            Running = Nothing
+        End Try
         If curCmd <> 0 AndAlso affected >= 0 Then
             Done(doneToken, &H10, curCmd, affected)
         ElseIf sets = 0 Then
