@@ -1,7 +1,8 @@
 ' Stands in for Microsoft SQL Server: reads a T-SQL batch as SQL Server would and gives its statements in
 ' MariaDB's dialect. Only the T-SQL-only constructs that the program's SQL uses are rewritten: [names] and
-' "names", strings with \, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE, dbo. and db..table, string + string,
-' INFORMATION_SCHEMA.TABLES (this database only) and USE. The rest passes through as it is.
+' "names", strings with \ or a month-first date, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE,
+' dbo. and db..table, string + string, INFORMATION_SCHEMA.TABLES (this database only) and USE. The rest passes
+' through as it is.
 Imports System.Text
 Imports System.Text.RegularExpressions
 
@@ -16,6 +17,8 @@ Public Module TSql
     ' Token kinds: w word (incl. @var), s string literal, q quoted name, n number, p punctuation, " " space or comment.
     Private ReadOnly TokenRx As New Regex("\s+|--[^\n]*|/\*.*?\*/|N?'(?:[^']|'')*'|\[(?:[^\]]|\]\])*\]|""(?:[^""]|"""")*""|`(?:[^`]|``)*`|[\w@#$]+|.",
                                           RegexOptions.Singleline Or RegexOptions.Compiled)
+
+    Private ReadOnly UsDate As New Regex("^N?'(\d{1,2}/\d{1,2}/\d{4}( \d{1,2}:\d{2}(:\d{2}(\.\d+)?)?( ?[AP]M)?)?)'$", RegexOptions.IgnoreCase)
 
     Private Structure Tok
         Public Kind As Char
@@ -34,6 +37,11 @@ Public Module TSql
             ElseIf s.StartsWith("'") OrElse (s.Length > 1 AndAlso s.StartsWith("N'")) Then
                 k = "s"c
                 s = s.Replace("\", "\\") ' a T-SQL string has no backslash escapes
+                ' SQL Server (us_english) reads 'MM/dd/yyyy[ time]' as a date; MariaDB wants 'yyyy-MM-dd'.
+                Dim d As Date, dm = UsDate.Match(s)
+                If dm.Success AndAlso Date.TryParse(dm.Groups(1).Value, Globalization.CultureInfo.GetCultureInfo("en-US"), Globalization.DateTimeStyles.None, d) Then
+                    s = "'" & d.ToString(If(dm.Groups(2).Value = "", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss.fff"), Globalization.CultureInfo.InvariantCulture) & "'"
+                End If
             ElseIf s(0) = "["c OrElse s(0) = """"c OrElse s(0) = "`"c Then
                 k = "q"c
                 Dim inner = s.Substring(1, s.Length - 2)
@@ -149,8 +157,6 @@ Public Module TSql
             Case "103" : Return "%d/%m/%Y"
             Case "104" : Return "%d.%m.%Y"
             Case "105" : Return "%d-%m-%Y"
-            Case "111" : Return "%Y/%m/%d"
-            Case "112" : Return "%Y%m%d"
         End Select
         Return Nothing
     End Function
@@ -169,7 +175,10 @@ Public Module TSql
                         If u = "CONVERT" AndAlso ar.Count >= 2 Then
                             Dim type = MapType(Raw(t, ar(0)(0), ar(0)(1))), expr = Emit(t, ar(1)(0), ar(1)(1))
                             Dim fmt = If(ar.Count > 2, DateStyle(Raw(t, ar(2)(0), ar(2)(1))), Nothing)
-                            sb.Append(If(fmt IsNot Nothing AndAlso type = "DATETIME", "STR_TO_DATE(" & expr & ", '" & fmt & "')", "CAST(" & expr & " AS " & type & ")"))
+                            ' The style applies to text only; a datetime stays as it is.
+                            sb.Append(If(fmt IsNot Nothing AndAlso type = "DATETIME",
+                                "IF(" & expr & " REGEXP '^[0-9]{1,2}[-/.]', STR_TO_DATE(" & expr & ", '" & fmt & " %H:%i:%s'), " & expr & ")",
+                                "CAST(" & expr & " AS " & type & ")"))
                             i = close + 1 : Continue While
                         End If
                         Dim asAt = Enumerable.Range(nx + 1, close - nx - 1).LastOrDefault(Function(j) t(j).Upper() = "AS")
