@@ -78,6 +78,9 @@ Public Module TSql
         For i = 0 To t.Count
             If i < t.Count AndAlso Not (t(i).Kind = "p"c AndAlso t(i).Text = ";") Then Continue For
             Dim a = NextToken(t, start, i)
+            ' A procedure, function or trigger body runs to the end of the batch, as in SQL Server.
+            If a < i AndAlso t(a).Upper() = "CREATE" AndAlso i < t.Count AndAlso
+                t.Skip(a + 1).Take(i - a).Where(Function(x) x.Kind = "w"c).Take(3).Any(Function(x) {"PROCEDURE", "PROC", "FUNCTION", "TRIGGER"}.Contains(x.Upper())) Then Continue For
             ' USE db may stand before the next statement without a semicolon.
             If a < i AndAlso t(a).Upper() = "USE" Then
                 Dim n = NextToken(t, a + 1, i)
