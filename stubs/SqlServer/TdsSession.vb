@@ -349,7 +349,7 @@ Public Class TdsSession
     End Sub
 
     ' Calls the MariaDB procedure of that name, binding the parameters by name to its parameter list;
-    ' one a caller doesn't pass arrives as NULL.
+    ' one a caller doesn't pass arrives as NULL. Names compare without trailing blanks, as identifiers do in SQL Server.
     Private Sub CallProcedure(name As String, params As List(Of MySqlParameter))
         name = name.Split("."c).Last().Trim("["c, "]"c)
         Dim known As Boolean, formal As New List(Of String()), found As String = name
@@ -366,7 +366,7 @@ Public Class TdsSession
         End Using
         If Not known Then Throw New SqlServerError(2812, "Could not find stored procedure '" & name & "'.")
         For Each p In params
-            Dim pn = p.ParameterName.TrimStart("@"c)
+            Dim pn = p.ParameterName.TrimStart("@"c).TrimEnd()
             If Not formal.Any(Function(f) f(0).Equals(pn, StringComparison.OrdinalIgnoreCase)) Then
                 Throw New SqlServerError(8145, p.ParameterName & " is not a parameter for procedure " & found & ".")
             End If
@@ -377,7 +377,7 @@ Public Class TdsSession
             For i = 0 To formal.Count - 1
                 Dim f = formal(i)
                 If f(2) <> "IN" Then args.Add("@__out" & i) : Continue For
-                Dim given = params.FirstOrDefault(Function(p) p.ParameterName.TrimStart("@"c).Equals(f(0), StringComparison.OrdinalIgnoreCase))
+                Dim given = params.FirstOrDefault(Function(p) p.ParameterName.TrimStart("@"c).TrimEnd().Equals(f(0), StringComparison.OrdinalIgnoreCase))
                 args.Add("@__p" & i)
                 cmd.Parameters.AddWithValue("@__p" & i, If(given Is Nothing, DBNull.Value, TdsValue.AsSqlServerWould(given.Value, f(1))))
             Next
