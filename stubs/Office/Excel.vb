@@ -115,6 +115,11 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Sub New(ByVal Book As Workbook)
             _Book = Book
         End Sub
+        Public ReadOnly Property Count As Integer
+            Get
+                Return _Book.Book.NumberOfSheets
+            End Get
+        End Property
         ' By sheet name, or by one-based position.
         Default Public ReadOnly Property Item(ByVal Index As Object) As Worksheet
             Get
