@@ -202,7 +202,7 @@ Public Class CommonFunctions
         dr.RequestCommand = "SEL_ALL_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        dr.AddParameter("NODE_NUM", USER_ID, DataRequest.datatype.ctypenumber)
+        dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
         dt = _Helper.ExecuteDataTable(dr)
         Return dt
     End Function
