@@ -33,7 +33,7 @@ Public Module TSql
         For Each m As Match In TokenRx.Matches(sql)
             Dim s = m.Value, k As Char
             If Char.IsWhiteSpace(s(0)) OrElse s.StartsWith("--") OrElse s.StartsWith("/*") Then
-                k = " "c
+                k = " "c : If Not Char.IsWhiteSpace(s(0)) Then s = " " ' a comment; MariaDB wants a blank after --
             ElseIf s.StartsWith("'") OrElse (s.Length > 1 AndAlso s.StartsWith("N'")) Then
                 k = "s"c
                 s = s.Replace("\", "\\") ' a T-SQL string has no backslash escapes
