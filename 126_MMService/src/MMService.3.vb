@@ -1,6 +1,6 @@
 Imports MM_CommonFunctions
 Imports System.Security.AccessControl
-Imports MM_ErrorLog
+Imports MM_Error_Log
 Imports MM_Lock
 Imports MM_LicenseKey
 Imports MM_CommonApp
@@ -76,8 +76,8 @@ Partial Public Class MMService
             TableList = objTables.SERVICE_TABLE_LIST()
             If Not TableList Is Nothing Then
                 If TableList.Rows.Count > 0 Then
+                    TransForItem = New ArrayList
                     For k = 0 To TableList.Rows.Count - 1
-                        TransForItem = New ArrayList
                         aArray = New ArrayList
                         bArray = New ArrayList
 

@@ -1,5 +1,5 @@
 Imports System.ServiceProcess
-Imports MM_Document.MM_Doc
+Imports MM_Document.Document
 Imports MM_ReadServiceSetting
 Imports System.IO.File
 Imports System.Configuration.Install

@@ -117,8 +117,7 @@ Partial Public Class MMService
                                             MailMessage = ALERT_DESC
 
                                             Scope = 21
-                                            ' No copy list and no attachments are sent, and port
-                                            ' 25 is fixed.
+                                            ' No copy list and no attachments are sent.
                                             objMail.SendMailToMultipleReceipent(Service_SMPT_HOST, _
                                                                                         Service_AdminMailID, _
                                                                                         USER_EMAIL_Adrs, _
@@ -126,7 +125,7 @@ Partial Public Class MMService
                                                                                         MailSubject, _
                                                                                         MailMessage, _
                                                                                         alAttachements, _
-                                                                                        25)
+                                                                                        Service_SMTP_PORT)
                                             Scope = 22
                                             If objMail.MailSent = False Then
                                                 EventLog.WriteEntry("Error while sending mail. Please check the SMTP settings in Lanmetec service")

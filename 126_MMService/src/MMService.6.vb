@@ -36,9 +36,9 @@ Partial Public Class MMService
                 TransForItem = New ArrayList
                 TableDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(dr("TABLENO")))
 
-                UserId = dr("ASSIGNED_USER_ID")
+                UserId = Val(dr("ASSIGNED_USER_ID").ToString)
                 ' Items with no assigned user fall back to the owner of their node.
-                If dr("ASSIGNED_USER_ID") = "" Then
+                If dr("ASSIGNED_USER_ID").ToString = "" Then
                     UserId = objPseudoTables.SelectOwnedBy(dr("NODE_NO"))
                 End If
                 UserDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMUSER(UserId)

@@ -4,7 +4,7 @@ Imports MM_CommonFunctions
 Imports MM_Send_Meeting
 Imports System.Data.OleDb
 Imports OP = MM_ServiceOutPutFinalized.Output
-Imports PM = BrateZo.PseudoMMTables
+Imports PM = BrateZo.PseudoTables
 Imports System.Data
 Imports System.Data.SqlClient
 Imports Microsoft.Office.Interop

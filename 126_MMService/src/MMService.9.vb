@@ -16,7 +16,6 @@ Imports System.Data.OleDb
 Partial Public Class MMService
     Inherits System.ServiceProcess.ServiceBase
 
-    Dim SqlStr As String
 
     ''' <summary>
     ''' The seconds are added to midnight, so whole days are dropped. 3725 gives "01:02:05", and

@@ -92,7 +92,7 @@ Partial Public Class MMService
     Dim SCHEDULED_FINISH As Date
     Dim NEXT_VISIT_DATE As Date
     Dim VISIT_FREQ_DAYS As Integer
-    Dim objMail As Mail = New Mail
+    Dim objMail As MM_Mail.Mail = New MM_Mail.Mail
     Dim RecOWner As Boolean
     Dim ConnStr As String = "", SqlStr As String = ""
     Dim RecExi As Integer, RES As String
@@ -248,7 +248,7 @@ Partial Public Class MMService
             Dim reqFTP As Net.FtpWebRequest
 
             ' Create FtpWebRequest object from the Uri provided
-            reqFTP = Net.FtpWebRequest.Create(New Uri("ftp://203.0.113.10"))
+            reqFTP = Net.FtpWebRequest.Create(New Uri("ftp://" & Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\LANMETEC", "UPDATE_FTP_SERVER", "127.0.0.1")))
 
             ' Provide the WebPermission Credintials
             reqFTP.UseBinary = True
@@ -390,7 +390,7 @@ Partial Public Class MMService
                                     MailSubject = "New version of document available: " & DocumentDR("DOC_REF") & " - " & DocumentDR("DOC_DESC")
                                     MailMessage = "Hello," & vbCrLf & vbCrLf & "This is an automated notice to report that actions have been assigned to you, or alerts/watches have been updated.  This action or alert is as follows: " & vbCrLf & vbCrLf & ALERT_DESC
                                     MailMessage = MailMessage & vbCrLf & vbCrLf & "Please connect to Lanmetec and review your alerts."
-                                    objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, Splitvariable, Nothing, MailSubject, MailMessage, AttachmentFiles, 25)
+                                    objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, Splitvariable, Nothing, MailSubject, MailMessage, AttachmentFiles, MM_ReadServiceSetting.Service_SMTP_PORT)
                                 End If
                             End If
 
