@@ -4,7 +4,6 @@
 Imports System.Collections
 Imports System.IO
 Imports System.Net.Sockets
-Imports System.Numerics
 Imports System.Text
 Imports MySqlConnector
 
