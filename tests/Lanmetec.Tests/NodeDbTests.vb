@@ -189,4 +189,31 @@ Public Class NodeDbTests
         Assert.Equal(1, doc.DCT_DELETE_MMNODECLASS(n, "MEMO"))
         Assert.False(doc.DCT_IsRecord_In_MMNODECLASS(n, "MEMO"))
     End Sub
+
+    <Fact>
+    Public Sub NodeTree_ListsTheOwnersActiveNodesUnderTheirParents()
+        Dim owner = NewUser("own"), root = NewNode(owner, "Root"), a = NewNode(owner, "A"), b = NewNode(owner, "B")
+        Link(root, a) : Link(root, b)
+        Nodes.UPDATE_CHILDNODES_STATUS(b, "H")
+        Dim grid = New ZenleVan.ControlsXMLDocument(P, Cn).XMLGridDataString(CStr(owner))
+        Dim mine = grid.Select("NODE_NUM IN ('" & root & "','" & a & "','" & b & "')")
+        Assert.Equal({CStr(root), CStr(a)}, mine.Select(Function(r) r("NODE_NUM").ToString()).ToArray())
+        Assert.Equal({"Root" & Tag, "->A" & Tag}, mine.Select(Function(r) r("NODE_DESC").ToString()).ToArray())
+        Dim tree As New Xml.XmlDocument
+        tree.LoadXml(New ZenleVan.ControlsXMLDocument(P, Cn).XMLTreeDataString(CStr(owner)))
+        Assert.Equal(2, tree.SelectNodes("/Head/Node" & root & "/*").Count)
+    End Sub
+
+    <Fact>
+    Public Sub NodeTree_ShowsOthersNodesOnlyOnceGrantedDown()
+        Dim owner = NewUser("own"), cat = NewUser("cat"), root = NewNode(owner, "Root"), a = NewNode(owner, "A")
+        Link(root, a)
+        Dim Mine = Function() Column(New ZenleVan.ControlsXMLDocument(P, Cn).XMLGridDataString(CStr(cat)), "NODE_NUM")
+        Assert.DoesNotContain(CStr(root), Mine())
+        Common.GRANT_INSERT_MMGRANT("U", "CAT" & Tag, "N", CStr(root), "D", "Y", CStr(owner))
+        Assert.DoesNotContain(CStr(root), Mine())
+        Common.GRANT_DELETE_MMGRANT("U", "CAT" & Tag, "N", CStr(root))
+        Common.GRANT_INSERT_MMGRANT("U", "CAT" & Tag, "N", CStr(root), "V", "Y", CStr(owner))
+        Assert.Equal({CStr(root), CStr(a)}, Mine().Where(Function(n) n = CStr(root) Or n = CStr(a)).ToArray())
+    End Sub
 End Class
