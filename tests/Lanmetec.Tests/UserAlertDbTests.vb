@@ -184,4 +184,23 @@ Public Class UserAlertDbTests
         Assert.Equal(1, Common.DELETE_MMWATCHES(a, "D", 77))
         Assert.False(Common.CheckDocHasWatch(a, "D", 77))
     End Sub
+
+    <Fact>
+    Public Sub Service_AnnouncesAWatchedDocumentAndANodeStatusOnce()
+        Dim a = NewUser("a"), n = NewNode(a), doc As New MM_Document.Document(P, Cn), t As New ArrayList
+        Dim d = doc.INSERT_MMDOCUMENT("W" & Tag, "Watched", 2, "SPEC", "1", "syn", Now, CStr(a), Nothing, Nothing, Nothing, "N", Now, CStr(a), n, Nothing, True)
+        Common.INSERT_MMWATCHES(a, "D", d, "V", "E", "")
+        Assert.Contains(CStr(d), Column(doc.SERVICE_WATCH_DOC_SEL_MMDOC(), "DOC_NO"))
+        Assert.Equal({CStr(a)}, Column(doc.SERVICE_WATCH_DOC_SEL_MMWATCH(d, "D"), "USER_ID"))
+        doc.SERVICE_WATCH_DOC_INS_MMALERT(t, a, d, "new version", "1", "D")
+        doc.SERVICE_WATCH_DOC_UPD_MMDOC(t, d)
+        Assert.Equal(1, doc.SERVICE_WATCH_DOC_EXECUTE_TRANS(t))
+        Assert.True(Common.SERVICE_RECORD_EXISTS_IN_MMALERT(a, "D", d))
+        Assert.DoesNotContain(CStr(d), Column(doc.SERVICE_WATCH_DOC_SEL_MMDOC(), "DOC_NO"))
+        Assert.Equal(1, New MM_Nodes.Nodes(P, Cn).INS_UPD_NODE_STATUS_FOR_NODE(n, "3/1/2024", a, "on track", "A"))
+        Assert.Contains(CStr(n), Column(doc.SERVICE_WATCH_NODE_SEL_NODESTAT(), "NODE_NUM"))
+        t = New ArrayList : doc.SERVICE_WATCH_NODE_UPD_NODESTAT(t, n)
+        Assert.Equal(1, doc.SERVICE_WATCH_NODE_EXECUTE_TRANS(t))
+        Assert.DoesNotContain(CStr(n), Column(doc.SERVICE_WATCH_NODE_SEL_NODESTAT(), "NODE_NUM"))
+    End Sub
 End Class
