@@ -216,4 +216,20 @@ Public Class NodeDbTests
         Common.GRANT_INSERT_MMGRANT("U", "CAT" & Tag, "N", CStr(root), "V", "Y", CStr(owner))
         Assert.Equal({CStr(root), CStr(a)}, Mine().Where(Function(n) n = CStr(root) Or n = CStr(a)).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub NewNodeStructure_SavesTheNodeItsNewChildAndBothLinks()
+        Dim owner = NewUser("own"), parent = NewNode(owner, "P")
+        Dim parents = Common.SEL_PARENT_NODE_NP(-1), children = parents.Clone()
+        parents.Rows.Add(parent, "P", "PRJ", Now, owner, owner)
+        children.Rows.Add(-5, "Kid" & Tag, "TSK", Now, owner, owner)
+        Assert.NotEqual(-1, Nodes.DeleteAddNewNodeStructure("New" & Tag, "PRJ", "A", "", Now, owner, owner, Nothing, Nothing,
+                                                             Now, parents.Clone(), parents, children.Clone(), children))
+        Dim added = Nodes.GetNewlyAddedNodes()
+        Assert.Equal({"Base", "Child"}, Column(added, "Relation"))
+        Dim base = CInt(added.Rows(0)("Node No.")), kid = CInt(added.Rows(1)("Node No."))
+        Assert.Equal({CStr(parent)}, Column(Common.SEL_PARENT_NODE_NP(base), "NODE_NUM"))
+        Assert.Equal({CStr(kid)}, Column(Common.SEL_CHILD_NODE_NP(base), "NODE_NUM"))
+        Assert.Equal(1, Nodes.DD_GetNodeExistanceInStructure(kid, base))
+    End Sub
 End Class
