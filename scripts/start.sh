@@ -50,9 +50,20 @@ start_deps() {
   fi
 }
 
+# The service (126) under mono-service with the settings of scripts/service-settings.sh; its event log entries are
+# files under .run/eventlog. Stop it with: kill $(cat .run/service.lock)
+start_service() {
+  source scripts/service-settings.sh
+  export MONO_EVENTLOG_TYPE=local:$PWD/.run/eventlog
+  local exe=126_MMService/src/bin/Debug/MMService.exe
+  [ -f $exe ] || dotnet build 126_MMService/src/MMService.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || return 1
+  [ -f .run/service.lock ] && kill -0 "$(cat .run/service.lock)" 2>/dev/null && { echo "service: already running"; return 0; }
+  mono-service -l:$PWD/.run/service.lock -d:$PWD $exe && echo "service: started (lock file .run/service.lock)"
+}
+
 case "$what" in
   deps) start_deps ;;
   web) start_deps && echo "web site: not yet" ;;
-  service) start_deps && echo "service: not yet" ;;
+  service) start_deps && start_service ;;
   *) echo "usage: start.sh deps|web|service"; exit 2 ;;
 esac
