@@ -19,7 +19,7 @@ Public Class TdsSession
     Private LoginDb As String = "", CurrentDb As String = ""
     Private TranId As Long
     Private ReadOnly Inbox As New Concurrent.BlockingCollection(Of Object())
-    Private Running As MySqlCommand
+    Private Running As MySqlCommand, LastSql As String
     ' The DONE of the last statement, held back until it is known whether more follows.
     Private PendingDone As Byte(), PendingToken As Byte
 
@@ -165,6 +165,7 @@ Public Class TdsSession
     End Sub
 
     Private Sub SqlError(number As Integer, cls As Byte, message As String, Optional proc As String = "")
+        Console.WriteLine("error " & number & ": " & message & If(LastSql IsNot Nothing, " in: " & LastSql, ""))
         FlushDone(1)
         Dim start = Out.Position
         W.Write(CByte(&HAA)) : W.Write(CUShort(0))
@@ -241,6 +242,7 @@ Public Class TdsSession
 #Region "Requests"
     ' Runs one request; an error comes back as a SQL Server error ending the request.
     Private Sub Request(work As Action, doneToken As Byte)
+        LastSql = Nothing
         Try
             work()
         Catch ex As MySqlException
@@ -303,7 +305,7 @@ Public Class TdsSession
     ' Writes every result set of the command and, for DML (curCmd C3 insert, C4 delete, C5 update), its row count.
     Private Sub RunCommand(cmd As MySqlCommand, doneToken As Byte, curCmd As Integer)
         Dim affected As Integer, sets = 0
-        Running = cmd
+        Running = cmd : LastSql = cmd.CommandText
         Try
             Using r = cmd.ExecuteReader()
                 Do
