@@ -112,6 +112,8 @@ Public Class UserAlertDbTests
         Assert.Equal({"a", "U", "I" & Tag, "C"}, {dt.Rows(0)("User Name"), dt.Rows(0)("Audit Type"), dt.Rows(0)("Item Ref."), dt.Rows(0)("Event")})
         Assert.Equal(2, Audit.Get_Audit("", "01 Mar 2024", "06 Mar 2024", "", "", "", "", "I" & Tag).Rows.Count)
         Assert.Equal(1, Audit.Get_Audit("", "01 Mar 2024", "06 Mar 2024", "", "Made", "", "", "I" & Tag).Rows.Count)
+        Assert.Equal(1, Audit.Del_Audit(CStr(a), "01 Mar 2024", "05 Mar 2024", "", "", "", "", "I" & Tag))
+        Assert.Equal({"Later"}, Column(Audit.Get_Audit("", "01 Mar 2024", "06 Mar 2024", "", "", "", "", "I" & Tag), "Event Details"))
     End Sub
 
     <Fact>
