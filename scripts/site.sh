@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Lays out the precompiled web site in .run/site (PLAN.md item 3) from the build output, site/ and the parts'
 # markup, then starts it: fastcgi-mono-server4 on 127.0.0.1:9000 behind nginx on http://127.0.0.1:8080/Lanmetec/.
-#   site.sh layout | start | stop
+#   site.sh layout | start | stop        (SITE_TEST=1: the test site, with the test-only sign-in module)
 set -u
 cd "$(dirname "$0")/.."
 top=$PWD; run=$top/.run; site=$run/site
@@ -11,6 +11,10 @@ layout() {
   rm -rf "$site"; mkdir -p "$site/bin"
   cp -r site/. "$site/"
   cp 001_ASP/src/bin/Debug/*.dll "$site/bin/"
+  if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module (PLAN.md item 12)
+    cp tests/SignInModule/bin/Debug/SignInModule.dll "$site/bin/"
+    sed -i 's#<system.web>#<system.web><httpModules><add name="TestSignIn" type="Lanmetec.Tests.SignInModule, SignInModule"/></httpModules>#' "$site/web.config"
+  fi
   # One NAME.compiled per generated class, and a marker file at its page's path.
   grep -rl --include=*.vb --include=*.cs -E 'AppRelativeVirtualPath = "~/' [0-9]*_*/src | while read -r f; do
     vpath=$(grep -ohE 'AppRelativeVirtualPath = "~/[^"]+"' "$f" | head -1 | sed -E 's/.*"~(\/[^"]+)"/\1/')
