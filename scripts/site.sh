@@ -10,7 +10,7 @@ export MONO_IOMAP=all
 layout() {
   rm -rf "$site"; mkdir -p "$site/bin"
   cp -r site/. "$site/"
-  cp 001_ASP/src/bin/Debug/*.dll "$site/bin/"
+  cp 001_ASP/src/bin/Debug/*.dll 055_ASP/src/bin/Debug/AppCs.dll "$site/bin/"
   if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module (PLAN.md item 12)
     cp tests/SignInModule/bin/Debug/SignInModule.dll "$site/bin/"
     sed -i 's#<system.web>#<system.web><httpModules><add name="TestSignIn" type="Lanmetec.Tests.SignInModule, SignInModule"/></httpModules>#' "$site/web.config"
