@@ -6,6 +6,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build Lanmetec.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 bash scripts/start.sh deps || { echo "0 passed, 1 failed"; exit 1; }
+source scripts/service-settings.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 mkdir -p .run
 mono "$runner" tests/Lanmetec.Tests/bin/Debug/Lanmetec.Tests.dll -noshadow -xml .run/results.xml "$@"

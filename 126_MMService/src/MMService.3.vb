@@ -13,7 +13,7 @@ Partial Public Class MMService
     ''' <summary>
     ''' Rebuilds the META summary rows for every service table. Data rows are grouped by time
     ''' period, node and x-axis entry, each data column is aggregated, the old summary is deleted
-    ''' and the new rows are queued for one transaction.
+    ''' and the new rows are written in one transaction per table.
     ''' </summary>
     Public Sub RecalculationMetaTotals()
 
@@ -76,8 +76,8 @@ Partial Public Class MMService
             TableList = objTables.SERVICE_TABLE_LIST()
             If Not TableList Is Nothing Then
                 If TableList.Rows.Count > 0 Then
-                    TransForItem = New ArrayList
                     For k = 0 To TableList.Rows.Count - 1
+                        TransForItem = New ArrayList
                         aArray = New ArrayList
                         bArray = New ArrayList
 
@@ -401,12 +401,12 @@ Partial Public Class MMService
                             End If
                             objTables.SERVICE_UPD_MMTABLEDEF_RECALC_META(TransForItem, TableList.Rows(k).Item(0))
                         End If
+                        ' A result of -1 is only logged. Nothing is retried or rethrown.
+                        Flag = objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
+                        If Flag = -1 Then
+                            EventLog.WriteEntry("Error while performing DB operation for RecalculationMetaTotals in Lanmetec Service")
+                        End If
                     Next
-                    ' A result of -1 is only logged. Nothing is retried or rethrown.
-                    Flag = objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
-                    If Flag = -1 Then
-                        EventLog.WriteEntry("Error while performing DB operation for RecalculationMetaTotals in Lanmetec Service")
-                    End If
                 End If
             End If
 

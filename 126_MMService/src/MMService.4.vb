@@ -34,7 +34,7 @@ Partial Public Class MMService
                     End If
 
                     If rw("ASSIGNED_USER_ID") = "" Then
-                        assignedto = service_obj.SelectOwnedBy(rw("NODE_NO"))
+                        assignedto = service_obj.SelectOwnedBy(rw("NODE_NO")).Rows(0)("OWNED_BY")
                     End If
                     UserDT = service_obj.SERVICE_DATA_ITEM_SEL_MMUSER(assignedto)
                     ' Only "N" counts as inactive; any other value sends the alert to the resolved
@@ -79,7 +79,7 @@ Partial Public Class MMService
                         assignedto1 = rw("ASSIGNED_USER_ID")
                     End If
                     If rw("ASSIGNED_USER_ID") = "" Then
-                        assignedto1 = service_obj.SelectOwnedBy(rw("NODE_NO"))
+                        assignedto1 = service_obj.SelectOwnedBy(rw("NODE_NO")).Rows(0)("OWNED_BY")
                     End If
                     UserDT = service_obj.SERVICE_DATA_ITEM_SEL_MMUSER(assignedto1)
                     If UserDT.Rows.Item(0).Item("USER_ACTIVE") = "N" Then

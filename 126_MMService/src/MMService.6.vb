@@ -39,7 +39,7 @@ Partial Public Class MMService
                 UserId = Val(dr("ASSIGNED_USER_ID").ToString)
                 ' Items with no assigned user fall back to the owner of their node.
                 If dr("ASSIGNED_USER_ID").ToString = "" Then
-                    UserId = objPseudoTables.SelectOwnedBy(dr("NODE_NO"))
+                    UserId = objPseudoTables.SelectOwnedBy(dr("NODE_NO")).Rows(0)("OWNED_BY")
                 End If
                 UserDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMUSER(UserId)
                 If UserDT.Rows(0).Item("USER_ACTIVE") = "N" Then

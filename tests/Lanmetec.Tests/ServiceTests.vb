@@ -1,0 +1,170 @@
+Imports System.Data
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports Xunit
+
+<CollectionDefinition("Service", DisableParallelization:=True)>
+Public Class ServiceCollection
+End Class
+
+' The service's jobs (126), each run as one cycle runs it, against the database through the SQL Server stand-in, with
+' the registry settings of scripts/service-settings.sh. Rows that other tests left pending are marked done first, so
+' each job sees only the rows its test makes.
+<Collection("Service")>
+Public Class ServiceTests
+    Private Const Cn As String = "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec"
+    Private ReadOnly Svc As MM_Service.MMService
+    Private ReadOnly Tag As String = "svc" & New Random().Next(100000, 900000)
+
+    Public Sub New()
+        Dim Setup As New MM_Service.MMService
+        Run(Setup, "SetServiceProperties")
+        Svc = New MM_Service.MMService
+        For Each Q In {"UPDATE MMDOCREVIEW SET SERVICE_DONE = NOW()", "UPDATE MMDOCUMENT SET SERVICE_DONE = NOW(), DOCPROCESSED = 'Y'",
+                         "UPDATE MMTABLEDEF SET SERVICE_DONE = NOW(), RECALC_NEEDED = 'N', DATA_CONNECT_PARAM = NULL",
+                         "UPDATE MMNODESTATUS SET VIEWED = 'Y'", "UPDATE MMDATA SET DONE_MARKER = 'Y'"}
+            Exec(Q)
+        Next
+    End Sub
+
+    Private Shared Sub Run(S As MM_Service.MMService, Job As String)
+        GetType(MM_Service.MMService).GetMethod(Job, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(S, Nothing)
+    End Sub
+
+    Private Shared Function Exec(Sql As String, ParamArray Values As Object()) As Object
+        Using C As New SqlConnection(Cn), Cmd As New SqlCommand(Sql, C)
+            For i = 0 To Values.Length - 1
+                Cmd.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
+            C.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Function NewUser(Optional Name As String = "u") As Integer
+        Exec("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, EMAIL) VALUES (@p0, @p0, 'Y', @p1)", Tag & Name, Tag & Name & "@example.com")
+        Return CInt(Exec("SELECT MAX(USER_ID) FROM MMUSER WHERE USER_CODE = @p0", Tag & Name))
+    End Function
+
+    Private Function NewDoc(Status As String, By As Integer, Optional Node As Integer = 0) As Integer
+        Exec("INSERT INTO MMDOCUMENT (DOC_REF, DOC_DESC, DOC_TYPE, DOC_STATUS, VERSION, NODE_NUM, SUBMISSION_URL, SUBMISSION_BY) " &
+             "VALUES (@p0, 'Spec', 1, @p1, '1', @p2, 'c:\docs\spec.txt', @p3)", Tag, Status, Node, By)
+        Dim No = CInt(Exec("SELECT MAX(DOC_NO) FROM MMDOCUMENT WHERE DOC_REF = @p0", Tag))
+        Exec("INSERT INTO MMDOCBLOB (DOC_NO, DOC_BLOB) VALUES (@p0, @p1)", No, Text.Encoding.ASCII.GetBytes("Plain text of the spec"))
+        Return No
+    End Function
+
+    Private Function NewNode(Owner As Integer) As Integer
+        Exec("INSERT INTO MMNODES (NODE_DESC, NODE_STATUS, OWNED_BY) VALUES (@p0, 'A', @p1)", Tag, Owner)
+        Return CInt(Exec("SELECT MAX(NODE_NUM) FROM MMNODES WHERE NODE_DESC = @p0", Tag))
+    End Function
+
+    Private Function NewTable(Owner As Integer, Node As Integer) As Integer
+        Exec("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TABLE_OWNER, TIME_PERIOD, ACTIVE, RECALC_NEEDED) VALUES (@p0, @p1, @p2, 'I', 'Y', 'Y')", Tag, Node, Owner)
+        Return CInt(Exec("SELECT MAX(TABLENO) FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag))
+    End Function
+
+    ' One overdue item (start, finish and revisit date passed) of a new table owned by Owner on a node owned by Owner.
+    Private Function NewItem(Owner As Integer, Assigned As Object) As Integer
+        Dim Node = NewNode(Owner), T = NewTable(Owner, Node)
+        Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO, ASSIGNED_USER_ID, SCHEDULED_START, SCHEDULED_FINISH, " &
+             "VISIT_FREQ_DAYS, NEXT_VISIT_DATE) VALUES (@p0, 'I', '7', 'Item', @p1, @p2, @p3, @p3, 5, @p3)", T, Node, Assigned, Now.AddDays(-2))
+        Return T
+    End Function
+
+    Private Shared Function Alert(User As Integer, Type As String) As String
+        Return CStr(Exec("SELECT MAX(ALERT_DESC) FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = @p1", User, Type))
+    End Function
+
+    ' The SMTP stand-in writes each mail it receives to .run/smtp.log; True once a mail to Address has arrived.
+    Private Shared Function Mailed(Address As String, Subject As String) As Boolean
+        Dim Log = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.run/smtp.log")
+        For i = 1 To 20
+            Dim Text = IO.File.ReadAllText(Log)
+            If Text.Contains(Address) AndAlso Text.Contains(Subject) Then Return True
+            Threading.Thread.Sleep(250)
+        Next
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub DocumentApprovers_AlertsAndMailsTheReviewer()
+        Dim Submitter = NewUser("s"), Reviewer = NewUser("r")
+        Dim No = NewDoc("R", Submitter)
+        Exec("INSERT INTO MMDOCREVIEW (DOC_NO, USER_ID, REVIEW, APPROVE, VERSION, STATUS, NEXT_ACTION) VALUES (@p0, @p1, 'Y', 'N', '1', 'P', 'R')", No, Reviewer)
+        Run(Svc, "DocumentApprovers")
+        Assert.StartsWith("Document needs your REVIEW. Document is reference " & Tag, Alert(Reviewer, "R"))
+        Assert.True(Mailed(Tag & "r@example.com", "Document needs your Review"))
+    End Sub
+
+    <Fact>
+    Public Sub WatchedDocuments_AlertsAndMailsTheWatcher()
+        Dim Watcher = NewUser("w")
+        Dim No = NewDoc("I", Watcher)
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'D', @p1, 'V')", Watcher, No)
+        Run(Svc, "WatchedDocuments")
+        Assert.Equal("New Version 1 of document submitted. Document is reference " & Tag & " titled Spec.", Alert(Watcher, "D"))
+        Assert.True(Mailed(Tag & "w@example.com", "New version of document available: " & Tag))
+    End Sub
+    <Fact>
+    Public Sub WatchedNodes_AlertsTheWatcherOfNewDocumentsAndTables()
+        Dim Watcher = NewUser("w"), Node = NewNode(Watcher)
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'N', @p1, 'V')", Watcher, Node)
+        NewDoc("I", Watcher, Node)
+        Dim T = NewTable(Watcher, Node)
+        Run(Svc, "WatchedNodes")
+        Assert.StartsWith("New document created in " & Tag & ". Document is reference " & Tag, Alert(Watcher, "D"))
+        Assert.Equal("New table created in " & Tag & ". Table is reference " & T & " titled " & Tag & ".", Alert(Watcher, "T"))
+    End Sub
+
+    <Fact>
+    Public Sub AssignItemMMData_AlertsTheAssigneeOfAnOverdueItem()
+        Dim Owner = NewUser("o"), Assignee = NewUser("a")
+        Dim T = NewItem(Owner, CStr(Assignee))
+        Run(Svc, "AssignItemMMData")
+        Assert.StartsWith("Allocated data task should have been completed on ", Alert(Assignee, "Q"))
+        Assert.Equal(T & "^I^7", Exec("SELECT MAX(ALERT_REF) FROM MMALERTS WHERE USER_ID = @p0", Assignee))
+    End Sub
+
+    <Fact>
+    Public Sub CompleteItemMMData_AlertsAndMailsTheTableOwner()
+        Dim Owner = NewUser("o")
+        NewItem(Owner, DBNull.Value)
+        Run(Svc, "CompleteItemMMData")
+        Assert.EndsWith("ID is 7 and name of Item.", Alert(Owner, "Q"))
+        Assert.True(Mailed(Tag & "o@example.com", "Allocated data task should have been completed on "))
+    End Sub
+
+    <Fact>
+    Public Sub RevisitedItemMMData_AlertsTheNodeOwnerOfAnUnassignedItem()
+        Dim Owner = NewUser("o")
+        NewItem(Owner, DBNull.Value)
+        Run(Svc, "RevisitedItemMMData")
+        Assert.Equal("Data needs reviewing for " & Tag & ". ID is 7 and name of Item.", Alert(Owner, "O"))
+    End Sub
+
+    <Fact>
+    Public Sub RecalculationMetaTotals_WritesTheTotalsOfEveryTable()
+        Dim Owner = NewUser("o"), Node = NewNode(Owner)
+        Dim Tables = {NewTable(Owner, Node), NewTable(Owner, Node)}
+        For Each T In Tables
+            Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME) VALUES (@p0, 'VALUE1', 'AMT')", T)
+            Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, 'I', '1', @p1, '2'), (@p0, 'I', '2', @p1, '3')", T, Node)
+        Next
+        Run(Svc, "RecalculationMetaTotals")
+        For Each T In Tables
+            Assert.Equal(5.0, Val(Exec("SELECT VALUE1 FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", T, "*META*" & Node & "*NODE_NO=" & Node)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TextExtracter_StoresTheTextAndSynopsisOfADocument()
+        IO.Directory.CreateDirectory(Environment.SystemDirectory & "\Lanmetec\Temp")
+        Dim No = NewDoc("I", NewUser())
+        Exec("UPDATE MMDOCUMENT SET SYNOPSIS = NULL WHERE DOC_NO = @p0", No)
+        Run(Svc, "TextExtracter")
+        Assert.Equal("Plain text of the spec", Exec("SELECT DOC_TEXT FROM MMDOCTEXT WHERE DOC_NO = @p0", No))
+        Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+    End Sub
+End Class
