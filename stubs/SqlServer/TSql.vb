@@ -1,6 +1,6 @@
 ' Stands in for Microsoft SQL Server: reads a T-SQL batch as SQL Server would and gives its statements in
 ' MariaDB's dialect. Only the T-SQL-only constructs that the program's SQL uses are rewritten: [names] and
-' "names", strings with \ or a month-first date, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE,
+' "names", strings with \ or a month-first or 'dd MMM yyyy' date, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE,
 ' dbo. and db..table, string + string, INFORMATION_SCHEMA.TABLES (this database only) and USE. The rest passes
 ' through as it is.
 Imports System.Text
@@ -18,7 +18,7 @@ Public Module TSql
     Private ReadOnly TokenRx As New Regex("\s+|--[^\n]*|/\*.*?\*/|N?'(?:[^']|'')*'|\[(?:[^\]]|\]\])*\]|""(?:[^""]|"""")*""|`(?:[^`]|``)*`|[\w@#$]+|.",
                                           RegexOptions.Singleline Or RegexOptions.Compiled)
 
-    Private ReadOnly UsDate As New Regex("^N?'(\d{1,2}/\d{1,2}/\d{4}( \d{1,2}:\d{2}(:\d{2}(\.\d+)?)?( ?[AP]M)?)?)'$", RegexOptions.IgnoreCase)
+    Private ReadOnly UsDate As New Regex("^N?'((?:\d{1,2}/\d{1,2}/\d{4}|\d{1,2} [a-z]{3,9} \d{4})( \d{1,2}:\d{2}(:\d{2}(\.\d+)?)?( ?[AP]M)?)?)'$", RegexOptions.IgnoreCase)
 
     Private Structure Tok
         Public Kind As Char
@@ -37,7 +37,7 @@ Public Module TSql
             ElseIf s.StartsWith("'") OrElse (s.Length > 1 AndAlso s.StartsWith("N'")) Then
                 k = "s"c
                 s = s.Replace("\", "\\") ' a T-SQL string has no backslash escapes
-                ' SQL Server (us_english) reads 'MM/dd/yyyy[ time]' as a date; MariaDB wants 'yyyy-MM-dd'.
+                ' SQL Server (us_english) reads 'MM/dd/yyyy[ time]' and 'dd MMM yyyy[ time]' as a date; MariaDB wants 'yyyy-MM-dd'.
                 Dim d As Date, dm = UsDate.Match(s)
                 If dm.Success AndAlso Date.TryParse(dm.Groups(1).Value, Globalization.CultureInfo.GetCultureInfo("en-US"), Globalization.DateTimeStyles.None, d) Then
                     s = "'" & d.ToString(If(dm.Groups(2).Value = "", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss.fff"), Globalization.CultureInfo.InvariantCulture) & "'"

@@ -204,8 +204,9 @@ Public Class TdsSession
         Try
             Db = New MySqlConnection(cs.ConnectionString)
             Db.Open()
-            ' + on strings becomes || (see TSql).
-            Using cmd As New MySqlCommand("SET SESSION sql_mode = CONCAT(@@sql_mode, ',PIPES_AS_CONCAT')", Db)
+            ' + on strings becomes || (see TSql). Not strict: as in SQL Server, '' written to a number is 0 and to a
+            ' datetime MariaDB's zero date, read back as SQL Server's 1900-01-01 (see TdsValue.Write).
+            Using cmd As New MySqlCommand("SET SESSION sql_mode = REPLACE(CONCAT(@@sql_mode, ',PIPES_AS_CONCAT'), 'STRICT_TRANS_TABLES', '')", Db)
                 cmd.ExecuteNonQuery()
             End Using
         Catch ex As MySqlException

@@ -112,6 +112,7 @@ Friend Module TdsValue
 
     ' Writes one column value of a ROW token.
     Public Sub Write(w As BinaryWriter, kind As Col, size As Integer, scale As Byte, v As Object)
+        If kind = Col.DateTime AndAlso Date.MinValue.Equals(v) Then v = Day0 ' the zero date that '' became
         If v Is Nothing OrElse (kind = Col.DateTime AndAlso CDate(v) < New Date(1753, 1, 1)) Then
             Select Case kind
                 Case Col.Text, Col.Binary

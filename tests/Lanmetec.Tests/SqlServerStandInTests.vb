@@ -51,4 +51,13 @@ Public Class SqlServerStandInTests
         Record.Exception(Sub() Db.ExecuteDataTable(r))
         Assert.IsType(Of SqlException)(r.RequestException)
     End Sub
+
+    <Fact>
+    Public Sub ServiceDataRefresh_EmptyCellsAndDayMonthNameDates_AreWrittenAsSqlServerWould()
+        ' What the service's external data refresh sends for empty number and date cells (CommonFunctions.InsertInToMMdata).
+        Dim f As New MM_CommonFunctions.CommonFunctions("SqlServer", Db.ConnectionString)
+        Assert.True(f.InsertInToMMdata("VALUE1,DATE1", "'',''", -DocNo, 0, "1", "I", 0, "", New Date(2024, 3, 5, 23, 59, 59)))
+        Dim row = Db.ExecuteDataTable(Req("SELECT VALUE1, DATE1, NEXT_VISIT_DATE FROM MMDATA WHERE TABLENO = " & -DocNo, CommandType.Text)).Rows(0)
+        Assert.Equal({0.0, New Date(1900, 1, 1), New Date(2024, 3, 5, 23, 59, 59)}, row.ItemArray)
+    End Sub
 End Class
