@@ -63,7 +63,7 @@ start_service() {
 
 case "$what" in
   deps) start_deps ;;
-  web) start_deps && echo "web site: not yet" ;;
+  web) start_deps && bash scripts/site.sh start && echo "web site: http://127.0.0.1:8080/Lanmetec/login.aspx" ;;
   service) start_deps && start_service ;;
   *) echo "usage: start.sh deps|web|service"; exit 2 ;;
 esac
