@@ -1,5 +1,5 @@
 Namespace ASP
-Partial Class Heart
+Partial Public Class Heart
     Inherits System.Web.UI.MasterPage
 
 End Class
