@@ -4,7 +4,8 @@
 #   site.sh layout | start | stop        (SITE_TEST=1: the test site, with the test-only sign-in module)
 set -u
 cd "$(dirname "$0")/.."
-top=$PWD; run=$top/.run; site=$run/site
+top=$PWD; run=${RUN_DIR:-$top/.run}; site=$run/site
+port=${SITE_PORT:-8080}; fcgi=${FCGI_PORT:-9000}   # another instance: RUN_DIR, SITE_PORT, FCGI_PORT
 export MONO_IOMAP=all MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$run/registry}
 
 layout() {
@@ -52,18 +53,18 @@ start() {
   [ -x /usr/bin/vbnc ] || install -m 755 stubs/vbnc/vbnc /usr/bin/vbnc
   [ -d "$MONO_REGISTRY_PATH/LocalMachine" ] || bash scripts/service-settings.sh   # the registry the program reads
   mkdir -p "$run/nginx"
-  sed "s#@RUN@#$run#g" scripts/nginx.conf > "$run/nginx/nginx.conf"
+  sed "s#@RUN@#$run#g; s#@PORT@#$port#; s#@FCGI@#$fcgi#" scripts/nginx.conf > "$run/nginx/nginx.conf"
   nginx -c "$run/nginx/nginx.conf"
-  nohup fastcgi-mono-server4 --applications=/Lanmetec:"$site" --socket=tcp:127.0.0.1:9000 > "$run/fastcgi.log" 2>&1 &
+  nohup fastcgi-mono-server4 --applications=/Lanmetec:"$site" --socket=tcp:127.0.0.1:$fcgi > "$run/fastcgi.log" 2>&1 &
   for i in $(seq 1 120); do
-    code=$(curl -s -o /dev/null -w '%{http_code}' -m 120 http://127.0.0.1:8080/Lanmetec/login.aspx) && [ "$code" != 502 ] && [ "$code" != 000 ] && return 0
+    code=$(curl -s -o /dev/null -w '%{http_code}' -m 120 http://127.0.0.1:$port/Lanmetec/login.aspx) && [ "$code" != 502 ] && [ "$code" != 000 ] && return 0
     sleep 1
   done
   echo "web site did not start (see $run/fastcgi.log)"; return 1
 }
 
 stop() {
-  pkill -f fastcgi-mono-server4 2>/dev/null
+  pkill -f "fastcgi-mono-server4.*tcp:127.0.0.1:$fcgi" 2>/dev/null
   [ -f "$run/nginx/nginx.pid" ] && kill "$(cat "$run/nginx/nginx.pid")" 2>/dev/null
   sleep 1; return 0
 }

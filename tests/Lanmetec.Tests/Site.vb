@@ -6,7 +6,7 @@ Imports System.Text.RegularExpressions
 ''' user this client names. Keeps cookies (session), follows redirects, and posts a page back as a browser would.
 ''' </summary>
 Public Class Site
-    Public Const BaseUrl As String = "http://127.0.0.1:8080/Lanmetec/"
+    Public Shared ReadOnly BaseUrl As String = If(Environment.GetEnvironmentVariable("LANMETEC_SITE"), "http://127.0.0.1:8080/Lanmetec/")
     Public ReadOnly Cookies As New CookieContainer
     Public User As String
     Public Html As String
