@@ -46,11 +46,12 @@ Public Class ServiceTests
         Return CInt(Exec("SELECT MAX(USER_ID) FROM MMUSER WHERE USER_CODE = @p0", Tag & Name))
     End Function
 
-    Private Function NewDoc(Status As String, By As Integer, Optional Node As Integer = 0) As Integer
+    Private Function NewDoc(Status As String, By As Integer, Optional Node As Integer = 0, Optional File As String = "spec.txt",
+                            Optional Content As String = "Plain text of the spec") As Integer
         Exec("INSERT INTO MMDOCUMENT (DOC_REF, DOC_DESC, DOC_TYPE, DOC_STATUS, VERSION, NODE_NUM, SUBMISSION_URL, SUBMISSION_BY) " &
-             "VALUES (@p0, 'Spec', 1, @p1, '1', @p2, 'c:\docs\spec.txt', @p3)", Tag, Status, Node, By)
+             "VALUES (@p0, 'Spec', 1, @p1, '1', @p2, @p3, @p4)", Tag, Status, Node, "c:\docs\" & File, By)
         Dim No = CInt(Exec("SELECT MAX(DOC_NO) FROM MMDOCUMENT WHERE DOC_REF = @p0", Tag))
-        Exec("INSERT INTO MMDOCBLOB (DOC_NO, DOC_BLOB) VALUES (@p0, @p1)", No, Text.Encoding.ASCII.GetBytes("Plain text of the spec"))
+        Exec("INSERT INTO MMDOCBLOB (DOC_NO, DOC_BLOB) VALUES (@p0, @p1)", No, Text.Encoding.ASCII.GetBytes(Content))
         Return No
     End Function
 
@@ -166,5 +167,29 @@ Public Class ServiceTests
         Assert.Equal("Plain text of the spec", Exec("SELECT DOC_TEXT FROM MMDOCTEXT WHERE DOC_NO = @p0", No))
         Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+    End Sub
+    ' The source query reads a derived table: for columns straight from a table, the connection test (127) asks for key
+    ' information, and the MariaDB ODBC driver crashes the process under Mono (README).
+    <Fact>
+    Public Sub ExternalDataRefresh_CopiesAnOdbcSourceIntoTheTable()
+        Dim Owner = NewUser("o"), T = NewTable(Owner, NewNode(Owner))
+        Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_SELECT = @p2, DATA_CONNECT_REFRESH_TIME = 0, " &
+             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T,
+             "Driver={MariaDB Unicode};Server=127.0.0.1;Database=lanmetec;User=lanmetec;Password=lanmetec",
+             "SELECT * FROM (SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_CODE = '" & Tag & "o') U")
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME')", T)
+        Run(Svc, "External_Data_Refersh")
+        Assert.Equal(Tag & "o", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", T, Tag & "o"))
+    End Sub
+    <Fact>
+    Public Sub ExternalDataRefresh_CopiesTheTasksOfAProjectPlan()
+        Dim Owner = NewUser("o"), T = NewTable(Owner, NewNode(Owner))
+        Dim Plan = NewDoc("I", Owner, 0, "plan.xml", "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks>" &
+                          "<Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
+        Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'P', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_REFRESH_TIME = 0, " &
+             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, CStr(Plan))
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'NAME', 'Name')", T)
+        Run(Svc, "External_Data_Refersh")
+        Assert.Equal("Design", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", T))
     End Sub
 End Class
