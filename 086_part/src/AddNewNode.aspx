@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPage.master"   AutoEventWireup="false" CodeFile="AddNewNode.aspx.vb" Inherits="Nodes_AddNewNode"  EnableEventValidation="false" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPage.master"   AutoEventWireup="false" CodeBehind="AddNewNode.aspx.vb" Inherits="Nodes_AddNewNode"  EnableEventValidation="false" %>
 
 <asp:Content ID="ContentID" ContentPlaceHolderID="ContentPlaceHolder1" Runat="Server">
 

@@ -6,7 +6,7 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls.Panel
 
-Class Nodes_AddNewNode
+Public Class Nodes_AddNewNode
     Inherits System.Web.UI.Page
 
     Protected WithEvents txtDescription As TextBox

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="NewNodeDetails.aspx.vb" Inherits="Nodes_NewNodeDetails" EnableEventValidation="false"%>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="NewNodeDetails.aspx.vb" Inherits="Nodes_NewNodeDetails" EnableEventValidation="false"%>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 

@@ -8,6 +8,7 @@ Namespace ASP
 <CompilerGlobalScope()>
 Public Class nodes_nodestatusreporting_aspx
     Inherits Nodes_NodeStatusReporting
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 

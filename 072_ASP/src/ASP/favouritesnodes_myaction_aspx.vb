@@ -11,6 +11,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class favouritesnodes_myaction_aspx
         Inherits Global.FavouritesNodes_MyAction
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These fields are shared across all requests. The first instance fills them, and later
