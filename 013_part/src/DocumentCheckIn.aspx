@@ -1,4 +1,4 @@
-<%@ Page language="VB" AspCompat="true" CodeFile="DocumentCheckIn.aspx.vb" Inherits="Document_DocumentCheckIn" MasterPageFile="~/MasterPage.master" Debug="true" EnableEventValidation="false" %>
+<%@ Page language="VB" AspCompat="true" CodeBehind="DocumentCheckIn.aspx.vb" Inherits="Document_DocumentCheckIn" MasterPageFile="~/MasterPage.master" Debug="true" EnableEventValidation="false" %>
 <%@ Register TagPrefix="uc1" TagName="NavigationBar" Src="../Main Controls/navigationbar.ascx" %>
 <%@ Register TagPrefix="uc1" TagName="Header" Src="../Main Controls/header.ascx" %>
 <%@ Register TagPrefix="uc1" TagName="Footer" Src="../Main Controls/footer.ascx" %>

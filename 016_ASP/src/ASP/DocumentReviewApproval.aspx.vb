@@ -7,6 +7,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class document_documentreviewapproval_aspx
     Inherits Global.Document_DocumentReviewApproval
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' These three fields are Shared, so they are filled once by the first instance built in the

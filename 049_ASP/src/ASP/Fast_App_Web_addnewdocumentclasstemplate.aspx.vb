@@ -13,6 +13,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()> _
 Public Class document_addnewdocumentclasstemplate_aspx
     Inherits Global.Document_AddNewDocumentClassTemplate
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 
