@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" EnableEventValidation="false" MasterPageFile="~/MasterPage/MasterPage.master" CodeFile="OutofOffice.aspx.vb" Inherits="User_OutofOffice" %>
+<%@ Page Language="VB" AutoEventWireup="false" EnableEventValidation="false" MasterPageFile="~/MasterPage/MasterPage.master" CodeBehind="OutofOffice.aspx.vb" Inherits="User_OutofOffice" %>
 
 <asp:content id="Content1" contentplaceholderid="ContentPlaceHolder1" Runat="Server">
 

@@ -14,6 +14,7 @@ Namespace ASP
     <CompilerGlobalScope()>
     Public Class common_grant_aspx
         Inherits Global.Common_Grant
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object

@@ -6,6 +6,7 @@ Namespace ASP
 <Global.System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class user_addnewuser_aspx
     Inherits Global.AddNewUser
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 
