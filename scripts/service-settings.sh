@@ -20,4 +20,4 @@ reg_key 'Software\ValriVan\Lanmetec' SLEEP_TIME=60 DB_PROVIDER=SqlServer DB_SERV
   DB_USERNAME=lanmetec DB_PASSWORD=lanmetec MAIL_FOLDER="$PWD/.run/mail" SMTP_PORT=2525
 reg_key 'Software\ValriVan\Lanmetec\SMTP' SMTP_MAIL_SERVER_MAIL_ADDRESS=lanmetec@localhost SMTP_HOST_NAME=127.0.0.1 \
   SMTP_PORT=2525
-reg_key 'SOFTWARE\LANMETEC' Path="$PWD/site/" UPDATE_FTP_SERVER=127.0.0.1
+reg_key 'SOFTWARE\LANMETEC' Path="${RUN_DIR:-$PWD/.run}/site/" UPDATE_FTP_SERVER=127.0.0.1
