@@ -9,7 +9,8 @@ Partial Public Class Nodes_NewNodeDetails
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-
+        GrdNewNode.DataSource = Dt
+        GrdNewNode.DataBind()
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
