@@ -11,6 +11,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class table_tablelayoutdefinition_aspx
         Inherits Global.Table_TableLayoutDefinition
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These three shared fields are filled on the first construction and reused by every later

@@ -14,6 +14,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>  _
     Public Class table_displaylayout_aspx
         Inherits Global.Table_DisplayLayout
+        Implements System.Web.SessionState.IRequiresSessionState
         
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
         Private Function __BuildControl__control3() As System.Web.UI.HtmlControls.HtmlTitle

@@ -6,6 +6,7 @@ Namespace ASP
     <CompilerGlobalScope()>
     Public Class favouritesnodes_myinformation_aspx
         Inherits Global.FavouritesNodes_MyInformation
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
