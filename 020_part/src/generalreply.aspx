@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="../MasterPage/MasterPage.master" AutoEventWireup="false" EnableEventValidation="false" CodeFile="generalreply.aspx.cs" Inherits="GeneralReply" %>
+<%@ Page Language="C#" MasterPageFile="../MasterPage/MasterPage.master" AutoEventWireup="false" EnableEventValidation="false" CodeBehind="generalreply.aspx.cs" Inherits="GeneralReply" %>
 <asp:Content ID="ContentID" ContentPlaceHolderID="ContentPlaceHolder1" runat="Server">
     <asp:Label ID="taglabel" runat="server" Text="General Forum - Reply" Width="236px"></asp:Label>
     <asp:Label ID="lbltitle" runat="server" Font-Names="Arial" Font-Size="X-Small">Label</asp:Label>

@@ -38,18 +38,18 @@ Public Class Updater
 
             Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", False)
             Dim sPath As String = key.GetValue("Path")
-            For Each File In System.IO.Directory.GetFiles(sPath & "DraviVia", "*.txt")
+            For Each File In System.IO.Directory.GetFiles(sPath & "MMupdater", "*.txt")
                 Try
-                    Dim fi As New FileInfo(sPath & "DraviVia\Releasenotes.nte")
+                    Dim fi As New FileInfo(sPath & "MMupdater\Releasenotes.nte")
                     If fi.Exists Then
                         fi.Delete()
                     End If
-                    System.IO.File.Move(sPath & "DraviVia\" & Path.GetFileName(File), sPath & "DraviVia\Releasenotes.nte")
+                    System.IO.File.Move(sPath & "MMupdater\" & Path.GetFileName(File), sPath & "MMupdater\Releasenotes.nte")
 
 
-                    Dim finst As New FileInfo(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi")
+                    Dim finst As New FileInfo(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi")
                     If finst.Exists Then
-                        System.IO.File.Move(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi", sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "ms2")
+                        System.IO.File.Move(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi", sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "ms2")
                     End If
                 Catch ex As Exception
                     Exit Try
@@ -75,16 +75,16 @@ Public Class Updater
             Dim releasenotes As String = ""
             Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", False)
             Dim sPath As String = key.GetValue("Path")
-            For Each File In System.IO.Directory.GetFiles(sPath & "DraviVia", "*.txt")
+            For Each File In System.IO.Directory.GetFiles(sPath & "MMupdater", "*.txt")
                 Try
-                    Dim finst As New FileInfo(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "txt")
+                    Dim finst As New FileInfo(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "txt")
                     If finst.Exists Then
-                        System.IO.File.Move(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "txt", sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "rtxt")
+                        System.IO.File.Move(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "txt", sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "rtxt")
                     End If
 
-                    finst = New FileInfo(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi")
+                    finst = New FileInfo(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi")
                     If finst.Exists Then
-                        System.IO.File.Move(sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi", sPath & "DraviVia\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "rmsi")
+                        System.IO.File.Move(sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "msi", sPath & "MMupdater\" & Mid(Path.GetFileName(File), 1, Len(Path.GetFileName(File)) - 3) & "rmsi")
                     End If
                 Catch ex As Exception
                     Exit Try
@@ -112,12 +112,12 @@ Public Class Updater
         Dim releasenotes As String = ""
         Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", False)
         Dim sPath As String = key.GetValue("Path")
-        For Each File In System.IO.Directory.GetFiles(sPath & "DraviVia", "*.txt")
+        For Each File In System.IO.Directory.GetFiles(sPath & "MMupdater", "*.txt")
             Try
-                infoReader = New StreamReader(sPath & "DraviVia\" & Path.GetFileName(File))
+                infoReader = New StreamReader(sPath & "MMupdater\" & Path.GetFileName(File))
                 theLastLine = infoReader.ReadToEnd()
                 infoReader.Close()
-                TextBox1.Text = sPath & "DraviVia\" & Path.GetFileName(File)
+                TextBox1.Text = sPath & "MMupdater\" & Path.GetFileName(File)
                 txtReleaseNotes.Text = theLastLine
             Catch ex As Exception
                 Exit Try

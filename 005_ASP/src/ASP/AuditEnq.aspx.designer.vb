@@ -13,6 +13,7 @@ Namespace ASP
     <CompilerGlobalScope()>
     Public Class admin_auditenq_aspx
         Inherits Global.Admin_AuditEnq
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
 

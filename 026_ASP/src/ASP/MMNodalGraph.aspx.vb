@@ -2,6 +2,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class graph_mmnodalgraph_aspx
         Inherits Global.Graph_MMNodalGraph
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object

@@ -6,6 +6,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Partial Public Class test_webform1_aspx
     Inherits Global.test_WebForm1
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' These fields are shared by every instance and request of this page.

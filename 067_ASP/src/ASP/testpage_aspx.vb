@@ -2,6 +2,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()> _
     Public Class testpage_aspx
         Inherits Global.testpage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared, so the dependency list is built once per application domain and reused by every

@@ -10,6 +10,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()> _
 Public Class searches_specificitemsearch_aspx
     Inherits Global.Searches_SpecificItemSearch
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object

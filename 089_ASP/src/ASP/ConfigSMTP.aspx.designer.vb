@@ -3,6 +3,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()> _
     Public Class admin_configsmtp_aspx
         Inherits Global.Admin_ConfigSMTP
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
 
