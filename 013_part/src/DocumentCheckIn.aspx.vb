@@ -348,7 +348,7 @@ Public Class Document_DocumentCheckIn
             If Doc_No > 0 Then
                 Dim DATA_STREAM As Stream = FileUpd.PostedFile.InputStream
                 Dim CONTENT_LEN As Integer = FileUpd.PostedFile.ContentLength
-                ReDim DOC_BLOB(CONTENT_LEN)
+                ReDim DOC_BLOB(CONTENT_LEN - 1)
                 DATA_STREAM.Read(DOC_BLOB, 0, CONTENT_LEN)
 
                 If Not (ObjDocument.DocumentExistsInBLOB(Doc_No)) Then

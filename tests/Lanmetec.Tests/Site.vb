@@ -10,6 +10,7 @@ Public Class Site
     Public ReadOnly Cookies As New CookieContainer
     Public User As String
     Public Html As String
+    Public Bytes As Byte()
     Public Url As String
     Public Status As Integer
 
@@ -21,8 +22,10 @@ Public Class Site
         Return Send("GET", If(path.StartsWith("http"), path, BaseUrl & path), Nothing)
     End Function
 
-    ''' <summary>Posts the current page's form with its inputs, these fields set, and the button or event target named.</summary>
-    Public Function Post(ByVal fields As IDictionary(Of String, String), Optional ByVal eventTarget As String = "") As String
+    ''' <summary>Posts the current page's form with its inputs, these fields set, and the button or event target named;
+    ''' with files (input name -> local file), as multipart/form-data.</summary>
+    Public Function Post(ByVal fields As IDictionary(Of String, String), Optional ByVal eventTarget As String = "",
+                         Optional ByVal files As IDictionary(Of String, String) = Nothing) As String
         Dim form As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
             Dim name = Attr(m.Value, "name"), type = Attr(m.Value, "type").ToLower()
@@ -40,15 +43,35 @@ Public Class Site
             form(f.Key) = f.Value
         Next
         Dim action = Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
+        Dim target = New Uri(New Uri(Url), WebUtility.HtmlDecode(action)).ToString()
+        If files IsNot Nothing Then Return Send("POST", target, Nothing, Multipart(form, files))
         Dim body = String.Join("&", form.Select(Function(kv) WebUtility.UrlEncode(kv.Key) & "=" & WebUtility.UrlEncode(kv.Value)))
-        Return Send("POST", New Uri(New Uri(Url), WebUtility.HtmlDecode(action)).ToString(), body)
+        Return Send("POST", target, body)
+    End Function
+
+    Private Shared Function Multipart(ByVal form As Dictionary(Of String, String), ByVal files As IDictionary(Of String, String)) As Byte()
+        Dim ms As New IO.MemoryStream, w = Sub(t As String) ms.Write(Text.Encoding.UTF8.GetBytes(t), 0, Text.Encoding.UTF8.GetByteCount(t))
+        For Each kv In form
+            w("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & kv.Key & """" & vbCrLf & vbCrLf & kv.Value & vbCrLf)
+        Next
+        For Each f In files
+            w("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """; filename=""" & IO.Path.GetFileName(f.Value) & """" & vbCrLf &
+              "Content-Type: " & Web.MimeMapping.GetMimeMapping(f.Value) & vbCrLf & vbCrLf)
+            Dim data = IO.File.ReadAllBytes(f.Value)
+            ms.Write(data, 0, data.Length)
+            w(vbCrLf)
+        Next
+        w("--" & Boundary & "--" & vbCrLf)
+        Return ms.ToArray()
     End Function
 
     Private Shared Function Attr(ByVal tag As String, ByVal name As String) As String
         Return Regex.Match(tag, "\s" & name & "=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
     End Function
 
-    Private Function Send(ByVal method As String, ByVal address As String, ByVal body As String) As String
+    Private Const Boundary As String = "----LanmetecTestBoundary"
+
+    Private Function Send(ByVal method As String, ByVal address As String, ByVal body As String, Optional ByVal multipartBody As Byte() = Nothing) As String
         Dim req = CType(WebRequest.Create(address), HttpWebRequest)
         req.Method = method
         req.CookieContainer = Cookies
@@ -58,6 +81,9 @@ Public Class Site
             req.ContentType = "application/x-www-form-urlencoded"
             Dim bytes = Text.Encoding.UTF8.GetBytes(body)
             req.GetRequestStream().Write(bytes, 0, bytes.Length)
+        ElseIf multipartBody IsNot Nothing Then
+            req.ContentType = "multipart/form-data; boundary=" & Boundary
+            req.GetRequestStream().Write(multipartBody, 0, multipartBody.Length)
         End If
         Dim resp As HttpWebResponse
         Try
@@ -67,9 +93,11 @@ Public Class Site
         End Try
         Status = CInt(resp.StatusCode)
         Url = resp.ResponseUri.ToString()
-        Using reader As New IO.StreamReader(resp.GetResponseStream())
-            Html = reader.ReadToEnd()
+        Using ms As New IO.MemoryStream
+            resp.GetResponseStream().CopyTo(ms)
+            Bytes = ms.ToArray()
         End Using
+        Html = Text.Encoding.UTF8.GetString(Bytes)
         resp.Close()
         Return Html
     End Function
