@@ -13,6 +13,11 @@ RETURN CASE S WHEN 'I' THEN 'Checked In' WHEN 'O' THEN 'Checked Out' WHEN 'H' TH
   WHEN 'R' THEN 'Pending Review' WHEN 'A' THEN 'Pending Approval' WHEN 'C' THEN 'Complete'
   ELSE 'New Document being Created' END$$
 
+-- A bit(1) result reaches SqlClient as a Boolean (bit), as the page code compares it with True.
+DROP FUNCTION IF EXISTS E3_BIT$$
+CREATE FUNCTION E3_BIT(V int) RETURNS bit(1) DETERMINISTIC
+RETURN V$$
+
 DROP FUNCTION IF EXISTS E3_FILTER$$
 CREATE FUNCTION E3_FILTER(P varchar(50), V varchar(50)) RETURNS int DETERMINISTIC
 RETURN P IS NULL OR P IN ('', '-1') OR P = V$$
@@ -436,11 +441,11 @@ CREATE PROCEDURE UPD_MMDOCREVIEW_FOR_DOC_RVW(IN DOC_NO int, IN USER_ID int, IN S
   UPDATE MMDOCREVIEW r SET r.STATUS = STATUS, r.ACTION_DATE = NOW(), r.SERVICE_DONE = NULL
   WHERE r.DOC_NO = DOC_NO AND r.USER_ID = USER_ID$$
 
--- DocumentReviewApproval.aspx grid: 0 DOC_NO .. 6 STATUS (as text); REVIEW/APPROVE as 1/0 for its check boxes.
+-- DocumentReviewApproval.aspx grid: 0 DOC_NO .. 6 STATUS (as text); REVIEW/APPROVE as bits for its check boxes.
 DROP PROCEDURE IF EXISTS SEL_MMDOCREVIEW_FOR_DOC$$
 CREATE PROCEDURE SEL_MMDOCREVIEW_FOR_DOC(IN DOC_NO int)
   SELECT r.DOC_NO, u.USER_CODE, u.USER_NAME, u.USER_ACTIVE,
-    CASE WHEN r.REVIEW = 'Y' THEN 1 ELSE 0 END AS REVIEW, CASE WHEN r.APPROVE = 'Y' THEN 1 ELSE 0 END AS APPROVE,
+    E3_BIT(r.REVIEW = 'Y') AS REVIEW, E3_BIT(r.APPROVE = 'Y') AS APPROVE,
     CASE COALESCE(r.STATUS, 'P') WHEN 'P' THEN 'Pending' WHEN 'A' THEN 'Approved' WHEN 'D' THEN 'Deferred'
       WHEN 'C' THEN 'Comments Returned' WHEN 'R' THEN 'Reviewed' ELSE r.STATUS END AS STATUS,
     r.USER_ID, r.NEXT_ACTION, r.VERSION, r.ADDED_DATE, r.ACTION_DATE, r.RESPONSE_DATE

@@ -37,6 +37,15 @@ Public Class WebDocumentTests
         Return path
     End Function
 
+    ''' <summary>Calls an AjaxMethod of a page class as its browser proxy does (ajaxpro/Type,App.ashx); gives back the JSON answer.</summary>
+    Private Shared Function Ajax(web As Site, type As String, method As String, json As String) As String
+        Dim w As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = web.User
+        w.Headers("Cookie") = web.Cookies.GetCookieHeader(New Uri(Site.BaseUrl))
+        w.Headers("X-AjaxPro-Method") = method
+        Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json)
+    End Function
+
     Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To kv.Length - 1 Step 2
@@ -46,12 +55,12 @@ Public Class WebDocumentTests
     End Function
 
     ''' <summary>Creates a document on DocumentProperties and checks it in with its first file; gives its number.</summary>
-    Private Function CreateAndCheckIn(node As Integer, cls As String, ref As String, file As String) As Integer
+    Private Function CreateAndCheckIn(node As Integer, cls As String, ref As String, file As String, Optional action As String = "1") As Integer
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
         Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
                    "txtDocumentDescription", "Desc " & ref, "txtDocumentVersion", "1.0", "btnCheckIn", "Check In"))
         Dim no = CInt(Text.RegularExpressions.Regex.Match(Web.Url, "DOC_NO=(\d+)").Groups(1).Value)
-        Web.Post(F("txtDocumentVersion", "1.1", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", file}})
+        Web.Post(F("txtDocumentVersion", "1.1", "drpNextAction", action, "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", file}})
         Return no
     End Function
 
@@ -62,5 +71,44 @@ Public Class WebDocumentTests
         Assert.Contains("DocumentProperties.aspx?RefNo=" & no, Web.Url)
         Assert.Equal("I", Doc.Select_Document_Status(no))
         Assert.Equal(IO.File.ReadAllBytes(file), CType(Doc.GET_DOC_BLOB(no).Rows(0)("DOC_BLOB"), Byte()))
+    End Sub
+    <Fact>
+    Public Sub CheckOutAndCheckInAgain_KeepsTheOldVersionInHistoryForDownload()
+        Dim node = NewNode(), first = TextFile("a.txt", "version one " & Tag), second = TextFile("b.txt", "version two " & Tag)
+        Dim no = CreateAndCheckIn(node, NewClass(), "H" & Tag, first)
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DOC_CHECK_OUT=Y&CallerPage=DocProp")
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+        Assert.Equal("O", Doc.Select_Document_Status(no))
+        Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Assert.Equal("I", Doc.Select_Document_Status(no))
+        Web.Get("Document/DocumentHistory.aspx?DOCNO=" & no)
+        Dim link = Text.RegularExpressions.Regex.Match(Web.Html, "href=""(\./DocumentTempalteDownload[^""]*)""").Groups(1).Value
+        Assert.Contains("VERSION=1.1&amp;DOCPROPDOCHIST=Y", link)
+        Web.Get("Document/" & Net.WebUtility.HtmlDecode(link))
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
+        Assert.Equal(IO.File.ReadAllBytes(second), Web.Bytes)
+    End Sub
+
+    <Fact>
+    Public Sub SubmitForApproval_AssignsTheApproverWhoApprovesOnTheReviewPage()
+        Dim approver = NewUser("AP"), code = "AP" & Tag
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "A" & Tag, TextFile("c.txt", "to approve"), "3")
+        Assert.Contains("DocumentReviewApproval.aspx?DOC_No=" & no & "&Action=A", Web.Url)
+        Assert.Contains(">A" & Tag & "<", Web.Html)
+        Assert.Contains(code, Ajax(Web, "Document_DocumentReviewApproval", "DrawAjaxGrid",
+            "{""ReviewerCode"":""" & code & """,""ReviewerName"":""AP"",""Active"":"""",""Review"":false,""Approve"":true,""Status"":""Pending""}"))
+        Web.Post(F("drpAction", "A", "txtDaysForAction", "3", "btnSave", "Save"))
+        Assert.Equal("A", Doc.Select_Document_Status(no))
+        Dim row = Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)
+        Assert.Equal({code, "True", "Pending"}, {row("USER_CODE").ToString(), row("APPROVE").ToString(), row("STATUS").ToString()})
+        Doc.SERVICE_WATCH_DOC_INS_MMALERT(approver, no, "Document needs your APPROVAL", "1.1", "A")   ' the service's alert
+        Dim reviewer As New Site(CStr(approver))
+        reviewer.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+        Assert.Contains(">A" & Tag & "<", reviewer.Html)
+        reviewer.Post(F("drpAction", "A", "btnSave", "Save"))
+        Assert.Equal("Approved", Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)("STATUS"))
+        Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(approver, no, "A"))
     End Sub
 End Class
