@@ -46,6 +46,18 @@ Public Class WebDocumentTests
         Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json)
     End Function
 
+    ''' <summary>A 1x1 GIF image.</summary>
+    Private Function ImageFile() As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "dot.gif")
+        IO.File.WriteAllBytes(path, Convert.FromBase64String("R0lGODlhAQABAIAAAAAAAP///yH5BAEAAAAALAAAAAABAAEAAAICRAEAOw=="))
+        Return path
+    End Function
+
+    Private Function AssignReviewer(no As Integer, code As String, action As String) As String
+        Return Ajax(Web, "Document_DocumentReviewApproval", "DrawAjaxGrid", "{""ReviewerCode"":""" & code & """,""ReviewerName"":""" & code &
+            """,""Active"":"""",""Review"":" & (action = "R").ToString().ToLower() & ",""Approve"":" & (action = "A").ToString().ToLower() & ",""Status"":""Pending""}")
+    End Function
+
     Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To kv.Length - 1 Step 2
@@ -97,8 +109,7 @@ Public Class WebDocumentTests
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "A" & Tag, TextFile("c.txt", "to approve"), "3")
         Assert.Contains("DocumentReviewApproval.aspx?DOC_No=" & no & "&Action=A", Web.Url)
         Assert.Contains(">A" & Tag & "<", Web.Html)
-        Assert.Contains(code, Ajax(Web, "Document_DocumentReviewApproval", "DrawAjaxGrid",
-            "{""ReviewerCode"":""" & code & """,""ReviewerName"":""AP"",""Active"":"""",""Review"":false,""Approve"":true,""Status"":""Pending""}"))
+        Assert.Contains(code, AssignReviewer(no, code, "A"))
         Web.Post(F("drpAction", "A", "txtDaysForAction", "3", "btnSave", "Save"))
         Assert.Equal("A", Doc.Select_Document_Status(no))
         Dim row = Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)
@@ -110,5 +121,28 @@ Public Class WebDocumentTests
         reviewer.Post(F("drpAction", "A", "btnSave", "Save"))
         Assert.Equal("Approved", Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)("STATUS"))
         Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(approver, no, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub ReviewerRejectsWithCommentsAndACommentedCopy_TheAuthorReadsBoth()
+        Dim reviewerId = NewUser("RV"), image = ImageFile()
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "J" & Tag, TextFile("d.txt", "to review"), "4")
+        Assert.Contains("RV" & Tag, AssignReviewer(no, "RV" & Tag, "R"))
+        Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
+        Assert.Equal("R", Doc.Select_Document_Status(no))
+        Dim rv As New Site(CStr(reviewerId))
+        rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+        Assert.Contains("typo " & Tag, Ajax(rv, "Document_DocumentRejectionApproval", "DrawAjaxGrid", "{""DocNo"":""" & no & """,""UserId"":""" & reviewerId &
+            """,""Version"":""1.1"",""NewRowCommentNo"":"""",""NewRowPageTaskSection"":""p2"",""NewRowType"":""T"",""NewRowReviewComment"":""typo " & Tag &
+            """,""NewRowStatus"":""P"",""NewRowResponseBy"":"""",""NewRowAcceptRejectChange"":"""",""GridModeType"":""A""}"))
+        rv.Post(F("drpAction", "R", "btnSave", "Save"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", image}})
+        Assert.Equal("Comments Returned", Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)("STATUS"))
+        Assert.Equal(IO.File.ReadAllBytes(image), CType(Doc.SELECT_DOC_REVIEW_BLOB(no, "1.1", CStr(reviewerId)).Rows(0)("DOC_BLOB"), Byte()))
+        Web.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=C")
+        Assert.Contains("typo " & Tag, Web.Html)
+        Web.Get("Document/UploadedDocumentReview.aspx?DOC_NO=" & no & "&USER_ID=" & reviewerId & "&VERSION=1.1")
+        Assert.Contains(Tag & "dot.gif", Web.Html)
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DownloadFor=Y&VERSION=1.1&USER_ID=" & reviewerId)
+        Assert.Equal(IO.File.ReadAllBytes(image), Web.Bytes)
     End Sub
 End Class
