@@ -126,9 +126,7 @@ Partial Class Document_AddNewDocumentClassTemplate
             If Len(FileUpd.Value) > 0 Then
                 Dim stream As Stream = FileUpd.PostedFile.InputStream
                 Dim length As Integer = FileUpd.PostedFile.ContentLength
-                ' ReDim takes an upper bound, so the array holds length + 1 bytes, and Read fills
-                ' only the first length of them.
-                ReDim Template(length)
+                ReDim Template(length - 1)
                 SharedValues.Content = FileUpd.PostedFile.ContentType
                 stream.Read(Template, 0, length)
                 SharedValues.ImageData = Template

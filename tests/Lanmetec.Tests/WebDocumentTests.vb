@@ -145,4 +145,20 @@ Public Class WebDocumentTests
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DownloadFor=Y&VERSION=1.1&USER_ID=" & reviewerId)
         Assert.Equal(IO.File.ReadAllBytes(image), Web.Bytes)
     End Sub
+
+    <Fact>
+    Public Sub ClassTemplate_IsUploadedListedAndGivesNewReferencesAndTheTemplateFile()
+        Dim node = NewNode(), cls = NewClass(), template = TextFile("tpl.txt", "template " & Tag)
+        Web.Get("Document/AddNewDocumentClassTemplate.aspx")
+        Web.Post(F("drpNode", CStr(node), "drpDocClass", cls, "txtDocumentRef", "T" & Tag & "-???", "btnSave", "Save"),
+                 files:=New Dictionary(Of String, String) From {{C & "FileUpd", template}})
+        Assert.EndsWith("Document/ListDocumentClassTemplate.aspx", Web.Url)
+        Web.Post(F("drpForNode", CStr(node)), C & "drpForNode")
+        Assert.Contains("T" & Tag & "-???", Web.Html)
+        Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
+        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "btnNewDocumentReference", "New"))
+        Assert.Contains("value=""T" & Tag & "-001""", Web.Html)
+        Web.Post(F("btnDownLoadTemplate", "Download Template"))
+        Assert.Equal(IO.File.ReadAllBytes(template), Web.Bytes)
+    End Sub
 End Class
