@@ -45,6 +45,7 @@ layout() {
 086_part/src/AddNewNode.aspx Nodes/AddNewNode.aspx
 122_part/src/NewNodeDetails.aspx Nodes/NewNodeDetails.aspx
 020_part/src/generalreply.aspx Forum/generalreply.aspx
+008_DataGridDataEntry/src/DataGridDataEntry/DataGridDataEntry.aspx DataGridDataEntry/DataGridDataEntry.aspx
 LIST
 }
 

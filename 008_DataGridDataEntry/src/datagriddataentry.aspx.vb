@@ -1575,7 +1575,6 @@ Public Class DataGridDataEntry_DataGridDataEntry
 
         End If
 
-        Cursor.Current = Cursors.Default
         SaveData = strValidMessage
 
     End Function
@@ -1913,7 +1912,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     ' A1   This function is genaric all project can use it like a method  like a fucntion just pass the string it returns True or False
     'Value: String value question ie: Does HasOperand("abcdVALUE8----) contain an operand such as VALUE8 . It returns True or False
     'Role: Checks if string still contains an operand from GetOperands()
-    Function HasOperand(ByVal Expression As String) As String
+    Function HasOperand(ByVal Expression As String) As Boolean
         Dim arAllOpe As ArrayList
         Dim i As Integer = 0
         arAllOpe = GetOperands()

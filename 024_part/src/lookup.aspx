@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="lookup.aspx.vb" Inherits="DataGridDataEntry_lookup" EnableEventValidation="false" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="lookup.aspx.vb" Inherits="DataGridDataEntry_lookup" EnableEventValidation="false" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 

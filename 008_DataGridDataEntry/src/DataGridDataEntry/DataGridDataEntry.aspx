@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="DataGridDataEntry.aspx.vb" Inherits="DataGridDataEntry_DataGridDataEntry" EnableEventValidation="false" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="DataGridDataEntry.aspx.vb" Inherits="DataGridDataEntry_DataGridDataEntry" EnableEventValidation="false" %>
 <%@ Register TagPrefix="PHeader" TagName="header" Src="~/Main Controls/header.ascx" %>
 <%@ Register TagPrefix="PNavigationBar" TagName="navigationbar" Src="~/Main Controls/navigationbar.ascx" %>
 <%@ Register TagPrefix="PFooter" TagName="footer" Src="~/Main Controls/footer.ascx" %>
@@ -43,11 +43,11 @@
                   <asp:Label id="lblWindowTitle" runat="server" Width="100%" Text="Companies to Target" ForeColor="Black"></asp:Label>
                     <asp:Label id="lblTimePeriod" runat="server" Text ="Time Period : " CssClass="gText"></asp:Label>
                      <asp:TextBox id="txtTimePeriod" runat="server" CssClass="gTextField" style="width:50px" onkeydown="checkEnterKey()" onfocus="KeepOrg()" onchange="ValidTimePeriod()"></asp:TextBox>
-                     <input type="button" id="btnless" name="btnless" value="<" class="gButton" style="height:17px;" onclick="SubstractValue();"/> 
-                     <input type="button" id="btngreater" style="height:17px;" name="btngreater" value=">" class="gButton" onclick="AddValue();"/>
+                     <input type="button" id="btnless" runat="server" name="btnless" value="<" class="gButton" style="height:17px;" onclick="SubstractValue();"/> 
+                     <input type="button" id="btngreater" runat="server" style="height:17px;" name="btngreater" value=">" class="gButton" onclick="AddValue();"/>
                       &nbsp;<asp:Label id="lblDataNode" runat="server" Text="Data Node :" CssClass="gText"></asp:Label>
                       &nbsp;<asp:DropDownList id="drpDataNode" runat="server" CssClass="gDropDownList"></asp:DropDownList>
-                  <input type ="button" ID="btnNewRow" value="New Row" class="gButton" onclick="return Addrow();"/>
+                  <input type ="button" ID="btnNewRow" runat="server" value="New Row" class="gButton" onclick="return Addrow();"/>
                   
                   <input type="button" value="Download" class="gButton" id="btnDownload" onclick="OnDownLoad()" />
                   &nbsp;&nbsp;&nbsp;&nbsp;
