@@ -735,9 +735,13 @@ Public Class MMGrid
             OwnerGrid(sender).Check_Changed(sender, e)
         End Sub
 
-        ' Bound in its row, the button is in the grid's tree, so its click can go to Image_Command.
+        ' A grid may bind its rows before it joins the page (DocGrid does), so the click finds its grid when it comes.
         Private Sub ImageDataBinding(ByVal sender As Object, ByVal e As System.EventArgs)
-            AddHandler CType(sender, ImageButton).Click, AddressOf OwnerGrid(sender).Image_Command
+            AddHandler CType(sender, ImageButton).Click, AddressOf ImageClick
+        End Sub
+
+        Private Sub ImageClick(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+            OwnerGrid(sender).Image_Command(sender, e)
         End Sub
 
     End Class

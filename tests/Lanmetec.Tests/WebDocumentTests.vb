@@ -58,6 +58,13 @@ Public Class WebDocumentTests
             """,""Active"":"""",""Review"":" & (action = "R").ToString().ToLower() & ",""Approve"":" & (action = "A").ToString().ToLower() & ",""Status"":""Pending""}")
     End Function
 
+    ''' <summary>Clicks the image button of this id in the grid row of the document whose reference is given.</summary>
+    Private Function ClickInRow(ref As String, id As String) As String
+        Dim row = Text.RegularExpressions.Regex.Match(Web.Html, ">" & ref & "<.*?</tr>", Text.RegularExpressions.RegexOptions.Singleline).Value
+        Dim name = Text.RegularExpressions.Regex.Match(row, "name=""([^""]*\$" & id & ")""").Groups(1).Value
+        Return Web.Post(New Dictionary(Of String, String) From {{name & ".x", "1"}, {name & ".y", "1"}})
+    End Function
+
     Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To kv.Length - 1 Step 2
@@ -160,5 +167,19 @@ Public Class WebDocumentTests
         Assert.Contains("value=""T" & Tag & "-001""", Web.Html)
         Web.Post(F("btnDownLoadTemplate", "Download Template"))
         Assert.Equal(IO.File.ReadAllBytes(template), Web.Bytes)
+    End Sub
+
+    <Fact>
+    Public Sub MyDocuments_ListsTheDocumentCheckedOutToMeAndChecksItIn()
+        Dim ref = "M" & Tag, no = CreateAndCheckIn(NewNode(), NewClass(), ref, TextFile("e.txt", "mine"))
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DOC_CHECK_OUT=Y&CallerPage=Home")
+        Web.Get("MyDoc.aspx?FEV=DOC")
+        Assert.Contains(">" & ref & "<", Web.Html)
+        ClickInRow(ref, "MMCheckInImg")
+        Assert.Contains("Document/DocumentCheckIn.aspx?FEV=MyDoc&DOC_NO=" & no & "&CallerPage=MyDoc", Web.Url)
+        Web.Post(F("txtDocumentVersion", "2.0", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", TextFile("f.txt", "mine 2")}})
+        Assert.Contains("MyDoc.aspx?FEV=ACT", Web.Url)
+        Assert.Equal("I", Doc.Select_Document_Status(no))
+        Assert.DoesNotContain(">" & ref & "<", Web.Html)
     End Sub
 End Class
