@@ -182,4 +182,20 @@ Public Class WebDocumentTests
         Assert.Equal("I", Doc.Select_Document_Status(no))
         Assert.DoesNotContain(">" & ref & "<", Web.Html)
     End Sub
+
+    <Fact>
+    Public Sub NodalDocuments_ListTheNodesDocumentsAndHideTheOnesTicked()
+        Dim node = NewNode(), cls = NewClass(), N = "ctl00$ContentPlaceHolder1$Documents1$"
+        Dim hide = CreateAndCheckIn(node, cls, "X" & Tag, TextFile("g.txt", "one")), keep = CreateAndCheckIn(node, cls, "Y" & Tag, TextFile("h.txt", "two"))
+        Web.Get("MaxNodalDoc.aspx?FEV=DOC&Nodal_ID=" & node)
+        Assert.Contains(">X" & Tag & "<", Web.Html)
+        Assert.Contains(">Y" & Tag & "<", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{N & "chkOption", "on"}}, N & "chkOption")
+        Assert.Contains("$MMDocChk", Web.Html)
+        Ajax(Web, "Nodal_Display_Documents", "AddDeleteDocNoOnCheckedChanged", "{""DocNo"":""" & hide & """}")   ' as the tick's script does
+        Web.Post(New Dictionary(Of String, String) From {{N & "UpdateStatus", "Y"}, {N & "drpStatus", "H"}, {N & "btnUpdateDocument", "Update Document"}})
+        Assert.Equal({"H", "I"}, {Doc.Select_Document_Status(hide), Doc.Select_Document_Status(keep)})
+        Assert.DoesNotContain(">X" & Tag & "<", Web.Html)
+        Assert.Contains(">Y" & Tag & "<", Web.Html)
+    End Sub
 End Class
