@@ -259,7 +259,7 @@ Partial Public Class Document_DefineDataDocument
         'Request variables!
         Dim uploadedFileStreamData As System.IO.Stream = updFile.PostedFile.InputStream
         Dim fileLength As Integer = updFile.PostedFile.ContentLength
-        Dim uploadedFileBinaryData(fileLength) As Byte
+        Dim uploadedFileBinaryData(fileLength - 1) As Byte
         uploadedFileStreamData.Read(uploadedFileBinaryData, 0, fileLength)
         Dim retval As Integer
         retval = ObjDocument.Insert_MMDocBLOB(DOCNO, uploadedFileBinaryData)

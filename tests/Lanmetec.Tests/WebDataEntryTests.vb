@@ -1,0 +1,167 @@
+Imports System.Data
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Issue 18, data entry, summaries, datasheets, calculations and row documents, over HTTP through the test site. Each
+' test signs in as its own user, owner of a node and of a data table (NAME, VALUE1 mandatory, VALUE2, VALUE3 =
+' VALUE1 * 2 + VALUE2) holding the rows Apple 1 2 4 and Pear 3 1 7.
+Public Class WebDataEntryTests
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly User As Integer, Node As Integer, T As Integer, Web As Site
+
+    Public Sub New()
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "DE" & Tag)
+        User = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("DE" & Tag)
+        Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
+        T = NewTable("Stock " & Tag)
+        Col(T, "NAME", "Name") : Col(T, "VALUE1", "Qty", mandatory:="Y") : Col(T, "VALUE2", "Price") : Col(T, "VALUE3", "Total", "VALUE1 * 2 + VALUE2")
+        Row(T, "r1", "Apple", 1, 2, 4) : Row(T, "r2", "Pear", 3, 1, 7)
+        Web = New Site(CStr(User))
+    End Sub
+
+    Private Sub Sql(text As String, ParamArray values As Object())
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter(CStr(i), values(i))
+        Next
+        Db.ExecuteNonQuery(r)
+    End Sub
+
+    Private Function NewTable(name As String) As Integer
+        Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+            "I", Nothing, "Y", Now, User, User, 0, Nothing, Nothing)
+    End Function
+
+    Private Sub Col(table As Integer, name As String, label As String, Optional calc As String = "", Optional mandatory As String = "N", Optional validTable As Object = Nothing)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, COLUMN_MANDATORY, VALID_TABLE, VALID_COLUMN, VALID_DISPLAY) " &
+            "VALUES (@0, @1, @2, @2, 10, @3, '', @4, @5, 'NAME', 'STATUS1')", table, name, label, calc, mandatory, If(validTable, DBNull.Value))
+    End Sub
+
+    Private Sub Row(table As Integer, id As String, name As String, ParamArray v As Object())
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@0, 'I', @1, @2, @3, @4, @5, @6, @7)",
+            table, id, name, v(0), v(1), v(2), name.ToLower(), Node)
+    End Sub
+
+    Private Function Rows() As String
+        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
+            .RequestCommand = "SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T & " ORDER BY NAME"})
+        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+    End Function
+
+    ''' <summary>Calls an AjaxMethod as the page's browser proxy does (ajaxpro/Type,App.ashx, JSON in and out; a string "[...]" goes as an array).</summary>
+    Private Function Ajax(type As String, method As String, ParamArray kv As Object()) As String
+        Dim w As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = Web.User
+        w.Headers("Cookie") = Web.Cookies.GetCookieHeader(New Uri(Site.BaseUrl))
+        w.Headers("X-AjaxPro-Method") = method
+        Dim json = String.Join(",", Enumerable.Range(0, kv.Length \ 2).Select(Function(i) """" & CStr(kv(2 * i)) & """:" &
+            If(TypeOf kv(2 * i + 1) Is String AndAlso Not CStr(kv(2 * i + 1)).StartsWith("["), """" & CStr(kv(2 * i + 1)) & """", CStr(kv(2 * i + 1)))))
+        Return Regex.Unescape(w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", "{" & json & "}"))
+    End Function
+
+    Private Function Grid(method As String, ParamArray kv As Object()) As String
+        Return Ajax("DataGridDataEntry_DataGridDataEntry", method, kv)
+    End Function
+
+    <Fact>
+    Public Sub DataEntry_AddsARowWithItsCalculatedCell_AndRefusesABlankMandatoryCell()
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Assert.Contains("Stock " & Tag & " -- Data Maintenance", Web.Html)
+        Assert.Contains("<cell>Pear</cell>", Grid("Addrow", "Table_No", T, "intEditType", 3, "intOwnedBY", User, "Nodeno", Node, "RowCount", 2))
+        Assert.Contains("VALUE3#13", Grid("MakeEditPage", "tableno", T, "Id", "", "Tp", "I", "NodeNo", CStr(Node), "UserId", CStr(User),
+            "ColName", "VALUE1", "ColValue", "5", "ColumnData", "|Kiwi|5|3|", "ColumnNames", ",NAME,VALUE1,VALUE2,VALUE3"))
+        Dim save = {"Table_No", CObj(T), "Node_No", Node, "FormatList", "^^^^", "TypeList", "ch,ed,ed,ed,ed", "MandList", "N,Y,N,N",
+            "FieldList", "chk,FT,FT,FT,FT", "Tperiod", "I", "strCellVal", "Apple||2|4|Pear|3|1|7|Kiwi|5|3|13"}
+        Assert.Contains("Cell(1,2) should not be blank as it is a mandatory field", Grid("SaveData", save))
+        save(save.Length - 1) = "Apple|1|2|4|Pear|3|1.5|7|Kiwi|5|3|13"
+        Assert.Contains("""value"":""""", Grid("SaveData", save))
+        Assert.Equal("Apple,1,2,4;Kiwi,5,3,13;Pear,3,1.5,7", Rows())
+    End Sub
+
+    <Fact>
+    Public Sub Download_GivesTheRowsOfTheGridAndOfTheSummaryAsCsv()
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T)
+        Assert.Contains("""Name"",""Qty"",""Price"",""Total""" & vbCrLf & """Apple"",""1"",""2"",""4""" & vbCrLf & """Pear"",""3"",""1"",""7""", Web.Html)
+        Web.Get("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T & "&PageIndex=1")
+        Assert.StartsWith("Stock " & Tag & " As ", Web.Html)
+        Assert.Contains("""Pear"",""3"",""1"",""7""", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Summary_FiltersRows_OpensTheDatasheetOfOne_AndDeletesOne()
+        Web.Get("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        Assert.Contains("NAME,VALUE1,VALUE2,VALUE3", Web.Html)
+        Dim found = Ajax("DataGridDataEntry_DataSummary", "Ajax_OnFilter", "Table_No", T, "ColumnList", "NAME,VALUE1,VALUE2,VALUE3", "TimePeriod", "",
+            "NodeNo", 0, "IncludeComplete", "0", "FilterFieldList", "NAME", "FilterValueList", "ea", "pageSize", 10, "FieldTypeList", "chk,FT,FT,FT,FT",
+            "NodeNoList", Node & ",", "FormatList", "^^^^")
+        Assert.Contains("<cell>Pear</cell>", found)
+        Assert.DoesNotContain("Apple", found)
+        Dim sheet = Ajax("DataGridDataEntry_DataSummary", "Ajax_OpenDataSheetPanel", "Table_No", T, "RowNo", 0)
+        Assert.Contains(T & "[#]I[#]r2[#]" & Node, sheet)
+        Web.Get("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=I&NodeNo=" & Node)
+        Assert.Matches("id=""VALUE2""[^>]*value=""1""", Web.Html)
+        Ajax("DataGridDataEntry_DataSummary", "Ajax_OnDelete", "strDeleteRow", "1", "Cur_page", 1, "pageSize", 10, "intTabNo", T)
+        Assert.Equal("Apple,1,2,4", Rows())
+    End Sub
+
+    <Fact>
+    Public Sub Datasheet_ValidatesAnEntry_AndRecalculatesTheRowFromTheChangedValue()
+        Web.Get("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        Assert.Contains("r1, Apple   Data sheet", Web.Html)
+        Assert.Contains("Mandatory Error", Ajax("Table_Editdatasheet", "Column_Validation", "tabNo", T, "ColumnName", "VALUE1", "CtrlText", ""))
+        Assert.Contains("Entry exceeds maximum length of 10", Ajax("Table_Editdatasheet", "Column_Validation", "tabNo", T, "ColumnName", "NAME", "CtrlText", "Apple pie 12"))
+        Ajax("Table_Editdatasheet", "RowCalulation", "tabno", T, "tid", "r1", "TP", "I", "ColName", "VALUE2", "ColValue", "10")
+        Assert.Equal("Apple,1,10,12;Pear,3,1,7", Rows())
+        Assert.Contains("Not Changed", Ajax("Table_Editdatasheet", "CheckDataChangeinDataSheet", "TABLENO", T, "TIMEPERIOD", "I", "ID", "r1", "Arr", "[[""VALUE2"",""10""]]"))
+    End Sub
+
+    <Fact>
+    Public Sub RowDocument_AddedFromTheDatasheet_IsListedAndOpenedFromTheRow()
+        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@0, @1, 'Invoices', 'Y', '10')", T, "I" & Tag)
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "note.txt")
+        IO.File.WriteAllText(file, "delivery note " & Tag)
+        Dim sheet = "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node
+        Web.Get(sheet)
+        Web.Post(New Dictionary(Of String, String) From {{"ctl00$ContentPlaceHolder1$MMDocTab$btnAddDoc", "Add Document"}})
+        Assert.Contains("Adding document against record r1 :- Apple", Web.Html)
+        Const C = "ctl00$ContentPlaceHolder1$"
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDocumentDescription", "Note " & Tag}, {C & "txtDocumentReference", "N1"},
+            {C & "btnSaveDocumentProperties", "Save"}}, files:=New Dictionary(Of String, String) From {{C & "updFile", file}})
+        Assert.Contains(sheet, Web.Url, StringComparison.OrdinalIgnoreCase)
+        Assert.Contains("Note " & Tag, Web.Html)
+        Web.Get("Document/OpenDataDocBlobContent.aspx?TABNO=" & T & "&ID=r1&TP=I")
+        Assert.Contains("(Attached File:- " & Tag & "note.txt )", Web.Html)
+        Web.Get("Document/DataDocTab.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I")
+        Web.Post(New Dictionary(Of String, String), Regex.Match(Web.Html, "__doPostBack\(&#39;(DataDocTabStrip1\$GridTab\$[^&]*lnkImg)").Groups(1).Value)
+        Assert.Equal(IO.File.ReadAllBytes(file), Web.Bytes)
+    End Sub
+
+    <Fact>
+    Public Sub Lookup_ListsTheValidationTable_WithTheCellsValueSelected()
+        Dim colours = NewTable("Colours " & Tag)
+        Row(colours, "c1", "Red", 0, 0, 0) : Row(colours, "c2", "Blue", 0, 0, 0)
+        Col(T, "STATUS2", "Colour", validTable:=colours)
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Dim p = Grid("ajax_TPNID", "Table_No", T, "RowID", 1, "CellID", 6, "ValidColumn", "NAME", "VDisplay", "STATUS1", "VTableNo", colours, "OriginalVal", "Blue")
+        Dim a = Regex.Match(p, """value"":""([^""]*)""").Groups(1).Value.Split("#"c)
+        Web.Get("DataGridDataEntry/lookup.aspx?tabNo=" & a(0) & "&TP=" & a(1) & "&ID=" & a(2) & "&RowID=" & a(3) & "&CellID=" & a(4) &
+            "&ValidColumn=" & a(5) & "&VDisplay=" & a(6) & "&VTableNo=" & a(7) & "&OriginalVal=" & a(8))
+        Assert.Matches("<option selected=""selected"" value=""Blue"">blue</option>\s*<option value=""Red"">red</option>", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Calculation_ListsTheTablesColumns_AndParsesAnExpression()
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & T)
+        Web.Get("Table/Calculation.aspx?TableNo=" & T)
+        Assert.Matches(">VALUE3<[\s\S]*>Total<", Web.Html)
+        Dim parse = Function(e As String) Ajax("Table_Calculation", "ParseExpression", "Expression", e)
+        Assert.Contains("""True""", parse("(VALUE1 * 2) + VALUE2"))
+        Assert.Contains("missing ')'", parse("(VALUE1 * 2 + VALUE2"))
+    End Sub
+End Class
