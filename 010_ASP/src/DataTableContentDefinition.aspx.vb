@@ -332,7 +332,7 @@ Partial Class Table_DataTableContentDefinition
         oPseduoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
 
         For count As Integer = 0 To SharedValues.TempNewTblDef.Rows.Count - 1
-            If (SharedValues.TempNewTblDef.Rows(count)("META_NAME") = metaname) And (SharedValues.TempNewTblDef.Rows(count)("COLUMN_NAME").ToString() <> COL_NAME) Then
+            If (SharedValues.TempNewTblDef.Rows(count)("META_NAME").ToString() = metaname) And (SharedValues.TempNewTblDef.Rows(count)("COLUMN_NAME").ToString() <> COL_NAME) Then
                 Exist = False
                 TempColName = SharedValues.TempNewTblDef.Rows(count)("COLUMN_NAME")
                 tempTableName = oPseduoTable.GetTableDescription(Table_No)

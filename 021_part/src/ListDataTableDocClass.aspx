@@ -1,5 +1,5 @@
 <%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPage/MasterPage.master"
-    CodeFile="ListDataTableDocClass.aspx.vb" Inherits="Table_ListDataTableDocClass" EnableEventValidation="false"%>
+    CodeBehind="ListDataTableDocClass.aspx.vb" Inherits="Table_ListDataTableDocClass" EnableEventValidation="false"%>
 
 <asp:Content ContentPlaceHolderId="ContentPlaceHolder1" runat="server">
     <!-- Main Page holder -->

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="DataTableDefinition.aspx.vb" Inherits="Table_DataTableDefinition" EnableEventValidation="false" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="DataTableDefinition.aspx.vb" Inherits="Table_DataTableDefinition" EnableEventValidation="false" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" >

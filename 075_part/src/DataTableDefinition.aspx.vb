@@ -1,4 +1,4 @@
-Partial Class Table_DataTableDefinition
+Partial Public Class Table_DataTableDefinition
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
     ''' <summary>
