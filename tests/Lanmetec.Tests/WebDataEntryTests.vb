@@ -137,8 +137,17 @@ Public Class WebDataEntryTests
         Assert.Contains("Note " & Tag, Web.Html)
         Web.Get("Document/OpenDataDocBlobContent.aspx?TABNO=" & T & "&ID=r1&TP=I")
         Assert.Contains("(Attached File:- " & Tag & "note.txt )", Web.Html)
-        Web.Get("Document/DataDocTab.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I")
-        Web.Post(New Dictionary(Of String, String), Regex.Match(Web.Html, "__doPostBack\(&#39;(DataDocTabStrip1\$GridTab\$[^&]*lnkImg)").Groups(1).Value)
+        Dim gif = Convert.FromBase64String("R0lGODlhAQABAIAAAAAAAP///yH5BAEAAAAALAAAAAABAAEAAAICRAEAOw==")
+        Dim img = New BrateZo.DocumentData(P, Cn).INS_DOCUMENT_FOR_DATA(T, "r1", "I", "I" & Tag, "Photo", 10, "P1", "dot.gif", User, Node, "1", "")
+        Call New MM_Document.Document(P, Cn).Insert_MMDocBLOB(img, gif)
+        Dim tab = "Document/DataDocTab.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I", links = "__doPostBack\(&#39;(DataDocTabStrip1\$GridTab\$[^&]*lnkImg)"
+        Web.Get(tab)
+        Web.Post(New Dictionary(Of String, String), Regex.Matches(Web.Html, links)(1).Groups(1).Value)
+        Assert.Contains("src=""../showimage.aspx""", Web.Html)
+        Web.Get("showimage.aspx")
+        Assert.Equal(gif, Web.Bytes.Take(gif.Length))
+        Web.Get(tab)
+        Web.Post(New Dictionary(Of String, String), Regex.Match(Web.Html, links).Groups(1).Value)
         Assert.Equal(IO.File.ReadAllBytes(file), Web.Bytes)
     End Sub
 
