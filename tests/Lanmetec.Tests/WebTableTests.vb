@@ -68,4 +68,87 @@ Public Class WebTableTests
         Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}})
         Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
     End Sub
+
+    <Fact>
+    Public Sub ColumnDefinition_TakesColumnsFromTheBrowser_AndSavesThem()
+        Dim t = NewTable(0)
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+        Dim args = Function(col As String, meta As String) {"RowUniqId", "", "tblno", CObj(t), "ColName", col, "ColDesc", col & " d", "ColLink", "",
+            "MetaName", meta, "MetaDesc", meta, "MetaGroup", "", "MetaSpread", "N", "UpLink", "", "UpId", "", "DownLink", "", "DId", "", "ShowType", "",
+            "ShowX", "", "EntryLabel", col & " l", "MaxLen", "20", "Format", "--Select--", "EntryList", "", "ValidTable", "", "ValidCol", "", "VDisplay", "",
+            "Mandatory", "Y", "Cal", "", "DataFilter", "Y", "ShowSummary", "Y"}
+        Assert.Contains("NAME d", Ajax("Table_DataTableContentDefinition", "Ins_Temp", args("NAME", "M" & Tag)))
+        Assert.Contains("VALUE1 l", Ajax("Table_DataTableContentDefinition", "Ins_Temp", args("VALUE1", "")))
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnSave", "Save"}})
+        Assert.Equal("NAME,NAME d,NAME l,M" & Tag & ",20;VALUE1,VALUE1 d,VALUE1 l,,20",
+            Query("SELECT COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, META_NAME, COLUMN_MAXLEN FROM MMCOLUMNDEF WHERE TABLENO = " & t & " ORDER BY 1"))
+        Assert.Contains("Column NAME added to table definition", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
+    End Sub
+
+    <Fact>
+    Public Sub Layout_GroupsColumnsThroughThePopup_SavesThem_AndDisplaysTheSheet()
+        Dim t = NewTable()
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+        Web.Get("Table/TableLayoutDefinition.aspx?Layout=1&TabNo=" & t)
+        Assert.Contains("Table Layout Definition : " & t & " (Tab " & Tag & ")", Web.Html)
+        Web.Get("Table/GroupOrderNo.aspx?Item=NAME")
+        Assert.Contains("value=""NAME""", Web.Html)
+        Dim group = Function(col As String, name As String, order As Integer) Ajax("Table_GroupOrderNo", "Ajax_UpdateSharedTable", "ColumnName", col, "Groupname", name, "Grouporder", order)
+        Assert.Contains("""value"":""1""", group("NAME", "Head", 1))
+        Assert.Contains("""value"":""0""", group("VALUE1", "Body", 1))
+        Assert.Contains("""value"":""1""", group("VALUE1", "Body", 2))
+        Web.Get("Table/TableLayoutDefinition.aspx?Layout=1&TabNo=" & t & "&newgroup=1")
+        Web.Post(New Dictionary(Of String, String) From {{"btnLayoutSave", "Save"}})
+        Assert.Equal("NAME,Head,1;VALUE1,Body,2", Query("SELECT COLUMN_NAME, GROUP_NAME, GROUP_ORDER FROM MMTABLELAYOUT WHERE TABLENO = " & t & " ORDER BY 1"))
+        Web.Get("Table/DisplayLayout.aspx?TableNo=" & t)
+        Assert.Matches("Head.*NAME.*Body.*VALUE1", Regex.Replace(Web.Html, "\s+", " "))
+    End Sub
+
+    <Fact>
+    Public Sub Layout_OfATableWithOneColumn_IsRefused()
+        Dim t = NewTable(1)
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+        Web.Get("Table/TableLayoutDefinition.aspx?Layout=1&TabNo=" & t)
+        Assert.Contains("Error:Need at least 2 columns in table to define screen.", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub MyInformation_ListsMyTables_AndDeletesOneFromItsRow()
+        Dim t = NewTable(), other = NewTable()
+        Web.Get("FavouritesNodes/MyInformation.aspx?FEV=INFH")
+        Dim row = Regex.Match(Web.Html, "DataSummary.aspx\?TabNo=" & t & """>Tab " & Tag & "</a>.*?name=""([^""]*ImgTableDelete)""", RegexOptions.Singleline)
+        Assert.True(row.Success)
+        Web.Post(New Dictionary(Of String, String) From {{row.Groups(1).Value & ".x", "1"}, {row.Groups(1).Value & ".y", "1"}})
+        Assert.Equal(CStr(other), Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO IN (" & t & "," & other & ")"))
+    End Sub
+
+    <Fact>
+    Public Sub NodalDisplay_ListsTheNodesTables()
+        Dim t = NewTable()
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & Node)
+        Assert.Contains("DataSummary.aspx?TabNo=" & t & """>Tab " & Tag & "</a>", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub DataTableDefinition_Opens()
+        Web.Get("Table/DataTableDefinition.aspx?RefNo=" & NewTable())
+        Assert.Contains("name=""Des""", Web.Html)
+    End Sub
+
+    ' Issue 10: AjaxPro methods run through the handler as the browser's proxy calls them.
+    <Fact>
+    Public Sub AjaxPro_ArraysGoBothWays_AndAnExceptionComesBackAsError()
+        Dim t = NewTable()
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+        Dim check = Function(meta As String) Ajax("Table_DataTableContentDefinition", "checkMetaname", "metaname", meta, "COL_NAME", "VALUE1", "Table_No", t)
+        Assert.Contains("""value"":[""True"","""",""""]", check("N" & Tag))
+        Assert.Contains("""value"":[""False"",""NAME"",""Tab " & Tag & """]", check("M" & Tag))
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@0, 'I', 'r1', 'Apple', 2)", t)
+        Dim changed = Function(arr As String) Ajax("Table_Editdatasheet", "CheckDataChangeinDataSheet", "TABLENO", t, "TIMEPERIOD", "I", "ID", "r1", "Arr", arr)
+        Assert.Contains("""Changed""", changed("[[""name"",""Apple""],[""VALUE1"",""3""]]"))
+        Assert.Contains("""Not Changed""", changed("[[""name"",""Apple""],[""VALUE1"",""2.0""]]"))
+        Dim failed = Ajax("Table_DataTableContentDefinition", "FillColumnInfomation", "TableNo", t, "Column_Name", "NOSUCH")
+        Assert.Contains("""value"":null,""error"":{""Message"":", failed)
+        Assert.Contains("System.IndexOutOfRangeException", failed)
+    End Sub
 End Class
