@@ -198,4 +198,39 @@ Public Class WebDocumentTests
         Assert.DoesNotContain(">X" & Tag & "<", Web.Html)
         Assert.Contains(">Y" & Tag & "<", Web.Html)
     End Sub
+
+    <Fact>
+    Public Sub DocumentProperties_SavesANewDocumentEditsItAndDeletesIt()
+        Dim node = NewNode(), cls = NewClass(), ref = "S" & Tag
+        Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
+        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
+                   "txtDocumentDescription", "First", "txtDocumentVersion", "0.1", "btnSaveDocumentProperties", "Save"))
+        Dim no = CInt(Doc.Select_Document_Created_By_Me(CStr(Author)).Select("DOC_REF = '" & ref & "'")(0)("DOC_NO"))
+        Assert.Equal("N", Doc.Select_Document_Status(no))
+        Web.Get("Document/DocumentProperties.aspx?RefNo=" & no)
+        Assert.Contains("value=""First""", Web.Html)
+        Web.Post(F("txtDocumentDescription", "Second", "btnSaveDocumentProperties", "Save"))
+        Assert.Equal("Second", Doc.GetDocumentDetailForDoc(no).Rows(0)("DOC_DESC"))
+        Web.Get("Document/DocumentProperties.aspx?RefNo=" & no)
+        Web.Post(F("BtnDelete", "Delete"))
+        Assert.Equal(0, Doc.GetDocumentDetailForDoc(no).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentRules_RefuseAnEmptyDescriptionATakenReferenceAFileOfAnotherTypeAndNoFile()
+        Dim node = NewNode(), cls = NewClass(), ref = "E" & Tag
+        Dim no = CreateAndCheckIn(node, cls, ref, TextFile("i.txt", "kept"))
+        Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
+        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "txtDocumentReference", "E2" & Tag, "txtDocumentDescription", "", "btnSaveDocumentProperties", "Save"))
+        Assert.Contains("Enter document description", Web.Html)
+        Web.Post(F("txtDocumentReference", ref, "txtDocumentDescription", "Again", "btnSaveDocumentProperties", "Save"))
+        Assert.Contains("ERROR: Document " & ref & " already exists", Web.Html)
+        Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        Web.Post(F("txtDocumentVersion", "1.5", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", ImageFile()}})
+        Assert.Contains("WARNING: File selected is a different type than the catalogue assumes.", Web.Html)
+        Web.Post(F("txtDocumentVersion", "1.5", "btnSubmit", "Submit"))
+        Assert.Contains("Please select the document to be checked in", Web.Html)
+        Assert.Equal("1.1", Doc.GetDocumentDetailForDoc(no).Rows(0)("VERSION"))
+        Assert.Equal(1, Doc.Select_Document_Created_By_Me(CStr(Author)).Rows.Count)
+    End Sub
 End Class
