@@ -135,6 +135,18 @@ Public Class WebTableTests
         Assert.Contains("name=""Des""", Web.Html)
     End Sub
 
+    <Fact>
+    Public Sub DocClasses_OfATable_AreListedFromItsDefinition()
+        Dim t = NewTable(), tables = New BrateZo.PseudoTables(P, Cn)
+        tables.INS_UPD_MMTABLEDOCCLASS(t, "INV" & Tag, "Invoices", "Y", "", "N", User)
+        tables.INS_UPD_MMTABLEDOCCLASS(t, "OLD" & Tag, "Old notes", "N", "", "N", User)
+        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+        Assert.Contains("2 classes defined", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnTableDocClass", "Define Classes"}})
+        Assert.Contains("ListDataTableDocClass.aspx?TABLENO=" & t, Web.Url)
+        Assert.Matches("DOCCLASS=INV" & Tag & """>INV" & Tag & "<.*Invoices.*Yes.*DOCCLASS=OLD" & Tag & """>OLD" & Tag & "<.*Old notes.*No", Regex.Replace(Web.Html, "\s+", " "))
+    End Sub
+
     ' Issue 10: AjaxPro methods run through the handler as the browser's proxy calls them.
     <Fact>
     Public Sub AjaxPro_ArraysGoBothWays_AndAnExceptionComesBackAsError()
