@@ -68,7 +68,7 @@ Public Class WebDataEntryTests
     End Function
 
     <Fact>
-    Public Sub DataEntry_AddsARowWithItsCalculatedCell_AndRefusesABlankMandatoryCell()
+    Public Sub DataEntry_AddsARowWithItsCalculatedCell_RefusesABlankMandatoryCell_AndDeletesARow()
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Assert.Contains("Stock " & Tag & " -- Data Maintenance", Web.Html)
         Assert.Contains("<cell>Pear</cell>", Grid("Addrow", "Table_No", T, "intEditType", 3, "intOwnedBY", User, "Nodeno", Node, "RowCount", 2))
@@ -80,6 +80,9 @@ Public Class WebDataEntryTests
         save(save.Length - 1) = "Apple|1|2|4|Pear|3|1.5|7|Kiwi|5|3|13"
         Assert.Contains("""value"":""""", Grid("SaveData", save))
         Assert.Equal("Apple,1,2,4;Kiwi,5,3,13;Pear,3,1.5,7", Rows())
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Grid("Ajax_OnDelete", "strDeleteRow", "1", "intTabNo", T)
+        Assert.Equal(2, Rows().Split(";"c).Length)
     End Sub
 
     <Fact>
