@@ -70,6 +70,17 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ATableHoldingRows_IsOfferedForNoDelete()
+        Dim t = NewTable()
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME) VALUES (@0, 'I', 'r1', 'Apple')", t)
+        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+        Assert.Contains("Data Table Definition : " & t, Web.Html)
+        Assert.DoesNotContain("BtnDelete", Web.Html)
+        Web.Get("FavouritesNodes/MyInformation.aspx?FEV=INFH")
+        Assert.Matches("TabNo=" & t & """>Tab " & Tag & "</a>((?!</tr>).)*ImgTableDelete[^>]*Blank_Icon.gif", Regex.Replace(Web.Html, "\s+", " "))
+    End Sub
+
+    <Fact>
     Public Sub ColumnDefinition_TakesColumnsFromTheBrowser_AndSavesThem()
         Dim t = NewTable(0)
         Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
@@ -120,6 +131,19 @@ Public Class WebTableTests
         Assert.True(row.Success)
         Web.Post(New Dictionary(Of String, String) From {{row.Groups(1).Value & ".x", "1"}, {row.Groups(1).Value & ".y", "1"}})
         Assert.Equal(CStr(other), Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO IN (" & t & "," & other & ")"))
+    End Sub
+
+    <Fact>
+    Public Sub MyInformation_TablesIHaveAccessTo_AddOthersSharableTables()
+        Dim mine = NewTable(), others = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Shared " & Tag, "syn", "Y", "Y", Nothing, 3, Nothing, Nothing,
+            Nothing, Nothing, Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        Web.Get("FavouritesNodes/MyInformation.aspx?FEV=INFH")
+        Assert.Contains("TabNo=" & mine & """", Web.Html)
+        Assert.DoesNotContain("TabNo=" & others & """", Web.Html)
+        Dim access = C & "NodalDisplayArea$drpTableAccess"
+        Web.Post(New Dictionary(Of String, String) From {{access, "2"}}, access)
+        Assert.Contains("TabNo=" & mine & """", Web.Html)
+        Assert.Contains("TabNo=" & others & """>Shared " & Tag, Web.Html)
     End Sub
 
     <Fact>
