@@ -12,6 +12,9 @@ layout() {
   rm -rf "$site"; mkdir -p "$site/bin"
   cp -r site/. "$site/"
   cp 001_ASP/src/bin/Debug/*.dll 055_ASP/src/bin/Debug/AppCs.dll "$site/bin/"
+  # Mono's CreateObject finds a ProgId's class beside its caller or in the web root, not in bin/ (shadow-copied one
+  # assembly per folder): the classes it makes (Excel/MS Project, script control, mail) go in the web root too.
+  cp 001_ASP/src/bin/Debug/{Office,MSScriptControl,MMMail}.dll "$site/"
   if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module (PLAN.md item 12)
     cp tests/SignInModule/bin/Debug/SignInModule.dll "$site/bin/"
     sed -i 's#<system.web>#<system.web><httpModules><add name="TestSignIn" type="Lanmetec.Tests.SignInModule, SignInModule"/></httpModules>#' "$site/web.config"

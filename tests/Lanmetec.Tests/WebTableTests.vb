@@ -97,6 +97,20 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ColumnDefinition_ReadsTheColumnsOfAnExcelRange()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "link" & Tag & ".xls"), book As New NPOI.HSSF.UserModel.HSSFWorkbook()
+        book.CreateSheet("Sheet1")
+        Dim name = book.CreateName()
+        name.NameName = "Costs"
+        name.RefersToFormula = "Sheet1!$B$2:$D$9"
+        Using f = IO.File.Create(path)
+            book.Write(f)
+        End Using
+        Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & NewTable())
+        Assert.Contains("""value"":"",B,C,D""", Ajax("Table_DataTableContentDefinition", "Ajax_CreateExcelDoc", "DocNo", path, "range", "Costs"))
+    End Sub
+
+    <Fact>
     Public Sub Layout_GroupsColumnsThroughThePopup_SavesThem_AndDisplaysTheSheet()
         Dim t = NewTable()
         Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
