@@ -33,7 +33,7 @@ Public Class Test
 
     Dim ds As New DataSet
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Response.Redirect("user\OutofOffice.aspx")
+        Response.Redirect("User\OutofOffice.aspx")
     End Sub
 
     Private Sub UpdateWebConfig(ByVal keyName As String, ByVal keyVal As String)

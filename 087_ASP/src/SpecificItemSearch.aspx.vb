@@ -767,6 +767,7 @@ Partial Public Class Searches_SpecificItemSearch
             ReturnValue = "Document.ico"
         ElseIf ResultType = "DocClass" Then
             ReturnValue = "Document.ico"
+        ElseIf ResultType = "Users" Then
         ElseIf ResultType = 1 Then
             ReturnValue = "WordExport.ico"
         ElseIf ResultType = 2 Then
