@@ -1,0 +1,75 @@
+Imports System.Data
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Issue 16, alerts and watches, over HTTP through the test site, each test signed in as a user of its own.
+<Collection("Service")>
+Public Class WebAlertTests
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Common As New MM_CommonFunctions.CommonFunctions(P, Cn)
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Me1 As Integer = NewUser("W", "w" & Tag & "@example.com"), Web As New Site(CStr(Me1))
+    Private Const C As String = "ctl00$ContentPlaceHolder1$"
+
+    Private Function NewUser(name As String, mail As String) As Integer
+        Query("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE, EMAIL) VALUES (@p0, @p1, 'Y', 'C', @p2)", name & Tag, name, mail)
+        Return Common.GRANT_GET_USERID(name & Tag)
+    End Function
+
+    Private Function NewNode() As Integer
+        Return New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, Me1, Me1, Nothing, Nothing)
+    End Function
+
+    Private Function NewDoc(node As Integer) As Integer
+        Return New MM_Document.Document(P, Cn).INSERT_MMDOCUMENT("R" & Tag, "Doc " & Tag, 2, "SPEC", "1", "syn", Now, CStr(Me1), Nothing, Nothing, Nothing, "I", Now, CStr(Me1), node, Nothing, True)
+    End Function
+
+    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter("p" & i, values(i))
+        Next
+        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
+    End Function
+
+    ''' <summary>The user's watch on the item as STATUS|SEND_TYPE|EXTERNAL_EMAIL, or "" if none.</summary>
+    Private Function Watch(type As String, item As Integer) As String
+        Dim dt = Query("SELECT CONCAT(STATUS_TO_SEND, '|', SEND_TYPE, '|', COALESCE(EXTERNAL_EMAIL, '')) AS W FROM MMWATCHES WHERE USER_ID = @p0 AND WATCH_TYPE = @p1 AND ITEM_NO = @p2", Me1, type, item)
+        Return If(dt.Rows.Count = 0, "", dt.Rows(0)(0).ToString())
+    End Function
+
+    Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i = 0 To kv.Length - 1 Step 2
+            d(C & kv(i)) = kv(i + 1)
+        Next
+        Return d
+    End Function
+
+    Private Function Options(list As String) As String()
+        Dim sel = Regex.Match(Web.Html, "name=""[^""]*\$" & list & """.*?</select>", RegexOptions.Singleline).Value
+        Return Regex.Matches(sel, "<option[^>]*value=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).OrderBy(Function(v) v).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub WatchDocument_SetsChangesAndRemovesAWatchOnADocument()
+        Dim d = NewDoc(NewNode()), page = "Alert/WatchDocument.aspx?Type=D&RefNo=" & d
+        Web.Get(page)
+        Assert.Contains(">Doc " & Tag & "<", Web.Html)
+        Assert.Equal({"A", "V"}, Options("drpStatusToWatchFor"))
+        Assert.Equal({"E", "M"}, Options("drpNotificationType"))
+        Web.Post(F("drpNotificationType", "E"), C & "drpNotificationType")
+        Web.Post(F("drpStatusToWatchFor", "V", "txtExternalAddress", "x@example.com", "btnSaveAndWatch", "Save and Watch"))
+        Assert.EndsWith("/home.aspx", Web.Url)
+        Assert.Equal("V|E|x@example.com", Watch("D", d))
+        Web.Get(page)
+        Assert.Contains("value=""x@example.com""", Web.Html)
+        Web.Post(F("drpStatusToWatchFor", "A", "drpNotificationType", "M", "btnSaveAndWatch", "Save and Watch"))
+        Assert.Equal("A|M|x@example.com", Watch("D", d))
+        Web.Get(page)
+        Web.Post(F("btnRemoveWatch", "Remove Watch"))
+        Assert.Equal("", Watch("D", d))
+    End Sub
+End Class
