@@ -49,6 +49,8 @@ Public Module TSql
                 s = "`" & inner.Replace("`", "``") & "`"
             ElseIf Char.IsDigit(s(0)) Then
                 k = "n"c
+                ' SQL Server ends a number where a word follows it (OWNED_BY=1AND reads as 1 AND); MariaDB wants a blank.
+                s = Regex.Replace(s, "^(\d+)(?=[a-z_]+$)(?!x[0-9a-f]*$)", "$1 ", RegexOptions.IgnoreCase)
             ElseIf Char.IsLetterOrDigit(s(0)) OrElse "_@#$".Contains(s(0)) Then
                 k = "w"c
             Else

@@ -1,0 +1,175 @@
+Imports System.Data
+Imports System.Net
+Imports Microsoft.Win32
+Imports Xunit
+
+' Issue 20, over HTTP through the test site: searches, audit enquiry, SMTP settings, updater and release notes,
+' image and error pages, test pages. Signed in as the seeded administrator (user 1) unless a test says otherwise.
+Public Class WebMiscTests
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Nodes As New MM_Nodes.Nodes(P, Cn)
+    Private ReadOnly Tag As String = "Q" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper()
+    Private ReadOnly Web As New Site("1")
+    Private Const C As String = "ctl00$ContentPlaceHolder1$"
+
+    Private Function Ajax(type As String, method As String) As String
+        Dim w As New WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = Web.User
+        w.Headers("Cookie") = Web.Cookies.GetCookieHeader(New Uri(Site.BaseUrl))
+        w.Headers("X-AjaxPro-Method") = method
+        Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", "{}")
+    End Function
+
+    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter("p" & i, values(i))
+        Next
+        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
+    End Function
+
+    Private Function NewUser(type As String) As Integer
+        Query("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p1, 'Y', @p2)", Tag, "Name" & Tag, type)
+        Return CInt(Query("SELECT USER_ID FROM MMUSER WHERE USER_CODE = @p0", Tag).Rows(0)(0))
+    End Function
+
+    Private Function NewNode(desc As String, Optional icon As Byte() = Nothing) As Integer
+        Return Nodes.INSERT_MMNODES_GET_IDENTITY(desc, "PRJ", "syn", "A", Now, 1, 1, icon, If(icon Is Nothing, Nothing, "image/gif"))
+    End Function
+
+    ''' <summary>The laid-out site's folder: the registry's SOFTWARE\LANMETEC Path, as the site reads it.</summary>
+    Private Shared Function SiteFolder() As String
+        Return CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC").GetValue("Path"))
+    End Function
+
+    <Fact>
+    Public Sub AdvanceSearch_ScoresWordsAndPhrasesOverTheNodesIControl()
+        Dim a = NewNode("Alpha " & Tag), b = NewNode("Beta " & Tag)
+        Web.Get("Searches/AdvanceSearch.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchString", Tag & " ""beta " & Tag & """"}, {C & "chkNodes", "on"},
+                 {C & "drpOwner", "1"}, {C & "btnSearch", "Search"}})
+        Assert.Contains("nodeid=" & b & "' class='searchLink' title='syn'>NODE (" & b & ")- PRJ</a></td><td align='right' width='2%' class='gText'>100%", Web.Html)
+        Assert.Contains("NODE (" & a & ")- PRJ</a></td><td align='right' width='2%' class='gText'>25%", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchString", "THE AND"}, {C & "chkNodes", "on"}, {C & "btnSearch", "Search"}})
+        Assert.Contains("ERROR: No items matching search criteria", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Searches_ListsWhatTheHeaderSearchBoxFinds()
+        Dim a = NewNode("One " & Tag), b = NewNode("Two " & Tag)
+        Web.Get("testpage.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{"ctl00$PHeader$txtSearch", Tag}, {"ctl00$PHeader$btnSubmit", "Go"}})
+        Assert.Contains("searches.aspx?q=" & Tag, Web.Url)
+        Assert.Contains(">One " & Tag & "<", Web.Html)
+        Assert.Contains(">Two " & Tag & "<", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub SpecificItemSearch_FindsUsersAndNodeTypes()
+        Dim user = NewUser("C")
+        Web.Get("Searches/SpecificItemSearch.aspx?Type=Users&q=" & Tag)
+        Assert.Contains("AddNewUser.aspx?uid=" & user & "' class='searchLink' >User(" & user & ")Name" & Tag, Web.Html)
+        Query("INSERT INTO MMNODETYPE (TYPE_CODE, TYPE_DESC, ACTIVE) VALUES (@p0, @p1, 'Y')", Tag, "Kind " & Tag)
+        Web.Get("Searches/SpecificItemSearch.aspx?Type=NodeType&q=" & Tag)
+        Assert.Contains(">NODE TYPE(" & Tag & ")- Kind " & Tag & "<", Web.Html)
+        Web.Get("Searches/SpecificItemSearch.aspx?Type=NodeType&q=none" & Tag)
+        Assert.Contains("ERROR: No items matching search criteria", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub AuditEnquiry_FindsExportsAndPurgesTheEvents()
+        Dim audit As New MM_AUDIT.Audit(P, Cn)
+        audit.INSERT_AUDIT(1, Now, "N", "1", "first " & Tag, "", "", "1.0", "C")
+        audit.INSERT_AUDIT(1, Now, "N", "2", "second " & Tag, "", "", "1.0", "U")
+        Web.Get("Admin/AuditEnq.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchTerm", Tag}, {C & "btnenquiry", "Enquiry"}})
+        Assert.Contains(">first " & Tag & "<", Web.Html)
+        Assert.Contains(">second " & Tag & "<", Web.Html)
+        Dim page = Web.Html
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnExport", "Export"}})
+        Assert.Contains(",Administrator,N,2,second " & Tag & ",U", Web.Html)
+        Web.Html = page
+        Ajax("Admin_AuditEnq", "DEL_MMAUDIT")
+        Assert.Empty(Query("SELECT * FROM MMAUDIT WHERE DESCRIPTION LIKE @p0", "%" & Tag).Rows)
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchTerm", Tag}, {C & "btnenquiry", "Enquiry"}})
+        Assert.DoesNotContain("btnExport", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigSMTP_SavesTheSettingsToTheRegistryForAdministratorsOnly()
+        Query("INSERT INTO MMALERTS (USER_ID, ALERT_TYPE, ALERT_REF, ALERT_DESC) VALUES (1, 'X', 'SMTP1', @p0)", Tag)
+        Dim file = IO.Path.Combine(If(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), ""), "LocalMachine/software/valrivan/lanmetec/smtp/values.xml")
+        Web.Get("Admin/ConfigSMTP.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtName", "Relay" & Tag}, {C & "txtDescription", "Local " & Tag},
+                 {C & "txtFromAddress", "lanmetec@localhost"}, {C & "txtEmailPrefix", "LM"}, {C & "txtHostName", "127.0.0.1"},
+                 {C & "txtSMTPPort", "2525"}, {C & "txtUserName", ""}, {C & "txtPassword", ""}, {C & "btnAdd", "Add"}})
+        Assert.Empty(Query("SELECT * FROM MMALERTS WHERE ALERT_DESC = @p0", Tag).Rows)
+        For i = 1 To 40
+            If IO.File.ReadAllText(file).Contains("Relay" & Tag) Then Exit For
+            Threading.Thread.Sleep(250)
+        Next
+        Assert.Contains(">Local " & Tag & "<", IO.File.ReadAllText(file))
+        Web.Get("Admin/ConfigSMTP.aspx")
+        Assert.Contains("value=""Relay" & Tag & """", Web.Html)
+        Dim clerk As New Site(CStr(NewUser("C")))
+        Assert.Contains("value=""Add"" disabled=""disabled""", clerk.Get("Admin/ConfigSMTP.aspx"))
+    End Sub
+
+    <Fact>
+    Public Sub Updater_TakesOrRejectsAPackageAndReleaseNotesShowWhatItTook()
+        Dim dir = IO.Path.Combine(SiteFolder(), "MMupdater")
+        IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "a.txt"), "Notes " & Tag)
+        IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "a.msi"), "msi")
+        Assert.Contains("Notes " & Tag, Web.Get("Updater.aspx"))
+        Assert.Contains("""Success""", Ajax("Updater", "Downloader"))
+        Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "a.ms2")))
+        Assert.Contains("Notes " & Tag, Web.Get("UpdateNotes.aspx"))
+        IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "b.txt"), "Other")
+        Ajax("Updater", "Rejecter")
+        Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "b.rtxt")))
+        Assert.DoesNotContain("Other", Web.Get("Updater.aspx"))
+    End Sub
+
+    <Fact>
+    Public Sub ShowImage_WritesTheIconOfTheNodeLastOpened()
+        Dim gif = Convert.FromBase64String("R0lGODlhAQABAIAAAAAAAP///yH5BAEAAAAALAAAAAABAAEAAAIBRAA7")
+        Web.Get("Nodes/NodesProperties.aspx?nodeid=" & NewNode("Icon " & Tag, gif))
+        Assert.Contains("showimage.aspx", Web.Html)
+        Web.Get("showimage.aspx")
+        Assert.Equal(gif, Web.Bytes.Take(gif.Length))
+    End Sub
+
+    <Fact>
+    Public Sub PageError_EndsOnTheErrorPage()
+        Web.Get("Graph/MMNodalGraph.aspx")
+        Assert.EndsWith("External/Exception.aspx", Web.Url)
+        Assert.Contains("ErrorDets", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub TestPages_OpenAndFollowTheirLinks()
+        Assert.Contains("href=""Test.aspx""", Web.Get("MyTest.aspx"))
+        Assert.Contains("under Construction", Web.Get("Alert/ViewDocument.aspx"))
+        Assert.Contains("ctl00_form1", Web.Get("Nodes/TestContextMenu.aspx"))
+        Assert.Contains("ctl00_form1", Web.Get("testpage.aspx"))
+        Assert.Contains("ctl00_ContentPlaceHolder1_drpDataNode", Web.Get("test/Test.aspx"))
+        Assert.Contains("PHeader_txtSearch", Web.Get("test/WebForm1.aspx"))
+        Assert.Contains("txtSearchText", Web.Get("Searches/SearchText.aspx"))
+        Assert.Contains("MMDataTable1", Web.Get("Table/ForcheckColumn.aspx"))
+        Web.Get("Forum/generalreply.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSubject", "s"}, {C & "txtcomment", "c"}, {C & "btnSave", "Save"}})
+        Assert.EndsWith("Forum/GeneralForum.aspx", Web.Url)
+        Web.Get("Test.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{"Button1", "x"}})
+        Assert.Contains("User/OutofOffice.aspx", Web.Url)
+        Assert.Equal(200, Web.Status)
+        Dim clerk As New Site(CStr(NewUser("C")))
+        clerk.Get("Table/TestforDatasheet.aspx?TableNo=2")
+        Assert.Contains("ctl00_ContentPlaceHolder1_DataSheetDataEntry1", clerk.Html)
+        clerk.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
+        Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
+    End Sub
+End Class
