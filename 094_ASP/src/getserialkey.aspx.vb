@@ -265,7 +265,7 @@ Partial Public Class GetSerialKey
 
             ' The same single-entry recipient array built above is passed here. AdminMailID, read
             ' from AdminEmail, is passed alongside it.
-            ObjMail.SendMailToMultipleReceipent(SMTPHost, AdminMailID, ToReceipent, Nothing, mailsubject, mailBody, Nothing, 25)
+            ObjMail.SendMailToMultipleReceipent(SMTPHost, AdminMailID, ToReceipent, Nothing, mailsubject, mailBody, Nothing, CInt(ConfigurationManager.AppSettings.Get("MAIL_SMTP_PORT")))
 
             ' Success is judged only by ObjMail.MailSent after the call.
             If ObjMail.MailSent Then

@@ -1,0 +1,196 @@
+Imports System.Data
+Imports System.Net
+Imports Xunit
+
+' Issue 13 over HTTP through the site: the licence pages and sign-in, users, grants, out-of-office, and the header,
+' navigation bar and footer that every master page carries.
+Public Class WebUserTests
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Users As New MM_User.User(P, Cn)
+    Private ReadOnly Common As New MM_CommonFunctions.CommonFunctions(P, Cn)
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private Const C As String = "ctl00$ContentPlaceHolder1$"
+
+    Private Function NewUser(name As String, Optional type As String = "C") As Integer
+        Users.INSERT_MMUSER(name & Tag, name & Tag, "D" & Tag, "PW", "Y", Now, 1, type, name & "@localhost")
+        Return Common.GRANT_GET_USERID(name & Tag)
+    End Function
+
+    Private Shared Function Form(ParamArray kv As String()) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i = 0 To kv.Length - 1 Step 2
+            d(kv(i)) = kv(i + 1)
+        Next
+        Return d
+    End Function
+
+    ''' <summary>Calls an AjaxMethod as its browser proxy does (ajaxpro/Type,App.ashx), in the session of web.</summary>
+    Private Shared Function Ajax(web As Site, type As String, method As String, json As String) As String
+        Dim w As New WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = web.User
+        w.Headers("Cookie") = web.Cookies.GetCookieHeader(New Uri(Site.BaseUrl))
+        w.Headers("Content-Type") = "application/json; charset=utf-8"
+        w.Headers("X-AjaxPro-Method") = method
+        Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json)
+    End Function
+
+    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter("p" & i, values(i))
+        Next
+        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
+    End Function
+
+    Private Shared Function SmtpLog() As String
+        Return IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.run/smtp.log"))
+    End Function
+
+    <Fact>
+    Public Sub Login_WithoutALicence_GoesToTheLicencePage()
+        Dim web As New Site(Nothing)
+        web.Get("User/UserList.aspx")
+        Assert.EndsWith("/License.aspx", web.Url)
+        Assert.Contains("name=""txt_key1""", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub License_RefusesAMissingPartAndAWrongKey()
+        Dim web As New Site(Nothing)
+        web.Get("License.aspx")
+        Dim machine = Text.RegularExpressions.Regex.Match(web.Html, "value=""([0-9-]{23})""[^>]*name=""txt_licenseto""").Groups(1).Value
+        Assert.NotEqual("", machine)
+        web.Post(Form("txt_key1", "1A2B", "txt_key2", "", "BtnOK", "Ok"))
+        Assert.Contains(">Enter serial code2. <", web.Html)
+        web.Post(Form("txt_key1", "1A2B", "txt_key2", "2C3D", "txt_key3", "4E5F", "txt_key4", "6A7B", "txt_key5", "8C9D", "txt_key6", "0E1F", "BtnOK", "Ok"))
+        Assert.EndsWith("/License.aspx", web.Url)
+        Assert.Contains(">The key you have entered is not valid. Please enter a valid key.<", web.Html)
+        web.Post(Form("btnGetSerialKey", "Get Serial Key"))
+        Assert.EndsWith("/GetSerialKey.aspx", web.Url)
+        Assert.Contains("value=""" & machine & """", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub GetSerialKey_MailsTheRequest_AfterAskingForAMissingName()
+        Dim web As New Site(Nothing)
+        web.Get("GetSerialKey.aspx")
+        Dim fields = Form("txtFirstName", "", "txtLastName", "Doe", "txtEmailAddress", "jd@localhost", "txtReEmailAddress", "jd@localhost",
+                          "TxtCompany", "Co" & Tag, "txtAddress1", "1 Road", "txtCity", "Town", "txtState", "State", "txtZipCode", "123",
+                          "DropDownLstCountry", "Norway", "txtPhone", "555", "btnSUBMIT", "Submit")
+        web.Post(fields)
+        Assert.Contains(">Please enter the First name<", web.Html)
+        fields("txtFirstName") = "Jo"
+        web.Post(fields)
+        Assert.Contains(">Thank You.", web.Html)
+        Dim mail = SmtpLog()
+        Assert.Contains("Company: Co" & Tag, mail)
+        Assert.Contains("Country: Norway", mail)
+    End Sub
+
+    <Fact>
+    Public Sub AddNewUser_CreatesAUserWhoSignsIn_AfterAskingForTheMissingCode()
+        Dim web As New Site("1")
+        web.Get("User/AddNewUser.aspx")
+        Dim fields = Form(C & "txtUserCode", "", C & "txtUserName", "New " & Tag, C & "txtDepartment", "D" & Tag, C & "txtUserPassword", "pw1",
+                          C & "txtVerifyPassword", "pw1", C & "drpUserType", "W", C & "txtUserEmail", "n@localhost", C & "btnSave", "Save")
+        web.Post(fields)
+        Assert.Contains(">Enter User code<", web.Html)
+        fields(C & "txtUserCode") = "n" & Tag
+        web.Post(fields)
+        Assert.EndsWith("/User/UserList.aspx", web.Url)
+        Dim id = New MM_User.Authentication(P, Cn).AuthenticateUser("N" & Tag, "PW1")
+        Assert.True(id > 0)
+        Assert.Contains("href=""AddNewUser.aspx?uid=" & id & """>New " & Tag & "<", web.Html)
+        Dim row = Users.GetUserDetailsUserID(id).Rows(0)
+        Assert.Equal({"D" & Tag, "W", "n@localhost"}, {row("DEPARTMENT"), row("USER_TYPE"), row("EMAIL")})
+        Assert.Equal(1, Query("SELECT * FROM MMAUDIT WHERE ITEM_REF = @p0 AND DESCRIPTION = @p1", "N" & Tag, "User New " & Tag & " created.").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AddNewUser_EditsAUserAndAuditsWhatChanged()
+        Dim id = NewUser("E")
+        Dim web As New Site("1")
+        web.Get("User/AddNewUser.aspx?uid=" & id)
+        Assert.Contains("value=""E" & Tag & """", web.Html)
+        web.Post(Form(C & "txtUserName", "Renamed " & Tag, C & "drpStatus", "N", C & "btnSave", "Save"))
+        Assert.EndsWith("/User/UserList.aspx", web.Url)
+        Dim row = Users.GetUserDetailsUserID(id).Rows(0)
+        Assert.Equal({"Renamed " & Tag, "N", "PW"}, {row("USER_NAME"), row("USER_ACTIVE"), New LANMETEC.ENCRYPTION.Encryption().DecodeEncryption(row("USER_PASSWORD").ToString())})
+        Assert.Equal("User amend - changed are: Name from 'E" & Tag & "' to 'Renamed " & Tag & "', Status from 'Y' to 'N', ",
+                     Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = @p0", "E" & Tag).Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub AddNewUser_PasswordChangeByTheUser_NeedsTheOldPassword()
+        Dim id = NewUser("P")
+        Dim web As New Site(CStr(id))
+        web.Get("User/AddNewUser.aspx")
+        Assert.EndsWith("/home.aspx", web.Url)
+        web.Get("User/AddNewUser.aspx?Mode=P&uid=" & id)
+        Dim fields = Form(C & "txtOldPassword", "wrong", C & "txtUserPassword", "pw2", C & "txtVerifyPassword", "pw2", C & "btnSave", "Save")
+        web.Post(fields)
+        Assert.Contains(">Password doesn't match, please re-enter correct old password.<", web.Html)
+        fields(C & "txtOldPassword") = "PW"
+        web.Post(fields)
+        Assert.Equal(id, New MM_User.Authentication(P, Cn).AuthenticateUser("P" & Tag, "PW2"))
+    End Sub
+
+    <Fact>
+    Public Sub UserList_ListsEveryUserWithALinkToEditIt()
+        Dim id = NewUser("L")
+        Dim web As New Site("1")
+        web.Get("User/UserList.aspx")
+        Assert.Contains(">" & Users.GetAllLanmetecUsers().Tables(0).Rows.Count & "</span>", web.Html)
+        Assert.Contains("href=""AddNewUser.aspx?uid=" & id & """>L" & Tag & "<", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OutOfOffice_IsSetWithADelegateAndCleared()
+        Dim a = NewUser("A"), b = NewUser("B")
+        Dim web As New Site(CStr(a))
+        web.Get("User/OutofOffice.aspx")
+        Assert.Contains(">A" & Tag & "</span>", web.Html)
+        web.Post(Form(C & "DrpUserCode", "B" & Tag, C & "txtAreaDetails", "away " & Tag, C & "btnSave", "Save"))
+        Dim oof = Users.SEL_EXIST_OOF_USER_DETAILS(a).Rows(0)
+        Assert.Equal({"B" & Tag, "away " & Tag}, {oof("FORWARD_USER_ID"), oof("FORWARD_DESC")})
+        web.Get("User/OutofOffice.aspx")
+        Assert.Contains(">away " & Tag & "</textarea>", web.Html)
+        web.Post(Form(C & "btnClear", "Clear"))
+        Assert.Equal(0, Users.SEL_EXIST_OOF_USER_DETAILS(a).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub OofPopup_IsStartedOnceAfterSignIn_AndClearsTheOutOfOffice()
+        Dim a = NewUser("O"), b = NewUser("F")
+        Users.UPD_OOF_USER_DETAILS("F" & Tag, "away", a)
+        Dim web As New Site(CStr(a))
+        Assert.Contains("BK_OOFSSCRIPT()", web.Get("User/UserList.aspx"))
+        Assert.DoesNotContain("BK_OOFSSCRIPT()", web.Get("User/UserList.aspx"))
+        Assert.Contains("""error"":null", Ajax(web, "OOFS_POPUP", "UPDATE_OOFS", "{""x"":""""}"))
+        Assert.Equal(0, Users.SEL_EXIST_OOF_USER_DETAILS(a).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Grant_GivesAUserAccessToANode_ChangesAndWithdrawsIt()
+        Dim u = NewUser("G"), node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, 1, 1, Nothing, Nothing)
+        Dim web As New Site("1"), page = "Common/Grant.aspx?GrantType=N&GrantRef=" & node
+        Dim grants = Function() Common.GRANT_GetAllGrants(CStr(node), "N", 1).Tables(0).Select("GRANT_CODE = 'G" & Tag & "'")
+        web.Get(page)
+        Assert.Contains(">N" & Tag & "</span>", web.Html)
+        Assert.Contains("G" & Tag, Ajax(web, "Common_Grant", "DrawAjaxGrid", "{""id"":""G" & Tag & """,""uname"":""G" & Tag &
+            """,""Level"":""A"",""flow"":""Y"",""uid"":""1"",""gref"":""" & node & """,""gtype"":""N"",""gset"":""U""}"))
+        web.Post(Form(C & "btnSave", "Save"))
+        Assert.Equal({"U", "A", "Y"}, {grants()(0)("GRANT_SET"), grants()(0)("GRANT_LEVEL"), grants()(0)("GRANT_DOWN")})
+        web.Get(page)
+        Ajax(web, "Common_Grant", "ModifyTempTable", "{""OldUsercode"":""G" & Tag & """,""newUsercode"":""G" & Tag & """,""newUserName"":""G" & Tag &
+            """,""newLevel"":""D"",""newFlow"":""N"",""gref"":""" & node & """,""gtype"":""N"",""newgset"":""U"",""oldgset"":""U""}")
+        web.Post(Form(C & "btnSave", "Save"))
+        Assert.Equal({"D", "N"}, {grants()(0)("GRANT_LEVEL"), grants()(0)("GRANT_DOWN")})
+        web.Get(page)
+        Ajax(web, "Common_Grant", "DeleteValueTempTable", "{""usercode"":""G" & Tag & """}")
+        web.Post(Form(C & "btnSave", "Save"))
+        Assert.Empty(grants())
+    End Sub
+End Class
