@@ -623,7 +623,7 @@ Public Class Controls_Documents
         If IsNothing(Request.QueryString("FEV")) Then
             dr = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), Nothing, "N")
         Else
-            dr = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"), "N")
+            dr = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
         End If
 
         If Not IsNothing(Request.QueryString("FEV")) Then

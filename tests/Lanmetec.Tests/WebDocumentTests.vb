@@ -122,7 +122,10 @@ Public Class WebDocumentTests
         Dim row = Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)
         Assert.Equal({code, "True", "Pending"}, {row("USER_CODE").ToString(), row("APPROVE").ToString(), row("STATUS").ToString()})
         Doc.SERVICE_WATCH_DOC_INS_MMALERT(approver, no, "Document needs your APPROVAL", "1.1", "A")   ' the service's alert
-        Dim reviewer As New Site(CStr(approver))
+        Dim reviewer As New Site(CStr(approver)), access = "ctl00$ContentPlaceHolder1$NodalDisplayArea$drpDocumentAccess"
+        reviewer.Get("MyDoc.aspx?FEV=DOC")
+        reviewer.Post(New Dictionary(Of String, String) From {{access, "-4"}}, access)
+        Assert.Contains(">A" & Tag & "<", reviewer.Html)
         reviewer.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
         Assert.Contains(">A" & Tag & "<", reviewer.Html)
         reviewer.Post(F("drpAction", "A", "btnSave", "Save"))
