@@ -11,7 +11,7 @@ export MONO_IOMAP=all MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$run/registry}
 layout() {
   rm -rf "$site"; mkdir -p "$site/bin"
   cp -r site/. "$site/"
-  cp 001_ASP/src/bin/Debug/*.dll 055_ASP/src/bin/Debug/AppCs.dll "$site/bin/"
+  cp 001_ASP/src/bin/Debug/*.dll 001_ASP/src/bin/Debug/App.dll.config 055_ASP/src/bin/Debug/AppCs.dll "$site/bin/"
   # Mono's CreateObject finds a ProgId's class beside its caller or in the web root, not in bin/ (shadow-copied one
   # assembly per folder): the classes it makes (Excel/MS Project, script control, mail) go in the web root too.
   cp 001_ASP/src/bin/Debug/{Office,MSScriptControl,MMMail}.dll "$site/"
@@ -44,6 +44,7 @@ layout() {
 024_part/src/lookup.aspx DataGridDataEntry/lookup.aspx
 075_part/src/DataTableDefinition.aspx Table/DataTableDefinition.aspx
 079_part/src/SqlQueryBuilder.aspx Table/SqlQueryBuilder.aspx
+107_Table/src/Table/MSProjectLinkForm.aspx Table/MSProjectLinkForm.aspx
 080_part/src/OutofOffice.aspx User/OutofOffice.aspx
 086_part/src/AddNewNode.aspx Nodes/AddNewNode.aspx
 122_part/src/NewNodeDetails.aspx Nodes/NewNodeDetails.aspx

@@ -24,6 +24,8 @@ start_deps() {
   port_up 3306 || service mariadb start >/dev/null || return 1
   [ "$(mysql -Nse 'SELECT @@lower_case_table_names')" = 1 ] || service mariadb restart >/dev/null || return 1
   port_up 3306 30 || { echo "MariaDB does not answer" >&2; return 1; }
+  # The DSN wizard's "SQL Server" driver is, on this machine, the MariaDB ODBC driver (README).
+  odbcinst -q -d -n "SQL Server" >/dev/null 2>&1 || printf '[SQL Server]\nDriver=libmaodbc.so\n' | odbcinst -i -d -r >/dev/null
   { echo "DROP DATABASE IF EXISTS lanmetec; CREATE DATABASE lanmetec CHARACTER SET utf8mb4;"
     for u in "'lanmetec'@'localhost'" "'lanmetec'@'127.0.0.1'"; do
       echo "CREATE USER IF NOT EXISTS $u IDENTIFIED BY 'lanmetec'; GRANT ALL ON lanmetec.* TO $u; GRANT SELECT ON master.* TO $u;"

@@ -41,7 +41,7 @@ Public Module _Excel
     Private Function BuildTempPath(ByVal Folder As String, ByVal SubmittedName As String) As String
         Dim Name As String = System.IO.Path.GetFileName(UserIdentity & CStr(Rnd()) & Mid(SubmittedName, SubmittedName.LastIndexOf("\") + 2))
         Dim FullPath As String = System.IO.Path.GetFullPath(Folder & Name)
-        If Not String.Equals(System.IO.Path.GetDirectoryName(FullPath) & "\", System.IO.Path.GetFullPath(Folder), StringComparison.OrdinalIgnoreCase) Then
+        If Not String.Equals(System.IO.Path.GetDirectoryName(FullPath) & System.IO.Path.DirectorySeparatorChar, System.IO.Path.GetFullPath(Folder), StringComparison.OrdinalIgnoreCase) Then
             Throw New UnauthorizedAccessException("The file name does not resolve to a location inside the temp folder.")
         End If
         Return Folder & Name

@@ -40,7 +40,7 @@ Public Module _Project
         Dim FullPath As String = System.IO.Path.GetFullPath(Folder & Name)
         ' Throws if the resolved directory is anything other than Folder, so the returned path
         ' always lies directly inside Folder.
-        If Not String.Equals(System.IO.Path.GetDirectoryName(FullPath) & "\", System.IO.Path.GetFullPath(Folder), StringComparison.OrdinalIgnoreCase) Then
+        If Not String.Equals(System.IO.Path.GetDirectoryName(FullPath) & System.IO.Path.DirectorySeparatorChar, System.IO.Path.GetFullPath(Folder), StringComparison.OrdinalIgnoreCase) Then
             Throw New UnauthorizedAccessException("The file name does not resolve to a location inside the temp folder.")
         End If
         Return Folder & Name

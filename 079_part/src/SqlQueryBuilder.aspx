@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="SqlQueryBuilder.aspx.vb" Inherits="SqlQueryBuilder" EnableEventValidation="false" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="SqlQueryBuilder.aspx.vb" Inherits="SqlQueryBuilder" EnableEventValidation="false" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 

@@ -43,17 +43,17 @@ Public Class SqlQueryBuilder
                 strServer = CStr(objRegistrySubKey.GetValue("Server"))
                 strDriver = CStr(objRegistrySubKey.GetValue("Driver"))
 
-                Dim builder As New OleDbConnectionStringBuilder()
+                Dim builder As New System.Data.Common.DbConnectionStringBuilder() ' OleDb's own builder is not implemented on Mono
                 If strDriver = "C:\WINDOWS\SYSTEM\odbcjt32.dll" Or strDriver = "C:\WINDOWS\System32\odbcjt32.dll" Then
-                    builder.Provider = "Microsoft.Jet.OLEDB.4.0"
-                    builder.DataSource = strDatabase & ".mdb"
+                    builder("Provider") = "Microsoft.Jet.OLEDB.4.0"
+                    builder("Data Source") = strDatabase & ".mdb"
                     eConnectionString.Value = builder.ConnectionString
                 Else
-                    builder.Provider = "SQLOLEDB.1"
+                    builder("Provider") = "SQLOLEDB.1"
                     builder("User ID") = "" & strUID
                     builder("Pwd") = "" & strPwd
                     builder("Initial Catalog") = "" & strDatabase
-                    builder.DataSource = "" & strServer
+                    builder("Data Source") = "" & strServer
                     eConnectionString.Value = builder.ConnectionString
 
                 End If

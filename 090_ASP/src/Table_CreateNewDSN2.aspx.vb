@@ -27,6 +27,8 @@ Public Class Table_CreateNewDSN2
     Private driver, dsnname, servername, databasename As String
     Protected tablmainid As String = "display:Block;"
     Protected tablemsgid As String = "display:none;"
+    Private Declare Function SQLSetConfigMode Lib "odbccp32.dll" (ByVal wConfigMode As UShort) As Boolean
+    Private Declare Function SQLWritePrivateProfileString Lib "odbccp32.dll" (ByVal lpszSection As String, ByVal lpszEntry As String, ByVal lpszString As String, ByVal lpszFilename As String) As Boolean
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         DVR = Request.QueryString("DVR")
@@ -106,6 +108,11 @@ Public Class Table_CreateNewDSN2
             objSourceRegKey.SetValue(DSN, Driver_Name)
             objSourceRegKey.Close()
             objNewRegKey.Close()
+            ' The ODBC installer's system DSNs too (ODBC_SYSTEM_DSN), which unixODBC keeps in odbc.ini, not in the registry.
+            SQLSetConfigMode(2)
+            SQLWritePrivateProfileString(DSN, "Driver", Driver_Name, "odbc.ini")
+            SQLWritePrivateProfileString(DSN, "Server", Server_Name, "odbc.ini")
+            SQLWritePrivateProfileString(DSN, "Database", DB_Name, "odbc.ini")
             Return True
         Catch ex As Exception
             Return False

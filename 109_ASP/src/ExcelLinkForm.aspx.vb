@@ -235,7 +235,7 @@ Partial Public Class Table_ExcelLinkForm
         Dim i As Integer = 0
         Dim list As New StringBuilder
         Try
-            ExcelApp = Server.CreateObject("Excel.Application")
+            ExcelApp = CreateObject("Excel.Application")
             filepath = Filename
             Thread.Sleep(6000)
             ExcelWorkBook = ExcelApp.Workbooks.Open(Filename:=filepath)

@@ -243,9 +243,10 @@ Friend Module OdbcMMHelper
                 'Extract the schema for the table using the Fill Schema method
 
                 oda = New Odbc.OdbcDataAdapter(QueryStr, objconn)
-                ' Fetches only the result shape, not rows. A statement with no result set
-                ' leaves no table, so Tables(0) throws and the catch returns False.
-                oda.FillSchema(dsSchema, SchemaType.Mapped)
+                ' Fetches only the result shape, not rows, and no key information (asking the
+                ' MariaDB ODBC driver for keys crashes the process under Mono). A statement with
+                ' no result set gives a table without columns, and False.
+                dsSchema.Tables.Add().Load(oda.SelectCommand.ExecuteReader(CommandBehavior.SchemaOnly))
                 If dsSchema.Tables(0).Columns.Count > 0 Then
                     Return True
                 ElseIf dsSchema.Tables(0).Columns.Count = 0 Then
@@ -285,7 +286,7 @@ Friend Module OdbcMMHelper
                 'Extract the schema for the table using the Fill Schema method
 
                 oda = New Odbc.OdbcDataAdapter(QueryStr, objconn)
-                oda.FillSchema(dsSchema, SchemaType.Mapped)
+                dsSchema.Tables.Add().Load(oda.SelectCommand.ExecuteReader(CommandBehavior.SchemaOnly))
                 If dsSchema.Tables(0).Columns.Count > 0 Then
                     Return True
                 ElseIf dsSchema.Tables(0).Columns.Count = 0 Then
@@ -344,7 +345,7 @@ Friend Module OdbcMMHelper
                 'Extract the schema for the table using the Fill Schema method
 
                 oda = New Odbc.OdbcDataAdapter(QueryStr, Cn)
-                oda.FillSchema(ds, SchemaType.Mapped)
+                ds.Tables.Add().Load(oda.SelectCommand.ExecuteReader(CommandBehavior.SchemaOnly))
                 If ds.Tables(0).Columns.Count > 0 Then
 
                     For i = 0 To ds.Tables(0).Columns.Count - 1

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="MSProjectLinkForm.aspx.vb" EnableEventValidation="false" Inherits="Table_MSProjectLinkForm" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="MSProjectLinkForm.aspx.vb" EnableEventValidation="false" Inherits="Table_MSProjectLinkForm" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 

@@ -1,0 +1,150 @@
+Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Issue 19, the DSN wizard, the ODBC, Excel and MS Project links and the query builder, over HTTP through the test site
+' (user 1). DSNs go to the site's registry and, for unixODBC, to odbc.ini; "SQL Server" is the MariaDB driver (start.sh).
+Public Class WebLinkTests
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Web As New Site("1")
+    Private Const Query As String = "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_CODE = 'ADMIN'"
+
+    Private Shared Function Exec(Sql As String, ParamArray Values As Object()) As Object
+        Using C As New SqlConnection(Cn), Cmd As New SqlCommand(Sql, C)
+            For i = 0 To Values.Length - 1
+                Cmd.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
+            C.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Calls an AjaxMethod of a page class as its browser proxy does; gives back its value (or error) as JSON.</summary>
+    Private Function Ajax(type As String, method As String, json As String) As String
+        Dim w As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = Web.User
+        w.Headers("X-AjaxPro-Method") = method
+        Return Regex.Unescape(w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json))
+    End Function
+
+    Private Function Odbc(method As String, conn As String, Optional sql As String = Query) As String
+        Return Ajax("Table_ODBCLinkForm", method, "{""conn"":""" & conn & """,""sql"":""" & sql & """}")
+    End Function
+
+    ''' <summary>A node with a stored document of this type (2 Excel, 5 Project) holding the file; gives node and DOC_NO.</summary>
+    Private Function NewDoc(Type As Integer, File As String) As Integer()
+        Dim Node = CInt(Exec("INSERT INTO MMNODES (NODE_DESC, NODE_STATUS, OWNED_BY) VALUES (@p0, 'A', 1); SELECT MAX(NODE_NUM) FROM MMNODES", Tag))
+        Dim No = CInt(Exec("INSERT INTO MMDOCUMENT (DOC_REF, DOC_DESC, DOC_TYPE, DOC_STATUS, VERSION, NODE_NUM, SUBMISSION_URL) " &
+            "VALUES (@p0, @p0, @p1, 'I', '1', @p2, @p3); SELECT MAX(DOC_NO) FROM MMDOCUMENT", Tag, Type, Node, "c:\docs\" & IO.Path.GetFileName(File)))
+        Exec("INSERT INTO MMDOCBLOB (DOC_NO, DOC_BLOB) VALUES (@p0, @p1)", No, IO.File.ReadAllBytes(File))
+        Return {Node, No}
+    End Function
+
+    ''' <summary>Runs the wizard (system DSN, driver) and gives the page it ends on.</summary>
+    Private Function Wizard(Driver As String) As String
+        Web.Get("Table/CreatNewDsn.aspx")
+        Web.Post(New Dictionary(Of String, String), "btnnext1")
+        Return Web.Post(New Dictionary(Of String, String) From {{"ListDriver", Driver}}, "btnnext2")
+    End Function
+
+    <Fact>
+    Public Sub DsnWizard_LeadsToTheDriversDsnPage()
+        Wizard("DSQL")
+        Assert.EndsWith("Table/createnewDSN2.aspx?DVR=DSQL", Web.Url)
+        Wizard("DACCESS")
+        Assert.EndsWith("Table/AccessDSNForm.aspx?DVR=DACCESS", Web.Url)
+        Wizard("DEXCEL")   ' no DSN page for a system DSN on this driver: the driver step stays
+        Assert.EndsWith("Table/CreatNewDsn.aspx", Web.Url)
+        Assert.Contains("id=""ListDriver""", Web.Html)
+    End Sub
+
+    ''' <summary>Creates a system DSN "SQL Server" on the wizard's page; gives its name.</summary>
+    Private Function NewDsn() As String
+        Wizard("DSQL")
+        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Dsn" & Tag}, {"txtDSNDesc", "lanmetec"}, {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
+        Assert.Contains("DSN create successfully!!!", Web.Html)
+        Return "Dsn" & Tag
+    End Function
+
+    <Fact>
+    Public Sub NewDsn_IsReadByTheQueryBuilderAndOpensThroughUnixOdbc()
+        Dim Dsn = NewDsn()
+        Web.Get("Table/SqlQueryBuilder.aspx?DSN=" & Dsn & "&UID=lanmetec&Pwd=x&Database=lanmetec")
+        Assert.Contains("Initial Catalog=lanmetec;Data Source=127.0.0.1", Web.Html)
+        Assert.Equal("True", Regex.Match(Odbc("ODBCTestConnection", "DSN=" & Dsn & ";UID=lanmetec;PWD=lanmetec"), """value"":""(\w*)""").Groups(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub QueryBuilder_UnknownDsnOrNone()
+        Web.Get("Table/SqlQueryBuilder.aspx?DSN=None" & Tag)
+        Assert.Contains("id=""eConnectionString"" type=""text"" value=""""", Web.Html)
+        Web.Get("Table/SqlQueryBuilder.aspx")
+        Assert.Contains("Initial Catalog=Northwind;Data Source=.", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub AccessDsn_IsWrittenAndReported()
+        Wizard("DACCESS")
+        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Mdb" & Tag}, {"txtserver", "Plans"}, {"btnok", "OK"}})
+        Assert.Contains("Data source name sucessfully created", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OdbcLink_ListsTheDsnsAndTestsTheirQuery()
+        Dim Dsn = NewDsn()
+        Web.Get("Table/ODBCLinkForm.aspx")
+        Assert.Contains("<option value=""" & Dsn & """>", Web.Html)
+        Assert.Contains("""value"":""True""", Odbc("ODBCTestConnectionOK", "DSN=" & Dsn & ";UID=lanmetec;PWD=lanmetec"))
+        Assert.Contains("""value"":""False""", Odbc("ODBCTestConnection", "DSN=" & Dsn & ";UID=lanmetec;PWD=wrong"))
+        Assert.Contains("""value"":""False""", Odbc("ODBCTestConnection", "DSN=None" & Tag))
+        ' the catalog list is SQL Server's (sqlsrv32.dll): nothing for another driver
+        Assert.Contains("""value"":""""", Ajax("Table_ODBCLinkForm", "ODBCCatalogConnection", "{""conn"":""DSN=" & Dsn & ";UID=lanmetec;PWD=lanmetec""}"))
+    End Sub
+
+    Private Function Workbook() As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "plan.xls")
+        Dim book As New NPOI.HSSF.UserModel.HSSFWorkbook()
+        book.CreateSheet("Sheet1")
+        For Each n In {"Costs", "Dates"}
+            Dim name = book.CreateName()
+            name.NameName = n
+            name.RefersToFormula = "Sheet1!$B$2:$D$9"
+        Next
+        Using f = IO.File.Create(path)
+            book.Write(f)
+        End Using
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub ExcelLink_ReadsTheRangesOfAnExternalAndAStoredWorkbook()
+        Dim File = Workbook(), Doc = NewDoc(2, File)
+        Web.Get("Table/ExcelLinkForm.aspx?Table=1&Node=" & Doc(0))
+        Assert.Contains("<option value=""" & Doc(1) & """>" & Tag & "</option>", Web.Html)
+        Const T As String = "Table_ExcelLinkForm"
+        Dim F = "{""filename"":""" & File & """"
+        Assert.Contains("""value"":""Costs,Dates""", Ajax(T, "GetRangeNamesForExtDoc", F & "}"))
+        Assert.Contains("""value"":""Costs,Dates""", Ajax(T, "GetRangeNames1", F & "}"))
+        Assert.Contains("""value"":""Test Connection Succeeded!!!""", Ajax(T, "TestExcelConnection", F & ",""range"":""Dates""}"))
+        Assert.Contains("""value"":""""", Ajax(T, "TestExcelConnection", F & ",""range"":""Nope""}"))
+        Assert.Contains("""value"":""Costs,Dates""", Ajax(T, "CreateExcelDoc", "{""DocNo"":" & Doc(1) & "}"))
+        Assert.Contains("""value"":""Test Connection Succeeded!!!""", Ajax(T, "ExcelTestConnection", "{""DocNo"":""" & Doc(1) & """,""RangeName"":""Costs""}"))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectLink_OpensAnExternalAndAStoredPlan()
+        Dim File = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "plan.xml")
+        IO.File.WriteAllText(File, "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks><Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
+        Dim Doc = NewDoc(5, File)
+        Web.Get("Table/MSProjectLinkForm.aspx?Table=1&Node=" & Doc(0))
+        Assert.Contains("<option value=""" & Doc(1) & """>" & Tag & "</option>", Web.Html)
+        Const T As String = "Table_MSProjectLinkForm"
+        Assert.Contains("""value"":""True""", Ajax(T, "ProjectTestExtDoc", "{""DocNo"":""" & File & """}"))
+        Assert.Contains("""value"":""False""", Ajax(T, "ProjectTestExtDoc", "{""DocNo"":""" & File & ".none""}"))
+        Assert.Contains("""value"":""Test Connection Succeed!!!""", Ajax(T, "ProjectTestConnection", "{""DocNo"":""" & Doc(1) & """}"))
+        Dim Copy = Regex.Match(Ajax(T, "CreateProjectDoc", "{""DocNo"":" & Doc(1) & "}"), """value"":""([^""]+)""").Groups(1).Value
+        Assert.Equal(IO.File.ReadAllText(File), IO.File.ReadAllText(Copy))
+    End Sub
+End Class
