@@ -353,7 +353,8 @@ Partial Class Nodes_NodesProperties
 
         t.Attributes.Add("style", "width:100%;height:170px; ")
         t.Controls.Add(r)
-
+        ' Built on first load only (its lists live in SharedValues): it keeps no view state, which a postback could not place.
+        t.EnableViewState = False
         MainPanel.Controls.Add(t)
     End Sub
 

@@ -52,7 +52,7 @@
   <tr> <td class="gBoldBlackText">
       
        Position: </td><td>
-          <div  id="MainPanel" runat="server" EnableViewState="false" style="width:100%">
+          <div  id="MainPanel" runat="server" EnableViewState="true" style="width:100%">
 
      <asp:Panel ID="PanelParent" runat="server" style="text-align:center;" Height="100%" 
              ScrollBars="Auto" Width="100%">

@@ -338,6 +338,8 @@ Public Class Nodes_AddNewNode
         TableRow.Controls.Add(cell)
         newtable.Attributes.Add("style", "width:100%;height:170px; ")
         newtable.Controls.Add(TableRow)
+        ' Built on first load only (its lists live in SharedValues): it keeps no view state, which a postback could not place.
+        newtable.EnableViewState = False
         MainPanel.Controls.Add(newtable)
     End Sub
 

@@ -1,0 +1,132 @@
+Imports System.Data
+Imports System.Net
+Imports Xunit
+
+' Issue 14, the node jobs, over HTTP through the test site, each test signed in as an administrator of its own.
+Public Class WebNodesTests
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Nodes As New MM_Nodes.Nodes(P, Cn)
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Web As Site, Me1 As Integer
+    Private Const C As String = "ctl00$ContentPlaceHolder1$"
+
+    Public Sub New()
+        Me1 = NewUser("me", "A")
+        Web = New Site(CStr(Me1))
+    End Sub
+
+    Private Function NewUser(name As String, type As String) As Integer
+        Query("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE, EMAIL) VALUES (@p0, @p0, 'Y', @p1, @p2)", name & Tag, type, name & Tag & "@localhost")
+        Return CInt(Query("SELECT USER_ID FROM MMUSER WHERE USER_CODE = @p0", name & Tag).Rows(0)(0))
+    End Function
+
+    ''' <summary>Calls an AjaxMethod of a page class as its browser proxy does (ajaxpro/Type,App.ashx); gives back the JSON answer.</summary>
+    Private Function Ajax(type As String, method As String, json As String) As String
+        Dim w As New WebClient With {.Encoding = Text.Encoding.UTF8}
+        w.Headers("X-Test-User") = Web.User
+        w.Headers("Cookie") = Web.Cookies.GetCookieHeader(New Uri(Site.BaseUrl))
+        w.Headers("Content-Type") = "application/json; charset=utf-8"
+        w.Headers("X-AjaxPro-Method") = method
+        Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json)
+    End Function
+
+    Private Function NewType() As String
+        Web.Get("Nodes/AddNewNodeType.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtNodeTypeCode", "t" & Tag}, {C & "txtDescription", "Type " & Tag},
+                 {C & "txtNodeTypeClass", "Class" & Tag}, {C & "btnSave", "Save"}})
+        Return "T" & Tag
+    End Function
+
+    Private Function NewNode(desc As String) As Integer
+        Return Nodes.INSERT_MMNODES_GET_IDENTITY(desc & Tag, "PRJ", "syn", "A", Now, Me1, Me1, Nothing, Nothing)
+    End Function
+
+    ''' <summary>A small GIF in a temporary file, for the image a node page uploads.</summary>
+    Private Shared Function Gif() As Dictionary(Of String, String)
+        Dim path = IO.Path.GetTempFileName() & ".gif"
+        IO.File.WriteAllBytes(path, Convert.FromBase64String("R0lGODlhAQABAIAAAAAAAP///yH5BAEAAAAALAAAAAABAAEAAAIBRAA7"))
+        Return New Dictionary(Of String, String) From {{C & "FileUpd", path}}
+    End Function
+
+    ''' <summary>Runs SQL with parameters @p0, @p1, ... through the program's data helper; gives back the rows.</summary>
+    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter("p" & i, values(i))
+        Next
+        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
+    End Function
+
+    Private Function Children(node As Integer) As String()
+        Return Nodes.GetNodeChildren(node).Rows.Cast(Of DataRow)().Select(Function(r) r("NODE_DESC").ToString()).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub NodeType_IsCreatedListedEditedAndRefusedTwice()
+        Dim code = NewType()
+        Assert.EndsWith("Nodes/ListNodeType.aspx", Web.Url)
+        Assert.Contains(">Type " & Tag & "<", Web.Html)
+        Web.Get("Nodes/AddNewNodeType.aspx?TypeCode=" & code)
+        Assert.Contains("value=""Type " & Tag & """", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Edited " & Tag}, {C & "drpNodeActive", "N"}, {C & "btnSave", "Save"}})
+        Assert.Contains(">Edited " & Tag & "<", Web.Html)
+        Assert.Equal("Edited " & Tag, Nodes.SELECT_ALL_MMNODETYPE().Select("TYPE_CODE='" & code & "'")(0)("TYPE_DESC"))
+        NewType()
+        Assert.Contains("Duplicate Node Type.", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub AddNewNode_SavesTheNodeUnderTheParentsChosenAndListsIt()
+        Dim type = NewType(), p1 = NewNode("P1"), p2 = NewNode("P2")
+        Web.Get("Nodes/AddNewNode.aspx")
+        Assert.Contains(">Type " & Tag & "<", Web.Html)
+        Assert.Contains("value=""" & p1 & """>P1" & Tag, Web.Html)
+        Assert.Contains("ctl00_ContentPlaceHolder1_PanelParent", Ajax("Nodes_AddNewNode", "ParentControlChange", "{""Value"":""" & p1 & """}"))
+        Ajax("Nodes_AddNewNode", "ParentControlChange", "{""Value"":""" & p2 & """}")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "New" & Tag}, {C & "drpNodeType", type},
+                 {C & "txtSynopsis", "about"}, {C & "btnSave", "Save"}}, , Gif())
+        Assert.Contains("window.location.href='../home.aspx'", Web.Html)
+        Assert.Equal({"New" & Tag}, Children(p1))
+        Assert.Equal({"New" & Tag}, Children(p2))
+        Web.Get("Nodes/NewNodeDetails.aspx")
+        Assert.Contains("New" & Tag, Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub NewChildNode_AddsChildrenThatAreSavedWithTheNewNode()
+        Dim type = NewType(), p = NewNode("P")
+        Web.Get("Nodes/AddNewNode.aspx")
+        Ajax("Nodes_AddNewNode", "ParentControlChange", "{""Value"":""" & p & """}")
+        Dim popup As New Site(Web.User)
+        Assert.Contains(">Type " & Tag & "<", popup.Get("Nodes/NewChildNode.aspx"))
+        Dim html = Ajax("Nodes_NewChildNode", "AddNewChild", "{""Description"":""Kid" & Tag & """,""NodeType"":""" & type & """,""Owner"":""" & Me1 & """,""Parent"":""w""}")
+        Assert.Contains("Kid" & Tag, html)
+        Assert.Contains("""error"":{", Ajax("Nodes_NewChildNode", "AddNewChild", "{""Description"":""Bad" & Tag & """,""NodeType"":""" & type & """,""Owner"":"""",""Parent"":""w""}"))
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Mom" & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , Gif())
+        Dim mom = Nodes.GetNodeChildren(p).Rows(0)
+        Assert.Equal("Mom" & Tag, mom("NODE_DESC"))
+        Assert.Equal({"Kid" & Tag}, Children(CInt(mom("NODE_NUM"))))
+    End Sub
+
+    <Fact>
+    Public Sub NodesProperties_SavesTheEditAlertsTheNewOwnerAndDeletes()
+        Dim type = NewType(), p = NewNode("P"), n = Nodes.CREATENODEANDRELATION(p, "N" & Tag, type, Me1, Me1, Now), owner = NewUser("owner", "C")
+        Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
+        Assert.Contains("value=""N" & Tag & """", Web.Html)
+        Assert.Contains("value=""P" & Tag & """", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Ed" & Tag}, {C & "drpStatus", "H"}, {C & "drpOwner", CStr(owner)},
+                 {C & "txtSynopsis", "new synopsis"}, {C & "btnSave", "Save"}}, , Gif())
+        Assert.EndsWith("/home.aspx", Web.Url)
+        Dim row = Query("SELECT * FROM MMNODES WHERE NODE_NUM = @p0", n).Rows(0)
+        Assert.Equal({"Ed" & Tag, "H", "new synopsis", CStr(owner)}, {row("NODE_DESC"), row("NODE_STATUS"), row("SYNOPSIS"), row("OWNED_BY").ToString()})
+        Assert.NotEmpty(CType(row("ICON"), Byte()))
+        Assert.Equal(1, Query("SELECT * FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_REF = @p1", owner, CStr(n)).Rows.Count)
+        Web.Get("Nodes/NodesProperties.aspx?nodeid=" & p)
+        Assert.DoesNotContain("BtnDelete", Web.Html)
+        Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
+        Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}}, , Gif())
+        Assert.Empty(Children(p))
+    End Sub
+End Class
