@@ -148,6 +148,9 @@ Public Class AlertGrid
                 TempGrdView.Style("width") = "100%"
                 TempGrdView.DataSource = DataSource
                 TempGrdView.GridLines = GridLines.None
+                ' The rows are bound again on every request; kept out of view state, where Mono's DataGrid reads the style
+                ' that a second binding sets (MMGrid.DataBind builds again) as columns, and throws on the postback.
+                TempGrdView.EnableViewState = False
                 TempGrdView.DataBind()
                 ' The ID is the current date and time with dashes, spaces and colons removed,
                 ' followed by a Rnd value that separates panels built within the same second. It

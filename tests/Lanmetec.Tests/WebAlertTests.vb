@@ -53,6 +53,47 @@ Public Class WebAlertTests
         Return Regex.Matches(sel, "<option[^>]*value=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).OrderBy(Function(v) v).ToArray()
     End Function
 
+    Private Function Alert(type As String, ref As Object, desc As String, hoursAgo As Integer) As Integer
+        Common.SMTP_INSERT_MMALERT_FOR_USER(Me1, type, CStr(ref), desc & Tag, Now.AddHours(-hoursAgo), "")
+        Return CInt(Query("SELECT MAX(REFNUMBER) FROM MMALERTS WHERE USER_ID = @p0", Me1).Rows(0)(0))
+    End Function
+
+    Private Function Alerts() As String()
+        Return Query("SELECT ALERT_DESC FROM MMALERTS WHERE USER_ID = @p0 ORDER BY REFNUMBER", Me1).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()
+    End Function
+
+    ''' <summary>The alert descriptions the page shows, in order.</summary>
+    Private Function Shown() As String()
+        Return Regex.Matches(Web.Html, ">([^<>]*)" & Tag & "</td>").Cast(Of Match)().Select(Function(m) m.Groups(1).Value & Tag).ToArray()
+    End Function
+
+    ''' <summary>Clicks the image button of this id in the grid row of the alert so described.</summary>
+    Private Function ClickInRow(desc As String, id As String) As String
+        Dim row = Regex.Match(Web.Html, ">" & desc & Tag & "<.*?</tr>", RegexOptions.Singleline).Value
+        Dim name = Regex.Match(row, "name=""([^""]*\$" & id & ")""").Groups(1).Value
+        Return Web.Post(New Dictionary(Of String, String) From {{name & ".x", "1"}, {name & ".y", "1"}})
+    End Function
+
+    <Fact>
+    Public Sub MyAlerts_ListsByDateAndTypeOpensAndDeletes()
+        Dim n = NewNode(), d = NewDoc(n)
+        Alert("D", d, "doc", 3) : Alert("P", n, "node", 2) : Alert("S", n, "status", 1)
+        Web.Get("MyAlert.aspx")
+        Assert.Equal({"status" & Tag, "node" & Tag, "doc" & Tag}, Shown())
+        Assert.Equal({"0", "1", "D", "P", "S"}, Options("drpAlertType"))
+        Web.Post(New Dictionary(Of String, String) From {{C & "NodalDisplayArea$drpAlertType", "D"}}, C & "NodalDisplayArea$drpAlertType")
+        Assert.Equal({"doc" & Tag}, Shown())
+        ClickInRow("doc", "MMBlueEyeImg")
+        Assert.Contains("Alert/WatchDocument.aspx?Type=D&RefNo=" & d, Web.Url)
+        Web.Get("MyAlert.aspx")
+        ClickInRow("doc", "MMViewImg")
+        Assert.Contains("Document/DocumentProperties.aspx?RefNo=" & d, Web.Url)
+        Assert.Equal({"node" & Tag, "status" & Tag}, Alerts())
+        Web.Get("MyAlert.aspx")
+        ClickInRow("status", "MMDeleteImg")
+        Assert.Equal({"node" & Tag}, Alerts())
+    End Sub
+
     <Fact>
     Public Sub WatchDocument_SetsChangesAndRemovesAWatchOnADocument()
         Dim d = NewDoc(NewNode()), page = "Alert/WatchDocument.aspx?Type=D&RefNo=" & d
