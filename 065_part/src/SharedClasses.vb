@@ -227,7 +227,7 @@ Public Class SharedValues
     Public Shared NodeNum As Integer
     Public Shared SharedSearchNode As ArrayList
     Public Shared SharedSearchTab As ArrayList
-    Public Shared SharedSearchDoc As ArrayList
+    Public Shared SharedSearchDoc As New ArrayList
     Public Shared SharedSearchUser As ArrayList
     Public Shared SharedDocClass As ArrayList
     '20090619: to store the classification selected for an MM table
