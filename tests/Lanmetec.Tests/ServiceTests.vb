@@ -168,8 +168,6 @@ Public Class ServiceTests
         Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
     End Sub
-    ' The source query reads a derived table: for columns straight from a table, the connection test (127) asks for key
-    ' information, and the MariaDB ODBC driver crashes the process under Mono (README).
     <Fact>
     Public Sub ExternalDataRefresh_CopiesAnOdbcSourceIntoTheTable()
         Dim Owner = NewUser("o"), T = NewTable(Owner, NewNode(Owner))

@@ -71,6 +71,8 @@ Public Class WebLinkTests
     <Fact>
     Public Sub NewDsn_IsReadByTheQueryBuilderAndOpensThroughUnixOdbc()
         Dim Dsn = NewDsn()
+        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", New String("x"c, 300)}, {"btnok", "OK"}})   ' too long for the registry
+        Assert.Contains("Error occured during ODBC data source creation!!!", Web.Html)
         Web.Get("Table/SqlQueryBuilder.aspx?DSN=" & Dsn & "&UID=lanmetec&Pwd=x&Database=lanmetec")
         Assert.Contains("Initial Catalog=lanmetec;Data Source=127.0.0.1", Web.Html)
         Assert.Equal("True", Regex.Match(Odbc("ODBCTestConnection", "DSN=" & Dsn & ";UID=lanmetec;PWD=lanmetec"), """value"":""(\w*)""").Groups(1).Value)
@@ -121,6 +123,8 @@ Public Class WebLinkTests
     <Fact>
     Public Sub ExcelLink_ReadsTheRangesOfAnExternalAndAStoredWorkbook()
         Dim File = Workbook(), Doc = NewDoc(2, File)
+        Web.Get("Table/ExcelLinkForm.aspx?Table=1&Node=x")
+        Assert.EndsWith("External/Exception.aspx", Web.Url)
         Web.Get("Table/ExcelLinkForm.aspx?Table=1&Node=" & Doc(0))
         Assert.Contains("<option value=""" & Doc(1) & """>" & Tag & "</option>", Web.Html)
         Const T As String = "Table_ExcelLinkForm"
@@ -138,6 +142,8 @@ Public Class WebLinkTests
         Dim File = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "plan.xml")
         IO.File.WriteAllText(File, "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks><Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
         Dim Doc = NewDoc(5, File)
+        Web.Get("Table/MSProjectLinkForm.aspx?Table=1&Node=x")
+        Assert.EndsWith("External/Exception.aspx", Web.Url)
         Web.Get("Table/MSProjectLinkForm.aspx?Table=1&Node=" & Doc(0))
         Assert.Contains("<option value=""" & Doc(1) & """>" & Tag & "</option>", Web.Html)
         Const T As String = "Table_MSProjectLinkForm"
