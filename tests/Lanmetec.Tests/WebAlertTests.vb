@@ -11,7 +11,7 @@ Public Class WebAlertTests
     Private ReadOnly Common As New MM_CommonFunctions.CommonFunctions(P, Cn)
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
     Private ReadOnly Me1 As Integer = NewUser("W", "w" & Tag & "@example.com"), Web As New Site(CStr(Me1))
-    Private Const C As String = "ctl00$ContentPlaceHolder1$"
+    Private Const C As String = "ctl00$ContentPlaceHolder1$", A As String = C & "NodalDisplayArea1$Alerts1$"
 
     Private Function NewUser(name As String, mail As String) As Integer
         Query("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE, EMAIL) VALUES (@p0, @p1, 'Y', 'C', @p2)", name & Tag, name, mail)
@@ -92,6 +92,25 @@ Public Class WebAlertTests
         Web.Get("MyAlert.aspx")
         ClickInRow("status", "MMDeleteImg")
         Assert.Equal({"node" & Tag}, Alerts())
+    End Sub
+
+    <Fact>
+    Public Sub NodalAlerts_ListTheNodesAlertsOpenAndDelete()
+        Dim n = NewNode(), other = NewNode(), d = NewDoc(n)
+        Alert("D", d, "doc", 3) : Alert("S", n, "status", 2) : Alert("P", other, "elsewhere", 1)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        Assert.Equal({"status" & Tag, "doc" & Tag}, Shown())
+        Web.Post(New Dictionary(Of String, String) From {{A & "drpAlertType", "1"}}, A & "drpAlertType")
+        Assert.Equal({"status" & Tag, "elsewhere" & Tag, "doc" & Tag}, Shown())
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        ClickInRow("doc", "MMBlueEyeImg")
+        Assert.Contains("Alert/WatchDocument.aspx?NodalRequest=Y&Type=D&RefNo=" & d, Web.Url)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        ClickInRow("doc", "MMViewImg")
+        Assert.Contains("Document/DocumentProperties.aspx?RefNo=" & d, Web.Url)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        ClickInRow("status", "MMDeleteImg")
+        Assert.Equal({"elsewhere" & Tag}, Alerts())
     End Sub
 
     <Fact>
