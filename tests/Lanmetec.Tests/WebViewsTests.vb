@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Issue 21 over HTTP through the test site: the pages, masters and scripts that were missing their view.
@@ -34,5 +35,21 @@ Public Class WebViewsTests
         Dim web As New Site(CStr(user))
         web.Get("NodalDisplay.aspx?Nodal_ID=" & node)
         Assert.Contains(">Node" & Tag & "<", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub NewPages_OpenAndTheScriptsTheyLoadAreServed()
+        Dim node As Integer, user = NewUserAndNode(node)
+        Dim web As New Site(CStr(user)), js As New Site(CStr(user))
+        For Each page In {"MaxNodalDoc.aspx?FEV=ACT&Nodal_ID=" & node, "MyFevDocs.aspx", "Nodes/NodePropertiesPopUp.aspx?NodeID=" & node,
+                          "Document/AddNewDocumentClass.aspx", "Table/AddDataTableDocClass.aspx?TABLENO=1", "Nodes/NewChildNode.aspx", "Nodes/DDNode.aspx?nodeid=" & node}
+            web.Get(page)
+            Assert.EndsWith(page, web.Url)
+            For Each m As Match In Regex.Matches(web.Html, "<script[^>]*src=""([^""]+\.js)""", RegexOptions.IgnoreCase)
+                js.Get(New Uri(New Uri(web.Url), m.Groups(1).Value).ToString())
+                Assert.Contains("function ", js.Html)
+            Next
+        Next
+        Assert.Contains("Nodes.js", web.Html)
     End Sub
 End Class
