@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Net
 Imports Xunit
 
-' Issue 14, the node jobs, over HTTP through the test site, each test signed in as an administrator of its own.
+' Issue 14, the node jobs, over HTTP through the test site, each test signed in as a user of its own.
 Public Class WebNodesTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
@@ -13,7 +13,7 @@ Public Class WebNodesTests
     Private Const C As String = "ctl00$ContentPlaceHolder1$"
 
     Public Sub New()
-        Me1 = NewUser("me", "A")
+        Me1 = NewUser("me", "C")
         Web = New Site(CStr(Me1))
     End Sub
 
@@ -128,5 +128,44 @@ Public Class WebNodesTests
         Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
         Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}}, , Gif())
         Assert.Empty(Children(p))
+    End Sub
+
+    <Fact>
+    Public Sub DDNode_DrawsTheStructureAndMovesJoinsAndSiblingsNodes()
+        Dim a = NewNode("A"), b = NewNode("B"), k = Nodes.CREATENODEANDRELATION(a, "K" & Tag, "PRJ", Me1, Me1, Now)
+        Dim dd = Function(m As String, x As Integer, y As Integer) Ajax("Nodes_DDNode", m, "{""NodeFrom"":""Node" & x & """,""NodeTo"":""Node" & y & """}")
+        Web.Get("Nodes/DDNode.aspx?nodeid=" & a)
+        Assert.Contains("id=""Node" & k & """", Web.Html)
+        dd("AjaxChangeParents", k, b)
+        Assert.Equal({"K" & Tag}, Children(b))
+        Assert.Empty(Children(a))
+        Assert.Contains("""NoChange""", dd("AjaxChangeParents", k, b))
+        dd("AjaxJoinParents", k, a)
+        Assert.Equal({"K" & Tag}, Children(a))
+        dd("AjaxAddSibling", a, b)
+        Assert.Equal(2, Query("SELECT * FROM MMNODESTRUCTURE WHERE NODE_FROM IN (@p0, @p1) AND LINK_TYPE = 'S'", a, b).Rows.Count)
+        Assert.Contains("""error"":{", Ajax("Nodes_DDNode", "AjaxJoinParents", "{""NodeFrom"":""NodeX"",""NodeTo"":""Node" & a & """}"))
+        Web.Get("Nodes/DDNode.aspx?nodeid=" & b)
+        Assert.Contains("id=""Node" & k & """", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub NodeStatusReporting_ShowsSubNodesSavesAlertsTheParentOwnerAndExports()
+        Dim boss = NewUser("boss", "C"), top = Nodes.INSERT_MMNODES_GET_IDENTITY("Top" & Tag, "PRJ", "", "A", Now, boss, boss, Nothing, Nothing)
+        Dim n = Nodes.CREATENODEANDRELATION(top, "N" & Tag, "PRJ", Me1, Me1, Now), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", Me1, Me1, Now)
+        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(s, Now.ToString("M/d/yyyy"), Me1, "sub is fine", "A")
+        Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
+        Assert.Contains(n & " - N" & Tag, Web.Html)
+        Assert.Contains("sub is fine", Web.Html)
+        Assert.Contains("[No status for selected date]", Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & Me1 & "}"))
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtNodeStatus", "all on time"}, {C & "btnSave", "Save"}})
+        Assert.EndsWith("/home.aspx", Web.Url)
+        Assert.Equal("all on time", Nodes.GET_NODE_STATUS_FOR_NODE(n).Rows(0)("STATUS"))
+        Assert.Equal(1, Query("SELECT * FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'N' AND ALERT_REF = @p1", boss, CStr(n)).Rows.Count)
+        Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
+        Assert.Contains("all on time", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnExportToWord", "Export"}})
+        Assert.Contains("1. N" & Tag & vbCrLf & "   all on time" & vbCrLf & "  1.1 S" & Tag, Web.Html)
+        Assert.Contains("sub is fine", Web.Html)
     End Sub
 End Class
