@@ -41,7 +41,7 @@ Public Class Nodal_Display_Alerts
     ''' the error.
     ''' </summary>
     Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
-        Response.Redirect("../External/External.aspx")
+        Response.Redirect("../External/Exception.aspx")
     End Sub
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         Dim lcstrStartupScript As String
@@ -392,7 +392,7 @@ Public Class Nodal_Display_Alerts
             Response.Redirect("Document/DocumentProperties.aspx?RefNo=" & AlertRefNo)
         ElseIf AlertType = "T" Or AlertType = "I" Then  ''for table title page
             If oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType) = 1 Then
-                Response.Redirect("Tables/DataTableContentDefinition.aspx?RefNo=" & AlertRefNo)
+                Response.Redirect("Table/DataTableContentDefinition.aspx?RefNo=" & AlertRefNo)
             Else
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
