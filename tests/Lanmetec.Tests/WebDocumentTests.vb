@@ -236,4 +236,21 @@ Public Class WebDocumentTests
         Assert.Equal("1.1", Doc.GetDocumentDetailForDoc(no).Rows(0)("VERSION"))
         Assert.Equal(1, Doc.Select_Document_Created_By_Me(CStr(Author)).Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub MyDocuments_MovesTheTickedDocumentToAnotherNodeAndAsksForATickFirst()
+        Dim n1 = NewNode(), n2 = NewNode(), cls = NewClass(), N = "ctl00$ContentPlaceHolder1$NodalDisplayArea$"
+        Dim docs = {"P", "Q"}.Select(Function(r) Doc.INSERT_MMDOCUMENT(r & Tag, "Doc " & r, 10, cls, "1", "", Now, CStr(Author), Nothing, Nothing, Nothing,
+                                                                      "N", Now, CStr(Author), n1, Nothing, True)).ToArray()
+        Web.Get("MyDoc.aspx?FEV=DOC")
+        Web.Post(New Dictionary(Of String, String) From {{N & "drpDocumentAccess", "-2"}}, N & "drpDocumentAccess")
+        Web.Post(New Dictionary(Of String, String) From {{N & "chkOption", "on"}}, N & "chkOption")
+        Assert.Contains(">Q" & Tag & "<", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{N & "drpOwningNode", CStr(n2)}, {N & "btnUpdateDocument", "Update Document"}})
+        Assert.Contains("Select document for status update", Web.Html)
+        Ajax(Web, "Controls_Documents", "AddDeleteDocNoOnCheckedChanged", "{""DocNo"":""" & docs(0) & """,""DocAccess"":""-2""}")   ' as the tick's script does
+        Web.Post(New Dictionary(Of String, String) From {{N & "UpdateStatus", "Y"}, {N & "drpOwningNode", CStr(n2)}, {N & "btnUpdateDocument", "Update Document"}})
+        Dim common As New MM_CommonFunctions.CommonFunctions(P, Cn)
+        Assert.Equal({n2, n1}, docs.Select(Function(d) common.GET_NODENO_FOR_DOC(d)).ToArray())
+    End Sub
 End Class
