@@ -76,6 +76,7 @@ Public Class Nodal_Display_Alerts
         End If
         oAlert = New MM_Alert.Alert(Provider, connection)
         oCommon = New MM_CommonFunctions.CommonFunctions(Provider, connection)
+        ObjNode = New MM_Nodes.Nodes(Provider, connection)
         ' On postback the grids from the last request are rebuilt here, before control events run,
         ' so their image clicks can still be raised. This only happens when the dropdown is
         ' unchanged; a changed selection is built by LoadAlertTypeSection.

@@ -113,6 +113,42 @@ Public Class WebAlertTests
         Assert.Equal({"elsewhere" & Tag}, Alerts())
     End Sub
 
+    ''' <summary>Sets a watch through the page as its user does: the status to watch for, notified by message.</summary>
+    Private Sub SetWatch(type As String, item As Integer, status As String)
+        Web.Get("Alert/WatchDocument.aspx?Type=" & type & "&RefNo=" & item)
+        Web.Post(F("drpStatusToWatchFor", status, "btnSaveAndWatch", "Save and Watch"))
+    End Sub
+
+    <Fact>
+    Public Sub ServiceWatchJob_AlertsAmendedVersionsOnMyAlertsAndLeavesApprovedOnlyWatchesQuiet()
+        Dim n = NewNode(), amended = NewDoc(n), approvedOnly = NewDoc(n)
+        SetWatch("D", amended, "V") : SetWatch("D", approvedOnly, "A")
+        Query("UPDATE MMDOCUMENT SET SERVICE_DONE = NOW() WHERE SERVICE_DONE IS NULL AND DOC_NO NOT IN (@p0, @p1)", amended, approvedOnly)
+        Dim svc As New MM_Service.MMService
+        For Each job In {"SetServiceProperties", "WatchedDocuments"}
+            GetType(MM_Service.MMService).GetMethod(job, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(svc, Nothing)
+        Next
+        Assert.Equal({CStr(amended)}, Query("SELECT ALERT_REF FROM MMALERTS WHERE USER_ID = @p0", Me1).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
+        Web.Get("MyAlert.aspx")
+        Assert.Contains(">New Version 1 of document submitted. Document is reference R" & Tag & " titled Doc " & Tag & ". (version 1)<", Web.Html)
+        Assert.Contains("eye_Icon_green.gif", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub StatusRequest_FromMyAlertsAndTheNodalDisplay_AlertsTheSubNodesOwner()
+        Dim n = NewNode(), other = NewUser("O", Nothing), nodes As New MM_Nodes.Nodes(P, Cn)
+        Dim c = nodes.INSERT_MMNODES_GET_IDENTITY("Sub" & Tag, "PRJ", "syn", "A", Now, other, other, Nothing, Nothing)
+        nodes.INSERT_MMNODESTRUCTURE(n, c, "P", Now, 1) : nodes.INSERT_MMNODESTRUCTURE(c, n, "C", Now, 1)
+        Alert("P", n, "node", 1)
+        For Each page In {"MyAlert.aspx", "NodalDisplay.aspx?Nodal_ID=" & n}
+            Query("DELETE FROM MMALERTS WHERE USER_ID = @p0", other)
+            Web.Get(page)
+            ClickInRow("node", "MMStatusImg")
+            Assert.Equal({"Please provide current state of play for Node " & c & " - Sub" & Tag},
+                         Query("SELECT ALERT_DESC FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'S' AND ALERT_REF = @p1", other, CStr(c)).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
+        Next
+    End Sub
+
     <Fact>
     Public Sub WatchDocument_SetsChangesAndRemovesAWatchOnADocument()
         Dim d = NewDoc(NewNode()), page = "Alert/WatchDocument.aspx?Type=D&RefNo=" & d
