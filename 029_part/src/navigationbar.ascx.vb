@@ -24,7 +24,7 @@ Public Class navigationbar
         ' authentication cookie can't keep the visitor signed in after the redirect.
         If Session("UserType") = Nothing Then
             System.Web.Security.FormsAuthentication.SignOut()
-            Response.Redirect("login.aspx")
+            Response.Redirect("~/login.aspx")
         Else
             'place your page load code here
             UserType = Session("UserType").ToString()
@@ -73,7 +73,7 @@ Public Class navigationbar
         End If
         Application.UnLock()
 
-        Response.Redirect("login.aspx")
+        Response.Redirect("~/login.aspx")
     End Sub
 
     ''' <summary>

@@ -33,7 +33,7 @@ Public Class includes_header
             Application("Users") = CInt(Application("Users")) - 1
         End If
         Application.UnLock()
-        Response.Redirect("login.aspx")
+        Response.Redirect("~/login.aspx")
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Net
+Imports Microsoft.Win32
 Imports Xunit
 
 ' Issue 13 over HTTP through the site: the licence pages and sign-in, users, grants, out-of-office, and the header,
@@ -174,13 +175,13 @@ Public Class WebUserTests
 
     <Fact>
     Public Sub Grant_GivesAUserAccessToANode_ChangesAndWithdrawsIt()
-        Dim u = NewUser("G"), node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, 1, 1, Nothing, Nothing)
-        Dim web As New Site("1"), page = "Common/Grant.aspx?GrantType=N&GrantRef=" & node
-        Dim grants = Function() Common.GRANT_GetAllGrants(CStr(node), "N", 1).Tables(0).Select("GRANT_CODE = 'G" & Tag & "'")
+        Dim u = NewUser("G"), owner = NewUser("W"), node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, owner, owner, Nothing, Nothing)
+        Dim web As New Site(CStr(owner)), page = "Common/Grant.aspx?GrantType=N&GrantRef=" & node
+        Dim grants = Function() Common.GRANT_GetAllGrants(CStr(node), "N", owner).Tables(0).Select("GRANT_CODE = 'G" & Tag & "'")
         web.Get(page)
         Assert.Contains(">N" & Tag & "</span>", web.Html)
         Assert.Contains("G" & Tag, Ajax(web, "Common_Grant", "DrawAjaxGrid", "{""id"":""G" & Tag & """,""uname"":""G" & Tag &
-            """,""Level"":""A"",""flow"":""Y"",""uid"":""1"",""gref"":""" & node & """,""gtype"":""N"",""gset"":""U""}"))
+            """,""Level"":""A"",""flow"":""Y"",""uid"":""" & owner & """,""gref"":""" & node & """,""gtype"":""N"",""gset"":""U""}"))
         web.Post(Form(C & "btnSave", "Save"))
         Assert.Equal({"U", "A", "Y"}, {grants()(0)("GRANT_SET"), grants()(0)("GRANT_LEVEL"), grants()(0)("GRANT_DOWN")})
         web.Get(page)
@@ -192,5 +193,73 @@ Public Class WebUserTests
         Ajax(web, "Common_Grant", "DeleteValueTempTable", "{""usercode"":""G" & Tag & """}")
         web.Post(Form(C & "btnSave", "Save"))
         Assert.Empty(grants())
+    End Sub
+
+    <Fact>
+    Public Sub SignIn_BehindTheLicence_RefusesAnInactiveUser_AndAuditsTheFailure()
+        Dim a = NewUser("I", "W"), auth As New MM_User.Authentication(P, Cn), audit As New MM_AUDIT.Audit(P, Cn)
+        Assert.Equal(a, auth.AuthenticateUser("I" & Tag, "PW"))
+        Assert.Equal("W", auth.GetUserRole(a))
+        Users.UPDATE_MMUSER(a, "", "I" & Tag, "D" & Tag, "PW", "N", "W", "")
+        Assert.Equal(-1, auth.AuthenticateUser("I" & Tag, "PW"))
+        Assert.Equal(1, audit.INSERT_AUDIT(-1, Now, "L", "I" & Tag, "Login failed", "", "", "", "F"))
+        Dim today = Format(Now, "dd MMM yyyy")
+        Assert.Equal("Login failed", audit.Get_Audit("", today, today, "L", "", "", "", "I" & Tag).Rows(0)("Event Details"))
+    End Sub
+
+    <Fact>
+    Public Sub Header_SearchesForTheTextTyped()
+        Dim web As New Site("1")
+        web.Get("User/UserList.aspx")
+        web.Post(Form("ctl00$PHeader$txtSearch", "find" & Tag, "ctl00$PHeader$btnSubmit", "Search"))
+        Assert.Contains("/searches/searches.aspx?q=find" & Tag, web.Url)
+    End Sub
+
+    <Fact>
+    Public Sub Header_StoresThePageAsMyView_AndTheBarGoesBackToIt()
+        Dim u = NewUser("V"), web As New Site(CStr(u))
+        web.Get("User/OutofOffice.aspx")
+        web.Post(Form("ctl00$PHeader$ImgStoreMyView.x", "1", "ctl00$PHeader$ImgStoreMyView.y", "1"))
+        Assert.Equal("/User/OutofOffice.aspx", Users.GetMyView(u))
+        web.Get("User/UserList.aspx")
+        web.Post(Form(), "ctl00$Navigationbar$lnkMyViewHome")
+        Assert.EndsWith("/User/OutofOffice.aspx", web.Url)
+    End Sub
+
+    <Fact>
+    Public Sub LogOut_FromTheHeaderOrTheBar_StampsTheLastLoginAndGoesToSignIn()
+        For Each button In {"ctl00$PHeader$Logout", "ctl00$Navigationbar$btnLogout"}
+            Dim u = NewUser("X" & button.Length), web As New Site(CStr(u))
+            web.Get("User/UserList.aspx")
+            Assert.Equal("", Users.GetLastLoginTimeOfUser(CStr(u)))
+            If button.Contains("PHeader") Then web.Post(Form(button & ".x", "1", button & ".y", "1")) Else web.Post(Form(), button)
+            Assert.Equal(200, web.Status)
+            Assert.EndsWith("/Lanmetec/License.aspx", web.Url)
+            Assert.True(CDate(Users.GetLastLoginTimeOfUser(CStr(u))) > Now.AddMinutes(-1))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Header_ShowsReleaseNotesUntilRead_AndUpdatesToAnAdministrator()
+        Dim dir = IO.Path.Combine(CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC").GetValue("Path")), "MMupdater")
+        Dim u = NewUser("R"), notes = IO.Path.Combine(dir, "Releasenotes.nte"), update = IO.Path.Combine(dir, Tag & ".txt")
+        IO.File.WriteAllText(notes, "notes")
+        IO.File.WriteAllText(update, "update")
+        Try
+            Dim web As New Site(CStr(u)), html = web.Get("User/UserList.aspx")
+            Assert.Contains("MMRELNOTES();", html)
+            Assert.DoesNotContain("MMUPDATER()", html)
+            Ajax(web, "includes_header", "ReleaseNote", "{""Version"":""1.0"",""UserId"":""" & u & """}")
+            Assert.DoesNotContain("MMRELNOTES();", web.Get("User/UserList.aspx"))
+            Assert.Contains("MMUPDATER()", New Site("1").Get("User/UserList.aspx"))
+        Finally
+            IO.File.Delete(notes)
+            IO.File.Delete(update)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Footer_ShowsTheProductVersion()
+        Assert.Matches("1\.0\s+" & Now.Year & "\. All Rights Reserved", New Site("1").Get("User/UserList.aspx"))
     End Sub
 End Class
