@@ -88,6 +88,8 @@ Public Class WebUserTests
         Dim mail = SmtpLog()
         Assert.Contains("Company: Co" & Tag, mail)
         Assert.Contains("Country: Norway", mail)
+        web.Post(Form("btnCancel", "Cancel"))
+        Assert.EndsWith("/License.aspx", web.Url)
     End Sub
 
     <Fact>
@@ -107,6 +109,9 @@ Public Class WebUserTests
         Dim row = Users.GetUserDetailsUserID(id).Rows(0)
         Assert.Equal({"D" & Tag, "W", "n@localhost"}, {row("DEPARTMENT"), row("USER_TYPE"), row("EMAIL")})
         Assert.Equal(1, Query("SELECT * FROM MMAUDIT WHERE ITEM_REF = @p0 AND DESCRIPTION = @p1", "N" & Tag, "User New " & Tag & " created.").Rows.Count)
+        web.Get("User/AddNewUser.aspx")
+        web.Post(fields)
+        Assert.Contains(">User code already exists. Please choose another.<", web.Html)
     End Sub
 
     <Fact>
@@ -168,6 +173,7 @@ Public Class WebUserTests
         Users.UPD_OOF_USER_DETAILS("F" & Tag, "away", a)
         Dim web As New Site(CStr(a))
         Assert.Contains("BK_OOFSSCRIPT()", web.Get("User/UserList.aspx"))
+        Assert.Contains("ajaxpro/OOFS_POPUP,App.ashx", web.Get("OOFS_POPUP.aspx"))
         Assert.DoesNotContain("BK_OOFSSCRIPT()", web.Get("User/UserList.aspx"))
         Assert.Contains("""error"":null", Ajax(web, "OOFS_POPUP", "UPDATE_OOFS", "{""x"":""""}"))
         Assert.Equal(0, Users.SEL_EXIST_OOF_USER_DETAILS(a).Rows.Count)
@@ -256,6 +262,12 @@ Public Class WebUserTests
             IO.File.Delete(notes)
             IO.File.Delete(update)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub NavigationBar_OffersTheUserPagesToAnAdministratorOnly()
+        Assert.Contains("/User/UserList.aspx"">Users<", New Site("1").Get("User/OutofOffice.aspx"))
+        Assert.DoesNotContain("/User/UserList.aspx"">Users<", New Site(CStr(NewUser("N"))).Get("User/OutofOffice.aspx"))
     End Sub
 
     <Fact>
