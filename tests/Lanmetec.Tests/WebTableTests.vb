@@ -174,6 +174,24 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub DocClass_AddedFromTheDefinition_RefusesABlankOrTakenCode_AndIsEdited()
+        Dim t = NewTable()
+        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnTableDocClass", "Define Classes"}})
+        Assert.Contains("Data Table Document Class Maintenance :  " & t & " - Tab " & Tag, Web.Html)
+        Dim save = Function(code As String, desc As String) Web.Post(New Dictionary(Of String, String) From {{C & "txtClassCode", code},
+            {C & "txtDescription", desc}, {C & "drpDocumentType", "2"}, {C & "btnSave", "Save"}})
+        Assert.Contains("Enter Class Code.", save("", "Invoices"))
+        save("inv" & Tag, "Invoices")
+        Assert.Contains("DOCCLASS=INV" & Tag & """>INV" & Tag & "</a>", Web.Html)
+        Web.Get("Table/AddDataTableDocClass.aspx?TABLENO=" & t)
+        Assert.Contains("Duplicate document class.", save("INV" & Tag, "Again"))
+        Web.Get("Table/AddDataTableDocClass.aspx?TABLENO=" & t & "&DOCCLASS=INV" & Tag)
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Invoices paid"}, {C & "btnSave", "Save"}})
+        Assert.Equal("INV" & Tag & ",Invoices paid,Y,2," & User, Query("SELECT DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE, CREATED_BY FROM MMTABLEDOCCLASS WHERE TABLENO = " & t))
+    End Sub
+
+    <Fact>
     Public Sub DocClasses_OfATable_AreListedFromItsDefinition()
         Dim t = NewTable(), tables = New BrateZo.PseudoTables(P, Cn)
         tables.INS_UPD_MMTABLEDOCCLASS(t, "INV" & Tag, "Invoices", "Y", "", "N", User)
