@@ -10,7 +10,8 @@ Public Class WebAlertTests
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
     Private ReadOnly Common As New MM_CommonFunctions.CommonFunctions(P, Cn)
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
-    Private ReadOnly Me1 As Integer = NewUser("W", "w" & Tag & "@example.com"), Web As New Site(CStr(Me1))
+    Private ReadOnly Me1 As Integer = NewUser("W", "w" & Tag & "@example.com")
+    Private Web As New Site(CStr(Me1))
     Private Const C As String = "ctl00$ContentPlaceHolder1$", A As String = C & "NodalDisplayArea1$Alerts1$"
 
     Private Function NewUser(name As String, mail As String) As Integer
@@ -167,5 +168,26 @@ Public Class WebAlertTests
         Web.Get(page)
         Web.Post(F("btnRemoveWatch", "Remove Watch"))
         Assert.Equal("", Watch("D", d))
+    End Sub
+
+    <Fact>
+    Public Sub WatchDocument_WatchesNodesAndTablesOffersMailOnlyWithAnAddressAndNoSaveToAViewer()
+        Dim n = NewNode(), d = NewDoc(n)
+        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", n, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        Web.Get("Alert/WatchDocument.aspx?Type=N&RefNo=" & n)
+        Assert.Contains(">Node Watch<", Web.Html) : Assert.Contains(">Node" & Tag & "<", Web.Html)
+        Assert.Equal({"V"}, Options("drpStatusToWatchFor"))
+        Web.Post(F("btnSaveAndWatch", "Save and Watch"))
+        Assert.EndsWith("/NodalDisplay.aspx?Nodal_ID=" & n, Web.Url)
+        Assert.Equal("V|M|", Watch("N", n))
+        Web.Get("Alert/WatchDocument.aspx?Type=T&RefNo=" & t)
+        Assert.Contains(">Table Watch<", Web.Html) : Assert.Contains(">T" & Tag & "<", Web.Html)
+        Dim viewer = NewUser("V", Nothing)
+        Common.GRANT_INSERT_MMGRANT("U", "V" & Tag, "D", CStr(d), "V", "N", CStr(Me1))
+        Web = New Site(CStr(viewer))
+        Web.Get("Alert/WatchDocument.aspx?Type=D&RefNo=" & d)
+        Assert.Equal({"M"}, Options("drpNotificationType"))
+        Assert.Matches("btnSaveAndWatch""[^>]*disabled=", Web.Html)
     End Sub
 End Class
