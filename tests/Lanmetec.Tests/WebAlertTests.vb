@@ -190,4 +190,20 @@ Public Class WebAlertTests
         Assert.Equal({"M"}, Options("drpNotificationType"))
         Assert.Matches("btnSaveAndWatch""[^>]*disabled=", Web.Html)
     End Sub
+
+    <Fact>
+    Public Sub MyAlerts_SayWhenEmptyRefuseAnAlertStandingTwiceAndOpenADataItemOnItsSheet()
+        Web.Get("MyAlert.aspx")
+        Assert.Matches("lblNoAlert""[^>]*>There are no action items to display<", Web.Html)
+        Dim n = NewNode(), d = NewDoc(n)
+        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", n, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+        Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@p0, 'I', '7', 'Item', @p1)", t, n)
+        Alert("D", d, "twice", 3) : Alert("D", d, "twice", 2) : Alert("Q", t & "^I^7", "item", 1)
+        Web.Get("MyAlert.aspx")
+        ClickInRow("twice", "MMViewImg")
+        Assert.Contains(">Error while performing db operation<", Web.Html)
+        ClickInRow("item", "MMViewImg")
+        Assert.Contains("Table/EditDataSheet.aspx?TableNo=" & t & "&NodeNo=" & n & "&TimePeriod=I&ID=7", Web.Url)
+        Assert.Equal(0, Alerts().Length)
+    End Sub
 End Class
