@@ -520,6 +520,8 @@ Namespace ASP
             ' 24495+719=25214, and so on up to 30423+979=31402. Changing one length shifts every
             ' later offset.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 23575, True))
+            ' The page's own script, which the literal above held: ~/JavaScripts/Grant.js.
+            parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Grant.js""></script>"))
             parser.AddParsedSubObject(__BuildControlddlpop())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            "))
             parser.AddParsedSubObject(__BuildControlddlpopucode())
