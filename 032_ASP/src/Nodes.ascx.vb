@@ -346,7 +346,7 @@ Public Class Nodal_Display_Nodes
         Favouritetable = oUser.GetAllUserFavourites(UserID)
         BindGrid_ComboSelectIndexChanged()
         FavouriteTree = New MMFavouriteTree(oNodes.GetNumberOfUserNodes(UserID), oDocs.GetNumberOfUserDocuments(UserID), oTables.GetNumberOfUserTables(UserID))
-        FavouriteTree.CreateTree(Page.Master.Controls(3).Controls(1).Controls(2).Controls(1), oUser.GetAllUserFavourites(UserID))
+        FavouriteTree.CreateTree(Page.Master.Controls(3).Controls(1).Controls(4).Controls(1), oUser.GetAllUserFavourites(UserID))
     End Sub
     Protected Sub NodePropertyTransfer(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 

@@ -59,6 +59,14 @@ Public Class WebNodesTests
         Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
     End Function
 
+    ''' <summary>Clicks an image button of a node's row in the nodes grid of the current page.</summary>
+    Private Sub ClickRow(node As Integer, button As String, Optional fields As Dictionary(Of String, String) = Nothing)
+        Dim name = Text.RegularExpressions.Regex.Match(Web.Html, ">" & node & "</td>.*?name=""([^""]*\$" & button & ")""", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+        fields = If(fields, New Dictionary(Of String, String))
+        fields(name & ".x") = "1" : fields(name & ".y") = "1"
+        Web.Post(fields)
+    End Sub
+
     Private Function Children(node As Integer) As String()
         Return Nodes.GetNodeChildren(node).Rows.Cast(Of DataRow)().Select(Function(r) r("NODE_DESC").ToString()).ToArray()
     End Function
@@ -167,5 +175,43 @@ Public Class WebNodesTests
         Web.Post(New Dictionary(Of String, String) From {{C & "btnExportToWord", "Export"}})
         Assert.Contains("1. N" & Tag & vbCrLf & "   all on time" & vbCrLf & "  1.1 S" & Tag, Web.Html)
         Assert.Contains("sub is fine", Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub MyAction_ShowsTheNodeAndItsChildrenAndKeepsItForTheNextPage()
+        Dim n = NewNode("N"), k = Nodes.CREATENODEANDRELATION(n, "K" & Tag, "PRJ", Me1, Me1, Now)
+        Assert.Contains(">General<", Web.Get("FavouritesNodes/MyAction.aspx"))
+        Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
+        Assert.Contains("sNodeName"">N" & Tag & "<", Web.Html)
+        Assert.Contains(">K" & Tag & "</a>", Web.Html)
+        Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & k)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
+        Assert.EndsWith("/NodalDisplay.aspx?Nodal_ID=" & n, Web.Url)
+    End Sub
+
+    <Fact>
+    Public Sub NodalDisplay_ShowsTheNodeAndActsOnItsChildNodes()
+        Dim other = NewUser("kid", "C"), n = Nodes.INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "about " & Tag, "A", Now, Me1, Me1, New Byte() {71, 73, 70}, "image/gif")
+        Dim k1 = Nodes.CREATENODEANDRELATION(n, "K1" & Tag, "PRJ", Me1, Me1, Now), k2 = Nodes.CREATENODEANDRELATION(n, "K2" & Tag, "PRJ", Me1, Me1, Now)
+        Dim g = Nodes.CREATENODEANDRELATION(k1, "G" & Tag, "PRJ", Me1, Me1, Now)
+        Query("UPDATE MMNODES SET OWNED_BY = @p0 WHERE NODE_NUM = @p1", other, g)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        Assert.Contains("sSynopsis"" class=""gText"">about " & Tag & "<", Web.Html)
+        Assert.Contains("showimage.aspx", Web.Html)
+        Assert.Contains(">K1" & Tag & "</a>", Web.Html)
+        Assert.Contains(">K2" & Tag & "</a>", Web.Html)
+        Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
+        ClickRow(k1, "ImgNodeFavourite")
+        Assert.Equal(1, Query("SELECT * FROM MMFAVORITES WHERE USER_ID = @p0 AND NODE_NUM = @p1", Me1, k1).Rows.Count)
+        Assert.Contains("&#39;K1" & Tag & "&#39;", Web.Html)
+        ClickRow(k1, "ImgNodeStatusUpdateSubNodes")
+        Assert.Contains("pop=1", Web.Url)
+        Assert.Equal(1, Query("SELECT * FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'S' AND ALERT_REF = @p1", other, CStr(g)).Rows.Count)
+        Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
+        ClickRow(k2, "ImgNodeDelete")
+        Assert.Equal({"K1" & Tag}, Children(n))
+        Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
+        Web.Post(New Dictionary(Of String, String) From {{C & "NodalDisplayArea$drpNodesAccess", "2"}}, C & "NodalDisplayArea$drpNodesAccess")
+        Assert.Contains(">N" & Tag & "</a>", Web.Html)
     End Sub
 End Class
