@@ -650,6 +650,7 @@ Public Class user_addnewuser_aspx
 
     Private Sub __RenderContentID(ByVal __w As Global.System.Web.UI.HtmlTextWriter, ByVal parameterContainer As Global.System.Web.UI.Control)
         Me.WriteUTF8ResourceString(__w, 0, 3238, True)
+        __w.Write("<script type=""text/javascript"" src=""../JavaScripts/AddNewUser.js""></script>")
         parameterContainer.Controls(0).RenderControl(__w)
         __w.Write("</td>" & vbCrLf & "                                            </tr>" & vbCrLf & "                                             <tr>" & vbCrLf & "                                                <td colspan=""2"" class=""BadMsg"" align=""center"">")
         parameterContainer.Controls(1).RenderControl(__w)
