@@ -253,4 +253,23 @@ Public Class WebDocumentTests
         Dim common As New MM_CommonFunctions.CommonFunctions(P, Cn)
         Assert.Equal({n2, n1}, docs.Select(Function(d) common.GET_NODENO_FOR_DOC(d)).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub DocumentClass_IsCreatedListedEditedAndRefusedTwiceOrWithoutDescription()
+        Dim code = "C" & Tag
+        Web.Get("Document/AddNewDocumentClass.aspx")
+        Web.Post(F("txtClassCode", code.ToLower(), "txtDescription", "Specs " & Tag, "drpDocumentType", "10", "btnSave", "Save"))
+        Assert.EndsWith("Document/ListDocumentClass.aspx", Web.Url)
+        Assert.Contains(">Specs " & Tag & "<", Web.Html)
+        Web.Get("Document/AddNewDocumentClass.aspx")
+        Web.Post(F("txtClassCode", code, "txtDescription", "Again", "btnSave", "Save"))
+        Assert.Contains("Duplicate Class Code.", Web.Html)
+        Web.Post(F("txtClassCode", "Z" & Tag, "txtDescription", " ", "btnSave", "Save"))
+        Assert.Contains("Enter Description", Web.Html)
+        Web.Get("Document/AddNewDocumentClass.aspx?DOC_CLASS=" & code)
+        Assert.Contains("value=""Specs " & Tag & """", Web.Html)
+        Web.Post(F("txtDescription", "Plans " & Tag, "drpStatus", "N", "btnSave", "Save"))
+        Assert.Contains(">Plans " & Tag & "<", Web.Html)
+        Assert.DoesNotContain(code, Doc.DCT_GetAllActiveDocClass().Rows.Cast(Of DataRow)().Select(Function(r) r("DOC_CLASS").ToString()))
+    End Sub
 End Class
