@@ -180,25 +180,26 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
-    Public Sub Grant_GivesAUserAccessToANode_ChangesAndWithdrawsIt()
-        Dim u = NewUser("G"), owner = NewUser("W"), node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, owner, owner, Nothing, Nothing)
+    Public Sub Grant_GivesAUserAndADepartmentAccessToANode_ChangesAndWithdrawsIt()
+        Dim owner = NewUser("W"), g = NewUser("G"), node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, owner, owner, Nothing, Nothing)
         Dim web As New Site(CStr(owner)), page = "Common/Grant.aspx?GrantType=N&GrantRef=" & node
-        Dim grants = Function() Common.GRANT_GetAllGrants(CStr(node), "N", owner).Tables(0).Select("GRANT_CODE = 'G" & Tag & "'")
+        Dim grid = Function(method As String, json As String) Ajax(web, "Common_Grant", method, "{""gref"":""" & node & """,""gtype"":""N""," & json & "}")
+        Dim grants = Function() Common.GRANT_GetAllGrants(CStr(node), "N", owner).Tables(0).Rows.Cast(Of DataRow)().Select(
+            Function(r) String.Join(" ", r("GRANT_SET"), r("GRANT_CODE"), r("GRANT_LEVEL"), r("GRANT_DOWN"))).ToArray()
         web.Get(page)
         Assert.Contains(">N" & Tag & "</span>", web.Html)
-        Assert.Contains("G" & Tag, Ajax(web, "Common_Grant", "DrawAjaxGrid", "{""id"":""G" & Tag & """,""uname"":""G" & Tag &
-            """,""Level"":""A"",""flow"":""Y"",""uid"":""" & owner & """,""gref"":""" & node & """,""gtype"":""N"",""gset"":""U""}"))
+        Assert.Contains("G" & Tag, grid("DrawAjaxGrid", """id"":""G" & Tag & """,""gset"":""U"",""uname"":""G"",""Level"":""A"",""flow"":""Y"",""uid"":""" & owner & """"))
+        Assert.Contains("ChkDelete_1", grid("DrawAjaxGrid", """id"":""D" & Tag & """,""gset"":""D"",""uname"":""D" & Tag & """,""Level"":""V"",""flow"":""N"",""uid"":""" & owner & """"))
         web.Post(Form(C & "btnSave", "Save"))
-        Assert.Equal({"U", "A", "Y"}, {grants()(0)("GRANT_SET"), grants()(0)("GRANT_LEVEL"), grants()(0)("GRANT_DOWN")})
+        Assert.Equal({"D D" & Tag & " V N", "U G" & Tag & " A Y"}, grants())
         web.Get(page)
-        Ajax(web, "Common_Grant", "ModifyTempTable", "{""OldUsercode"":""G" & Tag & """,""newUsercode"":""G" & Tag & """,""newUserName"":""G" & Tag &
-            """,""newLevel"":""D"",""newFlow"":""N"",""gref"":""" & node & """,""gtype"":""N"",""newgset"":""U"",""oldgset"":""U""}")
+        grid("ModifyTempTable", """OldUsercode"":""G" & Tag & """,""newUsercode"":""G" & Tag & """,""newUserName"":""G"",""newLevel"":""D"",""newFlow"":""N"",""newgset"":""U"",""oldgset"":""U""")
         web.Post(Form(C & "btnSave", "Save"))
-        Assert.Equal({"D", "N"}, {grants()(0)("GRANT_LEVEL"), grants()(0)("GRANT_DOWN")})
+        Assert.Equal({"D D" & Tag & " V N", "U G" & Tag & " D N"}, grants())
         web.Get(page)
-        Ajax(web, "Common_Grant", "DeleteValueTempTable", "{""usercode"":""G" & Tag & """}")
+        grid("DeleteValueTempTable", """usercode"":""D" & Tag & """")
         web.Post(Form(C & "btnSave", "Save"))
-        Assert.Empty(grants())
+        Assert.Equal({"U G" & Tag & " D N"}, grants())
     End Sub
 
     <Fact>
