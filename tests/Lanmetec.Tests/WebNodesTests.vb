@@ -214,4 +214,21 @@ Public Class WebNodesTests
         Web.Post(New Dictionary(Of String, String) From {{C & "NodalDisplayArea$drpNodesAccess", "2"}}, C & "NodalDisplayArea$drpNodesAccess")
         Assert.Contains(">N" & Tag & "</a>", Web.Html)
     End Sub
+
+    <Fact>
+    Public Sub Home_ListsTheNodesIControlByLevelAndTypeAndTheFavouritesTree()
+        Dim type = NewType(), r = NewNode("R"), k = Nodes.CREATENODEANDRELATION(r, "K" & Tag, type, Me1, Me1, Now), N = C & "DocumentArea1$Nodes1$"
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(Me1, k)
+        Web.Get("home.aspx")
+        Assert.Contains("=" & r & """>R" & Tag & "<", Web.Html)
+        Assert.DoesNotContain("=" & k & """>K" & Tag & "<", Web.Html)
+        Assert.Contains("&#39;K" & Tag & "&#39;,&#39;~/images/newicon.jpg&#39;,&#39;../NodalDisplay.aspx?Nodal_ID=" & k, Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{N & "drpNodeLevel", "2"}}, N & "drpNodeLevel")
+        Assert.Contains("=" & k & """>K" & Tag & "<", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{N & "drpNodeLevel", "0"}}, N & "drpNodeLevel")
+        Assert.Contains("=" & r & """>R" & Tag & "<", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{N & "drpNodeTypes", type}}, N & "drpNodeTypes")
+        Assert.Contains("=" & k & """>K" & Tag & "<", Web.Html)
+        Assert.DoesNotContain("=" & r & """>R" & Tag & "<", Web.Html)
+    End Sub
 End Class
