@@ -27,6 +27,10 @@ Public Class WebAlertTests
         Return New MM_Document.Document(P, Cn).INSERT_MMDOCUMENT("R" & Tag, "Doc " & Tag, 2, "SPEC", "1", "syn", Now, CStr(Me1), Nothing, Nothing, Nothing, "I", Now, CStr(Me1), node, Nothing, True)
     End Function
 
+    Private Function NewTable(node As Integer) As Integer
+        Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", node, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+    End Function
+
     Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
         Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
         For i = 0 To values.Length - 1
@@ -98,9 +102,12 @@ Public Class WebAlertTests
     <Fact>
     Public Sub NodalAlerts_ListTheNodesAlertsOpenAndDelete()
         Dim n = NewNode(), other = NewNode(), d = NewDoc(n)
-        Alert("D", d, "doc", 3) : Alert("S", n, "status", 2) : Alert("P", other, "elsewhere", 1)
+        Alert("D", d, "doc", 4) : Alert("S", n, "status", 3) : Alert("P", other, "elsewhere", 2) : Alert("I", NewTable(n), "table", 1)
         Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
-        Assert.Equal({"status" & Tag, "doc" & Tag}, Shown())
+        Assert.Equal({"status" & Tag, "table" & Tag, "doc" & Tag}, Shown())
+        ClickInRow("table", "MMViewImg")
+        Assert.Contains("Table/DataTableContentDefinition.aspx?RefNo=", Web.Url)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
         Web.Post(New Dictionary(Of String, String) From {{A & "drpAlertType", "1"}}, A & "drpAlertType")
         Assert.Equal({"status" & Tag, "elsewhere" & Tag, "doc" & Tag}, Shown())
         Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
@@ -173,7 +180,7 @@ Public Class WebAlertTests
     <Fact>
     Public Sub WatchDocument_WatchesNodesAndTablesOffersMailOnlyWithAnAddressAndNoSaveToAViewer()
         Dim n = NewNode(), d = NewDoc(n)
-        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", n, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+        Dim t = NewTable(n)
         Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
         Web.Get("Alert/WatchDocument.aspx?Type=N&RefNo=" & n)
         Assert.Contains(">Node Watch<", Web.Html) : Assert.Contains(">Node" & Tag & "<", Web.Html)
@@ -196,7 +203,7 @@ Public Class WebAlertTests
         Web.Get("MyAlert.aspx")
         Assert.Matches("lblNoAlert""[^>]*>There are no action items to display<", Web.Html)
         Dim n = NewNode(), d = NewDoc(n)
-        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", n, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+        Dim t = NewTable(n)
         Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@p0, 'I', '7', 'Item', @p1)", t, n)
         Alert("D", d, "twice", 3) : Alert("D", d, "twice", 2) : Alert("Q", t & "^I^7", "item", 1)
         Web.Get("MyAlert.aspx")
