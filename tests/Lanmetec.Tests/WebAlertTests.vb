@@ -97,6 +97,10 @@ Public Class WebAlertTests
         Web.Get("MyAlert.aspx")
         ClickInRow("status", "MMDeleteImg")
         Assert.Equal({"node" & Tag}, Alerts())
+        Web.Get("MyAlert.aspx?AM=MAX")
+        Assert.EndsWith("/MyAlert.aspx?FEV=ALE", Web.Url)
+        Web.Get("MyAlert.aspx?FEV=ALE&ATV=P")
+        Assert.Contains("<option selected=""selected"" value=""P"">", Web.Html)
     End Sub
 
     <Fact>
