@@ -234,6 +234,16 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
+    Public Sub Header_StoresHomeWithItsSectionsAsMyView()
+        Dim u = NewUser("H"), web As New Site(CStr(u)), h = "ctl00$PHeader$"
+        web.Get("home.aspx")
+        web.Post(Form(h & "hndAlertStatus", "1", h & "hnddrpAlertType", "2", h & "hndNodesStatus", "3", h & "hnddrpNodesAccess", "4",
+                      h & "hnddrpNodeTypes", "5", h & "hnddrpNodeLevel", "6", h & "ImgStoreMyView.x", "1", h & "ImgStoreMyView.y", "1"))
+        Assert.Equal("home.aspx?AM=1&ATV=2&NM=3&NAV=4&NTV=5&NLV=6&", Users.GetMyView(u))
+        Assert.EndsWith("/home.aspx?AM=1&ATV=2&NM=3&NAV=4&NTV=5&NLV=6&", web.Url)
+    End Sub
+
+    <Fact>
     Public Sub LogOut_FromTheHeaderOrTheBar_StampsTheLastLoginAndGoesToSignIn()
         For Each button In {"ctl00$PHeader$Logout", "ctl00$Navigationbar$btnLogout"}
             Dim u = NewUser("X" & button.Length), web As New Site(CStr(u))
