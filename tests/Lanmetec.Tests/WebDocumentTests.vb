@@ -101,7 +101,8 @@ Public Class WebDocumentTests
         Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
         Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
         Assert.Equal("I", Doc.Select_Document_Status(no))
-        Web.Get("Document/DocumentHistory.aspx?DOCNO=" & no)
+        Web.Post(F("btnSeePreviousVersions", "See Previous Versions"))
+        Assert.Contains("Document/DocumentHistory.aspx?DOCNO=" & no, Web.Url)
         Dim link = Text.RegularExpressions.Regex.Match(Web.Html, "href=""(\./DocumentTempalteDownload[^""]*)""").Groups(1).Value
         Assert.Contains("VERSION=1.1&amp;DOCPROPDOCHIST=Y", link)
         Web.Get("Document/" & Net.WebUtility.HtmlDecode(link))
