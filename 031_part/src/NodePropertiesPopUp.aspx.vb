@@ -369,6 +369,8 @@ Public Class Nodes_NodePropertiesPopUp
         BaseTable.Attributes.Add("style", "width:100%;height:170px; ")
         BaseTable.Controls.Add(BaseRow)
 
+        ' Built on first load only (its lists live in SharedValues): it keeps no view state, which a postback could not place.
+        BaseTable.EnableViewState = False
         MainPanel.Controls.Add(BaseTable)
     End Sub
 
@@ -421,7 +423,7 @@ Public Class Nodes_NodePropertiesPopUp
             SharedValues.ImageData = myData
             imgNode.ImageUrl = "../showimage.aspx"
         End If
-        ObjNode.DeleteAddNodeStructure(SharedValues.NodeNum, CInt(User.Identity.Name), Format(Now, CStr(Multilingual.InsertDatePattern)), SharedValues.TempNodesTable, SharedValues.TempParentTable, SharedValues.TempSiblingTable, SharedValues.TempChildTable, SharedValues.TempAvailableParent, SharedValues.TempAvailableChild, SharedValues.TempAvailableSibling, 0, "")
+        ObjNode.DeleteAddNodeStructure(SharedValues.NodeNum, CInt(User.Identity.Name), Format(Now, CStr(Multilingual.InsertDatePattern)), SharedValues.TempNodesTable, SharedValues.TempParentTable, SharedValues.TempSiblingTable, SharedValues.TempChildTable, SharedValues.TempAvailableParent, SharedValues.TempAvailableChild, SharedValues.TempAvailableSibling, CInt(drpOwner.SelectedValue), txtDescription.Text)
         ObjNode.UPDATE_MMNODES(SharedValues.NodeNum, txtDescription.Text, drpNodeType.SelectedValue, drpStatus.SelectedValue, txtSynopsis.Text, CreateDate, CInt(drpOwner.SelectedValue), SharedValues.ImageData, SharedValues.Content)
         LoadParentChildSiblingNodes()
     End Sub

@@ -231,4 +231,15 @@ Public Class WebNodesTests
         Assert.Contains("=" & k & """>K" & Tag & "<", Web.Html)
         Assert.DoesNotContain("=" & r & """>R" & Tag & "<", Web.Html)
     End Sub
+
+    <Fact>
+    Public Sub NodePropertiesPopUp_SavesTheEditAndTheChildChosen()
+        Dim type = NewType(), n = NewNode("N"), k = NewNode("K")
+        Web.Get("Nodes/NodePropertiesPopUp.aspx?NodeID=" & n)
+        Assert.Contains("value=""N" & Tag & """", Web.Html)
+        Assert.Contains("K" & Tag, Ajax("Nodes_NodePropertiesPopUp", "ChildControlChange", "{""Value"":""" & k & """}"))
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Ed" & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , Gif())
+        Assert.Equal({"Ed" & Tag, type}, Query("SELECT NODE_DESC, NODE_TYPE FROM MMNODES WHERE NODE_NUM = @p0", n).Rows(0).ItemArray)
+        Assert.Equal({"K" & Tag}, Children(n))
+    End Sub
 End Class
