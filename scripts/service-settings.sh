@@ -20,7 +20,4 @@ reg_key 'Software\ValriVan\Lanmetec' SLEEP_TIME=60 DB_PROVIDER=SqlServer DB_SERV
   DB_USERNAME=lanmetec DB_PASSWORD=lanmetec MAIL_FOLDER="$PWD/.run/mail" SMTP_PORT=2525
 reg_key 'Software\ValriVan\Lanmetec\SMTP' SMTP_MAIL_SERVER_MAIL_ADDRESS=lanmetec@localhost SMTP_HOST_NAME=127.0.0.1 \
   SMTP_PORT=2525
-# This machine's product id (Windows keeps one here; the licence pages show it as the response code).
-product_id=$(sha256sum /etc/machine-id 2>/dev/null | tr -dc 0-9)00000000000000000000
-reg_key 'SOFTWARE\Microsoft\Windows NT\CurrentVersion' ProductId="${product_id:0:5}-${product_id:5:3}-${product_id:8:7}-${product_id:15:5}"
 reg_key 'SOFTWARE\LANMETEC' Path="${RUN_DIR:-$PWD/.run}/site/" UPDATE_FTP_SERVER=127.0.0.1

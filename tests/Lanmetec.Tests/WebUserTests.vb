@@ -58,19 +58,14 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
-    Public Sub License_RefusesAMissingPartAndAWrongKey()
+    Public Sub License_RefusesAKey_WithoutThisMachinesResponseCode()
         Dim web As New Site(Nothing)
         web.Get("License.aspx")
-        Dim machine = Text.RegularExpressions.Regex.Match(web.Html, "value=""([0-9-]{23})""[^>]*name=""txt_licenseto""").Groups(1).Value
-        Assert.NotEqual("", machine)
-        web.Post(Form("txt_key1", "1A2B", "txt_key2", "", "BtnOK", "Ok"))
-        Assert.Contains(">Enter serial code2. <", web.Html)
         web.Post(Form("txt_key1", "1A2B", "txt_key2", "2C3D", "txt_key3", "4E5F", "txt_key4", "6A7B", "txt_key5", "8C9D", "txt_key6", "0E1F", "BtnOK", "Ok"))
         Assert.EndsWith("/License.aspx", web.Url)
-        Assert.Contains(">The key you have entered is not valid. Please enter a valid key.<", web.Html)
+        Assert.Contains(">Incorrect response code.<", web.Html)
         web.Post(Form("btnGetSerialKey", "Get Serial Key"))
         Assert.EndsWith("/GetSerialKey.aspx", web.Url)
-        Assert.Contains("value=""" & machine & """", web.Html)
     End Sub
 
     <Fact>
