@@ -25,6 +25,7 @@ Public Class TdsSession
 
     Public Sub New(c As TcpClient)
         Client = c
+        c.NoDelay = True   ' each reply goes out at once (Nagle's delay cost about 40 ms per call)
         Net = c.GetStream()
         W = New BinaryWriter(Out, Encoding.Unicode)
     End Sub
