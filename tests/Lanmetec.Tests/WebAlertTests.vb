@@ -132,7 +132,7 @@ Public Class WebAlertTests
     End Sub
 
     <Fact>
-    Public Sub ServiceWatchJob_AlertsAmendedVersionsOnMyAlertsAndLeavesApprovedOnlyWatchesQuiet()
+    Public Sub ServiceWatchJob_MailsTheWatcherAndAlertsOnMyAlertsAmendedVersionsNotApprovedOnlyOnes()
         Dim n = NewNode(), amended = NewDoc(n), approvedOnly = NewDoc(n)
         SetWatch("D", amended, "V") : SetWatch("D", approvedOnly, "A")
         Query("UPDATE MMDOCUMENT SET SERVICE_DONE = NOW() WHERE SERVICE_DONE IS NULL AND DOC_NO NOT IN (@p0, @p1)", amended, approvedOnly)
@@ -144,6 +144,12 @@ Public Class WebAlertTests
         Web.Get("MyAlert.aspx")
         Assert.Contains(">New Version 1 of document submitted. Document is reference R" & Tag & " titled Doc " & Tag & ". (version 1)<", Web.Html)
         Assert.Contains("eye_Icon_green.gif", Web.Html)
+        Dim mail = "To: w" & Tag & "@example.com'" & vbLf & "b'Subject: New version of document available: R" & Tag
+        For i = 1 To 20
+            If IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.run/smtp.log")).Contains(mail) Then Return
+            Threading.Thread.Sleep(250)
+        Next
+        Assert.Fail("no mail to the watcher")
     End Sub
 
     <Fact>
