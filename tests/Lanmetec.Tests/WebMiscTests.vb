@@ -80,6 +80,27 @@ Public Class WebMiscTests
     End Sub
 
     <Fact>
+    Public Sub Metrics_ChartMyNodesTablesOnHomeAndTheGraphRedrawsThemByType()
+        Dim user = NewUser("C"), own As New Site(CStr(user))
+        Dim a = Nodes.INSERT_MMNODES_GET_IDENTITY("A" & Tag, "PRJ", "s", "A", Now, user, user, Nothing, Nothing)
+        Dim b = Nodes.INSERT_MMNODES_GET_IDENTITY("B" & Tag, "PRJ", "s", "A", Now, user, user, Nothing, Nothing)
+        Query("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'Q', 'Y', @p2)", Tag, a, user)
+        Dim t = CInt(Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag).Rows(0)(0))
+        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1), (@p0, 'VALUE2', 'Costs', 1, 1)", t)
+        Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1, VALUE2) VALUES (@p0, @p1, 'NODE_NO1', @p2, 120, 80), (@p0, @p1, 'NODE_NO2', @p3, 60, 90)",
+              t, "Q" & ((Now.Month - 1) \ 3 + 1) & "-" & Now.Year, a, b)
+        Dim chart = "Controls/XMLReport/StaChart0" & user & t & ".xml"
+        Assert.Contains("value=""" & chart & """", own.Get("home.aspx"))
+        Dim xml = IO.File.ReadAllText(IO.Path.Combine(SiteFolder(), chart))
+        Assert.Contains("toolText=""B" & Tag & """", xml)
+        Assert.Contains("<set value=""30"" tooltext='Costs - 90'/>", xml)
+        own.Get("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
+        Assert.Contains("dataURL=../" & chart, own.Html)
+        own.Post(New Dictionary(Of String, String) From {{C & "ddDisplayType", "2"}}, C & "ddDisplayType")
+        Assert.Contains("dataURL=../Controls/XMLReport/PieChart01" & user & t & ".xml", own.Html)
+    End Sub
+
+    <Fact>
     Public Sub AuditEnquiry_FindsExportsAndPurgesTheEvents()
         Dim audit As New MM_AUDIT.Audit(P, Cn)
         audit.INSERT_AUDIT(1, Now, "N", "1", "first " & Tag, "", "", "1.0", "C")
