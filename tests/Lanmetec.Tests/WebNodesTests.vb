@@ -172,6 +172,10 @@ Public Class WebNodesTests
         Assert.Equal(1, Query("SELECT * FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'N' AND ALERT_REF = @p1", boss, CStr(n)).Rows.Count)
         Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
         Assert.Contains("all on time", Web.Html)
+        Query("DELETE FROM MMALERTS WHERE USER_ID = @p0", boss)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnSave", "Save"}})
+        Assert.Empty(Query("SELECT * FROM MMALERTS WHERE USER_ID = @p0", boss).Rows)
+        Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
         Web.Post(New Dictionary(Of String, String) From {{C & "btnExportToWord", "Export"}})
         Assert.Contains("1. N" & Tag & vbCrLf & "   all on time" & vbCrLf & "  1.1 S" & Tag, Web.Html)
         Assert.Contains("sub is fine", Web.Html)
@@ -241,5 +245,15 @@ Public Class WebNodesTests
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Ed" & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , Gif())
         Assert.Equal({"Ed" & Tag, type}, Query("SELECT NODE_DESC, NODE_TYPE FROM MMNODES WHERE NODE_NUM = @p0", n).Rows(0).ItemArray)
         Assert.Equal({"K" & Tag}, Children(n))
+    End Sub
+
+    <Fact>
+    Public Sub NodesProperties_ShowsNoSaveToAViewer()
+        Dim n = NewNode("N"), viewer = NewUser("view", "C")
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_INSERT_MMGRANT("U", "view" & Tag, "N", CStr(n), "V", "N", CStr(Me1))
+        Assert.Contains("btnSave", Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n))
+        Dim html = New Site(CStr(viewer)).Get("Nodes/NodesProperties.aspx?nodeid=" & n)
+        Assert.Contains("value=""N" & Tag & """", html)
+        Assert.DoesNotContain("btnSave", html)
     End Sub
 End Class
