@@ -57,6 +57,6 @@ Public Class FavouritesNodes_MyAction
     ''' </summary>
     Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
         Session.Abandon()
-        Response.Redirect("./External/Exception.aspx")
+        Response.Redirect("~/External/Exception.aspx")
     End Sub
 End Class
