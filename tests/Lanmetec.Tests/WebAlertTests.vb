@@ -58,10 +58,9 @@ Public Class WebAlertTests
         Return Regex.Matches(sel, "<option[^>]*value=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).OrderBy(Function(v) v).ToArray()
     End Function
 
-    Private Function Alert(type As String, ref As Object, desc As String, hoursAgo As Integer) As Integer
+    Private Sub Alert(type As String, ref As Object, desc As String, hoursAgo As Integer)
         Common.SMTP_INSERT_MMALERT_FOR_USER(Me1, type, CStr(ref), desc & Tag, Now.AddHours(-hoursAgo), "")
-        Return CInt(Query("SELECT MAX(REFNUMBER) FROM MMALERTS WHERE USER_ID = @p0", Me1).Rows(0)(0))
-    End Function
+    End Sub
 
     Private Function Alerts() As String()
         Return Query("SELECT ALERT_DESC FROM MMALERTS WHERE USER_ID = @p0 ORDER BY REFNUMBER", Me1).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()
