@@ -289,8 +289,8 @@ Public Class Nodal_Display_Nodes
                 End If
 
                 For j As Integer = 0 To Dtable.Rows.Count - 1
-                    CommandStatus = OCommon.Check_Node_For_Data(Dtable.Rows(j).Item(0).ToString)
                     If Dtable.Rows(j).Item(0).ToString = e.Item.DataItem(0).ToString Then
+                        CommandStatus = OCommon.Check_Node_For_Data(Dtable.Rows(j).Item(0).ToString)
 
 
                         If OCommon.Delete_DISPLAY_CONDITION(e.Item.DataItem(0), "N", UserID) = True Then

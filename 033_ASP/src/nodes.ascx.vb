@@ -218,8 +218,8 @@ Partial Class Controls_Nodes
                 Dim bIsData As Boolean
 
                 For itemCount As Integer = 0 To (Dtable.Rows.Count - 1)
-                    bIsData = OCommon.Check_Node_For_Data(Dtable.Rows(itemCount)(0).ToString)
                     If Dtable.Rows(itemCount)(0).ToString = e.Item.DataItem(0).ToString() Then
+                        bIsData = OCommon.Check_Node_For_Data(Dtable.Rows(itemCount)(0).ToString)
                         If OCommon.Delete_DISPLAY_CONDITION(e.Item.DataItem(0), "N", UserID) = True Then
                             If bIsData = True Then
                                 CType(e.Item.Controls(4).Controls(13), System.Web.UI.WebControls.ImageButton).ImageUrl = "~/images/Blank_Icon.gif"
