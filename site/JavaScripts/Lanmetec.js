@@ -64,7 +64,8 @@ function Restore_Window() { window.location.href = LanmetecRoot + 'home.aspx'; }
 var AddAlertMetaArray = AddMetaArray, AddAlertTempArray = AddTempArray;
 var HideDocWindow = HideWindow, ShowDocWindow = ShowWindow, HideAlertWindow = HideWindow, ShowAlertWindow = ShowWindow;
 
-// Node position (parents, siblings, children): the page's AjaxPro method gives the panels anew.
+// Node editors: the position panels (parents, siblings, children) that the page's AjaxPro method gives anew, the
+// description needed to save, the image chosen shown.
 function LanmetecAjax(method) {
     for (var k in window) {
         try { if (window[k] && window[k].url && typeof window[k][method] == 'function') return window[k]; } catch (e) { }
@@ -83,3 +84,12 @@ function AjaxChildControlChange(v) { LanmetecNodePanel('ChildControlChange', v);
 function AjaxChildControlDelete(v) { LanmetecNodePanel('ChildControlDelete', v); }
 function AjaxSiblingControlChange(v) { LanmetecNodePanel('SiblingControlChange', v); }
 function AjaxSiblingControlDelete(v) { LanmetecNodePanel('SiblingControlDelete', v); }
+function validateSave() {
+    var d = LanmetecControl('txtDescription');
+    if (d && d.value.replace(/\s/g, '') == '') { alert('Enter a description.'); return false; }
+    return true;
+}
+function LoadImage() {
+    var f = LanmetecControl('FileUpd'), img = LanmetecControl('imgNode');
+    if (f && img && f.files && f.files.length) img.src = URL.createObjectURL(f.files[0]);
+}
