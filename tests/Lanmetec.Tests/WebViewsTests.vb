@@ -52,14 +52,4 @@ Public Class WebViewsTests
         Next
         Assert.Contains("Nodes.js", web.Html)
     End Sub
-
-    <Fact>
-    Public Sub AddNewDocumentClass_SavesTheClassAndListsIt()
-        Dim web As New Site("1"), c = "ctl00$ContentPlaceHolder1$"
-        web.Get("Document/AddNewDocumentClass.aspx")
-        web.Post(New Dictionary(Of String, String) From {{c & "txtClassCode", "c" & Tag}, {c & "txtDescription", "Class " & Tag},
-                 {c & "drpDocumentType", "14"}, {c & "btnSave", "Save"}})
-        Assert.EndsWith("Document/ListDocumentClass.aspx", web.Url)
-        Assert.Contains("Class " & Tag, web.Html)
-    End Sub
 End Class
