@@ -93,3 +93,42 @@ function LoadImage() {
     var f = LanmetecControl('FileUpd'), img = LanmetecControl('imgNode');
     if (f && img && f.files && f.files.length) img.src = URL.createObjectURL(f.files[0]);
 }
+
+// Document grids (Controls/Documents, Nodal Display/Documents): a tick marks or unmarks its document (the row's
+// link names it, RefNo=) in the control's checked list; the bulk update keeps that list (UpdateStatus not "N").
+function CheckedChangedRow(box) {
+    var tr = box.parentNode, a, m;
+    while (tr.tagName != 'TR') tr = tr.parentNode;
+    a = tr.getElementsByTagName('a');
+    for (var i = 0; !m && i < a.length; i++) m = /RefNo=(\d+)/.exec(a[i].href);
+    var r = LanmetecAjax('AddDeleteDocNoOnCheckedChanged').AddDeleteDocNoOnCheckedChanged(m[1], LanmetecValue('drpDocumentAccess'));
+    if (r.error) alert(r.error.Message);
+}
+function CheckSelectedItem() {
+    var all = document.getElementsByTagName('input');
+    for (var i = 0; i < all.length; i++) if (/(^|_)UpdateStatus$/.test(all[i].id)) all[i].value = 'Y';
+    return true;
+}
+
+// Datasheet (Table/Editdatasheet.aspx): a cell left is checked by the page (Column_Validation: an error, or the
+// value in the column's format); a cell that formulas use recalculates the row (RowCalulation).
+function LanmetecQuery(name) {
+    var m = new RegExp('[?&]' + name + '=([^&]*)', 'i').exec(window.location.search);
+    return m ? decodeURIComponent(m[1]) : '';
+}
+function txtValid(col, box) {
+    if (!LanmetecAjax('Column_Validation')) return;
+    var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecQuery('TableNo'), col, box.value);
+    if (r.error) alert(r.error.Message);
+    else if (r.value.indexOf('Error:') == 0) alert(r.value);
+    else if (r.value != '') box.value = r.value;
+}
+function RowCalculation(col, value) {
+    var r = LanmetecAjax('RowCalulation').RowCalulation(LanmetecQuery('TableNo'), LanmetecQuery('ID'), LanmetecQuery('TimePeriod'), col, value);
+    if (r.error) alert(r.error.Message);
+}
+// A sub-grid cell changed (its id: table|row id|time period|column|node): the page keeps it until the sheet is saved.
+function SaveGridData(box) {
+    var p = box.id.split('|'), r = LanmetecAjax('StoreSubGrid').StoreSubGrid(p[0], p[1], p[2], p[3], box.value, p[4]);
+    if (r.error) alert(r.error.Message);
+}
