@@ -132,3 +132,29 @@ function SaveGridData(box) {
     var p = box.id.split('|'), r = LanmetecAjax('StoreSubGrid').StoreSubGrid(p[0], p[1], p[2], p[3], box.value, p[4]);
     if (r.error) alert(r.error.Message);
 }
+
+// Review comments grid (Document/DocumentRejectionApproval.aspx): a row's change or deletion goes to the page's
+// shared table (UpdateShareTableForValueChange, DeleteValueTempTable), which gives the grid anew.
+function LanmetecRow(c) {
+    var tr = c, row = {}, all;
+    while (tr.tagName != 'TR') tr = tr.parentNode;
+    all = tr.getElementsByTagName('*');
+    for (var i = 0; i < all.length; i++) if (all[i].id) row[all[i].id.split('_').pop()] = all[i];
+    return row;
+}
+function LanmetecReviewGrid(r) {
+    if (r.error) { alert(r.error.Message); return; }
+    LanmetecControl('MMDocRejectionApprovGrd').outerHTML = r.value;
+}
+function SaveToShareTable(c) {
+    var page = LanmetecAjax('UpdateShareTableForValueChange'), row = LanmetecRow(c);
+    if (!page) return;
+    LanmetecReviewGrid(page.UpdateShareTableForValueChange(row.txtCommentNo.value, row.txtPageTaskSection.value, row.drpType.value,
+        row.txtReviewComment.value, row.drpStatus.value, row.txtAcceptRejectNotes.value, LanmetecValue('hdnGridModeType')));
+}
+function DeleteReviewCommentRow(c) {
+    if (c.checked == null) c = c.getElementsByTagName('input')[0];
+    if (!c.checked || !confirm('Delete this comment?')) { c.checked = false; return; }
+    LanmetecReviewGrid(LanmetecAjax('DeleteValueTempTable').DeleteValueTempTable(LanmetecRow(c).txtCommentNo.value,
+        LanmetecQuery('DOC_NO'), '', LanmetecQuery('Version'), LanmetecValue('hdnGridModeType')));
+}
