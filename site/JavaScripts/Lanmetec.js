@@ -163,3 +163,15 @@ function DeleteReviewCommentRow(c) {
 function OpenNewWindow(page) { LanmetecPopup(page, 'MMWatch', 600, 400); return false; }
 // A datasheet cell left takes back the colour its focus changed.
 function OnMouseOutStyle(box) { box.style.background = '#ffffff'; }
+
+// -- data entry, data sheets and summaries
+// -- end data entry
+
+// -- documents and reviews
+// -- end documents
+
+// -- table definitions and layouts
+// -- end table definitions
+
+// -- searches, audit, links and graphs
+// -- end searches
