@@ -174,4 +174,43 @@ function OnMouseOutStyle(box) { box.style.background = '#ffffff'; }
 // -- end table definitions
 
 // -- searches, audit, links and graphs
+// Searches: the text is needed; Enter runs the page's own search button; a date is dd/mm/yyyy and goes to its hidden field.
+function LanmetecSearchText(id) {
+    if (LanmetecValue(id).replace(/\s/g, '') != '') return true;
+    alert('Enter the text to search for.');
+    return false;
+}
+function ValidSearchString() { return LanmetecSearchText('txtSearchString'); }
+function ValidData() { return LanmetecSearchText('txtSearchText'); }
+function OnKeyEnter(box) {
+    if (window.event.keyCode != 13) return;
+    window.event.preventDefault();
+    document.getElementById(box.id.replace(/txtSearchString$/, 'btnSearch')).click();
+}
+function KeyCheck(code) {
+    if (code != 13) return;
+    window.event.preventDefault();
+    document.getElementById('btnSearch').click();
+}
+function checkTable() { if (LanmetecControl('chkTablesData').checked) LanmetecControl('chkTables').checked = true; }
+function checkTableData() { if (!LanmetecControl('chkTables').checked) LanmetecControl('chkTablesData').checked = false; }
+function showDates(id) {
+    var h = LanmetecControl(id.split('_').pop().replace(/^txt/, 'hdn'));
+    if (h) h.value = document.getElementById(id).value;
+}
+function CheckDate(box) {
+    var m = /^(\d{1,2})\/(\d{1,2})\/(\d{4})$/.exec(box.value), d = m && new Date(m[3], m[2] - 1, m[1]);
+    if (box.value == '' || (d && d.getDate() == m[1] && d.getMonth() == m[2] - 1)) return true;
+    alert('Enter the date as dd/mm/yyyy.');
+    box.value = '';
+    showDates(box.id);
+    return false;
+}
+
+// Audit enquiry: the export can also purge the events found (the page keeps the enquiry's terms).
+function Purge1() {
+    if (!confirm('Purge the audit events found from the audit trail?')) return;
+    var r = LanmetecAjax('DEL_MMAUDIT').DEL_MMAUDIT();
+    alert(r.error ? r.error.Message : r.value);
+}
 // -- end searches
