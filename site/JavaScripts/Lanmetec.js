@@ -165,6 +165,148 @@ function OpenNewWindow(page) { LanmetecPopup(page, 'MMWatch', 600, 400); return 
 function OnMouseOutStyle(box) { box.style.background = '#ffffff'; }
 
 // -- data entry, data sheets and summaries
+// Time period box of the data entry, summary and test pages (its kind in hdnTimePeriod): a valid change reloads the grid.
+var LanmetecPeriods = { Y: /^\d{4}$/, M: /^(0[1-9]|1[0-2])-\d{4}$/, Q: /^Q[1-4]-\d{4}$/, W: /^(0[1-9]|[1-4]\d|5[0-3])-\d{4}$/ };
+function LanmetecStepPeriod(n) {
+    var box = LanmetecControl('txtTimePeriod'), tp = LanmetecValue('hdnTimePeriod'), p = box.value.split('-'), y = +p.pop(), max = { M: 12, Q: 4, W: 53 }[tp], k;
+    if (!LanmetecPeriods[tp] || !LanmetecPeriods[tp].test(box.value)) return;
+    if (max) { k = +p[0].replace('Q', '') + n; if (k < 1) { k = max; y--; } else if (k > max) { k = 1; y++; } }
+    box.value = max ? (tp == 'Q' ? 'Q' + k : (k < 10 ? '0' : '') + k) + '-' + y : y + n;
+    ValidTimePeriod();
+}
+// A datasheet's or filter's visit days (the box after the < button) step by one.
+function LanmetecStepDays(b, n) {
+    var box = b.nextElementSibling;
+    if (window.event) window.event.preventDefault();
+    box.value = Math.min(999, Math.max(0, (parseInt(box.value, 10) || 0) + n));
+}
+function LanmetecStep(n) {
+    if (LanmetecControl('txtTimePeriod')) LanmetecStepPeriod(n); else LanmetecStepDays(document.getElementById('btnless'), n);
+}
+function AddValue() { LanmetecStep(1); }
+function SubstractValue() { LanmetecStep(-1); }
+function AddValue1() { var b = document.getElementsByName('btnless'); LanmetecStepDays(b[b.length - 1], 1); }
+function SubstractValue1() { var b = document.getElementsByName('btnless'); LanmetecStepDays(b[b.length - 1], -1); }
+function ValidateVisitdays(box) {
+    if (!/^\d{1,3}$/.test(box.value)) { alert('Enter the visit days as a whole number.'); box.value = box.defaultValue; }
+}
+function KeepOrg() { LanmetecControl('hdnOrgTP').value = LanmetecValue('txtTimePeriod'); }
+function checkEnterKey() {
+    var e = window.event;
+    if (e && e.keyCode == 13) { e.preventDefault(); e.target.blur(); }
+}
+function ValidTimePeriod() {
+    var box = LanmetecControl('txtTimePeriod'), org = LanmetecControl('hdnOrgTP'), re = LanmetecPeriods[LanmetecValue('hdnTimePeriod')];
+    if (re && !re.test(box.value)) { alert('Enter a valid time period.'); if (org) box.value = org.value; return false; }
+    if (org) org.value = box.value;
+    if (LanmetecAjax('Grid_Reload')) ReloadGrid(); else if (LanmetecAjax('Ajax_OnFilter')) OnFilter();
+    return true;
+}
+// The date of a datasheet or filter date box, asked in the column's format.
+function displayCalendar(field, format) {
+    var v = prompt('Date (' + format + ')', field.value);
+    if (v == null) return;
+    field.value = v;
+    if (field.onchange) field.onchange();
+    field.focus();
+}
+
+// Data entry grid (DataGridDataEntry.aspx): the page keeps the grid (rows XML and its lists) in hdnXmlString, as
+// Grid_Reload and Addrow give it; its cells, tick column left out, go to Addrow and SaveData joined by |.
+function LanmetecGridCells() {
+    var x = new DOMParser().parseFromString(LanmetecValue('hdnXmlString').split('[##]')[0] || '<rows/>', 'text/xml'), rows = x.getElementsByTagName('row'), c = [];
+    for (var i = 0; i < rows.length; i++) for (var j = 1, cells = rows[i].getElementsByTagName('cell'); j < cells.length; j++) c.push(cells[j].textContent);
+    return c.join('|');
+}
+function LanmetecGridResult(r) {
+    if (r.error) alert(r.error.Message);
+    else if (r.value == 'c0') alert('The table has no columns.');
+    else LanmetecControl('hdnXmlString').value = r.value;
+}
+function ReloadGrid() {
+    LanmetecGridResult(LanmetecAjax('Grid_Reload').Grid_Reload(LanmetecValue('txtTimePeriod'), LanmetecValue('drpDataNode') || 0, LanmetecValue('hdnTableNo'),
+        0, LanmetecValue('hdnIntEditType'), LanmetecValue('hdnIntOwnedBY')));
+}
+function Addrow() {
+    LanmetecGridResult(LanmetecAjax('Addrow').Addrow(LanmetecValue('hdnTableNo'), LanmetecValue('hdnIntEditType'), LanmetecValue('hdnIntOwnedBY'),
+        LanmetecValue('hdnNodeNo'), LanmetecValue('hdnXmlString').split('[##]')[8] || 0, LanmetecGridCells() || null));
+    return false;
+}
+function OnSave() {
+    var p = LanmetecValue('hdnXmlString').split('[##]'), r = LanmetecAjax('SaveData').SaveData(LanmetecGridCells(), LanmetecValue('hdnTableNo'),
+        LanmetecValue('drpDataNode') || LanmetecValue('hdnNodeNo'), LanmetecValue('hdnFormatList'), p[4], p[6], p[5], LanmetecValue('txtTimePeriod') || LanmetecValue('hdnTimePeriod'));
+    if (r.error) alert(r.error.Message); else if (r.value) alert(r.value.replace(/<br>/g, '\n')); else ReloadGrid();
+    return false;
+}
+
+// Data summary (DataSummary.aspx): the filter's boxes (ids are column names) select the rows the page keeps for its
+// pages and download; the rows XML goes in hdnXmlString, the page list in divPageList.
+function OnFilter() {
+    var all = LanmetecControl('divFilter').getElementsByTagName('*'), f = [], v = [], e, a, r;
+    for (var i = 0; i < all.length; i++) {
+        e = all[i];
+        if (!/^(INPUT|SELECT)$/.test(e.tagName) || !e.id || /button|hidden|image|submit/.test(e.type)) continue;
+        f.push(e.id);
+        v.push(e.type == 'checkbox' ? (e.checked ? 'Y' : '') : e.value);
+    }
+    r = LanmetecAjax('Ajax_OnFilter').Ajax_OnFilter(LanmetecValue('hdnTableNo'), LanmetecValue('hdnColumnList'), LanmetecValue('txtTimePeriod'), 0, '0',
+        f.join(';'), v.join(';'), LanmetecValue('hdnPageSize'), LanmetecValue('hdnFieldTypeList'), LanmetecValue('hndNodeNoList'), LanmetecValue('hdnFormatList'));
+    if (r.error) { alert(r.error.Message); return false; }
+    a = r.value.split('[##]');
+    e = LanmetecControl('hdnXmlString'); v = e.value.split('[##]'); v[0] = a[0]; e.value = v.join('[##]');
+    LanmetecControl('hdnTotPage').value = a[1]; LanmetecControl('hdnLastPageSize').value = a[2]; LanmetecControl('hdnCurPage').value = 1;
+    LanmetecControl('divPageList').innerHTML = a[3] || '';
+    return false;
+}
+function ShowAll() {
+    var all = LanmetecControl('divFilter').getElementsByTagName('input');
+    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox') all[i].checked = false; else if (all[i].type == 'text') all[i].value = '';
+    return OnFilter();
+}
+// A new row: the datasheet that makes one from the table number.
+function OpenNewTable() { window.location.href = LanmetecRoot + 'Table/TestforDatasheet.aspx?TableNo=' + LanmetecValue('hdnTableNo'); }
+
+// Row documents (DataDocTabStrip, EditSheetDataDocTab): the clicked grid row (else row n) gives the document number.
+function LanmetecDocNo(n) {
+    var tr = window.event && window.event.target;
+    while (tr && tr.tagName != 'TR') tr = tr.parentNode;
+    return (tr || LanmetecControl('GridTab').rows[n]).cells[0].textContent.replace(/\s/g, '');
+}
+function openReadWindow(n) { LanmetecPopup('Document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=' + LanmetecDocNo(n), 'MMDocRead', 600, 400); }
+function closeme(n) {
+    var w = window.opener || window;
+    w.location.href = LanmetecRoot + 'Document/DocumentProperties.aspx?RefNo=' + LanmetecDocNo(n);
+    if (w != window) window.close();
+}
+function confirmation(n) { if (confirm('Open the properties of this document?')) closeme(n); }
+// Adding a document from the datasheet: its entries are compared with the stored row first.
+function CheckDataChangeInEditDataSheet() {
+    var all = (LanmetecControl('controldiv') || document).getElementsByTagName('*'), arr = [], e, r;
+    for (var i = 0; i < all.length; i++) {
+        e = all[i];
+        if (!/^(INPUT|SELECT|TEXTAREA)$/.test(e.tagName) || !/^\w+$/.test(e.id) || /button|hidden|image|submit/.test(e.type)) continue;
+        if (/VALUE/i.test(e.id) && (e.value == '' || isNaN(e.value))) continue;
+        arr.push([e.id, e.type == 'checkbox' ? (e.checked ? 'Y' : 'N') : e.value]);
+    }
+    r = LanmetecAjax('CheckDataChangeinDataSheet').CheckDataChangeinDataSheet(LanmetecValue('hdnTableNo'), LanmetecValue('hdntimeperiod'), LanmetecValue('hdnid'), arr);
+    if (r.error) { alert(r.error.Message); return false; }
+    if (r.value != 'Changed') return true;
+    LanmetecControl('hdnDataChangedInDataSheet').value = 'Y';
+    return confirm('The data sheet has changes that are not saved. Add the document anyway?');
+}
+
+// Calculation popup (Table/Calculation.aspx): items go into the expression at the cursor; Save hands it to the
+// column definition page that opened it.
+function insertAtCursor(id, text) {
+    var a = document.getElementById(id), s = a.selectionStart, e = a.selectionEnd;
+    a.value = a.value.substring(0, s) + text + a.value.substring(e);
+    a.selectionStart = a.selectionEnd = s + text.length;
+}
+function TrasferObjects() {
+    var c = window.opener && window.opener.LanmetecControl && window.opener.LanmetecControl('drpCalculation');
+    if (c) c.value = document.getElementById('CalcArea').value;
+    window.close();
+}
 // -- end data entry
 
 // -- documents and reviews
