@@ -355,4 +355,117 @@ function Purge1() {
     var r = LanmetecAjax('DEL_MMAUDIT').DEL_MMAUDIT();
     alert(r.error ? r.error.Message : r.value);
 }
+
+// Link forms (Table/ODBCLinkForm, ExcelLinkForm, MSProjectLinkForm): a tested source goes to the table definition
+// that opened the form (DATA_CONNECT_PARAM: connection, document number or file; DATA_CONNECT_SELECT: query or range).
+var FileName = '', LanmetecBuilder = null;
+function LanmetecLink(param, select) {
+    window.opener.LanmetecControl('hdnDATACONNECTPARAM').value = param;
+    if (select != null) window.opener.LanmetecControl('hdnDATACONNECTSELECT').value = select;
+    window.close();
+}
+function LanmetecEnable(ids, on) {
+    for (var i = 0; i < ids.length; i++) if (LanmetecControl(ids[i])) LanmetecControl(ids[i]).disabled = !on;
+}
+function EnableOptions() {
+    var on = (LanmetecControl('radDataSource') || LanmetecControl('radImportedDocument')).checked;
+    LanmetecEnable(['drpDataSource', 'btnRefresh', 'drpImportedDocument'], on);
+    LanmetecEnable(['txtConnection', 'btnBuild', 'externalFile'], !on);
+}
+function ShowPanels(name) {
+    LanmetecShow(['ConnectionPanel', 'RefreshPanel', 'FilterPanel'], false);
+    LanmetecShow([name + 'Panel'], true);
+}
+// ODBC: the DSN or connection string with the log-on and catalog; the query is the query builder's (else the stored one).
+function LanmetecOdbcConn() {
+    var c = LanmetecControl('radDataSource').checked ? 'DSN=' + LanmetecValue('drpDataSource') : LanmetecValue('txtConnection');
+    var u = LanmetecValue('txtUserName'), p = LanmetecValue('txtPassword'), db = LanmetecValue('hdnDatabase');
+    return c + (u ? ';UID=' + u : '') + (p ? ';PWD=' + p : '') + (db ? ';DATABASE=' + db : '');
+}
+function LanmetecOdbcSql() {
+    var b = LanmetecBuilder, s = b && !b.closed && b.document.getElementById('sql');
+    return s ? s.value : window.opener ? window.opener.LanmetecValue('hdnDATACONNECTSELECT') : '';
+}
+function LanmetecOdbcTest(method) {
+    var r = LanmetecAjax(method)[method](LanmetecOdbcConn(), LanmetecOdbcSql());
+    if (r.error) alert(r.error.Message);
+    else if (r.value != 'True') alert('Test connection failed: check the data source, the log-on and the select query.');
+    return !r.error && r.value == 'True';
+}
+function TestConnection1() { if (LanmetecOdbcTest('ODBCTestConnection')) alert('Test connection succeeded.'); }
+function TestConnectionOK() { if (LanmetecOdbcTest('ODBCTestConnectionOK')) LanmetecLink(LanmetecOdbcConn(), LanmetecOdbcSql()); }
+function BuildConnection() {
+    var r = LanmetecAjax('ODBCGetConnString').ODBCGetConnString();
+    if (r.error) alert(r.error.Message);
+    else if (r.value) LanmetecControl('txtConnection').value = r.value;
+}
+function GetCatalogs() {
+    var l = LanmetecControl('drpInitialCatalog'), r, n;
+    if (l.options.length > 1) return;
+    r = LanmetecAjax('ODBCCatalogConnection').ODBCCatalogConnection(LanmetecOdbcConn());
+    if (r.error) { alert(r.error.Message); return; }
+    l.options.length = 0;
+    l.options.add(new Option('--Please Select--', '-1'));
+    n = (r.value || '').split(',');
+    for (var i = 0; i < n.length; i++) if (n[i]) l.options.add(new Option(n[i], n[i]));
+}
+function ForQueryBuilder() {
+    var v = LanmetecValue('drpInitialCatalog');
+    LanmetecControl('hdnDatabase').value = v == '-1' ? '' : v;
+}
+function CheckPage() {
+    if (!LanmetecControl('radDataSource').checked) { alert('Choose a data source name to build the query on.'); return; }
+    var p = ['DSN', 'drpDataSource', 'UID', 'txtUserName', 'Pwd', 'txtPassword', 'Database', 'hdnDatabase'], q = [];
+    for (var i = 0; i < p.length; i += 2) q.push(p[i] + '=' + encodeURIComponent(LanmetecValue(p[i + 1])));
+    LanmetecBuilder = LanmetecPopup('Table/SqlQueryBuilder.aspx?' + q.join('&'), 'SqlQueryBuilder', 780, 520);
+}
+// Excel and MS Project: an imported document (its number) or an external file; Excel adds the named range.
+function SetRangeOnOptions() {
+    var l = LanmetecControl('drpRange'), r, n;
+    if (LanmetecControl('radImportedDocument').checked) r = LanmetecAjax('CreateExcelDoc').CreateExcelDoc(LanmetecValue('drpImportedDocument'));
+    else {
+        FileName = FileName || prompt('Path of the Excel workbook:', '') || '';
+        if (!FileName) return;
+        r = LanmetecAjax('GetRangeNamesForExtDoc').GetRangeNamesForExtDoc(FileName);
+    }
+    if (r.error) { alert(r.error.Message); return; }
+    l.options.length = 0;
+    n = (r.value || '').split(',');
+    for (var i = 0; i < n.length; i++) if (n[i]) l.options.add(new Option(n[i], n[i]));
+    if (!l.options.length) alert('The workbook has no named ranges.');
+}
+function LanmetecDocTest() {
+    var excel = !!LanmetecControl('drpRange'), imp = LanmetecControl('radImportedDocument').checked, r;
+    var doc = imp ? LanmetecValue('drpImportedDocument') : excel ? FileName : LanmetecValue('externalFile');
+    var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
+    r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
+    if (r.error) { alert(r.error.Message); return null; }
+    if (r.value && r.value != 'False') return { doc: doc, range: excel ? LanmetecValue('drpRange') : null };
+    alert('Test connection failed: choose a document' + (excel ? ' and a range.' : '.'));
+    return null;
+}
+function TestConnection() { if (LanmetecDocTest()) alert('Test connection succeeded.'); }
+function TestConnectionShow() {
+    var t = LanmetecDocTest();
+    if (t) LanmetecLink(t.doc, t.range);
+}
+function fillInfo() { TestConnectionShow(); }
+
+// New DSN pages (AccessDSNForm, createnewDSN2): the data source needs a name.
+function validate() {
+    if (LanmetecValue('txtDSNname').replace(/\s/g, '') != '') return true;
+    alert('Enter the data source name.');
+    return false;
+}
+
+// Metrics: a chart (its id: display type_meta group_table) opens full size in the graph page; restore goes back to its node.
+function handleclick(div) {
+    if (/MMNodalGraph\.aspx/i.test(window.location.pathname)) return;
+    var n = LanmetecValue('hdnNodeID') || LanmetecQuery('Nodal_ID');
+    window.location.href = LanmetecRoot + 'Graph/MMNodalGraph.aspx?ID=' + encodeURIComponent(div.id) + '&Nodal_ID=' + encodeURIComponent(n);
+}
+function restore() {
+    var n = LanmetecValue('hdnNodeId');
+    window.location.href = LanmetecRoot + (n ? 'NodalDisplay.aspx?Nodal_ID=' + encodeURIComponent(n) : 'home.aspx');
+}
 // -- end searches
