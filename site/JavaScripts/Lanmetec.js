@@ -144,7 +144,7 @@ function LanmetecRow(c) {
 }
 function LanmetecReviewGrid(r) {
     if (r.error) { alert(r.error.Message); return; }
-    LanmetecControl('MMDocRejectionApprovGrd').outerHTML = r.value;
+    LanmetecControl('MMDocRejectionApprovGrd').innerHTML = r.value;
 }
 function SaveToShareTable(c) {
     var page = LanmetecAjax('UpdateShareTableForValueChange'), row = LanmetecRow(c);
@@ -310,6 +310,129 @@ function TrasferObjects() {
 // -- end data entry
 
 // -- documents and reviews
+// Reviewer list (Document/DocumentReviewApproval.aspx): each change goes to the page's shared table through its
+// AjaxPro method, which gives the grid anew ("" when the reviewer is listed already).
+function LanmetecReviewers(r) {
+    if (r.error) alert(r.error.Message);
+    else if (r.value) LanmetecControl('MMDocRvwApprovGrd').innerHTML = r.value;
+}
+// The tick box a grid check box's script was put on (its wrapper or the box itself).
+function LanmetecBox(c) { return c.checked == null ? c.getElementsByTagName('input')[0] : c; }
+// A user's [active Yes/No, forward user id, forward name]; a forward of an absent user is told.
+function LanmetecUserStatus(code) {
+    var r = LanmetecAjax('GetUserStatus').GetUserStatus(code), s;
+    if (r.error) { alert(r.error.Message); return ['', '', '']; }
+    s = r.value.split('##');
+    if (s[1]) alert('This user is out of office: the work is forwarded to ' + s[2] + '.');
+    return s;
+}
+function SelectStatusForGrid(id) {
+    var c = document.getElementById(id);
+    LanmetecRow(c).txtUserActive.value = LanmetecUserStatus(c.value)[0];
+}
+// A row's reviewer changed: the one first shown gives way to the one chosen.
+function CheckUserCode(c) {
+    var row = LanmetecRow(c), old = c.options[0].value;
+    for (var i = 0; i < c.options.length; i++) if (c.options[i].defaultSelected) old = c.options[i].value;
+    if (old != c.value) LanmetecReviewers(LanmetecAjax('UpdateGrdItemForReviewerCode').UpdateGrdItemForReviewerCode(old, c.value,
+        c.options[c.selectedIndex].text, row.chkReview.checked, row.chkApprove.checked));
+}
+function LanmetecReviewFor(c, what) {
+    c = LanmetecBox(c);
+    LanmetecReviewers(LanmetecAjax('UpdateForReviewApprove').UpdateForReviewApprove(LanmetecRow(c).ddlUserCode.value, c.checked, what));
+}
+function UpdateApproveCol(c) { LanmetecReviewFor(c, 'A'); }
+function UpdateReviewCol(c) { LanmetecReviewFor(c, 'R'); }
+// The box's state is read when it is clicked.
+function SaveReviewCol(c) { return true; }
+function DeleteUserCode(c) {
+    c = LanmetecBox(c);
+    if (c.checked && confirm('Remove this reviewer?')) LanmetecReviewers(LanmetecAjax('DeleteValueTempTable').DeleteValueTempTable(LanmetecRow(c).ddlUserCode.value));
+    else c.checked = false;
+}
+// The new reviewer row: its name and status shown, a reviewer listed already refused, then the row joins the grid.
+function SelectStatusForNewRow(id) {
+    var c = document.getElementById(id), none = c.value == '-1';
+    LanmetecControl('txtNewRowActive').value = none ? '' : LanmetecUserStatus(c.value)[0];
+    LanmetecControl('txtNewRowReviewerName').value = none ? '' : c.options[c.selectedIndex].text;
+}
+function CheckDuplicateDataForNewRow(id, value) {
+    var all = LanmetecControl('MMDocRvwApprovGrd').getElementsByTagName('select');
+    for (var i = 0; i < all.length; i++) if (all[i].value == value) {
+        alert('This reviewer is in the list already.');
+        document.getElementById(id).value = '-1';
+        return SelectStatusForNewRow(id);
+    }
+}
+function CreateNewRow(c) {
+    var code = LanmetecControl('drpNewRowReviewerCode'), rv = LanmetecControl('chkNewRowReview'), ap = LanmetecControl('chkNewRowApprove');
+    if (!code) return SaveToShareTableForNewRow(c);
+    if (code.value == '-1') return;
+    LanmetecReviewers(LanmetecAjax('DrawAjaxGrid').DrawAjaxGrid(code.value, LanmetecValue('txtNewRowReviewerName'),
+        LanmetecValue('txtNewRowActive'), rv.checked, ap.checked, 'Pending'));
+    code.value = '-1'; rv.checked = ap.checked = false;
+    SelectStatusForNewRow(code.id);
+}
+// Review/approve needs a whole number of days for action.
+function DaysForAction(id, value) {
+    var t = LanmetecControl('txtDaysForAction');
+    t.disabled = value != 'A' && value != 'R';
+    if (t.disabled) t.value = '';
+}
+function ValidateDayForAction(value) {
+    var a = LanmetecValue('drpAction'), v = value == null ? LanmetecValue('txtDaysForAction') : value;
+    if ((a != 'A' && a != 'R') || /^\d+$/.test(v)) return true;
+    alert('Enter the number of days for action.');
+    return false;
+}
+
+// Review comments (Document/DocumentRejectionApproval.aspx): the new comment joins the grid once its type is chosen.
+function SaveToShareTableForNewRow(c) {
+    var type = LanmetecControl('drpNewRowType'), ids = ['txtNewRowPageTaskSection', 'txtNewRowReviewComment', 'txtNewRowAcceptRejectChange'];
+    if (type.value == '-1') return;
+    LanmetecReviewGrid(LanmetecAjax('DrawAjaxGrid').DrawAjaxGrid(LanmetecValue('hdnDOC_NO'), LanmetecValue('hdnUserID'),
+        LanmetecControl('lblDocumentVersion').innerHTML, LanmetecValue('txtNewRowCommentNo'), LanmetecValue(ids[0]), type.value,
+        LanmetecValue(ids[1]), LanmetecValue('drpNewRowStatus'), LanmetecValue('txtNewRowResponseBy'), LanmetecValue(ids[2]),
+        LanmetecValue('hdnGridModeType')));
+    type.value = '-1';
+    for (var i = 0; i < ids.length; i++) LanmetecControl(ids[i]).value = '';
+}
+// The action chosen: the page gives the grid anew (read-only to approve or defer).
+function SetGrid() {
+    LanmetecReviewGrid(LanmetecAjax('GridEnableDisable').GridEnableDisable(LanmetecValue('drpAction')));
+    return true;
+}
+// Rejecting needs a comment in the grid.
+function RejectWithComment() {
+    if (LanmetecValue('drpAction') != 'R' || LanmetecControl('MMDocRejectionApprovGrd').getElementsByTagName('textarea').length) return true;
+    alert('Add a comment to reject the document with.');
+    return false;
+}
+// The document this reviewer uploaded, in a popup.
+function OpenNewWindowUploadedDocument() {
+    LanmetecPopup('Document/DocumentTempalteDownload.aspx?DownloadFor=Y&DOC_NO=' + LanmetecValue('hdnDOC_NO') + '&VERSION=' +
+        encodeURIComponent(LanmetecControl('lblDocumentVersion').innerHTML) + '&USER_ID=' + LanmetecValue('hdnUserID'), 'MMReviewDoc', 600, 400);
+    return false;
+}
+function ShowAlertForCheckOut() { return confirm('Check out this document?'); }
+// The page has loaded: no unsaved change yet (change_Text marks one).
+function doLoad() { window.LanmetecChanged = false; }
+
+// Document properties: a node is needed for a new reference or the template; the save needs the required fields.
+function ValidateInput() {
+    if (LanmetecValue('drpDocumentNode') != '') return true;
+    alert('Please select the node for document.');
+    return false;
+}
+function ValidateFormInput() {
+    var need = [['txtDocumentReference', 'Enter document reference'], ['txtDocumentDescription', 'Enter document description'],
+        ['txtNodeTypeCode', 'Enter Type Code'], ['txtDescription', 'Enter Description']];
+    for (var i = 0; i < need.length; i++) {
+        var c = LanmetecControl(need[i][0]);
+        if (c && c.value.replace(/\s/g, '') == '') { alert(need[i][1]); return false; }
+    }
+    return true;
+}
 // -- end documents
 
 // -- table definitions and layouts
@@ -326,8 +449,9 @@ function ValidSearchString() { return LanmetecSearchText('txtSearchString'); }
 function ValidData() { return LanmetecSearchText('txtSearchText'); }
 function OnKeyEnter(box) {
     if (window.event.keyCode != 13) return;
+    var b = document.getElementById(box.id.replace(/txtSearchString$/, 'btnSearch'));
     window.event.preventDefault();
-    document.getElementById(box.id.replace(/txtSearchString$/, 'btnSearch')).click();
+    if (b) b.click();
 }
 function KeyCheck(code) {
     if (code != 13) return;
