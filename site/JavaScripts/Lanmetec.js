@@ -41,7 +41,7 @@ function LogIssue() {
 }
 function OnLogout() { return true; }
 function Even(box) { return true; }
-function Closeit() { window.close(); }
+function Closeit() { } // closes the date picker; displayCalendar asks with a prompt, so nothing stays open
 function change_Text() { window.LanmetecChanged = true; }
 function checkDownload(size) { return size > 0; }
 
