@@ -436,6 +436,212 @@ function ValidateFormInput() {
 // -- end documents
 
 // -- table definitions and layouts
+// Table definition (Table/AddNewTableDefinition.aspx): start year for yearly tables, review period for indefinite ones;
+// an external connection (ODBC, Project, Excel) is set in its link form, which hands the source back.
+function ShowHideReviewPeriod() {
+    var p = LanmetecValue('drpDataTimePeriod');
+    LanmetecShow([LanmetecControl('drpStartYear')], p == 'Y');
+    LanmetecShow([LanmetecControl('txtDefaultReviewPeriod')], p == 'I');
+}
+function ShowButtonsOnConnection() {
+    var b = LanmetecControl('btnConType');
+    b.style.visibility = LanmetecValue('drpType') == 'Null' ? 'hidden' : 'visible';
+    b.value = b.value || 'Connection...';
+}
+function ShowConnectionWindows() {
+    var page = { O: 'ODBCLinkForm', P: 'MSProjectLinkForm', S: 'ExcelLinkForm' }[LanmetecValue('drpType')], p = encodeURIComponent(LanmetecValue('hdnDATACONNECTPARAM'));
+    if (!ValidateNode()) return;
+    LanmetecPopup('Table/' + page + '.aspx?Table=' + (LanmetecValue('hdntblid') || 0) + '&Node=' + LanmetecValue('drpNode') + '&DocNo=' + p + '&hdnDATACONNECTPARAM=' + p, 'LinkForm', 420, 420);
+}
+function ValidateNode() {
+    if (LanmetecValue('drpNode') != '') return true;
+    alert('Select the node of the table.');
+    return false;
+}
+
+// Column definition (Table/DataTableContentDefinition.aspx): the form edits one column of the page's column list
+// (Ins_Temp gives the grid anew, FillColumnInfomation fills the form from a grid row), through the page's AjaxPro methods.
+function LanmetecOptions(list, values, first) {
+    list.options.length = 0;
+    if (first) list.options.add(new Option(first, ''));
+    for (var i = 0; i < values.length; i++) list.options.add(new Option(values[i], values[i]));
+}
+function LanmetecMeta() {
+    var meta = LanmetecValue('txtMetaName') != '', s = meta ? LanmetecValue('drpMetaSpread') : 'N';
+    LanmetecEnable(['txtMetaDesc', 'txtMetaGroup', 'drpMetaSpread', 'drpShowType', 'drpID3'], meta);
+    LanmetecEnable(['drpUpLink'], /[UB]/.test(s));
+    LanmetecEnable(['drpDownLink'], /[DB]/.test(s));
+    LanmetecEnable(['drpID1'], /[UB]/.test(s) && LanmetecValue('drpUpLink') != '');
+    LanmetecEnable(['drpID2'], /[DB]/.test(s) && LanmetecValue('drpDownLink') != '');
+}
+var disableMetaSpread = LanmetecMeta, disableMetaUplink = LanmetecMeta, disableMetaUplinkId = LanmetecMeta, disableMetaDownlinkId = LanmetecMeta;
+function validateMetaname() {
+    var m = LanmetecControl('txtMetaName');
+    m.value = m.value.replace(/^\s+|\s+$/g, '');
+    if (!/^\w*$/.test(m.value)) { alert('A meta name holds only letters, digits and _.'); m.value = LanmetecValue('hdnMetaName'); }
+    LanmetecMeta();
+}
+function checkUnqMeta() {
+    var m = LanmetecValue('txtMetaName'), r;
+    if (m == '' || m == LanmetecValue('hdnMetaName')) return;
+    r = LanmetecAjax('checkMetaname').checkMetaname(m, LanmetecValue('drpDataStore'), LanmetecValue('hdnTableNo'));
+    if (r.error) alert(r.error.Message);
+    else if (r.value[0] == 'False') alert('Meta name ' + m + ' is already used by column ' + r.value[1] + ' of table ' + r.value[2] + '.');
+    else return;
+    LanmetecControl('txtMetaName').value = LanmetecValue('hdnMetaName');
+    LanmetecMeta();
+}
+function validateMetaGroup() {
+    var g = LanmetecControl('txtMetaGroup');
+    if (/^\d*$/.test(g.value)) return true;
+    alert('The meta group is a whole number.');
+    g.value = '';
+    return false;
+}
+function visibleTextbox() { LanmetecControl('txtFormat').style.visibility = LanmetecValue('drpFormat') == 'Other' ? 'visible' : 'hidden'; }
+function setEntryLabel() {
+    var l = LanmetecControl('txtEntryLabel');
+    if (l.value == '') l.value = LanmetecValue('txtColumnName').substring(0, 40);
+}
+function fillValidColumn() {
+    var t = LanmetecValue('drpValidTable'), c = LanmetecControl('drpValidColumn'), r = t ? LanmetecAjax('FillValidColumn').FillValidColumn(t) : { value: [] };
+    if (r.error) { alert(r.error.Message); return; }
+    LanmetecOptions(c, r.value, '--Select--');
+    c.disabled = !t;
+}
+function checkEntrylist() {
+    var list = LanmetecValue('txtEntryList') != '', t = LanmetecControl('drpValidTable');
+    if (list && t.value != '') { t.value = ''; fillValidColumn(); }
+    t.disabled = list;
+}
+// The columns of the table's external source (hdnConnectType S: Excel range, P: Project plan, O: ODBC query).
+function LoadDataSource() {
+    var p = LanmetecValue('hdnParam'), s = LanmetecValue('hdnSelect'), r;
+    switch (LanmetecValue('hdnConnectType')) {
+        case 'S': r = LanmetecAjax('Ajax_CreateExcelDoc').Ajax_CreateExcelDoc(p, s); break;
+        case 'P': r = LanmetecAjax('Ajax_CreateProjectDoc').Ajax_CreateProjectDoc(p); break;
+        case 'O': r = LanmetecAjax('Ajax_MM_GetColumn').Ajax_MM_GetColumn(p, s); break;
+        default: return;
+    }
+    if (r.error) alert(r.error.Message);
+    else LanmetecOptions(LanmetecControl('drpDataSource'), (r.value || '').split(','));
+}
+var LanmetecColumnForm = ['hdnRowid', 'hdnExistcol', 'drpDataStore', 'txtColumnName', 'txtEntryLabel', 'txtMaxLength', 'drpCalculation',
+    'txtMetaName', 'hdnMetaName', 'txtMetaDesc', 'hdnMetaDesc', 'txtMetaGroup', 'drpMetaSpread', 'drpUpLink', 'drpID1', 'drpDownLink', 'drpID2',
+    'txtEntryList', 'drpDataSource', 'drpValidTable', 'drpValidColumn', 'hdnValidColumn', 'drpShowType', 'drpID3', 'drpFormat', 'txtFormat'];
+function LanmetecColumnFill(values) {
+    for (var i = 0; i < LanmetecColumnForm.length; i++) {
+        var e = LanmetecControl(LanmetecColumnForm[i]);
+        e.value = values[i];
+        if (e.selectedIndex < 0) e.selectedIndex = 0;
+    }
+    visibleTextbox();
+    checkEntrylist();
+    LanmetecControl('drpValidColumn').disabled = LanmetecValue('drpValidTable') == '';
+    LanmetecMeta();
+}
+function EmptyFormValues() {
+    LanmetecColumnFill(['', '', '', '', '', '', '', '', '', '', '', '', 'N', '', '', '', '', '', '', '', '', '', '3', '', '', '']);
+    LanmetecOptions(LanmetecControl('drpValidColumn'), [], '--Select--');
+    LanmetecControl('chkMandatory').checked = LanmetecControl('chkDataFilter').checked = LanmetecControl('chkShowSummary').checked = true;
+    return false;
+}
+// A grid row (its id: the column's data field) clicked: the column's settings in the form.
+function GetRowId(tr) {
+    var r = LanmetecAjax('FillColumnInfomation').FillColumnInfomation(LanmetecValue('hdnTableNo'), tr.id), v = r.value, ds = LanmetecControl('drpDataStore'), f;
+    if (r.error) { alert(r.error.Message); return; }
+    ds.value = v[1];
+    if (ds.value != v[1]) ds.options.add(new Option(v[1], v[1]));
+    LanmetecOptions(LanmetecControl('drpValidColumn'), v.slice(26), '--Select--');
+    f = LanmetecControl('drpFormat');
+    f.value = v[14];
+    LanmetecColumnFill([tr.id, v[1], v[1], v[2], v[3], v[4], v[5], v[6], v[6], v[7], v[7], v[8], v[9], v[10], v[11], v[12], v[13], v[15], v[16],
+        v[17], v[18], v[19], v[20], v[21], f.value == v[14] || !v[14] ? v[14] : 'Other', v[14]]);
+    LanmetecControl('chkMandatory').checked = v[22] == 'Y';
+    LanmetecControl('chkDataFilter').checked = v[23] == 'Y';
+}
+function Addnewrow() {
+    var v = LanmetecValue, sel = function (id) { return v(id) == '--Select--' ? '' : v(id); }, yes = function (id) { return LanmetecControl(id).checked ? 'Y' : 'N'; };
+    var row = document.getElementById('MainTable'), ds = LanmetecControl('drpDataStore'), r;
+    if (v('txtColumnName') == '' || ds.value == '') { alert('Enter the column name and choose its data field.'); return; }
+    r = LanmetecAjax('Ins_Temp').Ins_Temp(v('hdnRowid'), v('hdnTableNo'), ds.value, v('txtColumnName'), v('drpDataSource'), v('txtMetaName'), v('txtMetaDesc'),
+        v('txtMetaGroup'), v('drpMetaSpread'), v('drpUpLink'), sel('drpID1'), v('drpDownLink'), sel('drpID2'), v('drpShowType'), sel('drpID3'),
+        v('txtEntryLabel'), v('txtMaxLength'), v('drpFormat') == 'Other' ? v('txtFormat') : v('drpFormat'), v('txtEntryList'), v('drpValidTable'),
+        v('drpValidColumn'), v('hdnValidColumn'), yes('chkMandatory'), v('drpCalculation'), yes('chkDataFilter'), yes('chkShowSummary'));
+    if (r.error) { alert(r.error.Message); return; }
+    if (!row) { row = LanmetecControl('BadMsgForGridRow').cells[0]; row.parentNode.style.display = ''; row = row.appendChild(document.createElement('table')); }
+    row.outerHTML = r.value;
+    if (v('hdnRowid') == '') ds.remove(ds.selectedIndex);
+    EmptyFormValues();
+}
+// The calculation is checked by the page (ParseExpression) or built in the calculation popup.
+function CalculationDef(mode, tableNo) {
+    if (mode == 'wizard') { LanmetecPopup('Table/Calculation.aspx?TableNo=' + tableNo, 'Calculation', 520, 480); return; }
+    var r = LanmetecAjax('ParseExpression').ParseExpression((LanmetecControl('CalcArea') || LanmetecControl('drpCalculation')).value);
+    alert(r.error ? r.error.Message : r.value == 'True' ? 'The calculation is valid.' : r.value == 'False' ? 'The calculation is not valid.' : r.value);
+}
+
+// Table layout (Table/TableLayoutDefinition.aspx): a row's display group, group order and prompt number go to the
+// page's shared layout (Ajax_UpdateGroup, Ajax_UpdateSharedTable, Ajax_UpdatePromptNo), which refuses a number taken.
+function LanmetecLayout(method, box, a, b) {
+    var r = LanmetecAjax(method)[method](LanmetecRow(box).txtColumnName.value, a, b);
+    if (r.error) alert(r.error.Message);
+    return !r.error && r.value != '0';
+}
+function ExistingValue(box) { LanmetecControl('hdnExistValue').value = box.value; }
+function changeDisplay(drp) {
+    var none = drp.value == '0';
+    LanmetecRow(drp).txtGroupNo.value = none ? '' : drp.value;
+    LanmetecLayout('Ajax_UpdateGroup', drp, none ? '' : drp.options[drp.selectedIndex].text, drp.value);
+}
+function updateSharedTable(box) {
+    var old = LanmetecValue('hdnExistValue'), drp = LanmetecRow(box).drpDisplayGroup, name = drp.options[drp.selectedIndex].text, bad, all, i, j;
+    if (box.value == old) return true;
+    bad = drp.value == '0' ? 'Choose the display group first.' : !/^\d+$/.test(box.value) ? 'The group order is a whole number.' :
+        !LanmetecLayout('Ajax_UpdateSharedTable', box, name, box.value) ? 'Group order ' + box.value + ' is used by another group.' : '';
+    if (bad) { alert(bad); box.value = old; return false; }
+    all = document.getElementsByTagName('select');
+    for (i = 0; i < all.length; i++) for (j = 0; j < all[i].options.length; j++) if (all[i].options[j].text == name) {
+        all[i].options[j].value = box.value;
+        if (all[i].selectedIndex == j) LanmetecRow(all[i]).txtGroupNo.value = box.value;
+    }
+    return true;
+}
+function updatePromptNo(box) {
+    var old = LanmetecValue('hdnExistValue');
+    if (box.value == old) return true;
+    if (/^\d*$/.test(box.value) && LanmetecLayout('Ajax_UpdatePromptNo', box, LanmetecRow(box).txtGroupNo.value || '0', box.value || '0')) return true;
+    alert('Prompt number ' + box.value + ' is already used in the group.');
+    box.value = old;
+    return false;
+}
+// A new group: the group popup adds it for the row's column; the layout is shown anew once the popup closes.
+function OpenGroupOrder(btn) {
+    var w = LanmetecPopup('Table/GroupOrderNo.aspx?Item=' + encodeURIComponent(LanmetecRow(btn).txtColumnName.value), 'GroupOrderNo', 350, 200);
+    var t = setInterval(function () {
+        if (!w.closed) return;
+        clearInterval(t);
+        window.location.href = window.location.href.replace(/&newgroup=1/g, '') + '&newgroup=1';
+    }, 500);
+    return false;
+}
+function validatedata() {
+    var all = document.getElementsByTagName('input');
+    for (var i = 0; i < all.length; i++) if (/txtGroupNo$|txtPromptOrder$/.test(all[i].id) && !/^\d*$/.test(all[i].value)) {
+        alert('Group order and prompt numbers are whole numbers.');
+        return false;
+    }
+    return true;
+}
+// Display columns of a valid table (TableLayoutDefinition.aspx?VTabNo=): the ticked ones go back to the column definition.
+function checkSelectRow() {
+    var all = document.getElementsByTagName('input'), cols = [];
+    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox' && all[i].checked && /Checkbox1$/.test(all[i].id)) cols.push(all[i].value);
+    if (!cols.length) { alert('Tick the columns to display.'); return false; }
+    if (window.opener && window.opener.LanmetecControl) window.opener.LanmetecControl('hdnValidColumn').value = cols.join(',');
+    window.close();
+    return false;
+}
 // -- end table definitions
 
 // -- searches, audit, links and graphs
