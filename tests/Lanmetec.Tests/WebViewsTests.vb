@@ -51,5 +51,7 @@ Public Class WebViewsTests
             Next
         Next
         Assert.Contains("Nodes.js", web.Html)
+        web.Get("Searches/SearchText.aspx")
+        Assert.Contains("src=""../JavaScripts/Lanmetec.js""", web.Html)
     End Sub
 End Class

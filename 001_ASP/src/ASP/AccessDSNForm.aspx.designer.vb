@@ -600,6 +600,7 @@ Namespace ASP
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
             head = Me.__BuildControl__control2()
             __parser.AddParsedSubObject(head)
+            __parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body style=""margin-top:0px; margin-left:10px"" id=""btnCatalogs"" topmargin=""5"" bottommargin=""5"" leftmargin=""5"" rightmargin=""5"">" & vbCrLf & "    "))
             form = Me.__BuildControlform1()
             __parser.AddParsedSubObject(form)

@@ -75,6 +75,7 @@ Public Class table_calculation_aspx
         ' This writes the first 4020 characters of the string resource into the head. RenderForm1
         ' continues the same resource at offset 4020.
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 4020, False))
+        parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
         Return head
     End Function
 

@@ -572,6 +572,7 @@ Namespace ASP
             headCtrl = Me.__BuildControlHead1()
             parser.AddParsedSubObject(headCtrl)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(3212, 30824, True))
+            parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             formCtrl = Me.__BuildControlform1()
             parser.AddParsedSubObject(formCtrl)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))

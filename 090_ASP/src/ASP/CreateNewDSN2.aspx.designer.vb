@@ -306,6 +306,7 @@ Public Class table_createnewdsn2_aspx
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
         head = __BuildControlHead1()
         parser.AddParsedSubObject(head)
+        parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body style=""margin-top:0px; margin-left:10px"" id=""btnCatalogs"" topmargin=""5"" bottommargin=""5"" leftmargin=""5"" rightmargin=""5"" >" & vbCrLf & "    "))
         form = __BuildControlCreatNewDsn2()
         parser.AddParsedSubObject(form)

@@ -48,6 +48,7 @@ namespace ASP
             __ctrl1 = this.__BuildControl__control3();
             ((global::System.Web.UI.IParserAccessor)(__parser)).AddParsedSubObject(__ctrl1);
             ((global::System.Web.UI.IParserAccessor)(__parser)).AddParsedSubObject(this.CreateResourceBasedLiteralControl(0, 1614, true));
+            ((global::System.Web.UI.IParserAccessor)(__parser)).AddParsedSubObject(new global::System.Web.UI.LiteralControl("<script type=\"text/javascript\" src=\"../JavaScripts/Lanmetec.js\"></script>"));
             return ret;
         }
 

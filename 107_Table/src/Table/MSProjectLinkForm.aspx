@@ -6,6 +6,7 @@
 <head id="Head1" runat="server">
     <title>Data Link Properties - MS - Project Plan</title>
     <link href="../includes/style.css" rel="Stylesheet" />
+    <script type="text/javascript" src="../JavaScripts/Lanmetec.js"></script>
 </head>
 <body>
     <input type="file" id="externalFile" runat="server" class="gFile"

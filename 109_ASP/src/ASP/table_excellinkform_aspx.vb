@@ -346,6 +346,7 @@ Namespace ASP
             ' This segment starts at 2602, right after the last connection-panel segment, and runs
             ' 28196 characters. It relies on the same resource pointer as the connection panel.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2602, 28196, True))
+            parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             form = __BuildControlform1()
             parser.AddParsedSubObject(form)
             ' The script block is empty. EnableOptions, SetRangeOnOptions, fillInfo and Show_Help
