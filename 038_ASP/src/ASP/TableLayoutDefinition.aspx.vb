@@ -83,6 +83,7 @@ Namespace ASP
             ' Writes bytes 0 to 13632 of the resource after the title and stylesheet link. The
             ' form render continues from offset 13633.
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 13633, True))
+            __parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             Return __ctrl
         End Function
 
