@@ -5,6 +5,7 @@ Imports System.Collections
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports MySqlConnector
 
 Public Class TdsSession
@@ -301,6 +302,7 @@ Public Class TdsSession
                 End If
                 RunCommand(cmd, doneToken, st.CurCmd)
             End Using
+            If ChangesProcedures.IsMatch(st.Sql) Then Formals.Clear()
         Next
     End Sub
 
@@ -351,23 +353,45 @@ Public Class TdsSession
         Done(&HFE, 0, 0, 0)
     End Sub
 
+    ' Each procedure's name and parameter list by database and name, as looked up on its first call; all are
+    ' dropped when a statement here creates, drops or alters one, and an entry when its call finds it out of date.
+    Private Shared ReadOnly Formals As New Concurrent.ConcurrentDictionary(Of String, Tuple(Of String, List(Of String())))
+    Private Shared ReadOnly ChangesProcedures As New Regex("^\s*(CREATE|DROP|ALTER)\b[^(]*\b(PROC|DATABASE|SCHEMA)", RegexOptions.IgnoreCase)
+
     ' Calls the MariaDB procedure of that name, binding the parameters by name to its parameter list;
     ' one a caller doesn't pass arrives as NULL. Names compare without trailing blanks, as identifiers do in SQL Server.
     Private Sub CallProcedure(name As String, params As List(Of MySqlParameter))
         name = name.Split("."c).Last().Trim("["c, "]"c)
-        Dim known As Boolean, formal As New List(Of String()), found As String = name
-        Using cmd As New MySqlCommand("SELECT r.ROUTINE_NAME, p.PARAMETER_NAME, p.DATA_TYPE, p.PARAMETER_MODE FROM information_schema.ROUTINES r " &
-                                      "LEFT JOIN information_schema.PARAMETERS p ON p.SPECIFIC_SCHEMA = r.ROUTINE_SCHEMA AND p.SPECIFIC_NAME = r.ROUTINE_NAME AND p.ORDINAL_POSITION > 0 " &
-                                      "WHERE r.ROUTINE_SCHEMA = DATABASE() AND r.ROUTINE_NAME = @n AND r.ROUTINE_TYPE = 'PROCEDURE' ORDER BY p.ORDINAL_POSITION", Db)
-            cmd.Parameters.AddWithValue("@n", name)
-            Using r = cmd.ExecuteReader()
-                While r.Read()
-                    known = True : found = r.GetString(0)
-                    If Not r.IsDBNull(1) Then formal.Add({r.GetString(1), r.GetString(2).ToLowerInvariant(), r.GetString(3)})
-                End While
+        Dim key = CurrentDb.ToLowerInvariant() & "." & name.ToLowerInvariant(), entry As Tuple(Of String, List(Of String()))
+        Dim cached = Formals.TryGetValue(key, entry)
+        If Not cached Then
+            Dim known As Boolean, formal As New List(Of String()), found As String = name
+            Using cmd As New MySqlCommand("SELECT r.ROUTINE_NAME, p.PARAMETER_NAME, p.DATA_TYPE, p.PARAMETER_MODE FROM information_schema.ROUTINES r " &
+                                          "LEFT JOIN information_schema.PARAMETERS p ON p.SPECIFIC_SCHEMA = r.ROUTINE_SCHEMA AND p.SPECIFIC_NAME = r.ROUTINE_NAME AND p.ORDINAL_POSITION > 0 " &
+                                          "WHERE r.ROUTINE_SCHEMA = DATABASE() AND r.ROUTINE_NAME = @n AND r.ROUTINE_TYPE = 'PROCEDURE' ORDER BY p.ORDINAL_POSITION", Db)
+                cmd.Parameters.AddWithValue("@n", name)
+                Using r = cmd.ExecuteReader()
+                    While r.Read()
+                        known = True : found = r.GetString(0)
+                        If Not r.IsDBNull(1) Then formal.Add({r.GetString(1), r.GetString(2).ToLowerInvariant(), r.GetString(3)})
+                    End While
+                End Using
             End Using
-        End Using
-        If Not known Then Throw New SqlServerError(2812, "Could not find stored procedure '" & name & "'.")
+            If Not known Then Throw New SqlServerError(2812, "Could not find stored procedure '" & name & "'.")
+            entry = Tuple.Create(found, formal)
+            Formals(key) = entry
+        End If
+        Try
+            CallWith(entry.Item1, entry.Item2, params)
+        Catch ex As Exception When cached AndAlso (TypeOf ex Is SqlServerError OrElse (TypeOf ex Is MySqlException AndAlso
+            {1305, 1318}.Contains(CType(ex, MySqlException).Number) AndAlso Regex.IsMatch(ex.Message, "\." & Regex.Escape(entry.Item1) & "[ ;]", RegexOptions.IgnoreCase)))
+            ' Changed outside (e.g. a file loaded through mysql): look it up again and call once more.
+            Formals.TryRemove(key, Nothing)
+            CallProcedure(name, params)
+        End Try
+    End Sub
+
+    Private Sub CallWith(found As String, formal As List(Of String()), params As List(Of MySqlParameter))
         For Each p In params
             Dim pn = p.ParameterName.TrimStart("@"c).TrimEnd()
             If Not formal.Any(Function(f) f(0).Equals(pn, StringComparison.OrdinalIgnoreCase)) Then
