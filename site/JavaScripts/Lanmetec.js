@@ -40,6 +40,8 @@ function LogIssue() {
     return false;
 }
 function OnLogout() { return true; }
+// A Cancel button goes to the page it names, without posting back.
+function OnCancelBtn(page) { window.location.href = page; return false; }
 function Even(box) { return true; }
 function Closeit() { } // closes the date picker; displayCalendar asks with a prompt, so nothing stays open
 function change_Text() { window.LanmetecChanged = true; }
