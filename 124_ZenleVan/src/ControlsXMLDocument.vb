@@ -119,7 +119,7 @@ Public NotInheritable Class ControlsXMLDocument
     ''' </summary>
     Public Sub RemoveNodes(ByVal NodeID As Integer)
         Dim PointNodes() As DataRow
-        PointNodes = NodeTable.Select("NodeID=" & NodeID)
+        PointNodes = NodeTable.Select("NodeID='" & NodeID & "'")
         NodeTable.Rows.Remove(PointNodes(0))
     End Sub
     ''' <summary>
@@ -134,7 +134,7 @@ Public NotInheritable Class ControlsXMLDocument
         RemoveUnAuthNodes(AllNode, UserID)
         If AllNode.Rows.Count > 0 Then
             For Each nodeRow In AllNode.Rows
-                If NodeTable.Select("NodeID=" & nodeRow("Node_NUM")).Length = 0 Then
+                If NodeTable.Select("NodeID='" & nodeRow("Node_NUM") & "'").Length = 0 Then
                     TempTable = CommFunctions.SELECT_MMNODES_INFO_WITH_GRANTS(nodeRow("Node_NUM"), UserID).Rows
                     If TempTable.Count > 0 Then
                         mainRow = TempTable(0)
@@ -187,7 +187,7 @@ Public NotInheritable Class ControlsXMLDocument
             RemoveUnAuthNodes(AllNode, UserID)
             If AllNode.Rows.Count > 0 Then
                 For Each nodeRow In AllNode.Rows
-                    If NodeTable.Select("NodeID=" & nodeRow("Node_NUM")).Length = 0 Then
+                    If NodeTable.Select("NodeID='" & nodeRow("Node_NUM") & "'").Length = 0 Then
                         mainRow = CommFunctions.SELECT_MMNODES_INFO_WITH_GRANTS(nodeRow("Node_NUM"), UserID).Rows(0)
                         If IsDBNull(mainRow("GRANT_DOWN")) Then
                             If mainRow("NODE_STATUS").ToString.ToUpper = "ACTIVE" Then
@@ -224,7 +224,7 @@ Public NotInheritable Class ControlsXMLDocument
             RemoveUnAuthNodes(AllNode, UserID)
             If AllNode.Rows.Count > 0 Then
                 For Each nodeRow In AllNode.Rows
-                    If NodeTable.Select("NodeID=" & nodeRow("Node_NUM")).Length = 0 Then
+                    If NodeTable.Select("NodeID='" & nodeRow("Node_NUM") & "'").Length = 0 Then
                         mainRow = CommFunctions.SELECT_MMNODES_INFO_WITH_GRANTS(nodeRow("Node_NUM"), UserID).Rows(0)
                         If IsDBNull(mainRow("GRANT_DOWN")) Then
                             AddNodes(mainRow("Node_Num"), mainRow("Node_Desc"), mainRow("Type_Desc"), mainRow("Node_Status"))
@@ -258,28 +258,28 @@ Public NotInheritable Class ControlsXMLDocument
                     If rsNodeStructure.Rows.Count > 0 Then
                         ' Descends only when the first child is not yet in NodeTable, so a
                         ' subtree reached from an earlier branch is not walked again.
-                        If NodeTable.Select("NodeID=" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), UserID, False).Rows.Item(0).Item("NODE_TO")).Length = 0 Then
+                        If NodeTable.Select("NodeID='" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), UserID, False).Rows.Item(0).Item("NODE_TO") & "'").Length = 0 Then
                             TableRecursion(CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False), row("NODE_TO"))
                         End If
                     End If
                 ElseIf mainRow("GRANT_DOWN") = "N" And Not mainRow("GRANT_LEVEL").ToString = "D" Then
                     rsNodeStructure = CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), UserID, False)
                     If rsNodeStructure.Rows.Count > 0 Then
-                        If NodeTable.Select("NodeID=" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), UserID, False).Rows.Item(0).Item("NODE_TO")).Length = 0 Then
+                        If NodeTable.Select("NodeID='" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), UserID, False).Rows.Item(0).Item("NODE_TO") & "'").Length = 0 Then
                             TableRecursion(CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False), row("NODE_TO"))
                         End If
                     Else
                         ' With no children of its own, the walk turns to the children of
                         ' NODE_FROM instead, only when the NODE_FROM of their first row is not
                         ' yet in NodeTable.
-                        If NodeTable.Select("NodeID=" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_FROM"), UserID, False).Rows.Item(0).Item("NODE_FROM")).Length = 0 Then
+                        If NodeTable.Select("NodeID='" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_FROM"), UserID, False).Rows.Item(0).Item("NODE_FROM") & "'").Length = 0 Then
                             TableRecursion(CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_FROM"), Nothing, False), row("NODE_FROM"))
                         End If
                     End If
                 ElseIf mainRow("GRANT_DOWN") = "Y" And Not mainRow("GRANT_LEVEL").ToString = "D" Then
                     rsNodeStructure = CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False)
                     If rsNodeStructure.Rows.Count > 0 Then
-                        If NodeTable.Select("NodeID=" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False).Rows.Item(0).Item("NODE_TO")).Length = 0 Then
+                        If NodeTable.Select("NodeID='" & CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False).Rows.Item(0).Item("NODE_TO") & "'").Length = 0 Then
                             TableRecursion(CommFunctions.SELECT_MMNODESTRUCTURE_CHILDNODES(row("NODE_TO"), Nothing, False), row("NODE_TO"))
                         End If
                     End If

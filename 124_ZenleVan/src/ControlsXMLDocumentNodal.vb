@@ -138,7 +138,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 	'Removes node with the respective node id from the node table
 	Public Sub RemoveNodes(ByVal NodeID As Integer)
 		Dim Del() As DataRow
-		Del = Me.NodeTable.Select("NodeID=" & NodeID)
+		Del = Me.NodeTable.Select("NodeID='" & NodeID & "'")
 		' The node must exist, because an empty match makes Del(0) throw.
 		Me.NodeTable.Rows.Remove(Del(0))
 	End Sub
@@ -164,7 +164,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 				For Each dr In oDSTable.Rows
 					' Checking NodeTable first avoids querying grants again for a node already
 					' loaded by an earlier branch.
-					If Me.NodeTable.Select("NodeID=" & dr.Item("Node_NUM")).Length = 0 Then
+					If Me.NodeTable.Select("NodeID='" & dr.Item("Node_NUM") & "'").Length = 0 Then
 						' Rows(0) assumes the info query returns at least one row for every listed
 						' node.
 						drStructure = oCommonFunctions.SELECT_MMNODES_INFO_WITH_GRANTS(dr.Item("Node_NUM"), UserID).Rows(0)
@@ -199,7 +199,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			RemoveUnAuthNodes(oDSTable, UserID)
 			If oDSTable.Rows.Count > 0 Then
 				For Each dr In oDSTable.Rows
-					If Me.NodeTable.Select("NodeID=" & dr.Item("Node_NUM")).Length = 0 Then
+					If Me.NodeTable.Select("NodeID='" & dr.Item("Node_NUM") & "'").Length = 0 Then
 						drStructure = oCommonFunctions.SELECT_MMNODES_INFO_WITH_GRANTS(dr.Item("Node_NUM"), UserID).Rows(0)
 						If IsDBNull(drStructure.Item("GRANT_DOWN")) Then
 							AddNodes(drStructure.Item("Node_Num"), drStructure.Item("Node_Desc"), drStructure.Item("Type_Desc"), drStructure.Item("Node_Status"), "-1")
@@ -251,7 +251,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 					' The subtree is walked only when the first child returned is not yet in
 					' NodeTable. This keeps a branch that was reached earlier from being added
 					' again.
-					If Me.NodeTable.Select("NodeID=" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False).Rows(0).Item("NODE_TO")).Length = 0 Then
+					If Me.NodeTable.Select("NodeID='" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False).Rows(0).Item("NODE_TO") & "'").Length = 0 Then
 						' Deeper levels are queried with Nothing as the user, so the user filter
 						' applies only to the children of the node that carried the grant.
 						TableRecursion(oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False), CStr(odrNodes.Item("NODE_TO")))
@@ -260,14 +260,14 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			ElseIf odrNodesData.Item("GRANT_DOWN") = "N" And Not odrNodesData.Item("GRANT_LEVEL").ToString() = "D" Then
 				odsTable = oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False)
 				If odsTable.Rows.Count > 0 Then
-					If Me.NodeTable.Select("NodeID=" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False).Rows(0).Item("NODE_TO")).Length = 0 Then
+					If Me.NodeTable.Select("NodeID='" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False).Rows(0).Item("NODE_TO") & "'").Length = 0 Then
 						TableRecursion(oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False), CStr(odrNodes.Item("NODE_TO")))
 					End If
 				End If
 			ElseIf odrNodesData.Item("GRANT_DOWN") = "Y" And Not odrNodesData.Item("GRANT_LEVEL").ToString() = "D" Then
 				odsTable = oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False)
 				If odsTable.Rows.Count > 0 Then
-					If Me.NodeTable.Select("NodeID=" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False).Rows(0).Item("NODE_TO")).Length = 0 Then
+					If Me.NodeTable.Select("NodeID='" & oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False).Rows(0).Item("NODE_TO") & "'").Length = 0 Then
 						TableRecursion(oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), Nothing, False), CStr(odrNodes.Item("NODE_TO")))
 					End If
 				End If
