@@ -11,20 +11,7 @@ Friend Module MMExcel
     ''' workbook has none or does not open.
     ''' </summary>
     Friend Function GetExcelRange(ByVal FilePath As String) As String
-        Dim myApp As Object = Nothing
-        Dim str As String = ""
-        Try
-            myApp = CreateObject("Excel.Application")
-            Dim myBook As Object = myApp.Workbooks.Open(FilePath)
-            For i As Integer = 1 To myBook.Names.Count
-                str = str & IIf(i = 1, "", ",") & myBook.Names.Item(i).Name
-            Next
-        Catch ex As Exception
-            Return ""
-        Finally
-            QuitExcel(myApp)
-        End Try
-        Return str
+        Return JoinNames(FilePath, "Names")
     End Function
 
     ''' <summary>
@@ -96,13 +83,19 @@ Friend Module MMExcel
     ''' Names of the workbook's sheets joined with ","; "" when the workbook does not open.
     ''' </summary>
     Friend Function Return_All_ExcelSheetName(ByVal FilePath As String) As String
+        Return JoinNames(FilePath, "Worksheets")
+    End Function
+
+    ' The names of the workbook's collection Collection ("Names" or "Worksheets") joined with ",";
+    ' "" when the workbook does not open.
+    Private Function JoinNames(ByVal FilePath As String, ByVal Collection As String) As String
         Dim myApp As Object = Nothing
         Dim str As String = ""
         Try
             myApp = CreateObject("Excel.Application")
-            Dim myBook As Object = myApp.Workbooks.Open(FilePath)
-            For i As Integer = 1 To myBook.Worksheets.Count
-                str = str & IIf(i = 1, "", ",") & myBook.Worksheets.Item(i).Name
+            Dim Items As Object = CallByName(myApp.Workbooks.Open(FilePath), Collection, CallType.Get)
+            For i As Integer = 1 To Items.Count
+                str = str & IIf(i = 1, "", ",") & Items.Item(i).Name
             Next
         Catch ex As Exception
             Return ""
