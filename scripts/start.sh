@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts what a run needs on this machine.
-#   start.sh deps      MariaDB with db/ loaded, the SQL Server stand-in, the SMTP stand-in
+#   start.sh deps      MariaDB (db/ loaded into a new database lanmetec; one that is there keeps its data; DB_FRESH=1
+#                      loads it afresh), the SQL Server stand-in, the SMTP stand-in
 #   start.sh web       deps, then the web site on http://127.0.0.1:8080/Lanmetec/login.aspx
 #   start.sh service   deps, then the service under mono-service
 set -u
@@ -15,7 +16,7 @@ port_up() {
   return 1
 }
 
-# MariaDB with db/ loaded afresh, the SQL Server stand-in on 1433 and the SMTP stand-in on 2525; skips what runs.
+# MariaDB with db/ loaded where the database is new (or DB_FRESH=1), the SQL Server stand-in on 1433 and the SMTP stand-in on 2525; skips what runs.
 start_deps() {
   mkdir -p .run
   [ -x /usr/sbin/mariadbd ] || apt-get install -y -qq mariadb-server >/dev/null || return 1
@@ -26,13 +27,14 @@ start_deps() {
   port_up 3306 30 || { echo "MariaDB does not answer" >&2; return 1; }
   # The DSN wizard's "SQL Server" driver is, on this machine, the MariaDB ODBC driver (README).
   odbcinst -q -d -n "SQL Server" >/dev/null 2>&1 || printf '[SQL Server]\nDriver=libmaodbc.so\n' | odbcinst -i -d -r >/dev/null
-  { echo "DROP DATABASE IF EXISTS lanmetec; CREATE DATABASE lanmetec CHARACTER SET utf8mb4;"
+  local load=1
+  [ "${DB_FRESH:-}" != 1 ] && [ -n "$(mysql -Nse "SHOW DATABASES LIKE 'lanmetec'")" ] && load=0
+  { [ $load = 1 ] && echo "DROP DATABASE IF EXISTS lanmetec; CREATE DATABASE lanmetec CHARACTER SET utf8mb4;"
     for u in "'lanmetec'@'localhost'" "'lanmetec'@'127.0.0.1'"; do
       echo "CREATE USER IF NOT EXISTS $u IDENTIFIED BY 'lanmetec'; GRANT ALL ON lanmetec.* TO $u; GRANT SELECT ON master.* TO $u;"
     done; } | mysql || return 1
   mysql < stubs/SqlServer/master.sql || return 1
-  : > .run/db-load.log
-  for f in db/schema.sql db/procs_*.sql db/seed.sql; do
+  [ $load = 1 ] && : > .run/db-load.log && for f in db/schema.sql db/procs_*.sql db/seed.sql; do
     [ -f "$f" ] || continue
     mysql --force lanmetec < "$f" >> .run/db-load.log 2>&1 || echo "db: errors loading $f (see .run/db-load.log)" >&2
   done

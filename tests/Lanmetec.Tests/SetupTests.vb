@@ -47,4 +47,27 @@ Public Class SetupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StartScript_KeepsTheDataOfTheDatabaseThatIsThere()
+        Dim code = "kept" & Environment.TickCount, count = "SELECT COUNT(*) FROM MMNODETYPE WHERE TYPE_CODE = @p0"
+        Exec("INSERT INTO MMNODETYPE (TYPE_CODE, TYPE_DESC) VALUES (@p0, @p0)", code)
+        Dim top = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+        Using p = Process.Start(New ProcessStartInfo("bash", "scripts/start.sh deps") With {.WorkingDirectory = top, .UseShellExecute = False})
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+        Assert.Equal(1, CInt(Exec(count, code)))
+        Exec("DELETE FROM MMNODETYPE WHERE TYPE_CODE = @p0", code)
+    End Sub
+
+    Private Shared Function Exec(Sql As String, ParamArray Values As Object()) As Object
+        Using C As New SqlClient.SqlConnection("Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec"), Cmd As New SqlClient.SqlCommand(Sql, C)
+            For i = 0 To Values.Length - 1
+                Cmd.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
+            C.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
 End Class
