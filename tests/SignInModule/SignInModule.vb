@@ -2,7 +2,8 @@ Imports System.Web
 Imports System.Web.Security
 
 ''' <summary>
-''' Test-only HTTP module: a request that carries the header X-Test-User (a user id) is signed in as login.aspx signs
+''' Test-only HTTP module: a request that carries the header X-Test-User (a user id), or a cookie of that name (a
+''' browser's, for its popups too), is signed in as login.aspx signs
 ''' a user in after its licence check: forms identity = the user id; Session UserID, UserType (Authentication.GetUserRole),
 ''' OOFS and Updater. The licence check itself is not touched; the tests begin behind it.
 ''' </summary>
@@ -15,7 +16,7 @@ Public Class SignInModule
     End Sub
 
     Private Shared Function TestUser(ByVal app As HttpApplication) As String
-        Return app.Request.Headers("X-Test-User")
+        Return If(app.Request.Headers("X-Test-User"), app.Request.Cookies("X-Test-User")?.Value)
     End Function
 
     Private Sub Authenticate(ByVal sender As Object, ByVal e As EventArgs)
