@@ -12,7 +12,8 @@ End Class
 ' each job sees only the rows its test makes.
 <Collection("Service")>
 Public Class ServiceTests
-    Private Const Cn As String = "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
     Private ReadOnly Svc As MM_Service.MMService
     Private ReadOnly Tag As String = "svc" & New Random().Next(100000, 900000)
 

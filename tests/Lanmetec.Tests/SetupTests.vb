@@ -61,7 +61,7 @@ Public Class SetupTests
     End Sub
 
     Private Shared Function Exec(Sql As String, ParamArray Values As Object()) As Object
-        Using C As New SqlClient.SqlConnection("Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec"), Cmd As New SqlClient.SqlCommand(Sql, C)
+        Using C As New SqlClient.SqlConnection(If(Environment.GetEnvironmentVariable("LANMETEC_DB"), "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")), Cmd As New SqlClient.SqlCommand(Sql, C)
             For i = 0 To Values.Length - 1
                 Cmd.Parameters.AddWithValue("@p" & i, Values(i))
             Next
