@@ -1087,9 +1087,7 @@ Public Property NODE_NO() As Integer
                 ' formula that names only VALUE12.
                 Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
                 If leftcalcindex <> -1 Then
-                    ' The value passed to RowCalculation is the one rendered now, not the value
-                    ' the user later types.
-                    writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "','" & ColValue & "');")
+                    writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
                 End If
             End If
         Next
@@ -1127,7 +1125,7 @@ Public Property NODE_NO() As Integer
                     Dim Left_calc As String = Col_Calculation.Rows(Col)("COLUMN_CALC").ToString
                     Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
                     If leftcalcindex <> -1 Then
-                        writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "','" & ColValue & "');")
+                        writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
                     End If
                 End If
             Next
@@ -1183,7 +1181,7 @@ Public Property NODE_NO() As Integer
                 Dim Left_calc As String = Col_Calculation.Rows(Col)("COLUMN_CALC").ToString
                 Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
                 If leftcalcindex <> -1 Then
-                    writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "','" & ColValue & "');")
+                    writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
 
                 End If
             End If
