@@ -259,14 +259,14 @@ BEGIN
   SELECT t.EDIT_TYPE, t.ACTIVE, t.NODE_NO FROM MMTABLEDEF t WHERE t.TABLENO = tableno;
 END$$
 
--- The node of a table and every node below it.
+-- The node of a table and every node below it, with their descriptions (the datasheet's sub-grid rows).
 DROP PROCEDURE IF EXISTS SEL_CHILDNODES$$
 CREATE PROCEDURE SEL_CHILDNODES(IN TABLENO int)
 BEGIN
   WITH RECURSIVE tree (NODE_NUM) AS (
     SELECT t.NODE_NO FROM MMTABLEDEF t WHERE t.TABLENO = TABLENO AND t.NODE_NO IS NOT NULL
     UNION SELECT s.NODE_TO FROM tree JOIN MMNODESTRUCTURE s ON s.NODE_FROM = tree.NODE_NUM AND s.LINK_TYPE = 'P')
-  SELECT tree.NODE_NUM FROM tree ORDER BY tree.NODE_NUM;
+  SELECT tree.NODE_NUM, n.NODE_DESC FROM tree LEFT JOIN MMNODES n ON n.NODE_NUM = tree.NODE_NUM ORDER BY tree.NODE_NUM;
 END$$
 
 -- The number of child nodes under the node of a table (its data rolls up from them when > 0).
