@@ -84,6 +84,27 @@ Partial Class Table_Editdatasheet
         str = ""
         Return str
     End Function
+    ' Save Data: the sheet's cells (pairs of column name and value) into its row, then the sub-grid cells kept in SubGridTD.
+    <AjaxPro.AjaxMethod()> _
+            Public Function SaveDataSheet(ByVal tabno As Integer, ByVal tid As String, ByVal TP As String, ByVal Arr As AjaxPro.JavaScriptArray) As String
+        Connection = ConfigurationManager.AppSettings("ConnectionString")
+        Provider = ConfigurationManager.AppSettings("Provider")
+        oTable = New BrateZo.PseudoTables(Provider, Connection)
+        Dim Values As New Hashtable
+        Values("TABLENO") = tabno
+        Values("TIMEPERIOD") = TP
+        Values("ID") = tid
+        For i As Integer = 0 To Arr.Count - 1
+            Values(Arr(i)(0).ToString) = Arr(i)(1).ToString
+        Next
+        oTable.UPDATE_DATASHEET_INTO_MMDATA(Values)
+        For Each dr As DataRow In SubGridTD.Rows
+            oTable.UPDATE_SUBGRID(dr("TableNo"), dr("ColId"), dr("ColTimePeriod"), dr("ColumnName"), dr("ColumnValue"))
+        Next
+        SubGridTD.Clear()
+        Call New BrateZo.Data_Grid_Data_Entry(Provider, Connection).UPDATE_RECALC(tabno)
+        Return ""
+    End Function
 #End Region
 #Region "Formating the format valid function"
     Function NewColValue(ByVal Colvalue As String, ByVal ColFormat As String) As String

@@ -341,6 +341,25 @@ Partial Public Class Table_TestforDatasheet
         MakeEditPage = returnListText
     End Function
 
+    ' Save Data: a new row of the node from the sheet's cells (pairs of column name and value), in the table's current period.
+    <AjaxPro.AjaxMethod()> Public Function SaveDataSheet(ByVal tableno As Integer, ByVal NodeNo As String, ByVal Arr As AjaxPro.JavaScriptArray) As String
+        Connection = ConfigurationManager.AppSettings("ConnectionString")
+        Provider = ConfigurationManager.AppSettings("Provider")
+        oTable = New BrateZo.PseudoTables(Provider, Connection)
+        Dim Values As New Hashtable
+        Values("TABLENO") = tableno
+        Values("TIMEPERIOD") = GetTP(oTable.Select_Column_MMTableDef(tableno).Rows(0)("TIME_PERIOD").ToString)
+        Values("ID") = Now.Day & "-" & Now.Month & "-" & Now.Year & "-" & Now.Hour & ":" & Now.Minute & ":" & Now.Second & ":" & Now.Millisecond
+        Values("NODENO") = NodeNo
+        Values("ASSIGNED_USER_ID") = Me.Page.User.Identity.Name
+        For i As Integer = 0 To Arr.Count - 1
+            Values(Arr(i)(0).ToString) = Arr(i)(1).ToString
+        Next
+        oTable.INSERT_DATASHEET_INTO_MMDATA(Values)
+        Call New BrateZo.Data_Grid_Data_Entry(Provider, Connection).UPDATE_RECALC(tableno)
+        Return ""
+    End Function
+
     Public Function ExpressionCalculation(ByVal TableNo As Integer, ByVal Id As String, ByVal TimePeriod As String, ByVal Expression As String, ByVal ArAllOperands As ArrayList, ByVal TempTable As DataTable) As String
         Dim strOperand As String = ""
         Dim NewOperand As String = ""

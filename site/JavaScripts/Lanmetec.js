@@ -125,14 +125,41 @@ function txtValid(col, box) {
     else if (r.value.indexOf('Error:') == 0) alert(r.value);
     else if (r.value != '') box.value = r.value;
 }
+// The new row's datasheet (Table/TestforDatasheet.aspx) keeps its row in the page (MakeEditPage), which gives the
+// calculated cells (COLUMN#value joined by ##).
 function RowCalculation(col, value) {
-    var r = LanmetecAjax('RowCalulation').RowCalulation(LanmetecQuery('TableNo'), LanmetecQuery('ID'), LanmetecQuery('TimePeriod'), col, value);
+    var page = LanmetecAjax('RowCalulation'), r;
+    if (page) r = page.RowCalulation(LanmetecQuery('TableNo'), LanmetecQuery('ID'), LanmetecQuery('TimePeriod'), col, value);
+    else r = LanmetecAjax('MakeEditPage').MakeEditPage(LanmetecValue('hdnTableNo'), '', '', LanmetecValue('DrpDataNode'), LanmetecValue('hdnAssignUserId'), col, value);
     if (r.error) alert(r.error.Message);
+    else if (!page && r.value) r.value.split('##').forEach(function (c) { c = c.split('#'); document.getElementById(c[0]).value = c[1]; });
 }
 // A sub-grid cell changed (its id: table|row id|time period|column|node): the page keeps it until the sheet is saved.
 function SaveGridData(box) {
     var p = box.id.split('|'), r = LanmetecAjax('StoreSubGrid').StoreSubGrid(p[0], p[1], p[2], p[3], box.value, p[4]);
     if (r.error) alert(r.error.Message);
+}
+// A datasheet cell whose value differs from the one the page came with.
+function LanmetecEdited(e) {
+    if (e.type == 'checkbox') return e.checked != e.defaultChecked;
+    if (e.tagName != 'SELECT') return e.value != e.defaultValue;
+    for (var i = e.options.length - 1; i > 0 && !e.options[i].defaultSelected; i--);
+    return e.selectedIndex != i;
+}
+// Save Data: the cells changed (ids are column names) go to the page's SaveDataSheet, which stores the row (with the
+// sub-grid cells the page keeps) and is reloaded; the new row's datasheet stores a row of the node chosen and goes to the summary.
+function SaveAllData() {
+    var all = LanmetecControl('controldiv').getElementsByTagName('*'), arr = [], page = LanmetecAjax('SaveDataSheet'), edit = LanmetecControl('hdnid'), e, r;
+    if (LanmetecValue('hdnProtected')) { alert(LanmetecValue('hdnProtected')); return false; }
+    for (var i = 0; i < all.length; i++) {
+        e = all[i];
+        if (/^(INPUT|SELECT|TEXTAREA)$/.test(e.tagName) && /^\w+$/.test(e.id) && LanmetecEdited(e)) arr.push([e.id, e.type == 'checkbox' ? (e.checked ? 'Y' : 'N') : e.value]);
+    }
+    r = edit ? page.SaveDataSheet(LanmetecValue('hdnTableNo'), edit.value, LanmetecValue('hdntimeperiod'), arr) : page.SaveDataSheet(LanmetecValue('hdnTableNo'), LanmetecValue('DrpDataNode'), arr);
+    if (r.error) alert(r.error.Message);
+    else if (edit) window.location.href = window.location.href;
+    else window.location.href = LanmetecRoot + 'DataGridDataEntry/DataSummary.aspx?TabNo=' + LanmetecValue('hdnTableNo');
+    return false;
 }
 
 // Review comments grid (Document/DocumentRejectionApproval.aspx): a row's change or deletion goes to the page's

@@ -1,0 +1,89 @@
+Imports System.Data
+Imports OpenQA.Selenium
+Imports Xunit
+
+' Issue 26, the datasheets (Table/Editdatasheet.aspx, the new row's Table/TestforDatasheet.aspx) in a real browser. Each test
+' signs in as its own user, owner of a node and of a data table (NAME, VALUE1, VALUE2, VALUE3 = VALUE1 * 2 + VALUE2)
+' holding the row Apple 1 2 4, and of a second table whose VALUE1 (Apple's VALUE2 links down to it) holds 4 on the node.
+Public Class WebDatasheetBrowserTests
+    Implements IDisposable
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Node As Integer, T As Integer, Child As Integer, B As Browser
+
+    Public Sub New()
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "DS" & Tag)
+        Dim user = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("DS" & Tag)
+        Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, user, user, Nothing, Nothing)
+        Dim table = Function(name As String) New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing,
+            Nothing, Nothing, Nothing, Nothing, "I", Nothing, "Y", Now, user, user, 0, Nothing, Nothing)
+        T = table("Stock " & Tag) : Child = table("Shop " & Tag)
+        For Each c In {"NAME,,", "VALUE1,,", "VALUE2,,M" & Tag, "VALUE3,VALUE1 * 2 + VALUE2,"}.Select(Function(s) s.Split(","c))
+            Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, META_LINK_DOWN) " &
+                "VALUES (@0, @1, @1, @1, 10, @2, '', @3)", T, c(0), c(1), c(2))
+        Next
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@0, 'VALUE1', 'Qty', 'Qty', 10, @1)", Child, "M" & Tag)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, NODE_NO) VALUES (@0, 'I', 'r1', 'Apple', 1, 2, 4, @1)", T, Node)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@0, 'I', 'c1', 4, @1)", Child, Node)
+        B = New Browser(CStr(user))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        B.Dispose()
+    End Sub
+
+    Private Sub Sql(text As String, ParamArray values As Object())
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter(CStr(i), values(i))
+        Next
+        Db.ExecuteNonQuery(r)
+    End Sub
+
+    Private Function Query(text As String) As String
+        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text, .RequestCommand = text})
+        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+    End Function
+
+    Private Sub TypeAndLeave(id As String, text As String)
+        B.Type(id, text)
+        B.Find(id).SendKeys(Keys.Tab)
+    End Sub
+
+    <Fact>
+    Public Sub SaveData_StoresTheEditedCellAndSubGridCell()
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        TypeAndLeave("NAME", "Apricot")
+        TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("Apricot", B.Find("NAME").GetAttribute("value"))
+        Assert.Equal("Apricot,1,2,4", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Equal("9", Query("SELECT VALUE1 FROM MMDATA WHERE TABLENO = " & Child))
+        Assert.Empty(B.Errors)
+        Assert.Empty(B.Dialogs)
+    End Sub
+
+    <Fact>
+    Public Sub RowCalculation_UsesTheTypedValue()
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        TypeAndLeave("VALUE2", "10")
+        Assert.Equal("Apple,1,10,12", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
+    Public Sub NewRowSheet_SavesARowOfTheNode_WithItsCalculatedCell()
+        B.Open("Table/TestforDatasheet.aspx?TableNo=" & T)
+        TypeAndLeave("NAME", "Kiwi")
+        TypeAndLeave("VALUE1", "5")
+        TypeAndLeave("VALUE2", "3")
+        Assert.Equal("13", B.Find("VALUE3").GetAttribute("value"))
+        Assert.Empty(B.Errors)
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Contains("DataSummary.aspx?TabNo=" & T, B.Driver.Url)
+        Assert.Equal("Kiwi,5,3,13,I," & Node, Query("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+    End Sub
+End Class
