@@ -372,6 +372,8 @@ Public Class Document_DocumentCheckIn
         TransactionList = New ArrayList
         DOC_LAST_MODIFIED_DATE = Nothing 'we'll try saving the file lastmodified date
         DOC_VERSION = IIf(txtDocumentVersion.Text.Trim.Trim.Length > 0, txtDocumentVersion.Text.Trim, Nothing)
+        DOC_SYNOPSIS = IIf(txtSynopsis.Text.Trim().Trim().Length > 0, txtSynopsis.Text.Trim(), Nothing)
+        UPLOAD_FILE_URL = IIf(FileUpd.FileName.ToString().Trim().Length > 0, FileUpd.PostedFile.FileName.ToString().Trim(), Nothing)
 
         Try
             Dim RESULTID As Integer = 0

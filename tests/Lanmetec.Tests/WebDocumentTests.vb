@@ -112,6 +112,18 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub LeaveCheckedOut_KeepsTheFileForDownloadAndForTheHistoryAfterTheNextCheckIn()
+        Dim first = TextFile("k.txt", "left out " & Tag), second = TextFile("l.txt", "back in " & Tag)
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "K" & Tag, first, "2")
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+        Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&VERSION=1.1&DOCPROPDOCHIST=Y")
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+    End Sub
+
+    <Fact>
     Public Sub SubmitForApproval_AssignsTheApproverWhoApprovesOnTheReviewPage()
         Dim approver = NewUser("AP"), code = "AP" & Tag
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "A" & Tag, TextFile("c.txt", "to approve"), "3")
