@@ -108,6 +108,21 @@ Public Class ServiceTests
         Assert.Equal("New Version 1 of document submitted. Document is reference " & Tag & " titled Spec.", Alert(Watcher, "D"))
         Assert.True(Mailed(Tag & "w@example.com", "New version of document available: " & Tag))
     End Sub
+
+    ' The document jobs' rows as the pages write them, through their own library calls.
+    Private ReadOnly Doc As New MM_Document.Document("SqlServer", Cn)
+
+    <Fact>
+    Public Sub WatchedDocuments_AnnouncesEachVersionCheckedIn()
+        Dim Watcher = NewUser("w"), No = NewDoc("I", Watcher), Work As New ArrayList
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'D', @p1, 'V')", Watcher, No)
+        Run(Svc, "WatchedDocuments")
+        Doc.UpdateMMDocumentForCheckIn(Work, No, Now, Now, "I", Watcher, Watcher, "c:\docs\spec.txt", "2", "syn")   ' as DocumentCheckIn does
+        Doc.ExecuteCheckInTransction(Work)
+        Run(Svc, "WatchedDocuments")
+        Assert.StartsWith("New Version 2 of document submitted.", Alert(Watcher, "D"))
+    End Sub
+
     <Fact>
     Public Sub WatchedNodes_AlertsTheWatcherOfNewDocumentsAndTables()
         Dim Watcher = NewUser("w"), Node = NewNode(Watcher)
