@@ -170,6 +170,22 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub ReviewersApproveAndDeferTheRequestThatTheServiceGaveThem()
+        Dim ids = {NewUser("RA"), NewUser("RD")}
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "W" & Tag, TextFile("w.txt", "to review"), "4")
+        AssignReviewer(no, "RA" & Tag, "R") : AssignReviewer(no, "RD" & Tag, "R")
+        Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
+        For i = 0 To 1
+            Doc.SERVICE_WATCH_DOC_INS_MMALERT(ids(i), no, "Document needs your REVIEW", "1.1", "R")   ' the service's alert
+            Dim rv As New Site(CStr(ids(i)))
+            rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+            rv.Post(F("drpAction", {"A", "D"}(i), "btnSave", "Save"))
+        Next
+        Assert.Equal({"Approved", "Deferred"}, Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("STATUS").ToString()))
+        Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(ids(0), no, "A"))
+    End Sub
+
+    <Fact>
     Public Sub ClassTemplate_IsUploadedListedAndGivesNewReferencesAndTheTemplateFile()
         Dim node = NewNode(), cls = NewClass(), template = TextFile("tpl.txt", "template " & Tag)
         Web.Get("Document/AddNewDocumentClassTemplate.aspx")
