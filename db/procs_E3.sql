@@ -413,13 +413,16 @@ CREATE PROCEDURE SEL_AC_DOCCLASS_FOR_NODELCASS()
 
 -- ---------------------------------------------------------------- reviewers and approvers (MMDOCREVIEW)
 -- REVIEW and APPROVE are stored 'Y'/'N'. A row with both 'N' only carries a reviewer's uploaded copy.
+-- A row with no NEXT_ACTION (an approver while the document is in review) has no STATUS: it is not pending until the
+-- service hands the reviewed document on to its approval (STATUS 'P', NEXT_ACTION 'A').
 DROP PROCEDURE IF EXISTS INS_MMDOCREVIEW$$
 CREATE PROCEDURE INS_MMDOCREVIEW(IN DOC_NO int, IN USER_ID int, IN REVIEW varchar(1), IN APPROVE varchar(1),
   IN VERSION varchar(50), IN ADDED_DATE datetime, IN STATUS varchar(1), IN NEXT_ACTION varchar(1), IN ACTION_DATE datetime,
   IN RESPONSE_DATE datetime)
   INSERT INTO MMDOCREVIEW (DOC_NO, USER_ID, REVIEW, APPROVE, VERSION, ADDED_DATE, STATUS, NEXT_ACTION, ACTION_DATE,
     RESPONSE_DATE)
-  VALUES (DOC_NO, USER_ID, REVIEW, APPROVE, VERSION, ADDED_DATE, STATUS, NEXT_ACTION, ACTION_DATE, RESPONSE_DATE)
+  VALUES (DOC_NO, USER_ID, REVIEW, APPROVE, VERSION, ADDED_DATE, IF(NEXT_ACTION IS NULL, NULL, STATUS), NEXT_ACTION,
+    ACTION_DATE, RESPONSE_DATE)
   ON DUPLICATE KEY UPDATE REVIEW = VALUES(REVIEW), APPROVE = VALUES(APPROVE), VERSION = VALUES(VERSION),
     ADDED_DATE = VALUES(ADDED_DATE), STATUS = VALUES(STATUS), NEXT_ACTION = VALUES(NEXT_ACTION),
     ACTION_DATE = VALUES(ACTION_DATE), RESPONSE_DATE = VALUES(RESPONSE_DATE), SERVICE_DONE = NULL$$
@@ -436,10 +439,11 @@ DROP PROCEDURE IF EXISTS DEL_MMDOCREVIEW$$
 CREATE PROCEDURE DEL_MMDOCREVIEW(IN DOC_NO int, IN USER_ID int)
   DELETE FROM MMDOCREVIEW WHERE MMDOCREVIEW.DOC_NO = DOC_NO AND MMDOCREVIEW.USER_ID = USER_ID$$
 
--- A reviewer's answer ('A' approved, 'D' deferred, 'C' comments returned); the service acts on it next.
+-- A reviewer's answer ('A' approved, 'D' deferred, 'C' comments returned); the service acts on it next. The answered
+-- request leaves no next action, so that the service's stage check sees no one left to answer.
 DROP PROCEDURE IF EXISTS UPD_MMDOCREVIEW_FOR_DOC_RVW$$
 CREATE PROCEDURE UPD_MMDOCREVIEW_FOR_DOC_RVW(IN DOC_NO int, IN USER_ID int, IN STATUS varchar(1))
-  UPDATE MMDOCREVIEW r SET r.STATUS = STATUS, r.ACTION_DATE = NOW(), r.SERVICE_DONE = NULL
+  UPDATE MMDOCREVIEW r SET r.STATUS = STATUS, r.NEXT_ACTION = NULL, r.ACTION_DATE = NOW(), r.SERVICE_DONE = NULL
   WHERE r.DOC_NO = DOC_NO AND r.USER_ID = USER_ID$$
 
 -- DocumentReviewApproval.aspx grid: 0 DOC_NO .. 6 STATUS (as text); REVIEW/APPROVE as bits for its check boxes.

@@ -206,7 +206,7 @@ Partial Public Class MMService
                                             ' Approve='Y', the document moves to stage "A" for
                                             ' approval. Otherwise only DOC_STATUS is set to "C",
                                             ' and no alert is sent.
-                                            drAllReviewer = DTNextReviewer.Select("Approve='Y'")
+                                            drAllReviewer = MMDocReviewDT.Select("Approve='Y'")
                                             If drAllReviewer.Length > 0 Then
                                                 ObjDocument.SERVICE_DOC_APPROV_UPD_MMDOCRVW(currentrow("DOC_NO"))
                                                 ObjDocument.SERVICE_DOC_APPROV_UPD_MMDOCUMENT(currentrow("DOC_NO"), "BOTH", "A", "NULL")

@@ -123,6 +123,40 @@ Public Class ServiceTests
         Assert.StartsWith("New Version 2 of document submitted.", Alert(Watcher, "D"))
     End Sub
 
+    ' A document at Stage with the review rows that DocumentReviewApproval writes (user, review, approve, next action),
+    ' one cycle to announce them, the first user's Approve as DocumentRejectionApproval writes it, and the next cycle.
+    Private Function Answered(Stage As String, Author As Integer, ParamArray Rows As Object()()) As Integer
+        Dim No = NewDoc("I", Author), Work As New ArrayList
+        For Each R In Rows
+            Doc.INS_MMDOCREVIEW(Work, No, R(0), R(1), R(2), "1", Now, "P", R(3), Now, Now.AddDays(3))
+        Next
+        Doc.UPD_MMDOCUMEMT_FOR_APPROVAL_REVIEW(Work, Stage, No, True)
+        Doc.ExecuteTransactionsForDocApproveReview(Work)
+        Run(Svc, "DocumentApprovers")
+        Work = New ArrayList
+        Doc.UPDATE_MMDOCREVIEW_FOR_DOC_REVIEW(Work, No, Rows(0)(0), "A", True)
+        Doc.ExecuteTransactionListForDOCRvw(Work)
+        Run(Svc, "DocumentApprovers")
+        Return No
+    End Function
+
+    <Fact>
+    Public Sub DocumentApprovers_SendsAReviewedDocumentOnToItsApprover()
+        Dim Author = NewUser("s"), Approver = NewUser("a")
+        Dim No = Answered("R", Author, {NewUser("r"), "Y", "N", "R"}, {Approver, "N", "Y", Nothing})
+        Assert.Equal("A", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.StartsWith("Document has been reviewed and has been submitted for approval.", Alert(Author, "D"))
+        Run(Svc, "DocumentApprovers")
+        Assert.StartsWith("Document needs your APPROVAL.", Alert(Approver, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentApprovers_CompletesTheDocumentOnceItsApproverApproved()
+        Dim Author = NewUser("s")
+        Dim No = Answered("A", Author, {NewUser("a"), "N", "Y", "A"})
+        Assert.Equal("C", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.StartsWith("Document has been approved and completed.", Alert(Author, "D"))
+    End Sub
     <Fact>
     Public Sub WatchedNodes_AlertsTheWatcherOfNewDocumentsAndTables()
         Dim Watcher = NewUser("w"), Node = NewNode(Watcher)
