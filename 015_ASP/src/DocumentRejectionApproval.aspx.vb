@@ -318,7 +318,7 @@ Partial Class Document_DocumentRejectionApproval
         Dim DtCritialComment As DataRow
         DtCritialComment = StatusDt.NewRow()
         DtCritialComment.Item("StatusValue") = "Rejected"
-        DtCritialComment.Item("StatusCode") = "A"
+        DtCritialComment.Item("StatusCode") = "R"
         StatusDt.Rows.Add(DtCritialComment)
         drpNewRowStatus.DataSource = StatusDt
         drpNewRowStatus.DataValueField = "StatusCode"

@@ -186,6 +186,15 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub ReviewPage_OffersRejectedCommentsWithTheCodeOfARejectedComment()
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "Z" & Tag, TextFile("z.txt", "commented"))
+        Dim rv As New Site(CStr(NewUser("RC")))
+        rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+        Dim list = Text.RegularExpressions.Regex.Match(rv.Html, "drpNewRowStatus.*?</select>", Text.RegularExpressions.RegexOptions.Singleline).Value
+        Assert.Contains("<option value=""R"">Rejected</option>", list)
+    End Sub
+
+    <Fact>
     Public Sub ClassTemplate_IsUploadedListedAndGivesNewReferencesAndTheTemplateFile()
         Dim node = NewNode(), cls = NewClass(), template = TextFile("tpl.txt", "template " & Tag)
         Web.Get("Document/AddNewDocumentClassTemplate.aspx")
