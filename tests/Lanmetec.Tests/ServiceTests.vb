@@ -108,6 +108,55 @@ Public Class ServiceTests
         Assert.Equal("New Version 1 of document submitted. Document is reference " & Tag & " titled Spec.", Alert(Watcher, "D"))
         Assert.True(Mailed(Tag & "w@example.com", "New version of document available: " & Tag))
     End Sub
+
+    ' The document jobs' rows as the pages write them, through their own library calls.
+    Private ReadOnly Doc As New MM_Document.Document("SqlServer", Cn)
+
+    <Fact>
+    Public Sub WatchedDocuments_AnnouncesEachVersionCheckedIn()
+        Dim Watcher = NewUser("w"), No = NewDoc("I", Watcher), Work As New ArrayList
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'D', @p1, 'V')", Watcher, No)
+        Run(Svc, "WatchedDocuments")
+        Doc.UpdateMMDocumentForCheckIn(Work, No, Now, Now, "I", Watcher, Watcher, "c:\docs\spec.txt", "2", "syn")   ' as DocumentCheckIn does
+        Doc.ExecuteCheckInTransction(Work)
+        Run(Svc, "WatchedDocuments")
+        Assert.StartsWith("New Version 2 of document submitted.", Alert(Watcher, "D"))
+    End Sub
+
+    ' A document at Stage with the review rows that DocumentReviewApproval writes (user, review, approve, next action),
+    ' one cycle to announce them, the first user's Approve as DocumentRejectionApproval writes it, and the next cycle.
+    Private Function Answered(Stage As String, Author As Integer, ParamArray Rows As Object()()) As Integer
+        Dim No = NewDoc("I", Author), Work As New ArrayList
+        For Each R In Rows
+            Doc.INS_MMDOCREVIEW(Work, No, R(0), R(1), R(2), "1", Now, "P", R(3), Now, Now.AddDays(3))
+        Next
+        Doc.UPD_MMDOCUMEMT_FOR_APPROVAL_REVIEW(Work, Stage, No, True)
+        Doc.ExecuteTransactionsForDocApproveReview(Work)
+        Run(Svc, "DocumentApprovers")
+        Work = New ArrayList
+        Doc.UPDATE_MMDOCREVIEW_FOR_DOC_REVIEW(Work, No, Rows(0)(0), "A", True)
+        Doc.ExecuteTransactionListForDOCRvw(Work)
+        Run(Svc, "DocumentApprovers")
+        Return No
+    End Function
+
+    <Fact>
+    Public Sub DocumentApprovers_SendsAReviewedDocumentOnToItsApprover()
+        Dim Author = NewUser("s"), Approver = NewUser("a")
+        Dim No = Answered("R", Author, {NewUser("r"), "Y", "N", "R"}, {Approver, "N", "Y", Nothing})
+        Assert.Equal("A", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.StartsWith("Document has been reviewed and has been submitted for approval.", Alert(Author, "D"))
+        Run(Svc, "DocumentApprovers")
+        Assert.StartsWith("Document needs your APPROVAL.", Alert(Approver, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentApprovers_CompletesTheDocumentOnceItsApproverApproved()
+        Dim Author = NewUser("s")
+        Dim No = Answered("A", Author, {NewUser("a"), "N", "Y", "A"})
+        Assert.Equal("C", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.StartsWith("Document has been approved and completed.", Alert(Author, "D"))
+    End Sub
     <Fact>
     Public Sub WatchedNodes_AlertsTheWatcherOfNewDocumentsAndTables()
         Dim Watcher = NewUser("w"), Node = NewNode(Watcher)

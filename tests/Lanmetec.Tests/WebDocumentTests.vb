@@ -112,6 +112,18 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub LeaveCheckedOut_KeepsTheFileForDownloadAndForTheHistoryAfterTheNextCheckIn()
+        Dim first = TextFile("k.txt", "left out " & Tag), second = TextFile("l.txt", "back in " & Tag)
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "K" & Tag, first, "2")
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+        Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&VERSION=1.1&DOCPROPDOCHIST=Y")
+        Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
+    End Sub
+
+    <Fact>
     Public Sub SubmitForApproval_AssignsTheApproverWhoApprovesOnTheReviewPage()
         Dim approver = NewUser("AP"), code = "AP" & Tag
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "A" & Tag, TextFile("c.txt", "to approve"), "3")
@@ -155,6 +167,31 @@ Public Class WebDocumentTests
         Assert.Contains(Tag & "dot.gif", Web.Html)
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DownloadFor=Y&VERSION=1.1&USER_ID=" & reviewerId)
         Assert.Equal(IO.File.ReadAllBytes(image), Web.Bytes)
+    End Sub
+
+    <Fact>
+    Public Sub ReviewersApproveAndDeferTheRequestThatTheServiceGaveThem()
+        Dim ids = {NewUser("RA"), NewUser("RD")}
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "W" & Tag, TextFile("w.txt", "to review"), "4")
+        AssignReviewer(no, "RA" & Tag, "R") : AssignReviewer(no, "RD" & Tag, "R")
+        Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
+        For i = 0 To 1
+            Doc.SERVICE_WATCH_DOC_INS_MMALERT(ids(i), no, "Document needs your REVIEW", "1.1", "R")   ' the service's alert
+            Dim rv As New Site(CStr(ids(i)))
+            rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+            rv.Post(F("drpAction", {"A", "D"}(i), "btnSave", "Save"))
+        Next
+        Assert.Equal({"Approved", "Deferred"}, Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("STATUS").ToString()))
+        Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(ids(0), no, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub ReviewPage_OffersRejectedCommentsWithTheCodeOfARejectedComment()
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "Z" & Tag, TextFile("z.txt", "commented"))
+        Dim rv As New Site(CStr(NewUser("RC")))
+        rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+        Dim list = Text.RegularExpressions.Regex.Match(rv.Html, "drpNewRowStatus.*?</select>", Text.RegularExpressions.RegexOptions.Singleline).Value
+        Assert.Contains("<option value=""R"">Rejected</option>", list)
     End Sub
 
     <Fact>
