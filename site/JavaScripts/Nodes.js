@@ -3,7 +3,7 @@
 // one becomes its parent (Change Parents), one more parent (Joint Parents) or its sibling; the page's AjaxPro
 // methods save it and the page shows the structure anew.
 var CURSOR_HAND = 'pointer', TRANSPARENT = 0, SCROLL = 0;
-var RelationArray = [], dd = { elements: {} }, DDFrom = '', DDTo = '';
+var RelationArray = [], BaseArray = [], dd = { elements: {} }, DDFrom = '', DDTo = '';
 
 // Page coordinates to the element's own (those of its positioned container).
 function DDPlace(el, x, y) {
@@ -12,7 +12,7 @@ function DDPlace(el, x, y) {
     el.style.top = (y - r.top - window.pageYOffset + box.scrollTop) + 'px';
 }
 function DDElement(div) {
-    this.moveTo = function (x, y) { DDPlace(div, x, y); };
+    this.moveTo = function (x, y) { div.style.left = x + 'px'; div.style.top = y + 'px'; }; // in the node container
     this.setZ = function (z) { div.style.zIndex = z; };
     this.show = function () { div.style.visibility = 'visible'; };
     div.style.cursor = CURSOR_HAND;

@@ -710,12 +710,11 @@ Start:
         Dim PosYval As Integer = 1
         Dim PosIndexval As Integer = PositionBase
         Dim ICount As Integer
-        Dim FoundIndex As Integer
+        Dim FoundIndex As Integer = -1
         Dim DtRow As DataRow
         Dim FoundIndex1 As Integer = -1
         ' FoundIndex ends as the PositionList index of the first parent already positioned, or -1
-        ' if none is. With no parent rows the loop never runs and FoundIndex keeps 0, so the node
-        ' is placed relative to PositionList(0).
+        ' if none is (also when the user may see none of the node's parents).
         For ICount = 0 To ParentTable.Rows.Count - 1
             FoundIndex = CheckExistanceInArray(ParentTable.Rows(ICount)("Node_Num"))
             If Not FoundIndex = -1 Then
