@@ -189,7 +189,7 @@ Partial Class Controls_MyData
 
         Dim count As Integer = 0
         If NodeList.Count > 0 Then
-            While count <> NodeList.Count - 1
+            While count <> NodeList.Count
                 If TableDefTable.Rows.Count = 0 Then
                     TableDefTable = OTables.GetTableDefOnNodes(NodeList.Item(count))
                 Else

@@ -5,7 +5,7 @@ Partial Public Class Table_DataTableDefinition
     ''' The page markup writes this value into the form.
     ''' </summary>
     Protected ParamString As Integer
-    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ParamString = CInt(IIf(Not (Request.Params("RefNo") Is Nothing), CInt(Request.Params("RefNo").ToString), ""))
 

@@ -151,13 +151,25 @@ Public Class WebTableTests
     Public Sub MyInformation_TablesIHaveAccessTo_AddOthersSharableTables()
         Dim mine = NewTable(), others = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Shared " & Tag, "syn", "Y", "Y", Nothing, 3, Nothing, Nothing,
             Nothing, Nothing, Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        Dim onMyNode = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("OnMine " & Tag, "syn", "Y", "N", Node, 3, Nothing, Nothing,
+            Nothing, Nothing, Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
         Web.Get("FavouritesNodes/MyInformation.aspx?FEV=INFH")
         Assert.Contains("TabNo=" & mine & """", Web.Html)
         Assert.DoesNotContain("TabNo=" & others & """", Web.Html)
         Dim access = C & "NodalDisplayArea$drpTableAccess"
         Web.Post(New Dictionary(Of String, String) From {{access, "2"}}, access)
         Assert.Contains("TabNo=" & mine & """", Web.Html)
+        Assert.Contains("TabNo=" & onMyNode & """>OnMine " & Tag, Web.Html)
         Assert.Contains("TabNo=" & others & """>Shared " & Tag, Web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub MyInformation_FromTheNavigationBar_OpensANewTable()
+        Web.Get("User/OutofOffice.aspx")
+        Web.Get(New Uri(New Uri(Web.Url), Regex.Match(Web.Html, "href=""([^""]*)"">My Information<").Groups(1).Value).ToString())
+        Web.Post(New Dictionary(Of String, String), Regex.Match(Web.Html, "name=""([^""]*NewNodeButton)""").Groups(1).Value)
+        Assert.Equal(200, Web.Status)
+        Assert.EndsWith("/Table/AddNewTableDefinition.aspx", Web.Url)
     End Sub
 
     <Fact>
@@ -168,9 +180,9 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
-    Public Sub DataTableDefinition_Opens()
-        Web.Get("Table/DataTableDefinition.aspx?RefNo=" & NewTable())
-        Assert.Contains("name=""Des""", Web.Html)
+    Public Sub DataTableDefinition_ShowsTheTableItOpens()
+        Dim t = NewTable()
+        Assert.Matches("\s" & t & "\s+<input type=""text"" name=""Des""", Web.Get("Table/DataTableDefinition.aspx?RefNo=" & t))
     End Sub
 
     <Fact>

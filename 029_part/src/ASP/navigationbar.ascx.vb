@@ -25,7 +25,7 @@ Namespace ASP
             Favourites1 = New controls_favourites_ascx()
             Favourites1.InitializeAsUserControl(Page)
             Favourites1.ID = "Favourites1"
-            Dim pages As String = "home.aspx|Home|MyDoc.aspx|My Documents|MyAlert.aspx|My Alerts|FavouritesNodes/MyInformation.aspx|My Information|MyFevDocs.aspx|My Favourites|Searches/AdvanceSearch.aspx|Advanced Search|User/OutofOffice.aspx|Out of Office"
+            Dim pages As String = "home.aspx|Home|MyDoc.aspx|My Documents|MyAlert.aspx|My Alerts|FavouritesNodes/MyInformation.aspx?FEV=INFH|My Information|MyFevDocs.aspx|My Favourites|Searches/AdvanceSearch.aspx|Advanced Search|User/OutofOffice.aspx|Out of Office"
             If Context.Session IsNot Nothing AndAlso CStr(Context.Session("UserType")) = "A" Then pages &= "|User/UserList.aspx|Users|Nodes/ListNodeType.aspx|Node Types|Document/ListDocumentClass.aspx|Document Classes|Document/ListDocumentClassTemplate.aspx|Class Templates|Admin/AuditEnq.aspx|Audit|Admin/ConfigSMTP.aspx|SMTP Settings"
             Dim p() As String = pages.Split("|"c)
             For i As Integer = 0 To p.Length - 1 Step 2
