@@ -324,7 +324,7 @@ Public Class Search
         sqlStr += "AND NODE_NO IN("
         sqlStr += TabList & ")"
 
-        If SearchSynopsis = False Then
+        If SearchSynopsis = True Then
             sqlStr += "OR (SYNOPSIS LIKE '%" & SearchWord & "%'"
 
             If OwnedBy > 0 Then

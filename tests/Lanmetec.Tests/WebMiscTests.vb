@@ -58,6 +58,18 @@ Public Class WebMiscTests
     End Sub
 
     <Fact>
+    Public Sub AdvanceSearch_SearchesTheTablesSynopsesWhenSynopsisIsTicked()
+        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Tab", "about " & Tag, "Y", "N", NewNode("N"), 3, Nothing, Nothing, Nothing, Nothing,
+            Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        Web.Get("Searches/AdvanceSearch.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchString", Tag}, {C & "chkTables", "on"}, {C & "btnSearch", "Search"}})
+        Assert.DoesNotContain("TABLE (" & t & ")", Web.Html)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchString", Tag}, {C & "chkTables", "on"}, {C & "chkSynopsis", "on"}, {C & "btnSearch", "Search"}})
+        Assert.Contains("TABLE (" & t & ")- Tab</a>", Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub Searches_ListsWhatTheHeaderSearchBoxFinds()
         Dim a = NewNode("One " & Tag), b = NewNode("Two " & Tag)
         Web.Get("testpage.aspx")
