@@ -56,7 +56,7 @@ Public Class Controls_Alerts
         oCommon = New CommonFunctions(Provider, connection)
         If Page.IsPostBack = False Then
             LoadAlertType()
-            ListAllAlertDateWise()
+            LoadAlertTypeSection(Nothing, Nothing)
         Else
             ' Grids are added at run time, so they must be rebuilt on every postback or their
             ' image clicks never reach grd_ImageClick. ViewState holds the type shown last time;

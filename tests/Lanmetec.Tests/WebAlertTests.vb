@@ -87,6 +87,8 @@ Public Class WebAlertTests
         Assert.Equal({"0", "1", "D", "P", "S"}, Options("drpAlertType"))
         Web.Post(New Dictionary(Of String, String) From {{C & "NodalDisplayArea$drpAlertType", "D"}}, C & "NodalDisplayArea$drpAlertType")
         Assert.Equal({"doc" & Tag}, Shown())
+        Web.Get(New Uri(New Uri(Web.Url), Net.WebUtility.HtmlDecode(Regex.Match(Web.Html, "href=""([^""]*ATV=D)""").Groups(1).Value)).ToString())
+        Assert.Equal({"doc" & Tag}, Shown())
         ClickInRow("doc", "MMBlueEyeImg")
         Assert.Contains("Alert/WatchDocument.aspx?Type=D&RefNo=" & d, Web.Url)
         Web.Get("MyAlert.aspx")
