@@ -280,8 +280,6 @@ Partial Public Class Admin_AuditEnq
         rtnInt = 0
         rtnInt = oAudit.Del_Audit(CStr(hshpara("SEARCH_USER_ID")), CStr(hshpara("SEARCH_DATETIME_FROM")), CStr(hshpara("SEARCH_DATETIME_TO")), CStr(hshpara("SEARCH_TYPE")), CStr(hshpara("SEARCH_REF")), CStr(hshpara("SEARCH_VERSION")), CStr(hshpara("SEARCH_EVENT")), CStr(hshpara("SEARCH_ITEM_REF")))
 
-
-        btnExport.Visible = False
         str = "Data Purge Successfully!!!"
         Return str
     End Function

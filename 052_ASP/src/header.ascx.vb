@@ -145,8 +145,6 @@ Public Class includes_header
         Cxnstring = ConfigurationManager.AppSettings("ConnectionString")
         oUser = New MM_User.User(Provider, Cxnstring)
         Dim Catching As Integer = oUser.INSERT_MMRELEASE(Version, System.Web.HttpContext.Current.User.Identity.Name)
-        Dim cs As ClientScriptManager = Page.ClientScript
-        cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "MMRELNOTES()", True)
     End Sub
 
     Protected Sub ImgStoreMyView_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgStoreMyView.Click
@@ -177,7 +175,7 @@ Public Class includes_header
                 If strNUrl.Contains("&") Then
                     strNUrl = strNUrl.Substring(0, strNUrl.IndexOf("&"))
                 End If
-                StrMyView = strNUrl & "^Alerts$" & hndAlertStatus.Value.ToString() & "|" & hnddrpAlertType.Value.ToString() & "^Nodes$" & hndNodesStatus.Value.ToString() & "|" & hnddrpNodesAccess.Value.ToString() & "|" & hnddrpNodeTypes.Value.ToString() & "^Docs$" & hndMyDocsStatus.Value.ToString() & "|" & hnddrpDocumentAccess.Value.ToString() & "|" & hnddrpDocumentTypes.Value.ToString() & "^Data$" & hndMyDataStatus.Value.ToString() & "|" & hnddrpTableAccess.Value.ToString() & "|" & hnddrpTableTypes.Value.ToString() & "^Metrices$" & hndMetricsStatus.Value.ToString()
+                StrMyView = strNUrl & "^Alerts$" & hndAlertStatus.Value.ToString() & "|" & hnddrpAlertType.Value.ToString() & "^Nodes$" & hndNodesStatus.Value.ToString() & "|" & hnddrpNodesAccess.Value.ToString() & "|" & hnddrpNodeTypes.Value.ToString() & "|" & hnddrpNodeLevel.Value.ToString() & "^Docs$" & hndMyDocsStatus.Value.ToString() & "|" & hnddrpDocumentAccess.Value.ToString() & "|" & hnddrpDocumentTypes.Value.ToString() & "^Data$" & hndMyDataStatus.Value.ToString() & "|" & hnddrpTableAccess.Value.ToString() & "|" & hnddrpTableTypes.Value.ToString() & "^Metrices$" & hndMetricsStatus.Value.ToString()
                 oUser.UpdateMyView(iUserID, StrMyView)
                 If oUser.GetMyView(iUserID).ToString <> "" Then
                     Response.Redirect(oUser.GetMyView(iUserID).ToString, False)

@@ -229,6 +229,16 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
+    Public Sub Header_StoresTheNodalDisplayAsMyView_AndTheBarGoesBackToIt()
+        Dim u = NewUser("N"), web As New Site(CStr(u)), n = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "", "A", Now, u, u, Nothing, Nothing)
+        web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
+        web.Post(Form("ctl00$PHeader$ImgStoreMyView.x", "1", "ctl00$PHeader$ImgStoreMyView.y", "1"))
+        web.Get("User/UserList.aspx")
+        web.Post(Form(), "ctl00$Navigationbar$lnkMyViewHome")
+        Assert.Contains("/NodalDisplay.aspx?Nodal_ID=" & n & "&", web.Url)
+    End Sub
+
+    <Fact>
     Public Sub Header_StoresHomeWithItsSectionsAsMyView()
         Dim u = NewUser("H"), web As New Site(CStr(u)), h = "ctl00$PHeader$"
         web.Get("home.aspx")
