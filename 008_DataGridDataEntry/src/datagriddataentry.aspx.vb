@@ -1263,14 +1263,12 @@ Public Class DataGridDataEntry_DataGridDataEntry
         FormatArray = FormatList.Split("^")
         TypeArray = TypeList.Split(",")
         MandaArray = MandList.Split(",")
-        MandaArray.SetValue("N", 0)
         FieldArray = FieldList.Split(",")
         'Checking validation for mandatory list
         For j = 0 To StrArray.Length - 1
             CellVal = StrArray(j)
             Dim RowNo As Integer = CalRowNo(j + 1, TypeArray.Length - 1)
             If CellVal = "" Then
-                HasRowValue = True
                 If MandaArray(NOCol) = "Y" Then
                     If strErrorMessage = "" Then
                         strErrorMessage = "* Error::Cell(" & RowNo & "," & NOCol + 1 & ") should not be blank as it is a mandatory field."
@@ -1282,8 +1280,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
 
             Else
                 HasRowValue = False
-                If TypeArray(NOCol) <> "coro" Then
-                    If FormatArray(NOCol) <> "" Then
+                If TypeArray(NOCol + 1) <> "coro" Then
+                    If FormatArray(NOCol + 1) <> "" Then
                         StrCheck = ""
                         StrCheck = ValidEntry(CellVal, FormatArray(NOCol + 1), FieldArray(NOCol + 1))
                         If StrCheck <> "" Then
@@ -1298,7 +1296,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                     End If
                 End If
             End If
-            If HasRowValue = False And (j + 1) Mod (TypeArray.Length) = 0 And strErrorMessage <> "" Then
+            If HasRowValue = False And (j + 1) Mod (TypeArray.Length - 1) = 0 And strErrorMessage <> "" Then
                 If strValidMessage = "" Then
                     strValidMessage = strErrorMessage
                 Else
@@ -1306,11 +1304,11 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 End If
                 HasRowValue = True
                 strErrorMessage = ""
-            ElseIf HasRowValue = True And (j + 1) Mod (TypeArray.Length) = 0 Then
+            ElseIf HasRowValue = True And (j + 1) Mod (TypeArray.Length - 1) = 0 Then
                 ArrayDeleteRow.Add(RowNo)
                 HasRowValue = True
                 strErrorMessage = ""
-            ElseIf HasRowValue = False And (j + 1) Mod (TypeArray.Length) = 0 Then
+            ElseIf HasRowValue = False And (j + 1) Mod (TypeArray.Length - 1) = 0 Then
                 HasRowValue = True
                 strErrorMessage = ""
             End If

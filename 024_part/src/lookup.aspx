@@ -6,6 +6,7 @@
 <head id="head" runat="server">
     <title>LookUp</title>
     <link rel="stylesheet" href="../includes/style.css" />
+    <script type="text/javascript" src="../JavaScripts/Lanmetec.js"></script>
     <style type="text/css">
         .gDropDownList 
         {background-color: #9B95CA;

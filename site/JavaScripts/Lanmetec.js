@@ -213,17 +213,68 @@ function displayCalendar(field, format) {
     field.focus();
 }
 
-// Data entry grid (DataGridDataEntry.aspx): the page keeps the grid (rows XML and its lists) in hdnXmlString, as
-// Grid_Reload and Addrow give it; its cells, tick column left out, go to Addrow and SaveData joined by |.
+// Data grids (DataGridDataEntry, DataSummary, test pages): the page keeps the grid in hdnXmlString, joined by [##]: the
+// rows XML (cell 0 the tick column), the column labels, widths, alignments, edit types and field types, then on the entry
+// page the mandatory list and each cell's edit message (#). Shown as a plain table in gridbox (made after the page list
+// or the hidden field where the page has none): a tick box, a box for each cell the user may edit, else the cell's text
+// (its own HTML where it is CDATA).
+function doOnLoad() {
+    var hdn = LanmetecControl('hdnXmlString'), p = hdn.value.split('[##]'), labels = (p[1] || '').split(','), types = (p[4] || '').split(','),
+        fields = (p[5] || '').split(','), msgs = (p[7] || '').split('#'), box = document.getElementById('gridbox'), t = document.createElement('table'),
+        rows = new DOMParser().parseFromString(p[0] || '<rows/>', 'text/xml').getElementsByTagName('row'), tr = t.insertRow(), cells, td, e;
+    if (!box) { e = LanmetecControl('divPageList') || hdn; box = e.parentNode.insertBefore(document.createElement('div'), e.nextSibling); box.id = 'gridbox'; }
+    t.border = 1;
+    for (var j = 0; j < labels.length; j++) tr.insertCell().textContent = labels[j];
+    for (var i = 0; i < rows.length; i++) {
+        tr = t.insertRow();
+        for (j = 0, cells = rows[i].getElementsByTagName('cell'); j < labels.length && j < cells.length; j++) {
+            td = tr.insertCell(); e = document.createElement('input');
+            if (types[j] == 'ch') e.type = 'checkbox';
+            else if (!types[j] || types[j] == 'ro' || msgs[i * (labels.length - 1) + j]) {
+                td[cells[j].firstChild && cells[j].firstChild.nodeType == 4 ? 'innerHTML' : 'textContent'] = cells[j].textContent;
+                continue;
+            } else { e.defaultValue = cells[j].textContent; e.onchange = LanmetecCellChange; if (fields[j] == 'lookup') e.onclick = LanmetecLookup; }
+            td.appendChild(e);
+        }
+    }
+    box.innerHTML = '';
+    box.appendChild(t);
+}
+// The grid's rows XML anew (a reload, filter or page), shown.
+function LanmetecGridXml(xml) {
+    var e = LanmetecControl('hdnXmlString'), v = e.value.split('[##]');
+    v[0] = xml; e.value = v.join('[##]');
+    doOnLoad();
+}
+// A grid row's cells after its tick, as the user typed them.
+function LanmetecRowCells(tr) {
+    for (var j = 1, v = [], e; j < tr.cells.length; j++) { e = tr.cells[j].getElementsByTagName('input')[0]; v.push(e ? e.value : tr.cells[j].textContent); }
+    return v;
+}
+// The row numbers (1 up) of the ticked rows.
+function LanmetecTicked() {
+    for (var i = 1, rows = document.getElementById('gridbox').firstChild.rows, ids = []; i < rows.length; i++) if (rows[i].cells[0].firstChild.checked) ids.push(i);
+    return ids.join(',');
+}
+// Delete: the ticked rows (on the summary, of its page) through the page's Ajax_OnDelete, then the grid anew.
+function OnDelete() {
+    var ids = LanmetecTicked(), s = LanmetecAjax('Ajax_OnFilter'), r;
+    if (!ids) return;
+    r = s ? s.Ajax_OnDelete(ids, LanmetecValue('hdnCurPage'), LanmetecValue('hdnPageSize'), LanmetecValue('hdnTableNo'))
+        : LanmetecAjax('Ajax_OnDelete').Ajax_OnDelete(ids, LanmetecValue('hdnTableNo'));
+    if (r.error) alert(r.error.Message); else if (s) OnFilter(); else ReloadGrid();
+}
+
+// Data entry grid (DataGridDataEntry.aspx): Grid_Reload and Addrow give the grid anew; its cells, tick column left out,
+// go to Addrow and SaveData joined by |.
 function LanmetecGridCells() {
-    var x = new DOMParser().parseFromString(LanmetecValue('hdnXmlString').split('[##]')[0] || '<rows/>', 'text/xml'), rows = x.getElementsByTagName('row'), c = [];
-    for (var i = 0; i < rows.length; i++) for (var j = 1, cells = rows[i].getElementsByTagName('cell'); j < cells.length; j++) c.push(cells[j].textContent);
+    for (var i = 1, rows = document.getElementById('gridbox').firstChild.rows, c = []; i < rows.length; i++) c = c.concat(LanmetecRowCells(rows[i]));
     return c.join('|');
 }
 function LanmetecGridResult(r) {
     if (r.error) alert(r.error.Message);
     else if (r.value == 'c0') alert('The table has no columns.');
-    else LanmetecControl('hdnXmlString').value = r.value;
+    else { LanmetecControl('hdnXmlString').value = r.value; doOnLoad(); }
 }
 function ReloadGrid() {
     LanmetecGridResult(LanmetecAjax('Grid_Reload').Grid_Reload(LanmetecValue('txtTimePeriod'), LanmetecValue('drpDataNode') || 0, LanmetecValue('hdnTableNo'),
@@ -236,9 +287,33 @@ function Addrow() {
 }
 function OnSave() {
     var p = LanmetecValue('hdnXmlString').split('[##]'), r = LanmetecAjax('SaveData').SaveData(LanmetecGridCells(), LanmetecValue('hdnTableNo'),
-        LanmetecValue('drpDataNode') || LanmetecValue('hdnNodeNo'), LanmetecValue('hdnFormatList'), p[4], p[6], p[5], LanmetecValue('txtTimePeriod') || LanmetecValue('hdnTimePeriod'));
+        LanmetecValue('drpDataNode') || LanmetecValue('hdnNodeNo'), LanmetecValue('hdnFormatList'), p[4], p[6], p[5], LanmetecValue('hdnTimePeriod'));
     if (r.error) alert(r.error.Message); else if (r.value) alert(r.value.replace(/<br>/g, '\n')); else ReloadGrid();
     return false;
+}
+function OnDownLoad() { window.location.href = LanmetecRoot + 'DataGridDataEntry/DownLoadData.aspx?TabNo=' + LanmetecValue('hdnTableNo'); }
+// A cell changed: the page computes the row's calculated cells from its cells (MakeEditPage: column#value##...).
+function LanmetecCellChange() {
+    var tr = this.parentNode.parentNode, cols = LanmetecValue('hdnColumnList').split(','), r = LanmetecAjax('MakeEditPage').MakeEditPage(LanmetecValue('hdnTableNo'),
+        '', '', LanmetecValue('hdnNodeNo'), LanmetecValue('hdnUid'), cols[this.parentNode.cellIndex - 1], this.value, '|' + LanmetecRowCells(tr).join('|'), ',' + cols);
+    if (r.error) { alert(r.error.Message); return; }
+    for (var i = 0, a = r.value ? r.value.split('##') : []; i < a.length; i++) tr.cells[cols.indexOf(a[i].split('#')[0]) + 1].textContent = a[i].split('#')[1];
+}
+// A lookup cell (its column has a valid table): the lookup popup lists the valid table's values; ajax_TPNID gives its
+// arguments (table#period#id#row#cell#valid column#display#valid table#value).
+function LanmetecLookup() {
+    var td = this.parentNode, d = td.cellIndex - 1, r = LanmetecAjax('ajax_TPNID').ajax_TPNID(LanmetecValue('hdnTableNo'), td.parentNode.rowIndex, td.cellIndex,
+        LanmetecValue('hdnValidColumnList').split(',')[d], LanmetecValue('hdnVDisplayList').split('#')[d], LanmetecValue('hdnVTableNoList').split(',')[d], this.value), a;
+    if (r.error) { alert(r.error.Message); return; }
+    a = r.value.split('#');
+    LanmetecPopup('DataGridDataEntry/lookup.aspx?tabNo=' + a[0] + '&TP=' + a[1] + '&ID=' + encodeURIComponent(a[2]) + '&RowID=' + a[3] + '&CellID=' + a[4] +
+        '&ValidColumn=' + a[5] + '&VDisplay=' + a[6] + '&VTableNo=' + a[7] + '&OriginalVal=' + encodeURIComponent(a[8]), 'MMLookup', 300, 150);
+}
+// Lookup popup (DataGridDataEntry/lookup.aspx): Save puts the value picked in the grid cell that opened it (hdnRowID: row#cell after the tick).
+function SaveMe() {
+    var rc = LanmetecValue('hdnRowID').split('#');
+    window.opener.document.getElementById('gridbox').firstChild.rows[rc[0]].cells[+rc[1] + 1].firstChild.value = LanmetecValue('drpLookup');
+    window.close();
 }
 
 // Data summary (DataSummary.aspx): the filter's boxes (ids are column names) select the rows the page keeps for its
@@ -255,7 +330,7 @@ function OnFilter() {
         f.join(';'), v.join(';'), LanmetecValue('hdnPageSize'), LanmetecValue('hdnFieldTypeList'), LanmetecValue('hndNodeNoList'), LanmetecValue('hdnFormatList'));
     if (r.error) { alert(r.error.Message); return false; }
     a = r.value.split('[##]');
-    e = LanmetecControl('hdnXmlString'); v = e.value.split('[##]'); v[0] = a[0]; e.value = v.join('[##]');
+    LanmetecGridXml(a[0]);
     LanmetecControl('hdnTotPage').value = a[1]; LanmetecControl('hdnLastPageSize').value = a[2]; LanmetecControl('hdnCurPage').value = 1;
     LanmetecControl('divPageList').innerHTML = a[3] || '';
     return false;
@@ -264,6 +339,29 @@ function ShowAll() {
     var all = LanmetecControl('divFilter').getElementsByTagName('input');
     for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox') all[i].checked = false; else if (all[i].type == 'text') all[i].value = '';
     return OnFilter();
+}
+// Page links (F first, P previous, N next, L last, or a page number): the page gives that page's links and rows.
+function PageChange(n) {
+    var cur = +LanmetecValue('hdnCurPage'), tot = LanmetecValue('hdnTotPage'), r, a;
+    n = { F: 1, P: cur - 1, N: cur + 1, L: tot }[n] || n;
+    r = LanmetecAjax('Ajax_PageChange').Ajax_PageChange(n, tot, LanmetecValue('hdnFieldTypeList'), LanmetecValue('hdnPageSize'), LanmetecValue('hdnTableNo'));
+    if (r.error) { alert(r.error.Message); return; }
+    a = r.value.split('[##]');
+    LanmetecControl('divPageList').innerHTML = a[0];
+    LanmetecControl('hdnCurPage').value = n;
+    LanmetecGridXml(a[1]);
+}
+// A row's document links (its place in the whole list gives table[#]period[#]id[#]node): add a document to the row (A),
+// open its one document (S) or list its documents (M) in a popup.
+function TrapLinkedDocClick(kind) {
+    var tr = window.event.target.closest('#gridbox > table > tbody > tr'), m = { A: 'Ajax_OpenDefineDocumentData', S: 'Ajax_OpenDataDocBlobContent', M: 'Ajax_OpenDataDocTab' }[kind],
+        r = LanmetecAjax(m)[m](LanmetecValue('hdnTableNo'), (LanmetecValue('hdnCurPage') - 1) * LanmetecValue('hdnPageSize') + tr.rowIndex - 1), a;
+    window.event.preventDefault();
+    if (r.error) { alert(r.error.Message); return; }
+    a = r.value.split('[#]');
+    if (kind == 'A') window.location.href = LanmetecRoot + 'Document/DefineDataDocument.aspx?TABNO=' + a[0] + '&TP=' + a[1] + '&ID=' + encodeURIComponent(a[2]);
+    else LanmetecPopup(kind == 'S' ? 'Document/OpenDataDocBlobContent.aspx?TABNO=' + a[0] + '&TP=' + a[1] + '&ID=' + encodeURIComponent(a[2])
+        : 'Document/DataDocTab.aspx?TableNo=' + a[0] + '&TimePeriod=' + a[1] + '&ID=' + encodeURIComponent(a[2]), 'MMDataDoc', 600, 400);
 }
 // A new row: the datasheet that makes one from the table number.
 function OpenNewTable() { window.location.href = LanmetecRoot + 'Table/TestforDatasheet.aspx?TableNo=' + LanmetecValue('hdnTableNo'); }

@@ -247,8 +247,9 @@ Partial Public Class datagriddataentry_datasummary_aspx
         divFilter = div
         div.ID = "divFilter"
         ' Fixed 150px height with overflow:auto makes the filter area scroll rather than grow.
-        ' Absolute positioning takes it out of the normal page flow.
-        CType(div, IAttributeAccessor).SetAttribute("style", "position:absolute;height:150px;width:100%;overflow:auto;border:solid 1px #cccccc; vertical-align:top;")
+        ' It stays in the page flow: the literal HTML that held its absolutely placed box (App.res) is
+        ' blank here, so the box lay over the page links and the grid below and took their clicks.
+        CType(div, IAttributeAccessor).SetAttribute("style", "height:150px;width:100%;overflow:auto;border:solid 1px #cccccc; vertical-align:top;")
         Dim filter As ZenleVan.SummaryFilter
         Dim parser As IParserAccessor = div
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                          "))

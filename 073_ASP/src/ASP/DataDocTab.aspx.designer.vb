@@ -86,6 +86,7 @@ Public Class document_datadoctab_aspx
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
         head = BuildControlHead1()
         accessor.AddParsedSubObject(head)
+        accessor.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & "<body >" & vbCrLf & "    "))
         form = BuildControlForm1()
         accessor.AddParsedSubObject(form)

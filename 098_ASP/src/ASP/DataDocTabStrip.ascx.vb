@@ -435,6 +435,9 @@ Public Class controls_datadoctabstrip_ascx
         ' The grid's client ID goes into a script variable so the page's script can find the
         ' rendered grid. Changing the grid ID or its naming container changes this value.
         __w.Write(GridTab.ClientID)
+        ' The resource slice below held the rest of the script and its end; it is blank here, so the script
+        ' ends after the grid ID, else the page after it would be read as script.
+        __w.Write("';" & vbCrLf & "</script>")
         ' Writes 2334 bytes of the shared string resource, starting at offset 0. It sits between
         ' the grid ID literal and the first table cell, so its length must stay in step with the
         ' resource read in the constructor.
