@@ -1,0 +1,216 @@
+Imports System.Data
+Imports OpenQA.Selenium
+Imports Xunit
+
+' Issue 26, the data entry and data summary grids in a real browser. Each test signs in as its own user, owner of a node
+' and of a monthly data table (NAME mandatory, VALUE1, VALUE2 in the format #,###, VALUE3 = VALUE1 * 2 + VALUE2) holding
+' the rows Apple 1 2 4 and Pear 3 1 7 of this month.
+Public Class WebGridBrowserTests
+    Implements IDisposable
+    Private Const P As String = "SqlServer"
+    Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
+        "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Period As String = Now.ToString("MM-yyyy")
+    Private ReadOnly User As Integer, Node As Integer, T As Integer, B As Browser
+
+    Public Sub New()
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "GB" & Tag)
+        User = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("GB" & Tag)
+        Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
+        T = NewTable("Stock " & Tag, "M")
+        Col(T, "NAME", "Name", mandatory:="Y") : Col(T, "VALUE1", "Qty") : Col(T, "VALUE2", "Price", format:="#,###")
+        Col(T, "VALUE3", "Total", "VALUE1 * 2 + VALUE2")
+        Row(T, Period, "r1", "Apple", 1, 2, 4) : Row(T, Period, "r2", "Pear", 3, 1, 7)
+        B = New Browser(CStr(User))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        B.Dispose()
+    End Sub
+
+    Private Sub Sql(text As String, ParamArray values As Object())
+        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
+        For i = 0 To values.Length - 1
+            r.AddParameter(CStr(i), values(i))
+        Next
+        Db.ExecuteNonQuery(r)
+    End Sub
+
+    Private Function NewTable(name As String, period As String) As Integer
+        Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+            period, Nothing, "Y", Now, User, User, 0, Nothing, Nothing)
+    End Function
+
+    Private Sub Col(table As Integer, name As String, label As String, Optional calc As String = "", Optional mandatory As String = "N",
+                    Optional format As String = "", Optional validTable As Object = Nothing)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, COLUMN_MANDATORY, VALID_TABLE, VALID_COLUMN, VALID_DISPLAY) " &
+            "VALUES (@0, @1, @2, @2, 10, @3, @4, @5, @6, 'NAME', 'STATUS1')", table, name, label, calc, format, mandatory, If(validTable, DBNull.Value))
+    End Sub
+
+    Private Sub Row(table As Integer, period As String, id As String, name As String, ParamArray v As Object())
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@0, @1, @2, @3, @4, @5, @6, @7, @8)",
+            table, period, id, name, v(0), v(1), v(2), name.ToLower(), Node)
+    End Sub
+
+    Private Function Rows() As String
+        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
+            .RequestCommand = "SELECT TIMEPERIOD, NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T & " ORDER BY NAME"})
+        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+    End Function
+
+    Private Sub OpenEntry()
+        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T)
+    End Sub
+
+    ''' <summary>The grid as the user sees it: rows by ;, cells by | (a box's value, else the cell's text; a tick box empty).</summary>
+    Private Function Grid() As String
+        Return CStr(B.Script("return [].map.call(document.getElementById('gridbox').firstChild.rows, function (tr) { return [].map.call(tr.cells, " &
+            "function (td) { var e = td.querySelector('input'); return e ? (e.type == 'checkbox' ? '' : e.value) : td.textContent; }).join('|'); }).join(';')"))
+    End Function
+
+    ''' <summary>The grid row whose name cell holds name (the last row for "").</summary>
+    Private Function GridRow(name As String) As IWebElement
+        Return B.Driver.FindElement(By.XPath("//div[@id='gridbox']/table/tbody/tr[" &
+            If(name = "", "last()", "td[2]='" & name & "' or td[2]/input/@value='" & name & "'") & "]"))
+    End Function
+
+    ''' <summary>Types the values into the row's boxes after its tick.</summary>
+    Private Sub TypeRow(row As IWebElement, ParamArray values As String())
+        Dim boxes = row.FindElements(By.CssSelector("input:not([type=checkbox])"))
+        For i = 0 To values.Length - 1
+            boxes(i).Clear()
+            boxes(i).SendKeys(values(i))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Grids_ShowTheTablesRows_OnTheEntrySummaryAndTestPages()
+        OpenEntry()
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4;|Pear|3|1|7", Grid())
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4;|Pear|3|1|7", Grid())
+        B.Open("test/WebForm1.aspx")
+        B.Open("test/Test.aspx")
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
+    Public Sub NewRow_TypedTickedAndSaved_KeepsItsValuesAndThePeriod()
+        OpenEntry()
+        B.Find("btnNewRow").Click()
+        TypeRow(GridRow(""), "Kiwi", "5", "3")
+        GridRow("").FindElement(By.CssSelector("input[type=checkbox]")).Click()
+        B.Find("btnSave").Click()
+        OpenEntry()
+        Assert.Contains("|Kiwi|5|3|13", Grid())
+        Assert.Equal(Period & ",Apple,1,2,4;" & Period & ",Kiwi,5,3,13;" & Period & ",Pear,3,1,7", Rows())
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
+    Public Sub Save_ReportsAnEmptyRequiredCellAndAWrongNumber_AndStoresNothing()
+        OpenEntry()
+        B.Find("btnNewRow").Click()
+        TypeRow(GridRow(""), "", "5", "abc")
+        B.Find("btnSave").Click()
+        Dim said = String.Join(vbLf, B.Dialogs)
+        Assert.Contains("* Error::Cell(3,1) should not be blank as it is a mandatory field.", said)
+        Assert.Contains("* Error::Cell(3,3):Entry does not match format #,###", said)
+        Assert.Equal(Period & ",Apple,1,2,4;" & Period & ",Pear,3,1,7", Rows())
+    End Sub
+
+    <Fact>
+    Public Sub CalculatedCell_IsFilledAsTheRowChanges_AndSaved()
+        OpenEntry()
+        TypeRow(GridRow("Apple"), "Apple", "6")
+        B.Find("btnSave").Click()
+        Assert.Equal(Period & ",Apple,6,2,14;" & Period & ",Pear,3,1,7", Rows())
+        Assert.Contains("|Apple|6|2|14", Grid())
+    End Sub
+
+    <Fact>
+    Public Sub Lookup_SavePutsThePickedValueInTheCell()
+        Dim colours = NewTable("Colours " & Tag, "I")
+        Col(colours, "NAME", "Name") : Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
+        Col(T, "STATUS2", "Colour", validTable:=colours)
+        OpenEntry()
+        GridRow("Pear").FindElements(By.TagName("input"))(2).Click()
+        B.SwitchWindow()
+        B.Find("drpLookup").SendKeys("blue")
+        B.Find("btnSave").Click()
+        B.SwitchWindow(first:=True)
+        Assert.Contains("|Pear|Blue|3|1|7", Grid())
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
+    Public Sub EntryDelete_RemovesTheTickedRows()
+        OpenEntry()
+        GridRow("Pear").FindElement(By.CssSelector("input[type=checkbox]")).Click()
+        B.Find("btnDelete").Click()
+        Assert.Equal(Period & ",Apple,1,2,4", Rows())
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4", Grid())
+    End Sub
+
+    <Fact>
+    Public Sub Download_SavesTheGridAsCsv()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "dl" & Tag)
+        IO.Directory.CreateDirectory(dir)
+        B.Driver.ExecuteCdpCommand("Browser.setDownloadBehavior", New Dictionary(Of String, Object) From {{"behavior", "allow"}, {"downloadPath", dir}})
+        OpenEntry()
+        B.Find("btnDownload").Click()
+        Dim until = Now.AddSeconds(30)
+        Do Until IO.Directory.GetFiles(dir, "*.csv").Length > 0 OrElse Now > until
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Contains("""Apple"",""1"",""2"",""4""", IO.File.ReadAllText(IO.Directory.GetFiles(dir, "*.csv")(0)))
+    End Sub
+
+    <Fact>
+    Public Sub Summary_PagesForwardAndBack()
+        For i = 1 To 10
+            Row(T, Period, "x" & i, "Item" & i.ToString("00"), i, 1, 1)
+        Next
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        Assert.Equal(11, Grid().Split(";"c).Length)
+        B.Driver.FindElement(By.CssSelector("#divPageList a[title='Next Page']")).Click()
+        Assert.Equal(3, Grid().Split(";"c).Length)
+        Assert.Equal("2", B.Find("hdnCurPage").GetAttribute("value"))
+        B.Driver.FindElement(By.CssSelector("#divPageList a[title='Prev Page']")).Click()
+        Assert.Equal(11, Grid().Split(";"c).Length)
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
+    Public Sub SummaryDelete_RemovesTheTickedRows()
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        GridRow("Apple").FindElement(By.CssSelector("input[type=checkbox]")).Click()
+        B.Find("btnDelete").Click()
+        Assert.Equal(Period & ",Pear,3,1,7", Rows())
+        Assert.Equal("|Name|Qty|Price|Total;|Pear|3|1|7", Grid())
+    End Sub
+
+    <Fact>
+    Public Sub SummaryRowDocuments_AddOpenAndListTheRowsDocuments()
+        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@0, @1, 'Invoices', 'Y', '10')", T, "I" & Tag)
+        Dim docs = New BrateZo.DocumentData(P, Cn), note = System.Text.Encoding.ASCII.GetBytes("note " & Tag)
+        For Each d In {"r1:Note A", "r2:Note B", "r2:Note C"}
+            Call New MM_Document.Document(P, Cn).Insert_MMDocBLOB(docs.INS_DOCUMENT_FOR_DATA(T, d.Split(":"c)(0), Period, "I" & Tag, d.Split(":"c)(1),
+                10, "N" & d.Last(), "note.txt", User, Node, "1", ""), note)
+        Next
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        For Each link In {"Apple|S|Note A" & vbLf & "(Attached File:- note.txt )", "Pear|M|Note C"}
+            Dim l = link.Split("|"c)
+            GridRow(l(0)).FindElement(By.XPath(".//img[contains(@onclick, ""'" & l(1) & "'"")]")).Click()
+            B.SwitchWindow()
+            Assert.Contains(l(2), B.Text)
+            B.Driver.Close()
+            B.SwitchWindow(first:=True)
+        Next
+        B.ClickAndWait(GridRow("Pear").FindElement(By.LinkText("Add")))
+        Assert.Contains("Adding document against record r2 :- Pear", B.Text)
+        Assert.Empty(B.Errors)
+    End Sub
+End Class
