@@ -348,6 +348,9 @@ Namespace ASP
         Private Sub __Render__control1(__w As HtmlTextWriter, parameterContainer As Control)
             __w.Write(vbCrLf & "<script language=""javascript"" type=""text/javascript"">" & vbCrLf & vbCrLf & "    var gridViewCtlId  = '")
             __w.Write(GridTab.ClientID)
+            ' The resource slice below held the rest of the script and its end; it is blank here, so the script
+            ' ends after the grid ID, else the page after it would be read as script.
+            __w.Write("';" & vbCrLf & "</script>")
             Me.WriteUTF8ResourceString(__w, 0, 47954, True)
             parameterContainer.Controls(0).RenderControl(__w)
             __w.Write("</td></tr>" & vbCrLf & "                <tr valign=""top"">" & vbCrLf & "                      <td style=""height: 155px;""  valign=""top"">" & vbCrLf & "                       ")
