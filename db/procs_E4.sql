@@ -235,7 +235,7 @@ BEGIN
   DELETE FROM MMDATA WHERE MMDATA.TABLENO = TABLENO AND MMDATA.ID LIKE '*META*%';
 END$$
 
--- New tables not yet announced to the watchers of their node.
+-- New tables not yet announced to the watchers of their node (SERVICE_DONE: when they were told; a refresh keeps it).
 DROP PROCEDURE IF EXISTS SVR_WATCH_NODE_SEL_TABDEF$$
 CREATE PROCEDURE SVR_WATCH_NODE_SEL_TABDEF()
 BEGIN
@@ -625,11 +625,11 @@ CREATE PROCEDURE INS_MMDATA(
   IN PHONE4 varchar(50), IN PHONE5 varchar(50), IN MOBILE1 varchar(50), IN MOBILE2 varchar(50), IN VERSION1 varchar(50),
   IN VERSION2 varchar(50), IN VERSION3 varchar(50), IN VERSION4 varchar(50), IN VERSION5 varchar(50), IN STATUS1 varchar(255),
   IN STATUS2 varchar(255), IN STATUS3 varchar(255), IN STATUS4 varchar(255), IN STATUS5 varchar(255), IN NOTES1 longtext,
-  IN NOTES2 longtext, IN NOTES3 longtext, IN NOTES4 longtext, IN NOTES5 longtext, IN VALUE1 double,
-  IN VALUE2 double, IN VALUE3 double, IN VALUE4 double, IN VALUE5 double, IN VALUE6 double,
-  IN VALUE7 double, IN VALUE8 double, IN VALUE9 double, IN VALUE10 double, IN VALUE11 double,
-  IN VALUE12 double, IN VALUE13 double, IN VALUE14 double, IN VALUE15 double, IN VALUE16 double,
-  IN VALUE17 double, IN VALUE18 double, IN VALUE19 double, IN VALUE20 double, IN USER_ID1 int,
+  IN NOTES2 longtext, IN NOTES3 longtext, IN NOTES4 longtext, IN NOTES5 longtext, IN VALUE1 decimal(18,2),
+  IN VALUE2 decimal(18,2), IN VALUE3 decimal(18,2), IN VALUE4 decimal(18,2), IN VALUE5 decimal(18,2), IN VALUE6 decimal(18,2),
+  IN VALUE7 decimal(18,2), IN VALUE8 decimal(18,2), IN VALUE9 decimal(18,2), IN VALUE10 decimal(18,2), IN VALUE11 decimal(18,2),
+  IN VALUE12 decimal(18,2), IN VALUE13 decimal(18,2), IN VALUE14 decimal(18,2), IN VALUE15 decimal(18,2), IN VALUE16 decimal(18,2),
+  IN VALUE17 decimal(18,2), IN VALUE18 decimal(18,2), IN VALUE19 decimal(18,2), IN VALUE20 decimal(18,2), IN USER_ID1 int,
   IN USER_ID2 int, IN USER_ID3 int, IN USER_ID4 int, IN USER_ID5 int, IN USER_ID6 int,
   IN USER_ID7 int, IN USER_ID8 int, IN USER_ID9 int, IN USER_ID10 int, IN REF1 int,
   IN REF2 int, IN REF3 int, IN REF4 int, IN REF5 int, IN DATE1 datetime,
@@ -655,11 +655,11 @@ CREATE PROCEDURE UPD_MMDATA(
   IN PHONE4 varchar(50), IN PHONE5 varchar(50), IN MOBILE1 varchar(50), IN MOBILE2 varchar(50), IN VERSION1 varchar(50),
   IN VERSION2 varchar(50), IN VERSION3 varchar(50), IN VERSION4 varchar(50), IN VERSION5 varchar(50), IN STATUS1 varchar(255),
   IN STATUS2 varchar(255), IN STATUS3 varchar(255), IN STATUS4 varchar(255), IN STATUS5 varchar(255), IN NOTES1 longtext,
-  IN NOTES2 longtext, IN NOTES3 longtext, IN NOTES4 longtext, IN NOTES5 longtext, IN VALUE1 double,
-  IN VALUE2 double, IN VALUE3 double, IN VALUE4 double, IN VALUE5 double, IN VALUE6 double,
-  IN VALUE7 double, IN VALUE8 double, IN VALUE9 double, IN VALUE10 double, IN VALUE11 double,
-  IN VALUE12 double, IN VALUE13 double, IN VALUE14 double, IN VALUE15 double, IN VALUE16 double,
-  IN VALUE17 double, IN VALUE18 double, IN VALUE19 double, IN VALUE20 double, IN USER_ID1 int,
+  IN NOTES2 longtext, IN NOTES3 longtext, IN NOTES4 longtext, IN NOTES5 longtext, IN VALUE1 decimal(18,2),
+  IN VALUE2 decimal(18,2), IN VALUE3 decimal(18,2), IN VALUE4 decimal(18,2), IN VALUE5 decimal(18,2), IN VALUE6 decimal(18,2),
+  IN VALUE7 decimal(18,2), IN VALUE8 decimal(18,2), IN VALUE9 decimal(18,2), IN VALUE10 decimal(18,2), IN VALUE11 decimal(18,2),
+  IN VALUE12 decimal(18,2), IN VALUE13 decimal(18,2), IN VALUE14 decimal(18,2), IN VALUE15 decimal(18,2), IN VALUE16 decimal(18,2),
+  IN VALUE17 decimal(18,2), IN VALUE18 decimal(18,2), IN VALUE19 decimal(18,2), IN VALUE20 decimal(18,2), IN USER_ID1 int,
   IN USER_ID2 int, IN USER_ID3 int, IN USER_ID4 int, IN USER_ID5 int, IN USER_ID6 int,
   IN USER_ID7 int, IN USER_ID8 int, IN USER_ID9 int, IN USER_ID10 int, IN REF1 int,
   IN REF2 int, IN REF3 int, IN REF4 int, IN REF5 int, IN DATE1 datetime,

@@ -46,9 +46,10 @@ Partial Public Class Table_Editdatasheet
 
             If table.ContainsKey(varTable) Then
                 If varTable.IndexOf("VALUE") <> "-1" Then
-                    ' Columns named with VALUE compare as numbers, so "5.50" becomes "5.5".
-                    ' Non-numeric input makes CDbl throw.
+                    ' Columns named with VALUE compare as numbers, so "5.50" becomes "5.5" on both
+                    ' sides. Non-numeric input makes CDbl throw.
                     varCol = CDbl(varCol)
+                    If TypeOf table(varTable) Is Decimal Then table(varTable) = CDbl(table(varTable))
                 End If
                 If String.Compare(CStr(table(varTable)).ToUpper().Trim(), varCol, False) <> 0 Then
                     varChange = "Changed"

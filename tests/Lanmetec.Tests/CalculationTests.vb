@@ -26,7 +26,7 @@ Public Class CalculationTests
         sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1,VALUE2) VALUES(" & t & ",'032024','A','1','4')")
         Call New BrateZo.RowCalculation(P, Cn).Start_RowCalculation(t, "A", "032024", "VALUE1", "5", "")
         Dim row = db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT VALUE1, VALUE3 FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)
-        Assert.Equal({5.0, 14.0}, {row(0), row(1)})
+        Assert.Equal({5D, 14D}, {row(0), row(1)})
     End Sub
 
     <Fact>

@@ -79,7 +79,7 @@ Public Class WebDataEntryTests
         Assert.Contains("Cell(1,2) should not be blank as it is a mandatory field", Grid("SaveData", save))
         save(save.Length - 1) = "Apple|1|2|4|Pear|3|1.5|7|Kiwi|5|3|13"
         Assert.Contains("""value"":""""", Grid("SaveData", save))
-        Assert.Equal("Apple,1,2,4;Kiwi,5,3,13;Pear,3,1.5,7", Rows())
+        Assert.Equal("Apple,1.00,2.00,4.00;Kiwi,5.00,3.00,13.00;Pear,3.00,1.50,7.00", Rows())
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Grid("Ajax_OnDelete", "strDeleteRow", "1", "intTabNo", T)
         Assert.Equal(2, Rows().Split(";"c).Length)
@@ -89,11 +89,11 @@ Public Class WebDataEntryTests
     Public Sub Download_GivesTheRowsOfTheGridAndOfTheSummaryAsCsv()
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T)
-        Assert.Contains("""Name"",""Qty"",""Price"",""Total""" & vbCrLf & """Apple"",""1"",""2"",""4""" & vbCrLf & """Pear"",""3"",""1"",""7""", Web.Html)
+        Assert.Contains("""Name"",""Qty"",""Price"",""Total""" & vbCrLf & """Apple"",""1.00"",""2.00"",""4.00""" & vbCrLf & """Pear"",""3.00"",""1.00"",""7.00""", Web.Html)
         Web.Get("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T & "&PageIndex=1")
         Assert.StartsWith("Stock " & Tag & " As ", Web.Html)
-        Assert.Contains("""Pear"",""3"",""1"",""7""", Web.Html)
+        Assert.Contains("""Pear"",""3.00"",""1.00"",""7.00""", Web.Html)
     End Sub
 
     <Fact>
@@ -108,9 +108,9 @@ Public Class WebDataEntryTests
         Dim sheet = Ajax("DataGridDataEntry_DataSummary", "Ajax_OpenDataSheetPanel", "Table_No", T, "RowNo", 0)
         Assert.Contains(T & "[#]I[#]r2[#]" & Node, sheet)
         Web.Get("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=I&NodeNo=" & Node)
-        Assert.Matches("id=""VALUE2""[^>]*value=""1""", Web.Html)
+        Assert.Matches("id=""VALUE2""[^>]*value=""1.00""", Web.Html)
         Ajax("DataGridDataEntry_DataSummary", "Ajax_OnDelete", "strDeleteRow", "1", "Cur_page", 1, "pageSize", 10, "intTabNo", T)
-        Assert.Equal("Apple,1,2,4", Rows())
+        Assert.Equal("Apple,1.00,2.00,4.00", Rows())
     End Sub
 
     <Fact>
@@ -120,7 +120,7 @@ Public Class WebDataEntryTests
         Assert.Contains("Mandatory Error", Ajax("Table_Editdatasheet", "Column_Validation", "tabNo", T, "ColumnName", "VALUE1", "CtrlText", ""))
         Assert.Contains("Entry exceeds maximum length of 10", Ajax("Table_Editdatasheet", "Column_Validation", "tabNo", T, "ColumnName", "NAME", "CtrlText", "Apple pie 12"))
         Ajax("Table_Editdatasheet", "RowCalulation", "tabno", T, "tid", "r1", "TP", "I", "ColName", "VALUE2", "ColValue", "10")
-        Assert.Equal("Apple,1,10,12;Pear,3,1,7", Rows())
+        Assert.Equal("Apple,1.00,10.00,12.00;Pear,3.00,1.00,7.00", Rows())
         Assert.Contains("Not Changed", Ajax("Table_Editdatasheet", "CheckDataChangeinDataSheet", "TABLENO", T, "TIMEPERIOD", "I", "ID", "r1", "Arr", "[[""VALUE2"",""10""]]"))
     End Sub
 
