@@ -25,6 +25,7 @@ Partial Public Class MMService
                         If Not WatchDT Is Nothing Then
                             If WatchDT.Rows.Count > 0 Then
                                 For Each currentrow As DataRow In WatchDT.Rows
+                                    TransForWatchNode = New ArrayList
                                     ' Deleting before inserting keeps one "N" alert per user and
                                     ' node. If the delete fails, it is only logged, and the insert
                                     ' below still runs.
@@ -47,7 +48,7 @@ Partial Public Class MMService
                                             ALERT_DESC = "New Status has been entered for  " + CurrentNodeStatus("NODE_NUM").ToString & " - " & NODE_DESC
                                             ObjDocument.SERVICE_WATCH_DOC_INS_MMALERT( _
                                                                             TransForWatchNode, _
-                                                                            ObjCommFunc.SERVICE_GET_PARENT_NODE_OWNER(CurrentNodeStatus("NODE_NUM")), _
+                                                                            currentrow("USER_ID"), _
                                                                             ALERT_REF, _
                                                                             ALERT_DESC, _
                                                                             ALERT_VERSION, _

@@ -23,9 +23,9 @@ Partial Public Class MMService
             MMDataDT = service_obj.SERVICE_DATA_ITEM_SEL_MMDATA("S")
 
             If Not MMDataDT Is Nothing Then
-                ' One list is created per pass and shared by every row in that pass.
-                TransForItem = New ArrayList
+                ' One list is created per row.
                 For Each rw As DataRow In MMDataDT.Rows
+                    TransForItem = New ArrayList
                     TableDT = service_obj.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(rw("TABLENO")))
 
                     ' An empty assignee falls back to the user who owns the task's node.
@@ -72,8 +72,8 @@ Partial Public Class MMService
             ' This pass differs from the first only in quoting SCHEDULED_FINISH in the alert text.
             MMDataDT = service_obj.SERVICE_DATA_ITEM_SEL_MMDATA("F")
             If Not MMDataDT Is Nothing Then
-                TransForItem = New ArrayList
                 For Each rw As DataRow In MMDataDT.Rows
+                    TransForItem = New ArrayList
                     TableDT = service_obj.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(rw("TABLENO")))
                     If rw("ASSIGNED_USER_ID") <> "" Then
                         assignedto1 = rw("ASSIGNED_USER_ID")

@@ -37,6 +37,7 @@ Partial Public Class MMService
             Dim IdNo, IdValue As Object
             Dim DtFileRecived() As String
             objCommonFunc = New CommonFunctions(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
+            objPesudoTab = New BrateZo.ReRowCalculationUpTree(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
             If Not (IsNothing(objCommonFunc.GetAllTabels())) Then
                 MMTable = objCommonFunc.GetAllTabels()
             End If

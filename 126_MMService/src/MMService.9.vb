@@ -28,8 +28,8 @@ Partial Public Class MMService
     End Function
 
     ''' <summary>
-    ''' Each branch replaces every occurrence of one placeholder and returns. Dates are built as
-    ''' day/month/year text. An empty string, or one without "@", is returned unchanged.
+    ''' Each branch replaces one placeholder, then the others through the recursive call. Dates are
+    ''' built as day/month/year text. An empty string, or one without "@", is returned unchanged.
     ''' </summary>
     Public Function ChkSqlStrForMicro(ByVal SqlStr As String) As String
         If SqlStr.Length > 0 Then
@@ -43,7 +43,7 @@ Partial Public Class MMService
                     Dim Start As String
                     Start = SDate + "/" + SYear
                     SqlStr = SqlStr.Replace("@SYEAR@", Start)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@EYEAR@") <> -1 Then 'End Year
                     Dim SDate As String = "31/12"
@@ -51,7 +51,7 @@ Partial Public Class MMService
                     Dim Start As String
                     Start = SDate + "/" + SYear
                     SqlStr = SqlStr.Replace("@EYEAR@", Start)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@SMONTH@") <> -1 Then 'Start Month
                     Dim SDate As String = "01"
@@ -61,7 +61,7 @@ Partial Public Class MMService
                     ' The month is not zero-padded. For March 2024 this gives "01/3/2024".
                     Start = SDate + "/" + SMonth + "/" + SYear
                     SqlStr = SqlStr.Replace("@SMONTH@", Start)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@EMONTH@") <> -1 Then 'End Month
                     Dim EDate As String
@@ -72,7 +72,7 @@ Partial Public Class MMService
                     EDate = isLastDayOfMonth()
                     Ending = EDate + "/" + EMonth + "/" + EYear
                     SqlStr = SqlStr.Replace("@EMONTH@", Ending)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@SQUARTER@") <> -1 Then  'Start Quarter
                     Dim SQuarter As String
@@ -84,7 +84,7 @@ Partial Public Class MMService
                     Dim arrSQuarter As Array = SQuarter.Split("/")
                     Dim SQuarterDate As String = arrSQuarter(1) & "/" & arrSQuarter(0) & "/" & arrSQuarter(2)
                     SqlStr = SqlStr.Replace("@SQUARTER@", SQuarterDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@EQUARTER@") <> -1 Then 'End Quarter
                     Dim EQuarter As String
@@ -92,7 +92,7 @@ Partial Public Class MMService
                     Dim arrEQuarter As Array = EQuarter.Split("/")
                     Dim EQuarterDate As String = arrEQuarter(1) & "/" & arrEQuarter(0) & "/" & arrEQuarter(2)
                     SqlStr = SqlStr.Replace("@EQUARTER@", EQuarterDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@SWEEK@") <> -1 Then 'Start Week 
                     Dim WeekSDate As String
@@ -102,7 +102,7 @@ Partial Public Class MMService
                     Dim arrWeekSDate As Array = WeekSDate.Split("/")
                     Dim WeekSDated As String = arrWeekSDate(1) & "/" & arrWeekSDate(0) & "/" & arrWeekSDate(2)
                     SqlStr = SqlStr.Replace("@SWEEK@", WeekSDated)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 ElseIf SqlStr.LastIndexOf("@EWEEK@") <> -1 Then 'End Week
                     Dim WeekEDate As String
@@ -110,7 +110,7 @@ Partial Public Class MMService
                     Dim arrWeekEDated As Array = WeekEDate.Split("/")
                     Dim WeekEDated As String = arrWeekEDated(1) & "/" & arrWeekEDated(0) & "/" & arrWeekEDated(2)
                     SqlStr = SqlStr.Replace("@EWEEK@", WeekEDated)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ChkSqlStrForMicro(SqlStr)
                     Return SqlStr
                 Else
                     ' Reached when the string has an "@" but none of the known tokens. Callers get
@@ -215,7 +215,7 @@ Partial Public Class MMService
             Dim Subj As String = Err_Msg
             Dim BodyValue As String = Err_Msg
             objMail = New MM_Mail.Mail
-            objMail.SendMailToMultipleReceipent(EMAIL_FROM, USER_MAILID, SendTo, Nothing, Subj, BodyValue, Nothing, 25)
+            objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, SendTo, Nothing, Subj, BodyValue, Nothing, MM_ReadServiceSetting.Service_SMTP_PORT)
         End If
     End Sub
 
@@ -460,6 +460,8 @@ Partial Public Class MMService
         Dim stmpColNames As String = ""
         Dim RetCol As Integer = 0
         Try
+            MyTable = New DataTable
+            ArrColList = New ArrayList
             objPrjApp = New MSProject.ApplicationClass
             ' Opened read-only, with any resource pool also read-only.
             If objPrjApp.FileOpen(filePath, True, , , , , , , , , , MSProject.PjPoolOpen.pjPoolReadOnly) = True Then

@@ -414,11 +414,11 @@ Partial Public Class MMService
 
                 For Each DocumentDR As DataRow In DocumentDT.Rows
 
-                    TransForWatchNode = New ArrayList
                     WatchDT = ObjDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CInt(DocumentDR("NODE_NUM")), "N")
                     If IsNothing(WatchDT) = False AndAlso WatchDT.Rows.Count > 0 Then
 
                         For Each WatchDR As DataRow In WatchDT.Rows
+                            TransForWatchNode = New ArrayList
                             UserDT = ObjDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CInt(WatchDR("USER_ID")))
 
                             If ObjCommFunc.SERVICE_RECORD_EXISTS_IN_MMALERT(CInt(WatchDR("USER_ID")), "D", CInt(DocumentDR("DOC_NO"))) = True Then

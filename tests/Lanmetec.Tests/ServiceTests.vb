@@ -190,5 +190,78 @@ Public Class ServiceTests
         Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'NAME', 'Name')", T)
         Run(Svc, "External_Data_Refersh")
         Assert.Equal("Design", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", T))
+        Run(Svc, "External_Data_Refersh")
+        Assert.Equal(1L, Exec("SELECT COUNT(*) FROM MMDATA WHERE TABLENO = @p0", T))
+    End Sub
+
+    ' A cycle's jobs with several watchers, rows or refreshes.
+    Private Function WatchedNode(ParamArray Watchers As Integer()) As Integer
+        Dim Node = NewNode(Watchers(0))
+        For Each W In Watchers
+            Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'N', @p1, 'V')", W, Node)
+        Next
+        Return Node
+    End Function
+
+    Private Shared Function Alerts(User As Integer, Type As String) As Long
+        Return CLng(Exec("SELECT COUNT(*) FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = @p1", User, Type))
+    End Function
+
+    <Fact>
+    Public Sub WatchedNodes_AlertsEachWatcherOfEachNewDocument()
+        Dim W1 = NewUser("w1"), W2 = NewUser("w2"), Node = WatchedNode(W1, W2)
+        NewDoc("I", W1, Node) : NewDoc("I", W1, Node)
+        Run(Svc, "WatchedNodes")
+        Assert.Equal({2L, 2L}, {Alerts(W1, "D"), Alerts(W2, "D")})
+    End Sub
+
+    <Fact>
+    Public Sub WatchedNodes_AlertsEachWatcherOfANewNodeStatus()
+        Dim W1 = NewUser("w1"), W2 = NewUser("w2"), Node = WatchedNode(W1, W2)
+        Exec("INSERT INTO MMNODESTATUS (NODE_NUM, STATUS_DATE, STATUS, STATUS_BY) VALUES (@p0, NOW(), 'On track', @p1)", Node, W1)
+        Run(Svc, "WatchedNodes")
+        Assert.Equal({1L, 1L}, {Alerts(W1, "N"), Alerts(W2, "N")})
+    End Sub
+
+    <Fact>
+    Public Sub WatchedNodes_AlertsTheWatcherOfANewTableOnlyOnce()
+        Dim W = NewUser("w"), T = NewTable(W, WatchedNode(W))
+        Run(Svc, "WatchedNodes")
+        Dim First = Exec("SELECT REFNUMBER FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'T'", W)
+        Call New MM_CommonFunctions.CommonFunctions("SqlServer", Cn).UpdateTableMMDEF(T)
+        Run(Svc, "WatchedNodes")
+        Assert.Equal(First, Exec("SELECT REFNUMBER FROM MMALERTS WHERE USER_ID = @p0 AND ALERT_TYPE = 'T'", W))
+    End Sub
+
+    <Fact>
+    Public Sub AssignItemMMData_AlertsTheAssigneeOfEveryOverdueItem()
+        Dim Owner = NewUser("o"), Assignees = {NewUser("a1"), NewUser("a2"), NewUser("a3")}
+        Dim Tables = Assignees.Select(Function(A) NewItem(Owner, CStr(A))).ToArray()
+        Run(Svc, "AssignItemMMData")
+        Assert.Equal(Tables.Select(Function(T) T & "^I^7"), Assignees.Select(Function(A) CStr(Exec("SELECT MAX(ALERT_REF) FROM MMALERTS WHERE USER_ID = @p0", A))))
+    End Sub
+
+    ' A table refreshed from the test database through ODBC, Link mapping its columns to those of Query.
+    Private Function OdbcTable(Owner As Integer, Query As String, Link As String) As Integer
+        Dim T = NewTable(Owner, NewNode(Owner))
+        Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_SELECT = @p2, DATA_CONNECT_REFRESH_TIME = 0, " &
+             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" &
+             New SqlConnectionStringBuilder(Cn).InitialCatalog & ";User=lanmetec;Password=lanmetec", Query)
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES " & Link, T)
+        Run(Svc, "External_Data_Refersh")
+        Return T
+    End Function
+
+    <Fact>
+    Public Sub ExternalDataRefresh_ReplacesEveryMacroOfTheQuery()
+        Dim T = OdbcTable(NewUser("o"), "SELECT '@EYEAR@ @SMONTH@' AS PERIOD", "(@p0, 'NAME', 'PERIOD')")
+        Assert.Equal("31/12/" & Now.Year & " 01/" & Now.Month & "/" & Now.Year, Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", T))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalDataRefresh_AlertsTheOwnerOfTextForANumberColumn()
+        Dim Owner = NewUser("o"), T = OdbcTable(Owner, "SELECT 'n/a' AS QTY", "(@p0, 'VALUE1', 'QTY')")
+        Assert.Equal("Value feed into table " & Tag & "on ID " & T & " is not numeric.", Alert(Owner, "E"))
+        Assert.True(Mailed(Tag & "o@example.com", "Value feed into table " & Tag))
     End Sub
 End Class
