@@ -77,9 +77,9 @@ Public Class WebDataEntryTests
         Dim save = {"Table_No", CObj(T), "Node_No", Node, "FormatList", "^^^^", "TypeList", "ch,ed,ed,ed,ed", "MandList", "N,Y,N,N",
             "FieldList", "chk,FT,FT,FT,FT", "Tperiod", "I", "strCellVal", "Apple||2|4|Pear|3|1|7|Kiwi|5|3|13"}
         Assert.Contains("Cell(1,2) should not be blank as it is a mandatory field", Grid("SaveData", save))
-        save(save.Length - 1) = "Apple|1|2|4|Pear|3|1.5|7|Kiwi|5|3|13"
+        save(save.Length - 1) = "Apple|1|2|4|Pear|3|1.5|7|Kiwi|5||13"
         Assert.Contains("""value"":""""", Grid("SaveData", save))
-        Assert.Equal("Apple,1.00,2.00,4.00;Kiwi,5.00,3.00,13.00;Pear,3.00,1.50,7.00", Rows())
+        Assert.Equal("Apple,1.00,2.00,4.00;Kiwi,5.00,,13.00;Pear,3.00,1.50,7.00", Rows())
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Grid("Ajax_OnDelete", "strDeleteRow", "1", "intTabNo", T)
         Assert.Equal(2, Rows().Split(";"c).Length)
