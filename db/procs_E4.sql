@@ -235,12 +235,14 @@ BEGIN
   DELETE FROM MMDATA WHERE MMDATA.TABLENO = TABLENO AND MMDATA.ID LIKE '*META*%';
 END$$
 
--- New tables not yet announced to the watchers of their node (SERVICE_DONE: when they were told; a refresh keeps it).
+-- New tables not yet announced to the watchers of their node. SERVICE_DONE is NULL for a new table and again after
+-- each refresh (082 UpdateTableMMDEF), so a table whose announcement (a 'T' alert) is there is not new.
 DROP PROCEDURE IF EXISTS SVR_WATCH_NODE_SEL_TABDEF$$
 CREATE PROCEDURE SVR_WATCH_NODE_SEL_TABDEF()
 BEGIN
   SELECT t.TABLENO, t.TABLE_NAME, t.NODE_NO, t.TABLE_OWNER FROM MMTABLEDEF t
-  WHERE t.SERVICE_DONE IS NULL AND t.NODE_NO IS NOT NULL ORDER BY t.TABLENO;
+  WHERE t.SERVICE_DONE IS NULL AND t.NODE_NO IS NOT NULL
+    AND NOT EXISTS (SELECT 1 FROM MMALERTS a WHERE a.ALERT_TYPE = 'T' AND a.ALERT_REF = CAST(t.TABLENO AS CHAR)) ORDER BY t.TABLENO;
 END$$
 
 DROP PROCEDURE IF EXISTS SVR_WATCH_NODE_UPD_MMTABDEF$$

@@ -999,7 +999,7 @@ Public Class CommonFunctions
         Dim i As Integer
         dr = New DataRequest(Me._Provider)
         Dim today As Date = Now()
-        Dim qury As String = "update mmtabledef set recalc_needed='Y',data_connect_last_refresh='" & today.ToString("dd MMM yyyy HH:mm:ss") & "' where tableno=" & tableno
+        Dim qury As String = "update mmtabledef set service_done=null,recalc_needed='Y',data_connect_last_refresh='" & today.ToString("dd MMM yyyy HH:mm:ss") & "' where tableno=" & tableno
         dr.RequestCommand = qury
         dr.RequestCommandType = CommandType.Text
         Try
