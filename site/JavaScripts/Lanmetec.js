@@ -525,8 +525,14 @@ function SaveToShareTableForNewRow(c) {
     for (var i = 0; i < ids.length; i++) LanmetecControl(ids[i]).value = '';
 }
 // The action chosen: the page gives the grid anew (read-only to approve or defer).
+// An Approve or Defer makes the comment grid read only, as GridEnableDisable renders it (which, run through AjaxPro
+// on a page object without its request's fields, can't); another action gives back the boxes the page enabled.
 function SetGrid() {
-    LanmetecReviewGrid(LanmetecAjax('GridEnableDisable').GridEnableDisable(LanmetecValue('drpAction')));
+    var ro = /^[AD]$/.test(LanmetecValue('drpAction')), all = LanmetecControl('MMDocRejectionApprovGrd').querySelectorAll('input,select,textarea');
+    for (var i = 0; i < all.length; i++) {
+        if (all[i].lanmetecLocked === undefined) all[i].lanmetecLocked = all[i].disabled;
+        all[i].disabled = ro || all[i].lanmetecLocked;
+    }
     return true;
 }
 // Rejecting needs a comment in the grid.

@@ -177,10 +177,16 @@ Public Class WebDocumentTests
         Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
         For i = 0 To 1
             Doc.SERVICE_WATCH_DOC_INS_MMALERT(ids(i), no, "Document needs your REVIEW", "1.1", "R")   ' the service's alert
-            Dim rv As New Site(CStr(ids(i)))
-            rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
-            rv.Post(F("drpAction", {"A", "D"}(i), "btnSave", "Save"))
         Next
+        Using rv As New Browser(CStr(ids(0)))   ' the first reviewer approves in the browser, the second defers over HTTP
+            rv.Open("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+            rv.Find("drpAction").FindElement(OpenQA.Selenium.By.CssSelector("option[value='A']")).Click()
+            rv.ClickAndWait(rv.Find("btnSave"))
+            Assert.Empty(rv.Errors.Concat(rv.Dialogs))
+        End Using
+        Dim rd As New Site(CStr(ids(1)))
+        rd.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
+        rd.Post(F("drpAction", "D", "btnSave", "Save"))
         Assert.Equal({"Approved", "Deferred"}, Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("STATUS").ToString()))
         Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(ids(0), no, "A"))
     End Sub
