@@ -80,12 +80,14 @@ function LanmetecNodePanel(method, value) {
     var p = LanmetecControl('MainPanel');
     if (p && r.value != null) p.innerHTML = r.value;
 }
+// A Del button (its name: ...NodeButton<n>) hands on the node number of its row's hidden field (...NodeHidden<n>).
+function LanmetecNodeNum(name) { return document.getElementsByName(name.replace(/NodeButton([^$]*)$/, 'NodeHidden$1'))[0].value; }
 function AjaxParentControlChange(v) { LanmetecNodePanel('ParentControlChange', v); }
-function AjaxParentControlDelete(v) { LanmetecNodePanel('ParentControlDelete', v); }
+function AjaxParentControlDelete(v) { LanmetecNodePanel('ParentControlDelete', LanmetecNodeNum(v)); }
 function AjaxChildControlChange(v) { LanmetecNodePanel('ChildControlChange', v); }
-function AjaxChildControlDelete(v) { LanmetecNodePanel('ChildControlDelete', v); }
+function AjaxChildControlDelete(v) { LanmetecNodePanel('ChildControlDelete', LanmetecNodeNum(v)); }
 function AjaxSiblingControlChange(v) { LanmetecNodePanel('SiblingControlChange', v); }
-function AjaxSiblingControlDelete(v) { LanmetecNodePanel('SiblingControlDelete', v); }
+function AjaxSiblingControlDelete(v) { LanmetecNodePanel('SiblingControlDelete', LanmetecNodeNum(v)); }
 function validateSave() {
     var d = LanmetecControl('txtDescription');
     if (d && d.value.replace(/\s/g, '') == '') { alert('Enter a description.'); return false; }
