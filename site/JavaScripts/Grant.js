@@ -35,7 +35,7 @@ function ModifyTempLevel(c) {
     GrantShow(Common_Grant.ModifyTempTable(code, code, row.txtusername.value, row.drpdownlevel.value, row.drpdownflow.value,
         GrantRef, GrantType, set, set));
 }
-var ModifyTempFlow = ModifyTempLevel;
+function ModifyTempFlow(c) { ModifyTempLevel(c); }
 function DeleteUserCode(c) {
     if (c.checked) GrantShow(Common_Grant.DeleteValueTempTable(GrantCode(GrantRow(c))));
 }

@@ -46,6 +46,8 @@ function Even(box) { return true; }
 function Closeit() { } // closes the date picker; displayCalendar asks with a prompt, so nothing stays open
 function change_Text() { window.LanmetecChanged = true; }
 function checkDownload(size) { return size > 0; }
+// A page of the site (its path under the root) in a popup (Test.aspx's View Document, which its markup comments out).
+function poptastic(url) { LanmetecPopup(url, 'poptastic', 600, 400); }
 
 // Sections (Alerts, Nodes, Data, Table, Metrics) and the grids in them
 function MinimizeWindow() { LanmetecShow(arguments, false); }
@@ -63,8 +65,15 @@ function LanmetecPanel(id) {
 function HideWindow(id) { LanmetecShow([LanmetecPanel(id)], false); }
 function ShowWindow(id) { LanmetecShow([LanmetecPanel(id)], true); }
 function Restore_Window() { window.location.href = LanmetecRoot + 'home.aspx'; }
-var AddAlertMetaArray = AddMetaArray, AddAlertTempArray = AddTempArray;
-var HideDocWindow = HideWindow, ShowDocWindow = ShowWindow, HideAlertWindow = HideWindow, ShowAlertWindow = ShowWindow;
+// The alert and document grids' panels register and minimise/restore as the other grids' do.
+function AddAlertMetaArray(clientId) { AddMetaArray(clientId); }
+function AddAlertTempArray(id) { AddTempArray(id); }
+function HideAlertWindow(id) { HideWindow(id); }
+function ShowAlertWindow(id) { ShowWindow(id); }
+function HideDocWindow(id) { HideWindow(id); }
+function ShowDocWindow(id) { ShowWindow(id); }
+// The check-out image of a node's documents posts back itself: the page finds its row by the image's unique id.
+function GetUniq(img) { return true; }
 
 // Node editors: the position panels (parents, siblings, children) that the page's AjaxPro method gives anew, the
 // description needed to save, the image chosen shown.
@@ -478,7 +487,10 @@ function LanmetecMeta() {
     LanmetecEnable(['drpID1'], /[UB]/.test(s) && LanmetecValue('drpUpLink') != '');
     LanmetecEnable(['drpID2'], /[DB]/.test(s) && LanmetecValue('drpDownLink') != '');
 }
-var disableMetaSpread = LanmetecMeta, disableMetaUplink = LanmetecMeta, disableMetaUplinkId = LanmetecMeta, disableMetaDownlinkId = LanmetecMeta;
+function disableMetaSpread() { LanmetecMeta(); }
+function disableMetaUplink() { LanmetecMeta(); }
+function disableMetaUplinkId() { LanmetecMeta(); }
+function disableMetaDownlinkId() { LanmetecMeta(); }
 function validateMetaname() {
     var m = LanmetecControl('txtMetaName');
     m.value = m.value.replace(/^\s+|\s+$/g, '');
