@@ -148,11 +148,12 @@ function SaveGridData(box) {
 
 // Review comments grid (Document/DocumentRejectionApproval.aspx): a row's change or deletion goes to the page's
 // shared table (UpdateShareTableForValueChange, DeleteValueTempTable), which gives the grid anew.
+// The controls of the grid row holding c, by their server id (a client id may end in the row's index, _0).
 function LanmetecRow(c) {
     var tr = c, row = {}, all;
     while (tr.tagName != 'TR') tr = tr.parentNode;
     all = tr.getElementsByTagName('*');
-    for (var i = 0; i < all.length; i++) if (all[i].id) row[all[i].id.split('_').pop()] = all[i];
+    for (var i = 0; i < all.length; i++) if (all[i].id) row[all[i].id.replace(/_\d+$/, '').split('_').pop()] = all[i];
     return row;
 }
 function LanmetecReviewGrid(r) {
@@ -640,6 +641,15 @@ function OpenGroupOrder(btn) {
         window.location.href = window.location.href.replace(/&newgroup=1/g, '') + '&newgroup=1';
     }, 500);
     return false;
+}
+// The group popup (Table/GroupOrderNo.aspx): the new group's name and order for the column in hdnItem; the popup closes once taken.
+function SaveGroupOrder() {
+    var name = LanmetecValue('txtGroupName'), order = LanmetecValue('txtGroupOrder'), r;
+    if (name == '' || !/^\d+$/.test(order)) { alert('Enter the group name and a whole number for its order.'); return; }
+    r = LanmetecAjax('Ajax_UpdateSharedTable').Ajax_UpdateSharedTable(LanmetecValue('hdnItem'), name, order);
+    if (r.error) alert(r.error.Message);
+    else if (r.value == '0') alert('Group order ' + order + ' is used by another group.');
+    else window.close();
 }
 function validatedata() {
     var all = document.getElementsByTagName('input');

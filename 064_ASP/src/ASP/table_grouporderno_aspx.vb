@@ -56,6 +56,7 @@ Namespace ASP
             link = __BuildControl__control4()
             parser.AddParsedSubObject(link)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 3753, True))
+            parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             Return head
         End Function
 
@@ -76,6 +77,10 @@ Namespace ASP
             Dim hidden As HtmlInputHidden
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(3753, 1066, True))
+            ' The group's name and order for the column in hdnItem (the form's markup is not in the repository).
+            parser.AddParsedSubObject(New LiteralControl("<table><tr><td class=""gBoldText"">Group Name:</td><td><input type=""text"" id=""txtGroupName"" class=""gTextField"" maxlength=""255"" /></td></tr>" &
+                "<tr><td class=""gBoldText"">Group Order:</td><td><input type=""text"" id=""txtGroupOrder"" class=""gTextField"" /></td></tr><tr><td colspan=""2"" align=""center"">" &
+                "<input type=""button"" id=""btnOK"" value=""OK"" class=""gButton"" onclick=""SaveGroupOrder()"" /> <input type=""button"" value=""Cancel"" class=""gButton"" onclick=""window.close()"" /></td></tr></table>"))
             hidden = __BuildControlhdnItem()
             parser.AddParsedSubObject(hidden)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
