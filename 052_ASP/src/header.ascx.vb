@@ -63,7 +63,7 @@ Public Class includes_header
             DTOOFSUserData = oUser.SEL_EXIST_OOF_USER_DETAILS(CInt(UserID))
             If DTOOFSUserData.Rows.Count > 0 Then
                 Dim cs As ClientScriptManager = Page.ClientScript
-                cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "BK_OOFSSCRIPT()", True)
+                cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "BK_OOFSSCRIPT();", True)
             End If
             Session("OOFS") = "No"
         End If
@@ -86,7 +86,7 @@ Public Class includes_header
                         cs = Page.ClientScript
                         strVersion = MMVersion
                         cs = Page.ClientScript
-                        cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "MMUPDATER()", True)
+                        cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "MMUPDATER();", True)
                         runupdate = False
                         Exit For
                     Next
@@ -146,7 +146,7 @@ Public Class includes_header
         oUser = New MM_User.User(Provider, Cxnstring)
         Dim Catching As Integer = oUser.INSERT_MMRELEASE(Version, System.Web.HttpContext.Current.User.Identity.Name)
         Dim cs As ClientScriptManager = Page.ClientScript
-        cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "MMRELNOTES()", True)
+        cs.RegisterStartupScript(Me.GetType(), "OOFS_ALERT1", "MMRELNOTES();", True)
     End Sub
 
     Protected Sub ImgStoreMyView_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgStoreMyView.Click

@@ -29,6 +29,12 @@ function LanmetecShow(ids, show) {
 
 // Header
 function BK_OOFSSCRIPT() { LanmetecPopup('OOFS_POPUP.aspx', 'OOFS', 400, 200); }
+// The out-of-office popup (OOFS_POPUP.aspx): Clear ends the user's out of office (UPDATE_OOFS).
+function ClearOutOfOffice() {
+    var r = LanmetecAjax('UPDATE_OOFS').UPDATE_OOFS('');
+    if (r.error) alert(r.error.Message);
+    else window.close();
+}
 function MMUPDATER() { LanmetecPopup('Updater.aspx', 'MMUpdater', 600, 400); }
 function MMRELNOTES() {
     LanmetecPopup('UpdateNotes.aspx', 'MMRelNotes', 600, 400);

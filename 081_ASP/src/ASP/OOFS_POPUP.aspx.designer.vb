@@ -47,6 +47,7 @@ Namespace ASP
             Dim parser As IParserAccessor = head
             parser.AddParsedSubObject(title)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 345, True))
+            parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""JavaScripts/Lanmetec.js""></script>"))
             Return head
         End Function
 
@@ -71,6 +72,9 @@ Namespace ASP
             img = __BuildControlImage1()
             parser.AddParsedSubObject(img)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(345, 621, True))
+            ' The out-of-office question and its buttons (the form's markup is not in the repository).
+            parser.AddParsedSubObject(New LiteralControl("<p class=""gBoldText"">You are set as out of office. Clear the setting?</p>" &
+                "<input type=""button"" id=""btnClear"" value=""Clear"" class=""gButton"" onclick=""ClearOutOfOffice()"" /> <input type=""button"" value=""Close"" class=""gButton"" onclick=""window.close()"" /></div>"))
             Return frm
         End Function
 
