@@ -29,6 +29,12 @@ function LanmetecShow(ids, show) {
 
 // Header
 function BK_OOFSSCRIPT() { LanmetecPopup('OOFS_POPUP.aspx', 'OOFS', 400, 200); }
+// The out-of-office popup (OOFS_POPUP.aspx): Clear ends the user's out of office (UPDATE_OOFS).
+function ClearOutOfOffice() {
+    var r = LanmetecAjax('UPDATE_OOFS').UPDATE_OOFS('');
+    if (r.error) alert(r.error.Message);
+    else window.close();
+}
 function MMUPDATER() { LanmetecPopup('Updater.aspx', 'MMUpdater', 600, 400); }
 function MMRELNOTES() {
     LanmetecPopup('UpdateNotes.aspx', 'MMRelNotes', 600, 400);
@@ -46,6 +52,8 @@ function Even(box) { return true; }
 function Closeit() { } // closes the date picker; displayCalendar asks with a prompt, so nothing stays open
 function change_Text() { window.LanmetecChanged = true; }
 function checkDownload(size) { return size > 0; }
+// A page of the site (its path under the root) in a popup (Test.aspx's View Document, which its markup comments out).
+function poptastic(url) { LanmetecPopup(url, 'poptastic', 600, 400); }
 
 // Sections (Alerts, Nodes, Data, Table, Metrics) and the grids in them
 function MinimizeWindow() { LanmetecShow(arguments, false); }
@@ -63,8 +71,15 @@ function LanmetecPanel(id) {
 function HideWindow(id) { LanmetecShow([LanmetecPanel(id)], false); }
 function ShowWindow(id) { LanmetecShow([LanmetecPanel(id)], true); }
 function Restore_Window() { window.location.href = LanmetecRoot + 'home.aspx'; }
-var AddAlertMetaArray = AddMetaArray, AddAlertTempArray = AddTempArray;
-var HideDocWindow = HideWindow, ShowDocWindow = ShowWindow, HideAlertWindow = HideWindow, ShowAlertWindow = ShowWindow;
+// The alert and document grids' panels register and minimise/restore as the other grids' do.
+function AddAlertMetaArray(clientId) { AddMetaArray(clientId); }
+function AddAlertTempArray(id) { AddTempArray(id); }
+function HideAlertWindow(id) { HideWindow(id); }
+function ShowAlertWindow(id) { ShowWindow(id); }
+function HideDocWindow(id) { HideWindow(id); }
+function ShowDocWindow(id) { ShowWindow(id); }
+// The check-out image of a node's documents posts back itself: the page finds its row by the image's unique id.
+function GetUniq(img) { return true; }
 
 // Node editors: the position panels (parents, siblings, children) that the page's AjaxPro method gives anew, the
 // description needed to save, the image chosen shown.
@@ -80,12 +95,14 @@ function LanmetecNodePanel(method, value) {
     var p = LanmetecControl('MainPanel');
     if (p && r.value != null) p.innerHTML = r.value;
 }
+// A Del button (its name: ...NodeButton<n>) hands on the node number of its row's hidden field (...NodeHidden<n>).
+function LanmetecNodeNum(name) { return document.getElementsByName(name.replace(/NodeButton([^$]*)$/, 'NodeHidden$1'))[0].value; }
 function AjaxParentControlChange(v) { LanmetecNodePanel('ParentControlChange', v); }
-function AjaxParentControlDelete(v) { LanmetecNodePanel('ParentControlDelete', v); }
+function AjaxParentControlDelete(v) { LanmetecNodePanel('ParentControlDelete', LanmetecNodeNum(v)); }
 function AjaxChildControlChange(v) { LanmetecNodePanel('ChildControlChange', v); }
-function AjaxChildControlDelete(v) { LanmetecNodePanel('ChildControlDelete', v); }
+function AjaxChildControlDelete(v) { LanmetecNodePanel('ChildControlDelete', LanmetecNodeNum(v)); }
 function AjaxSiblingControlChange(v) { LanmetecNodePanel('SiblingControlChange', v); }
-function AjaxSiblingControlDelete(v) { LanmetecNodePanel('SiblingControlDelete', v); }
+function AjaxSiblingControlDelete(v) { LanmetecNodePanel('SiblingControlDelete', LanmetecNodeNum(v)); }
 function validateSave() {
     var d = LanmetecControl('txtDescription');
     if (d && d.value.replace(/\s/g, '') == '') { alert('Enter a description.'); return false; }
@@ -164,11 +181,12 @@ function SaveAllData() {
 
 // Review comments grid (Document/DocumentRejectionApproval.aspx): a row's change or deletion goes to the page's
 // shared table (UpdateShareTableForValueChange, DeleteValueTempTable), which gives the grid anew.
+// The controls of the grid row holding c, by their server id (a client id may end in the row's index, _0).
 function LanmetecRow(c) {
     var tr = c, row = {}, all;
     while (tr.tagName != 'TR') tr = tr.parentNode;
     all = tr.getElementsByTagName('*');
-    for (var i = 0; i < all.length; i++) if (all[i].id) row[all[i].id.split('_').pop()] = all[i];
+    for (var i = 0; i < all.length; i++) if (all[i].id) row[all[i].id.replace(/_\d+$/, '').split('_').pop()] = all[i];
     return row;
 }
 function LanmetecReviewGrid(r) {
@@ -607,7 +625,10 @@ function LanmetecMeta() {
     LanmetecEnable(['drpID1'], /[UB]/.test(s) && LanmetecValue('drpUpLink') != '');
     LanmetecEnable(['drpID2'], /[DB]/.test(s) && LanmetecValue('drpDownLink') != '');
 }
-var disableMetaSpread = LanmetecMeta, disableMetaUplink = LanmetecMeta, disableMetaUplinkId = LanmetecMeta, disableMetaDownlinkId = LanmetecMeta;
+function disableMetaSpread() { LanmetecMeta(); }
+function disableMetaUplink() { LanmetecMeta(); }
+function disableMetaUplinkId() { LanmetecMeta(); }
+function disableMetaDownlinkId() { LanmetecMeta(); }
 function validateMetaname() {
     var m = LanmetecControl('txtMetaName');
     m.value = m.value.replace(/^\s+|\s+$/g, '');
@@ -757,6 +778,15 @@ function OpenGroupOrder(btn) {
         window.location.href = window.location.href.replace(/&newgroup=1/g, '') + '&newgroup=1';
     }, 500);
     return false;
+}
+// The group popup (Table/GroupOrderNo.aspx): the new group's name and order for the column in hdnItem; the popup closes once taken.
+function SaveGroupOrder() {
+    var name = LanmetecValue('txtGroupName'), order = LanmetecValue('txtGroupOrder'), r;
+    if (name == '' || !/^\d+$/.test(order)) { alert('Enter the group name and a whole number for its order.'); return; }
+    r = LanmetecAjax('Ajax_UpdateSharedTable').Ajax_UpdateSharedTable(LanmetecValue('hdnItem'), name, order);
+    if (r.error) alert(r.error.Message);
+    else if (r.value == '0') alert('Group order ' + order + ' is used by another group.');
+    else window.close();
 }
 function validatedata() {
     var all = document.getElementsByTagName('input');
