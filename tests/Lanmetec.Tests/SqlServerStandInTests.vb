@@ -58,6 +58,6 @@ Public Class SqlServerStandInTests
         Dim f As New MM_CommonFunctions.CommonFunctions("SqlServer", Db.ConnectionString)
         Assert.True(f.InsertInToMMdata("VALUE1,DATE1", "'',''", -DocNo, 0, "1", "I", 0, "", New Date(2024, 3, 5, 23, 59, 59)))
         Dim row = Db.ExecuteDataTable(Req("SELECT VALUE1, DATE1, NEXT_VISIT_DATE FROM MMDATA WHERE TABLENO = " & -DocNo, CommandType.Text)).Rows(0)
-        Assert.Equal({0.0, New Date(1900, 1, 1), New Date(2024, 3, 5, 23, 59, 59)}, row.ItemArray)
+        Assert.Equal({0D, New Date(1900, 1, 1), New Date(2024, 3, 5, 23, 59, 59)}, row.ItemArray)
     End Sub
 End Class

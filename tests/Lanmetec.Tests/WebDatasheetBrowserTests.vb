@@ -60,8 +60,8 @@ Public Class WebDatasheetBrowserTests
         TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("Apricot", B.Find("NAME").GetAttribute("value"))
-        Assert.Equal("Apricot,1,2,4", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
-        Assert.Equal("9", Query("SELECT VALUE1 FROM MMDATA WHERE TABLENO = " & Child))
+        Assert.Equal("Apricot,1.00,2.00,4.00", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Equal("9.00", Query("SELECT VALUE1 FROM MMDATA WHERE TABLENO = " & Child))
         Assert.Empty(B.Errors)
         Assert.Empty(B.Dialogs)
     End Sub
@@ -70,13 +70,14 @@ Public Class WebDatasheetBrowserTests
     Public Sub RowCalculation_UsesTheTypedValue()
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
         TypeAndLeave("VALUE2", "10")
-        Assert.Equal("Apple,1,10,12", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Equal("Apple,1.00,10.00,12.00", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
         Assert.Empty(B.Errors)
     End Sub
 
     <Fact>
     Public Sub NewRowSheet_SavesARowOfTheNode_WithItsCalculatedCell()
         B.Open("Table/TestforDatasheet.aspx?TableNo=" & T)
+        B.Find("DrpDataNode").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Node & "']")).Click()
         TypeAndLeave("NAME", "Kiwi")
         TypeAndLeave("VALUE1", "5")
         TypeAndLeave("VALUE2", "3")
@@ -84,6 +85,6 @@ Public Class WebDatasheetBrowserTests
         Assert.Empty(B.Errors)
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Contains("DataSummary.aspx?TabNo=" & T, B.Driver.Url)
-        Assert.Equal("Kiwi,5,3,13,I," & Node, Query("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Assert.Equal("Kiwi,5.00,3.00,13.00,I," & Node, Query("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
     End Sub
 End Class

@@ -61,7 +61,7 @@ Public Class WebGridBrowserTests
     End Function
 
     Private Sub OpenEntry()
-        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T)
+        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
     End Sub
 
     ''' <summary>The grid as the user sees it: rows by ;, cells by | (a box's value, else the cell's text; a tick box empty).</summary>
@@ -88,9 +88,9 @@ Public Class WebGridBrowserTests
     <Fact>
     Public Sub Grids_ShowTheTablesRows_OnTheEntrySummaryAndTestPages()
         OpenEntry()
-        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4;|Pear|3|1|7", Grid())
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1.00|2|4.00;|Pear|3.00|1|7.00", Grid())
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
-        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4;|Pear|3|1|7", Grid())
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1.00|2|4.00;|Pear|3.00|1|7.00", Grid())
         B.Open("test/WebForm1.aspx")
         B.Open("test/Test.aspx")
         Assert.Empty(B.Errors)
@@ -104,8 +104,8 @@ Public Class WebGridBrowserTests
         GridRow("").FindElement(By.CssSelector("input[type=checkbox]")).Click()
         B.Find("btnSave").Click()
         OpenEntry()
-        Assert.Contains("|Kiwi|5|3|13", Grid())
-        Assert.Equal(Period & ",Apple,1,2,4;" & Period & ",Kiwi,5,3,13;" & Period & ",Pear,3,1,7", Rows())
+        Assert.Contains("|Kiwi|5.00|3|13.00", Grid())
+        Assert.Equal(Period & ",Apple,1.00,2.00,4.00;" & Period & ",Kiwi,5.00,3.00,13.00;" & Period & ",Pear,3.00,1.00,7.00", Rows())
         Assert.Empty(B.Errors)
     End Sub
 
@@ -118,7 +118,7 @@ Public Class WebGridBrowserTests
         Dim said = String.Join(vbLf, B.Dialogs)
         Assert.Contains("* Error::Cell(3,1) should not be blank as it is a mandatory field.", said)
         Assert.Contains("* Error::Cell(3,3):Entry does not match format #,###", said)
-        Assert.Equal(Period & ",Apple,1,2,4;" & Period & ",Pear,3,1,7", Rows())
+        Assert.Equal(Period & ",Apple,1.00,2.00,4.00;" & Period & ",Pear,3.00,1.00,7.00", Rows())
     End Sub
 
     <Fact>
@@ -126,8 +126,8 @@ Public Class WebGridBrowserTests
         OpenEntry()
         TypeRow(GridRow("Apple"), "Apple", "6")
         B.Find("btnSave").Click()
-        Assert.Equal(Period & ",Apple,6,2,14;" & Period & ",Pear,3,1,7", Rows())
-        Assert.Contains("|Apple|6|2|14", Grid())
+        Assert.Equal(Period & ",Apple,6.00,2.00,14.00;" & Period & ",Pear,3.00,1.00,7.00", Rows())
+        Assert.Contains("|Apple|6.00|2|14.00", Grid())
     End Sub
 
     <Fact>
@@ -141,7 +141,7 @@ Public Class WebGridBrowserTests
         B.Find("drpLookup").SendKeys("blue")
         B.Find("btnSave").Click()
         B.SwitchWindow(first:=True)
-        Assert.Contains("|Pear|Blue|3|1|7", Grid())
+        Assert.Contains("|Pear|Blue|3.00|1|7.00", Grid())
         Assert.Empty(B.Errors)
     End Sub
 
@@ -150,8 +150,8 @@ Public Class WebGridBrowserTests
         OpenEntry()
         GridRow("Pear").FindElement(By.CssSelector("input[type=checkbox]")).Click()
         B.Find("btnDelete").Click()
-        Assert.Equal(Period & ",Apple,1,2,4", Rows())
-        Assert.Equal("|Name|Qty|Price|Total;|Apple|1|2|4", Grid())
+        Assert.Equal(Period & ",Apple,1.00,2.00,4.00", Rows())
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1.00|2|4.00", Grid())
     End Sub
 
     <Fact>
@@ -165,7 +165,7 @@ Public Class WebGridBrowserTests
         Do Until IO.Directory.GetFiles(dir, "*.csv").Length > 0 OrElse Now > until
             Threading.Thread.Sleep(100)
         Loop
-        Assert.Contains("""Apple"",""1"",""2"",""4""", IO.File.ReadAllText(IO.Directory.GetFiles(dir, "*.csv")(0)))
+        Assert.Contains("""Apple"",""1.00"",""2.00"",""4.00""", IO.File.ReadAllText(IO.Directory.GetFiles(dir, "*.csv")(0)))
     End Sub
 
     <Fact>
@@ -188,8 +188,8 @@ Public Class WebGridBrowserTests
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         GridRow("Apple").FindElement(By.CssSelector("input[type=checkbox]")).Click()
         B.Find("btnDelete").Click()
-        Assert.Equal(Period & ",Pear,3,1,7", Rows())
-        Assert.Equal("|Name|Qty|Price|Total;|Pear|3|1|7", Grid())
+        Assert.Equal(Period & ",Pear,3.00,1.00,7.00", Rows())
+        Assert.Equal("|Name|Qty|Price|Total;|Pear|3.00|1|7.00", Grid())
     End Sub
 
     <Fact>
