@@ -96,7 +96,12 @@ Public Class Browser
     Public Sub SwitchWindow(Optional ByVal first As Boolean = False)
         Dim windows = Driver.WindowHandles
         Driver.SwitchTo().Window(If(first, windows(0), windows(windows.Count - 1)))
-        If Not first Then Driver.ExecuteScript(Recorder) : Record()
+        If first Then Return
+        Dim until = Now.AddMinutes(1)   ' a popup starts as about:blank
+        While Not CBool(Driver.ExecuteScript("return location.href != 'about:blank' && document.readyState == 'complete'")) AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Driver.ExecuteScript(Recorder) : Record()
     End Sub
 
     ' The recorder on every page that this window loads from now on.

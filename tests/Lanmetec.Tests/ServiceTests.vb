@@ -57,7 +57,7 @@ Public Class ServiceTests
     End Function
 
     Private Function NewNode(Owner As Integer) As Integer
-        Exec("INSERT INTO MMNODES (NODE_DESC, NODE_STATUS, OWNED_BY) VALUES (@p0, 'A', @p1)", Tag, Owner)
+        Exec("INSERT INTO MMNODES (NODE_DESC, NODE_TYPE, NODE_STATUS, OWNED_BY) VALUES (@p0, 'PRJ', 'A', @p1)", Tag, Owner)
         Return CInt(Exec("SELECT MAX(NODE_NUM) FROM MMNODES WHERE NODE_DESC = @p0", Tag))
     End Function
 

@@ -35,7 +35,7 @@ Public Class WebLinkTests
 
     ''' <summary>A node with a stored document of this type (2 Excel, 5 Project) holding the file; gives node and DOC_NO.</summary>
     Private Function NewDoc(Type As Integer, File As String) As Integer()
-        Dim Node = CInt(Exec("INSERT INTO MMNODES (NODE_DESC, NODE_STATUS, OWNED_BY) VALUES (@p0, 'A', 1); SELECT MAX(NODE_NUM) FROM MMNODES", Tag))
+        Dim Node = CInt(Exec("INSERT INTO MMNODES (NODE_DESC, NODE_TYPE, NODE_STATUS, OWNED_BY) VALUES (@p0, 'PRJ', 'A', 1); SELECT MAX(NODE_NUM) FROM MMNODES", Tag))
         Dim No = CInt(Exec("INSERT INTO MMDOCUMENT (DOC_REF, DOC_DESC, DOC_TYPE, DOC_STATUS, VERSION, NODE_NUM, SUBMISSION_URL) " &
             "VALUES (@p0, @p0, @p1, 'I', '1', @p2, @p3); SELECT MAX(DOC_NO) FROM MMDOCUMENT", Tag, Type, Node, "c:\docs\" & IO.Path.GetFileName(File)))
         Exec("INSERT INTO MMDOCBLOB (DOC_NO, DOC_BLOB) VALUES (@p0, @p1)", No, IO.File.ReadAllBytes(File))
