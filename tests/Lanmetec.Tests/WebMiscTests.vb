@@ -164,6 +164,7 @@ Public Class WebMiscTests
         Ajax("Updater", "Rejecter")
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "b.rtxt")))
         Assert.DoesNotContain("Other", Web.Get("Updater.aspx"))
+        IO.File.Delete(IO.Path.Combine(dir, "Releasenotes.nte"))   ' the notes taken: every user's header would open them
     End Sub
 
     <Fact>
