@@ -1,6 +1,6 @@
 ' Stands in for Microsoft SQL Server: reads a T-SQL batch as SQL Server would and gives its statements in
 ' MariaDB's dialect. Only the T-SQL-only constructs that the program's SQL uses are rewritten: [names] and
-' "names", strings with \ or a month-first or 'dd MMM yyyy' date, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE,
+' "names", strings with \, a month-first or 'dd MMM yyyy' date where a date is wanted, ISNULL, GETDATE, LEN, CONVERT and CAST types, TOP n, COLLATE,
 ' dbo. and db..table, string + string, INFORMATION_SCHEMA.TABLES (this database only) and USE. The rest passes
 ' through as it is.
 Imports System.Text
@@ -37,11 +37,6 @@ Public Module TSql
             ElseIf s.StartsWith("'") OrElse (s.Length > 1 AndAlso s.StartsWith("N'")) Then
                 k = "s"c
                 s = s.Replace("\", "\\") ' a T-SQL string has no backslash escapes
-                ' SQL Server (us_english) reads 'MM/dd/yyyy[ time]' and 'dd MMM yyyy[ time]' as a date; MariaDB wants 'yyyy-MM-dd'.
-                Dim d As Date, dm = UsDate.Match(s)
-                If dm.Success AndAlso Date.TryParse(dm.Groups(1).Value, Globalization.CultureInfo.GetCultureInfo("en-US"), Globalization.DateTimeStyles.None, d) Then
-                    s = "'" & d.ToString(If(dm.Groups(2).Value = "", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss.fff"), Globalization.CultureInfo.InvariantCulture) & "'"
-                End If
             ElseIf s(0) = "["c OrElse s(0) = """"c OrElse s(0) = "`"c Then
                 k = "q"c
                 Dim inner = s.Substring(1, s.Length - 2)
@@ -75,7 +70,43 @@ Public Module TSql
         Return i
     End Function
 
-    Public Function Translate(sql As String) As List(Of Statement)
+    ' The ( that encloses token j.
+    Private Function OpenParen(t As List(Of Tok), j As Integer, from As Integer) As Integer
+        Dim depth = 0
+        For o = j - 1 To from Step -1
+            If t(o).Text = ")" Then depth += 1
+            If t(o).Text = "(" Then If depth = 0 Then Return o Else depth -= 1
+        Next
+        Return -1
+    End Function
+
+    ' Whether SQL Server wants a date for the string at i: compared with, set to or BETWEEN a date column or an expression
+    ' of a date type, inserted into a date column, or CAST / CONVERT (without a style) to a date type. Elsewhere it stays text.
+    Private Function DateWanted(t As List(Of Tok), i As Integer, a As Integer, b As Integer, dateColumns As ICollection(Of String)) As Boolean
+        Dim isType = Function(j As Integer) j >= a AndAlso j < b AndAlso {"DATETIME", "SMALLDATETIME", "DATE"}.Contains(t(j).Upper())
+        Dim isDate = Function(j As Integer) isType(j) OrElse (j >= a AndAlso j < b AndAlso dateColumns.Contains(t(j).Text.Trim("`"c)))
+        Dim isOp = Function(j As Integer) j >= a AndAlso j < b AndAlso t(j).Kind = "p"c AndAlso "=<>!".Contains(t(j).Text)
+        Dim p = PrevToken(t, i - 1, a), n = NextToken(t, i + 1, b), o = OpenParen(t, i, a)
+        If p > a AndAlso t(p).Upper() = "AND" AndAlso t(PrevToken(t, p - 1, a)).Kind = "s"c Then p = PrevToken(t, PrevToken(t, p - 1, a) - 1, a)
+        Dim q = p, r = n
+        While isOp(q) : q = PrevToken(t, q - 1, a) : End While
+        While isOp(r) : r = NextToken(t, r + 1, b) : End While
+        If p >= a AndAlso t(p).Upper() = "BETWEEN" Then q = PrevToken(t, p - 1, a)
+        If q <> p AndAlso q >= a AndAlso t(q).Text = ")" Then
+            Dim close = q : q = OpenParen(t, close, a)
+            If isDate(NextToken(t, q + 1, b)) OrElse isDate(PrevToken(t, close - 1, a)) Then Return True
+        End If
+        If (q <> p AndAlso isDate(q)) OrElse (r <> n AndAlso isDate(r)) OrElse (n < b AndAlso t(n).Upper() = "AS" AndAlso isType(NextToken(t, n + 1, b))) Then Return True
+        If o <= a Then Return False
+        Dim w = t(PrevToken(t, o - 1, a)).Upper(), ar = Args(t, o, MatchParen(t, o, b)), k = ar.FindIndex(Function(x) x(1) > i)
+        If w = "CONVERT" Then Return ar.Count = 2 AndAlso k = 1 AndAlso isType(NextToken(t, o + 1, b))
+        Dim c = t.FindIndex(a, o - a, Function(x) x.Text = "(")
+        If w <> "VALUES" OrElse c < 0 Then Return False
+        Dim cols = Args(t, c, MatchParen(t, c, b))
+        Return k < cols.Count AndAlso isDate(PrevToken(t, cols(k)(1) - 1, a))
+    End Function
+
+    Public Function Translate(sql As String, dateColumns As ICollection(Of String)) As List(Of Statement)
         Dim t = Tokenize(sql), result As New List(Of Statement), start = 0
         For i = 0 To t.Count
             If i < t.Count AndAlso Not (t(i).Kind = "p"c AndAlso t(i).Text = ";") Then Continue For
@@ -89,14 +120,21 @@ Public Module TSql
                 result.Add(New Statement With {.UseDatabase = t(n).Text.Trim("`"c)})
                 a = NextToken(t, n + 1, i)
             End If
-            If a < i Then result.Add(MakeStatement(t, a, i))
+            If a < i Then result.Add(MakeStatement(t, a, i, dateColumns))
             start = i + 1
         Next
         Return result
     End Function
 
-    Private Function MakeStatement(t As List(Of Tok), a As Integer, b As Integer) As Statement
+    Private Function MakeStatement(t As List(Of Tok), a As Integer, b As Integer, dateColumns As ICollection(Of String)) As Statement
         Dim st As New Statement
+        ' SQL Server (us_english) reads 'MM/dd/yyyy[ time]' and 'dd MMM yyyy[ time]' as a date where it wants one; MariaDB wants 'yyyy-MM-dd'.
+        For i = a To b - 1
+            Dim d As Date, dm = UsDate.Match(t(i).Text)
+            If dm.Success AndAlso t(i).Kind = "s"c AndAlso DateWanted(t, i, a, b, dateColumns) AndAlso Date.TryParse(dm.Groups(1).Value, Globalization.CultureInfo.GetCultureInfo("en-US"), Globalization.DateTimeStyles.None, d) Then
+                t(i) = New Tok With {.Kind = "s"c, .Text = "'" & d.ToString(If(dm.Groups(2).Value = "", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss.fff"), Globalization.CultureInfo.InvariantCulture) & "'"}
+            End If
+        Next
         Dim first = t(a).Upper()
         st.CurCmd = If(first = "INSERT" OrElse first = "REPLACE", &HC3, If(first = "DELETE", &HC4, If(first = "UPDATE", &HC5, 0)))
         Dim limit = ""

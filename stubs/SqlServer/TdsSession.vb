@@ -18,6 +18,7 @@ Public Class TdsSession
     Private PacketSize As Integer = 4096
     Private Db As MySqlConnection
     Private LoginDb As String = "", CurrentDb As String = ""
+    Private ReadOnly DateColumns As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private TranId As Long
     Private ReadOnly Inbox As New Concurrent.BlockingCollection(Of Object())
     Private Running As MySqlCommand, LastSql As String
@@ -211,6 +212,10 @@ Public Class TdsSession
             Using cmd As New MySqlCommand("SET SESSION sql_mode = REPLACE(CONCAT(@@sql_mode, ',PIPES_AS_CONCAT'), 'STRICT_TRANS_TABLES', '')", Db)
                 cmd.ExecuteNonQuery()
             End Using
+            ' The date columns' names: TSql reads a month-first literal as a date where it meets one.
+            Using cmd As New MySqlCommand("SELECT DISTINCT COLUMN_NAME FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND DATA_TYPE IN ('date', 'datetime', 'timestamp')", Db), r = cmd.ExecuteReader()
+                While r.Read() : DateColumns.Add(r.GetString(0)) : End While
+            End Using
         Catch ex As MySqlException
             Db = Nothing
             SqlError(18456, 14, "Login failed for user '" & user & "'. " & ex.Message)
@@ -282,7 +287,7 @@ Public Class TdsSession
 
     ' Runs the statements of a T-SQL batch one by one, each with its result sets and its DONE.
     Private Sub RunBatch(sql As String, params As List(Of MySqlParameter), doneToken As Byte)
-        For Each st In TSql.Translate(sql)
+        For Each st In TSql.Translate(sql, DateColumns)
             If st.UseDatabase IsNot Nothing Then
                 Try
                     Db.ChangeDatabase(st.UseDatabase)

@@ -60,4 +60,12 @@ Public Class SqlServerStandInTests
         Dim row = Db.ExecuteDataTable(Req("SELECT VALUE1, DATE1, NEXT_VISIT_DATE FROM MMDATA WHERE TABLENO = " & -DocNo, CommandType.Text)).Rows(0)
         Assert.Equal({0D, New Date(1900, 1, 1), New Date(2024, 3, 5, 23, 59, 59)}, row.ItemArray)
     End Sub
+
+    <Fact>
+    Public Sub ServiceDataRefresh_MonthFirstDateText_StaysTextInTextColumnsAndIsADateInDateColumns()
+        Dim f As New MM_CommonFunctions.CommonFunctions("SqlServer", Db.ConnectionString)
+        Assert.True(f.InsertInToMMdata("ADDRESS1,DATE1", "'01/12/2026','01/12/2026'", -DocNo, 0, "1", "I", 0, "", Now))
+        Dim row = Db.ExecuteDataTable(Req("SELECT ADDRESS1, DATE1 FROM MMDATA WHERE DATE1 = '01/12/2026' AND TABLENO = " & -DocNo, CommandType.Text)).Rows(0)
+        Assert.Equal({"01/12/2026", New Date(2026, 1, 12)}, row.ItemArray)
+    End Sub
 End Class
