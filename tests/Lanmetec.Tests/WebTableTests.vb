@@ -1,8 +1,9 @@
 Imports System.Data
 Imports System.Text.RegularExpressions
+Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 17, data table definitions, columns, layouts and table document classes, over HTTP through the test site.
+' Issue 17, data table definitions, columns, layouts and table document classes, over HTTP through the test site and in a real browser.
 ' Each test signs in as its own user, owner of a node; most work on a new table of that node with two columns.
 Public Class WebTableTests
     Private Const P As String = "SqlServer", C As String = "ctl00$ContentPlaceHolder1$"
@@ -55,18 +56,30 @@ Public Class WebTableTests
 
     <Fact>
     Public Sub NewTableDefinition_GoesToItsColumns_ThenIsRenamedAndDeleted()
-        Web.Get("Table/AddNewTableDefinition.aspx")
-        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Tab " & Tag}, {C & "drpNode", CStr(Node)},
-            {C & "drpOwner", CStr(User)}, {C & "btnContent", "Define Content"}})
-        Dim t = CInt(Regex.Match(Web.Url, "DataTableContentDefinition.aspx\?RefNo=(\d+)").Groups(1).Value)
-        Assert.Contains("Data Content: &nbsp;" & t & "&nbsp;( Tab " & Tag & " )", Web.Html)
-        Assert.Equal(Node & "," & User, Query("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
-        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
-        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Sales " & Tag}, {C & "btnSave", "Update"}})
-        Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
-        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
-        Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}})
-        Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
+        Using b As New Browser(CStr(User))
+            b.Open("Table/AddNewTableDefinition.aspx")
+            b.Find("btnContent").Click()
+            Assert.Equal({"Enter a description."}, b.Dialogs)
+            b.Type("txtDescription", "Tab " & Tag)
+            Pick(b, "drpNode", Node)
+            b.ClickAndWait(b.Find("btnContent"))
+            Dim t = CInt(Regex.Match(b.Driver.Url, "DataTableContentDefinition.aspx\?RefNo=(\d+)").Groups(1).Value)
+            Assert.Contains(" " & t & " ( Tab " & Tag & " )", b.Text)
+            Assert.Equal(Node & "," & User, Query("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
+            b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+            b.Type("txtDescription", "Sales " & Tag)
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
+            b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+            b.ClickAndWait(b.Find("BtnDelete"))
+            Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>Picks the option of the page's list whose value is value, as a click does.</summary>
+    Private Shared Sub Pick(b As Browser, list As String, value As Object)
+        b.Driver.FindElement(By.CssSelector("select[id$=" & list & "] option[value='" & CStr(value) & "']")).Click()
     End Sub
 
     <Fact>

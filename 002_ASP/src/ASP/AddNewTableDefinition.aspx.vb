@@ -1143,10 +1143,8 @@ Namespace ASP
             parameterContainer.Controls(0).RenderControl(__w)
             Me.WriteUTF8ResourceString(__w, 11798, 1852, True)
             parameterContainer.Controls(1).RenderControl(__w)
-            ' This opens the value attribute's quote and TableId follows it. The closing quote and
-            ' the rest of the tag must come from the resource slice that starts at 13650.
-            __w.Write(vbCrLf & "                                        <input type=""hidden"" id=""TableID"" style=""display:none"" value =""")
-            __w.Write(TableId)
+            ' This opens the value attribute's quote, TableId follows it and the tag is closed after it.
+            __w.Write(vbCrLf & "                                        <input type=""hidden"" id=""TableID"" style=""display:none"" value =""" & TableId & """ />")
             Me.WriteUTF8ResourceString(__w, 13650, 923, True)
             parameterContainer.Controls(2).RenderControl(__w)
             Me.WriteUTF8ResourceString(__w, 14573, 624, True)
