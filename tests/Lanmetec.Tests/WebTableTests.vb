@@ -83,6 +83,30 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ColumnDefinition_ParsesACalculation_BuildsOneInTheWizard_AndSavesIt()
+        Dim t = NewTable(1)
+        Using b As New Browser(CStr(User))
+            b.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+            b.Type("drpCalculation", "VALUE1 +")
+            b.Driver.FindElement(By.CssSelector("input[value=Parse]")).Click()
+            Assert.Equal({"The calculation is not valid."}, b.Dialogs)
+            b.Driver.FindElement(By.CssSelector("input[value=Wizard]")).Click()
+            b.SwitchWindow()
+            For Each row In {"Ctrl_VALUE1", "*", "Ctrl_VALUE2"}
+                b.Find(row).Click()
+            Next
+            b.Find("btn_Save").Click()
+            b.SwitchWindow(first:=True)
+            b.Type("txtColumnName", "Total")
+            Pick(b, "drpDataStore", "VALUE3")
+            b.Find("Button1").Click()
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.Empty(b.Errors)
+        End Using
+        Assert.Equal("VALUE1*VALUE2", Query("SELECT COLUMN_CALC FROM MMCOLUMNDEF WHERE TABLENO = " & t & " AND COLUMN_NAME = 'VALUE3'"))
+    End Sub
+
+    <Fact>
     Public Sub ATableHoldingRows_IsOfferedForNoDelete()
         Dim t = NewTable()
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME) VALUES (@0, 'I', 'r1', 'Apple')", t)

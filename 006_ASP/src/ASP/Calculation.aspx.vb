@@ -267,12 +267,14 @@ Public Class table_calculation_aspx
         Me.WriteUTF8ResourceString(writer, 4020, 258, True)
         parameterContainer.Controls(0).RenderControl(writer)
         Me.WriteUTF8ResourceString(writer, 4278, 651, True)
+        writer.Write("<table>")
         parameterContainer.Controls(1).RenderControl(writer)
         Me.WriteUTF8ResourceString(writer, 4929, 847, True)
         ' Each pair of writes finishes the onmousedown attribute that the previous chunk opened,
-        ' then opens the next row, ending again with RowHandlers' open quote. The first row here
-        ' is opened by the resource slice at 4929. Any insert or edit must keep the quotes
-        ' balanced across these pairs.
+        ' then opens the next row, ending again with RowHandlers' open quote. The item rows and
+        ' these rows sit in the table opened before the repeater. Any insert or edit must keep the
+        ' quotes balanced across these pairs.
+        writer.Write("<tr id=""+""" & RowHandlers)
         writer.Write("javascript:insertAtCursor('CalcArea','+');")
         writer.Write(""" >  " & vbCrLf & RowCell & vbCrLf & "+" & vbCrLf & "</td></tr> " & vbCrLf & "<tr id=""-""" & RowHandlers)
         writer.Write("javascript:insertAtCursor('CalcArea','-');")
@@ -335,9 +337,8 @@ Public Class table_calculation_aspx
         writer.Write(""">" & RowCell & vbCrLf & "LEN" & vbCrLf & "</td></tr>" & vbCrLf & vbCrLf & "<tr id=""LeftBrace"" " & RowHandlers)
         writer.Write("javascript:insertAtCursor('CalcArea','(');")
         writer.Write(""">" & RowCell & vbCrLf & "(" & vbCrLf & "</td></tr>" & vbCrLf & vbCrLf & "<tr id=""RightBrace"" " & RowHandlers)
-        ' This leaves the last row's onmousedown attribute open. The resource slice that follows
-        ' must supply the closing quote and the rest of that row.
         writer.Write("javascript:insertAtCursor('CalcArea',')');")
+        writer.Write(""">" & RowCell & ")</td></tr><tr><td>")
         Me.WriteUTF8ResourceString(writer, 5776, 479, True)
         parameterContainer.Controls(2).RenderControl(writer)
         writer.Write(vbCrLf & "</td></tr><tr><td>" & vbCrLf & "    ")
