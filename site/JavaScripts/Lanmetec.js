@@ -799,7 +799,7 @@ function validatedata() {
 // Display columns of a valid table (TableLayoutDefinition.aspx?VTabNo=): the ticked ones go back to the column definition.
 function checkSelectRow() {
     var all = document.getElementsByTagName('input'), cols = [];
-    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox' && all[i].checked && /Checkbox1$/.test(all[i].id)) cols.push(all[i].value);
+    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox' && all[i].checked && /Checkbox1(_\d+)?$/.test(all[i].id)) cols.push(all[i].value);
     if (!cols.length) { alert('Tick the columns to display.'); return false; }
     if (window.opener && window.opener.LanmetecControl) window.opener.LanmetecControl('hdnValidColumn').value = cols.join(',');
     window.close();

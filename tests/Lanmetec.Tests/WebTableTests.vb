@@ -107,6 +107,33 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub LookupColumn_WithItsDisplayColumnChosen_ListsTheValidTablesValuesInDataEntry()
+        Dim t = NewTable(1), valid = NewTable(0)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@0, 'NAME', 'Name', 'Name', 10), (@0, 'STATUS1', 'Shade', 'Shade', 10)", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, STATUS1) VALUES (@0, 'I', 'c1', 'Red', 'dark'), (@0, 'I', 'c2', 'Blue', 'light')", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@0, 'I', 'r1', 'Apple', @1)", t, Node)
+        Using b As New Browser(CStr(User))
+            b.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+            Pick(b, "drpValidTable", valid)
+            Pick(b, "drpValidColumn", "NAME")
+            b.Driver.FindElement(By.CssSelector("input[value='Display Columns']")).Click()
+            b.SwitchWindow()
+            b.Driver.FindElement(By.CssSelector("input[type=checkbox][value=NAME]")).Click()
+            b.Find("btnSave").Click()
+            b.SwitchWindow(first:=True)
+            b.Type("txtColumnName", "Colour")
+            Pick(b, "drpDataStore", "STATUS2")
+            b.Find("Button1").Click()
+            b.ClickAndWait(b.Find("btnSave"))
+            b.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & t & "&NodeNo=" & Node)
+            b.Driver.FindElement(By.XPath("//div[@id='gridbox']/table/tbody/tr[td[2]='Apple']/td[3]/input")).Click()
+            b.SwitchWindow()
+            Assert.Equal("light|dark", b.Script("return [].slice.call(document.querySelector('[id$=drpLookup]').options, 1).map(function (o) { return o.text; }).join('|')"))
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ATableHoldingRows_IsOfferedForNoDelete()
         Dim t = NewTable()
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME) VALUES (@0, 'I', 'r1', 'Apple')", t)

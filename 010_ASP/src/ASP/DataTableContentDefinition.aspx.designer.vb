@@ -816,6 +816,7 @@ Public Class table_datatablecontentdefinition_aspx
         parser.AddParsedSubObject(Me.__BuildControldrpValidTable())
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(8521, 536, True))
         parser.AddParsedSubObject(Me.__BuildControldrpValidColumn())
+        parser.AddParsedSubObject(New LiteralControl("<input type=""button"" value=""Display Columns"" onclick=""LanmetecValue('drpValidTable') && LanmetecPopup('Table/TableLayoutDefinition.aspx?VTabNo=' + LanmetecValue('drpValidTable'), 'ValidDisplay', 500, 400);"" />"))
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(9057, 1322, True))
         parser.AddParsedSubObject(Me.__BuildControlchkMandatory())
         parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                    </tr>" & vbCrLf & "                            </table>" & vbCrLf & "                            "))
