@@ -1,8 +1,9 @@
 Imports System.Data
 Imports System.Text.RegularExpressions
+Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 17, data table definitions, columns, layouts and table document classes, over HTTP through the test site.
+' Issue 17, data table definitions, columns, layouts and table document classes, over HTTP through the test site and in a real browser.
 ' Each test signs in as its own user, owner of a node; most work on a new table of that node with two columns.
 Public Class WebTableTests
     Private Const P As String = "SqlServer", C As String = "ctl00$ContentPlaceHolder1$"
@@ -55,18 +56,81 @@ Public Class WebTableTests
 
     <Fact>
     Public Sub NewTableDefinition_GoesToItsColumns_ThenIsRenamedAndDeleted()
-        Web.Get("Table/AddNewTableDefinition.aspx")
-        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Tab " & Tag}, {C & "drpNode", CStr(Node)},
-            {C & "drpOwner", CStr(User)}, {C & "btnContent", "Define Content"}})
-        Dim t = CInt(Regex.Match(Web.Url, "DataTableContentDefinition.aspx\?RefNo=(\d+)").Groups(1).Value)
-        Assert.Contains("Data Content: &nbsp;" & t & "&nbsp;( Tab " & Tag & " )", Web.Html)
-        Assert.Equal(Node & "," & User, Query("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
-        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
-        Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Sales " & Tag}, {C & "btnSave", "Update"}})
-        Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
-        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
-        Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}})
-        Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
+        Using b As New Browser(CStr(User))
+            b.Open("Table/AddNewTableDefinition.aspx")
+            b.Find("btnContent").Click()
+            Assert.Equal({"Enter a description."}, b.Dialogs)
+            b.Type("txtDescription", "Tab " & Tag)
+            Pick(b, "drpNode", Node)
+            b.ClickAndWait(b.Find("btnContent"))
+            Dim t = CInt(Regex.Match(b.Driver.Url, "DataTableContentDefinition.aspx\?RefNo=(\d+)").Groups(1).Value)
+            Assert.Contains(" " & t & " ( Tab " & Tag & " )", b.Text)
+            Assert.Equal(Node & "," & User, Query("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
+            b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+            b.Type("txtDescription", "Sales " & Tag)
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
+            b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+            b.ClickAndWait(b.Find("BtnDelete"))
+            Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>Picks the option of the page's list whose value is value, as a click does.</summary>
+    Private Shared Sub Pick(b As Browser, list As String, value As Object)
+        b.Driver.FindElement(By.CssSelector("select[id$=" & list & "] option[value='" & CStr(value) & "']")).Click()
+    End Sub
+
+    <Fact>
+    Public Sub ColumnDefinition_ParsesACalculation_BuildsOneInTheWizard_AndSavesIt()
+        Dim t = NewTable(1)
+        Using b As New Browser(CStr(User))
+            b.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+            b.Type("drpCalculation", "VALUE1 +")
+            b.Driver.FindElement(By.CssSelector("input[value=Parse]")).Click()
+            Assert.Equal({"The calculation is not valid."}, b.Dialogs)
+            b.Driver.FindElement(By.CssSelector("input[value=Wizard]")).Click()
+            b.SwitchWindow()
+            For Each row In {"Ctrl_VALUE1", "*", "Ctrl_VALUE2"}
+                b.Find(row).Click()
+            Next
+            b.Find("btn_Save").Click()
+            b.SwitchWindow(first:=True)
+            b.Type("txtColumnName", "Total")
+            Pick(b, "drpDataStore", "VALUE3")
+            b.Find("Button1").Click()
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.Empty(b.Errors)
+        End Using
+        Assert.Equal("VALUE1*VALUE2", Query("SELECT COLUMN_CALC FROM MMCOLUMNDEF WHERE TABLENO = " & t & " AND COLUMN_NAME = 'VALUE3'"))
+    End Sub
+
+    <Fact>
+    Public Sub LookupColumn_WithItsDisplayColumnChosen_ListsTheValidTablesValuesInDataEntry()
+        Dim t = NewTable(1), valid = NewTable(0)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@0, 'NAME', 'Name', 'Name', 10), (@0, 'STATUS1', 'Shade', 'Shade', 10)", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, STATUS1) VALUES (@0, 'I', 'c1', 'Red', 'dark'), (@0, 'I', 'c2', 'Blue', 'light')", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@0, 'I', 'r1', 'Apple', @1)", t, Node)
+        Using b As New Browser(CStr(User))
+            b.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+            Pick(b, "drpValidTable", valid)
+            Pick(b, "drpValidColumn", "NAME")
+            b.Driver.FindElement(By.CssSelector("input[value='Display Columns']")).Click()
+            b.SwitchWindow()
+            b.Driver.FindElement(By.CssSelector("input[type=checkbox][value=NAME]")).Click()
+            b.Find("btnSave").Click()
+            b.SwitchWindow(first:=True)
+            b.Type("txtColumnName", "Colour")
+            Pick(b, "drpDataStore", "STATUS2")
+            b.Find("Button1").Click()
+            b.ClickAndWait(b.Find("btnSave"))
+            b.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & t & "&NodeNo=" & Node)
+            b.Driver.FindElement(By.XPath("//div[@id='gridbox']/table/tbody/tr[td[2]='Apple']/td[3]/input")).Click()
+            b.SwitchWindow()
+            Assert.Equal("light|dark", b.Script("return [].slice.call(document.querySelector('[id$=drpLookup]').options, 1).map(function (o) { return o.text; }).join('|')"))
+            Assert.Empty(b.Errors)
+        End Using
     End Sub
 
     <Fact>
