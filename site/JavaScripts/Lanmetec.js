@@ -137,7 +137,7 @@ function LanmetecQuery(name) {
 }
 function txtValid(col, box) {
     if (!LanmetecAjax('Column_Validation')) return;
-    var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecQuery('TableNo'), col, box.value);
+    var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecValue('hdnTableNo'), col, box.value);
     if (r.error) alert(r.error.Message);
     else if (r.value.indexOf('Error:') == 0) alert(r.value);
     else if (r.value != '') box.value = r.value;

@@ -184,6 +184,19 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub SummaryFilterBoxes_TakeGoodValues_AndReportABadOne()
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        B.Find("NAME").SendKeys("Apple" & Keys.Tab)
+        B.Find("VALUE2").SendKeys("2" & Keys.Tab)
+        Assert.Empty(B.Dialogs)
+        B.Type("VALUE2", "abc")
+        B.Find("VALUE2").SendKeys(Keys.Tab)
+        Assert.StartsWith("Error: Entry does not match format  abc", Assert.Single(B.Dialogs))
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
     Public Sub SummaryDelete_RemovesTheTickedRows()
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         GridRow("Apple").FindElement(By.CssSelector("input[type=checkbox]")).Click()
