@@ -725,7 +725,7 @@ Partial Class Table_DataTableContentDefinition
 
         MMDataTable1 = New ZenleVan.MMDataTable
 
-        MMDataTable1.DataSource = SharedValues.TempNewTblDef
+        MMDataTable1.DataSource = New DataView(SharedValues.TempNewTblDef, "Status <> 'D'", "", DataViewRowState.CurrentRows).ToTable()
         MMDataTable1.TableAlign = "Center"
         MMDataTable1.HeaderAlign = "left"
         MMDataTable1.ItemAlign = "left"
@@ -747,6 +747,15 @@ Partial Class Table_DataTableContentDefinition
         Return htmlout
 
     End Function
+
+    ' A column of the list marked for removal: Save removes it from the table definition; one not saved yet goes at once.
+    <AjaxPro.AjaxMethod()> _
+    Public Sub Del_Temp(ByVal ColName As String)
+        For Each Dr As DataRow In SharedValues.TempNewTblDef.Select("COLUMN_NAME='" & ColName & "'")
+            If Dr("Status") = "A" Then Dr.Delete() Else Dr("Status") = "D"
+        Next
+        SharedValues.TempNewTblDef.AcceptChanges()
+    End Sub
 
 #End Region
 

@@ -723,9 +723,18 @@ function Addnewrow() {
         v('txtEntryLabel'), v('txtMaxLength'), v('drpFormat') == 'Other' ? v('txtFormat') : v('drpFormat'), v('txtEntryList'), v('drpValidTable'),
         v('drpValidColumn'), v('hdnValidColumn'), yes('chkMandatory'), v('drpCalculation'), yes('chkDataFilter'), yes('chkShowSummary'));
     if (r.error) { alert(r.error.Message); return; }
-    if (!row) { row = LanmetecControl('BadMsgForGridRow').cells[0]; row.parentNode.style.display = ''; row = row.appendChild(document.createElement('table')); }
+    if (!row) row = LanmetecControl('lblMssgForGrid');
     row.outerHTML = r.value;
     if (v('hdnRowid') == '') ds.remove(ds.selectedIndex);
+    EmptyFormValues();
+}
+// The column shown in the form (picked in the list) is marked for removal in the page's column list; Save removes it.
+function Removerow() {
+    var id = LanmetecValue('hdnRowid'), r;
+    if (id == '') { alert('Choose the column to remove in the list.'); return; }
+    r = LanmetecAjax('Del_Temp').Del_Temp(id);
+    if (r.error) { alert(r.error.Message); return; }
+    document.getElementById(id).remove();
     EmptyFormValues();
 }
 // The calculation is checked by the page (ParseExpression) or built in the calculation popup.

@@ -97,6 +97,31 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ColumnPage_ListsTheColumnsAsAdded_AndRemovesOneForGood()
+        Dim t = NewTable(0), page = "Table/DataTableContentDefinition.aspx?RefNo=" & t
+        Using B As New Browser(CStr(User))
+            Dim rows = Function() CStr(B.Script("return [].map.call(document.querySelectorAll('#MainTable tr[id]'), function (r) { return r.id; }).join()"))
+            B.Open(page)
+            For Each col In {"Name:NAME", "Qty:VALUE1"}
+                B.Type("txtColumnName", col.Split(":"c)(0))
+                B.Find("drpDataStore").SendKeys(col.Split(":"c)(1))
+                B.Find("Button1").Click()
+            Next
+            Assert.Equal("NAME,VALUE1", rows())
+            B.ClickAndWait(B.Find("btnSave"))
+            B.Open(page)
+            B.Find("VALUE1").Click()
+            B.Find("btnRemove").Click()
+            Assert.Equal("NAME", rows())
+            B.ClickAndWait(B.Find("btnSave"))
+            B.Open(page)
+            Assert.Equal("NAME", rows())
+            Assert.Empty(B.Errors)
+        End Using
+        Assert.Equal("NAME", Query("SELECT COLUMN_NAME FROM MMCOLUMNDEF WHERE TABLENO = " & t))
+    End Sub
+
+    <Fact>
     Public Sub ColumnDefinition_ReadsTheColumnsOfAnExcelRange()
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "link" & Tag & ".xls"), book As New NPOI.HSSF.UserModel.HSSFWorkbook()
         book.CreateSheet("Sheet1")
