@@ -670,15 +670,16 @@ function checkEntrylist() {
 }
 // The columns of the table's external source (hdnConnectType S: Excel range, P: Project plan, O: ODBC query).
 function LoadDataSource() {
-    var p = LanmetecValue('hdnParam'), s = LanmetecValue('hdnSelect'), r;
+    var p = LanmetecValue('hdnParam'), s = LanmetecValue('hdnSelect'), sep = ',', r;
     switch (LanmetecValue('hdnConnectType')) {
         case 'S': r = LanmetecAjax('Ajax_CreateExcelDoc').Ajax_CreateExcelDoc(p, s); break;
         case 'P': r = LanmetecAjax('Ajax_CreateProjectDoc').Ajax_CreateProjectDoc(p); break;
-        case 'O': r = LanmetecAjax('Ajax_MM_GetColumn').Ajax_MM_GetColumn(p, s); break;
+        case 'O': r = LanmetecAjax('Ajax_MM_GetColumn').Ajax_MM_GetColumn(p, s); sep = '[##]'; break;
         default: return;
     }
     if (r.error) alert(r.error.Message);
-    else LanmetecOptions(LanmetecControl('drpDataSource'), (r.value || '').split(','));
+    else if ((r.value || '').indexOf('Error[##]') == 0) alert(r.value.split('[##]')[1]);
+    else LanmetecOptions(LanmetecControl('drpDataSource'), (r.value || '').split(sep));
 }
 var LanmetecColumnForm = ['hdnRowid', 'hdnExistcol', 'drpDataStore', 'txtColumnName', 'txtEntryLabel', 'txtMaxLength', 'drpCalculation',
     'txtMetaName', 'hdnMetaName', 'txtMetaDesc', 'hdnMetaDesc', 'txtMetaGroup', 'drpMetaSpread', 'drpUpLink', 'drpID1', 'drpDownLink', 'drpID2',

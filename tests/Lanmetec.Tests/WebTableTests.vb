@@ -122,6 +122,21 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ColumnPage_ListsTheColumnsOfAnOdbcSource_OrReportsItsError()
+        Dim t = NewTable(), source = "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" & Regex.Match(Cn, "Database=([^;]+)").Groups(1).Value &
+            ";User=lanmetec;Password=lanmetec"
+        Using B As New Browser(CStr(User))
+            For Each q In {"SELECT TABLENO, TABLE_NAME FROM MMTABLEDEF", "SELECT NOPE FROM MMTABLEDEF"}
+                Sql("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @0, DATA_CONNECT_SELECT = @1 WHERE TABLENO = @2", source, q, t)
+                B.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+                Assert.Equal(If(q.Contains("NOPE"), "", "TABLENO,TABLE_NAME"),
+                    B.Script("return [].map.call(LanmetecControl('drpDataSource').options, function (o) { return o.text; }).join()"))
+            Next
+            Assert.Equal({"Error:Unable to retrieve column(s) information!!!"}, B.Dialogs)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ColumnDefinition_ReadsTheColumnsOfAnExcelRange()
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "link" & Tag & ".xls"), book As New NPOI.HSSF.UserModel.HSSFWorkbook()
         book.CreateSheet("Sheet1")
