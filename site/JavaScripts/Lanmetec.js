@@ -943,7 +943,7 @@ function LanmetecDocTest() {
     var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
     r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
     if (r.error) { alert(r.error.Message); return null; }
-    if (r.value && r.value != 'False') return { doc: doc, range: excel ? LanmetecValue('drpRange') : null };
+    if (/^(True|Test Connection Succeed)/.test(r.value)) return { doc: doc, range: excel ? LanmetecValue('drpRange') : null };
     alert('Test connection failed: choose a document' + (excel ? ' and a range.' : '.'));
     return null;
 }

@@ -138,6 +138,23 @@ Public Class WebLinkTests
     End Sub
 
     <Fact>
+    Public Sub ExcelLink_TestWithNothingChosen_IsReported_AndHandsNothingBack()
+        NewDoc(2, Workbook())
+        Using B As New Browser("1")
+            B.Open("Table/AddNewTableDefinition.aspx")
+            B.Find("drpNode").SendKeys(Tag)
+            B.Find("drpType").SendKeys("Excel")
+            B.Find("btnConType").Click()
+            B.SwitchWindow()
+            B.Find("btnOK").Click()
+            Assert.Equal({"Test connection failed: choose a document and a range."}, B.Dialogs)
+            Assert.Equal(2, B.Driver.WindowHandles.Count)
+            B.SwitchWindow(first:=True)
+            Assert.Equal("", B.Find("hdnDATACONNECTPARAM").GetAttribute("value"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ProjectLink_OpensAnExternalAndAStoredPlan()
         Dim File = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "plan.xml")
         IO.File.WriteAllText(File, "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks><Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
