@@ -137,7 +137,7 @@ function LanmetecQuery(name) {
 }
 function txtValid(col, box) {
     if (!LanmetecAjax('Column_Validation')) return;
-    var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecQuery('TableNo'), col, box.value);
+    var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecValue('hdnTableNo'), col, box.value);
     if (r.error) alert(r.error.Message);
     else if (r.value.indexOf('Error:') == 0) alert(r.value);
     else if (r.value != '') box.value = r.value;
@@ -670,15 +670,16 @@ function checkEntrylist() {
 }
 // The columns of the table's external source (hdnConnectType S: Excel range, P: Project plan, O: ODBC query).
 function LoadDataSource() {
-    var p = LanmetecValue('hdnParam'), s = LanmetecValue('hdnSelect'), r;
+    var p = LanmetecValue('hdnParam'), s = LanmetecValue('hdnSelect'), sep = ',', r;
     switch (LanmetecValue('hdnConnectType')) {
         case 'S': r = LanmetecAjax('Ajax_CreateExcelDoc').Ajax_CreateExcelDoc(p, s); break;
         case 'P': r = LanmetecAjax('Ajax_CreateProjectDoc').Ajax_CreateProjectDoc(p); break;
-        case 'O': r = LanmetecAjax('Ajax_MM_GetColumn').Ajax_MM_GetColumn(p, s); break;
+        case 'O': r = LanmetecAjax('Ajax_MM_GetColumn').Ajax_MM_GetColumn(p, s); sep = '[##]'; break;
         default: return;
     }
     if (r.error) alert(r.error.Message);
-    else LanmetecOptions(LanmetecControl('drpDataSource'), (r.value || '').split(','));
+    else if ((r.value || '').indexOf('Error[##]') == 0) alert(r.value.split('[##]')[1]);
+    else LanmetecOptions(LanmetecControl('drpDataSource'), (r.value || '').split(sep));
 }
 var LanmetecColumnForm = ['hdnRowid', 'hdnExistcol', 'drpDataStore', 'txtColumnName', 'txtEntryLabel', 'txtMaxLength', 'drpCalculation',
     'txtMetaName', 'hdnMetaName', 'txtMetaDesc', 'hdnMetaDesc', 'txtMetaGroup', 'drpMetaSpread', 'drpUpLink', 'drpID1', 'drpDownLink', 'drpID2',
@@ -723,9 +724,18 @@ function Addnewrow() {
         v('txtEntryLabel'), v('txtMaxLength'), v('drpFormat') == 'Other' ? v('txtFormat') : v('drpFormat'), v('txtEntryList'), v('drpValidTable'),
         v('drpValidColumn'), v('hdnValidColumn'), yes('chkMandatory'), v('drpCalculation'), yes('chkDataFilter'), yes('chkShowSummary'));
     if (r.error) { alert(r.error.Message); return; }
-    if (!row) { row = LanmetecControl('BadMsgForGridRow').cells[0]; row.parentNode.style.display = ''; row = row.appendChild(document.createElement('table')); }
+    if (!row) row = LanmetecControl('lblMssgForGrid');
     row.outerHTML = r.value;
     if (v('hdnRowid') == '') ds.remove(ds.selectedIndex);
+    EmptyFormValues();
+}
+// The column shown in the form (picked in the list) is marked for removal in the page's column list; Save removes it.
+function Removerow() {
+    var id = LanmetecValue('hdnRowid'), r;
+    if (id == '') { alert('Choose the column to remove in the list.'); return; }
+    r = LanmetecAjax('Del_Temp').Del_Temp(id);
+    if (r.error) { alert(r.error.Message); return; }
+    document.getElementById(id).remove();
     EmptyFormValues();
 }
 // The calculation is checked by the page (ParseExpression) or built in the calculation popup.
@@ -933,7 +943,7 @@ function LanmetecDocTest() {
     var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
     r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
     if (r.error) { alert(r.error.Message); return null; }
-    if (r.value && r.value != 'False') return { doc: doc, range: excel ? LanmetecValue('drpRange') : null };
+    if (/^(True|Test Connection Succeed)/.test(r.value)) return { doc: doc, range: excel ? LanmetecValue('drpRange') : null };
     alert('Test connection failed: choose a document' + (excel ? ' and a range.' : '.'));
     return null;
 }

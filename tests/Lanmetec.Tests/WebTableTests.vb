@@ -161,6 +161,46 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub ColumnPage_ListsTheColumnsAsAdded_AndRemovesOneForGood()
+        Dim t = NewTable(0), page = "Table/DataTableContentDefinition.aspx?RefNo=" & t
+        Using B As New Browser(CStr(User))
+            Dim rows = Function() CStr(B.Script("return [].map.call(document.querySelectorAll('#MainTable tr[id]'), function (r) { return r.id; }).join()"))
+            B.Open(page)
+            For Each col In {"Name:NAME", "Qty:VALUE1"}
+                B.Type("txtColumnName", col.Split(":"c)(0))
+                B.Find("drpDataStore").SendKeys(col.Split(":"c)(1))
+                B.Find("Button1").Click()
+            Next
+            Assert.Equal("NAME,VALUE1", rows())
+            B.ClickAndWait(B.Find("btnSave"))
+            B.Open(page)
+            B.Find("VALUE1").Click()
+            B.Find("btnRemove").Click()
+            Assert.Equal("NAME", rows())
+            B.ClickAndWait(B.Find("btnSave"))
+            B.Open(page)
+            Assert.Equal("NAME", rows())
+            Assert.Empty(B.Errors)
+        End Using
+        Assert.Equal("NAME", Query("SELECT COLUMN_NAME FROM MMCOLUMNDEF WHERE TABLENO = " & t))
+    End Sub
+
+    <Fact>
+    Public Sub ColumnPage_ListsTheColumnsOfAnOdbcSource_OrReportsItsError()
+        Dim t = NewTable(), source = "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" & Regex.Match(Cn, "Database=([^;]+)").Groups(1).Value &
+            ";User=lanmetec;Password=lanmetec"
+        Using B As New Browser(CStr(User))
+            For Each q In {"SELECT TABLENO, TABLE_NAME FROM MMTABLEDEF", "SELECT NOPE FROM MMTABLEDEF"}
+                Sql("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @0, DATA_CONNECT_SELECT = @1 WHERE TABLENO = @2", source, q, t)
+                B.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
+                Assert.Equal(If(q.Contains("NOPE"), "", "TABLENO,TABLE_NAME"),
+                    B.Script("return [].map.call(LanmetecControl('drpDataSource').options, function (o) { return o.text; }).join()"))
+            Next
+            Assert.Equal({"Error:Unable to retrieve column(s) information!!!"}, B.Dialogs)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ColumnDefinition_ReadsTheColumnsOfAnExcelRange()
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "link" & Tag & ".xls"), book As New NPOI.HSSF.UserModel.HSSFWorkbook()
         book.CreateSheet("Sheet1")
