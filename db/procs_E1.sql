@@ -286,16 +286,16 @@ CREATE PROCEDURE DEL_ALERT_OLD_OWNER(IN ALERT_REF varchar(255), IN USER_ID int)
 DELETE a FROM MMALERTS a WHERE a.ALERT_REF = ALERT_REF AND a.USER_ID = USER_ID$$
 
 DROP PROCEDURE IF EXISTS SEL_MMALERT_FOR_DOC_RVW$$
--- ACTION_TYPE is the alert type of a review alert ('R' review, 'A' approve, 'P' pending, 'C' comments answered); the
--- review page answers with 'A' the request the service gave, a review ('R') or an approval ('A').
+-- ACTION_TYPE is the review page's answer: 'A' (approve) and 'D' (defer) answer the request the service gave, a review
+-- ('R' alert) or an approval ('A' alert); 'P', the author's answer, the service's 'C' alert (comments returned).
 CREATE PROCEDURE SEL_MMALERT_FOR_DOC_RVW(IN USER_ID int, IN ALERT_REF varchar(255), IN ACTION_TYPE varchar(10))
 SELECT a.* FROM MMALERTS a WHERE a.USER_ID = USER_ID AND a.ALERT_REF = ALERT_REF
-  AND (a.ALERT_TYPE = ACTION_TYPE OR ACTION_TYPE = 'A' AND a.ALERT_TYPE = 'R')$$
+  AND a.ALERT_TYPE IN (IF(ACTION_TYPE = 'P', 'C', 'R'), IF(ACTION_TYPE = 'P', 'C', 'A'))$$
 
 DROP PROCEDURE IF EXISTS DEL_MMALERT_FOR_DOC_RVW$$
 CREATE PROCEDURE DEL_MMALERT_FOR_DOC_RVW(IN USER_ID int, IN ALERT_REF varchar(255), IN ACTION_TYPE varchar(10))
 DELETE a FROM MMALERTS a WHERE a.USER_ID = USER_ID AND a.ALERT_REF = ALERT_REF
-  AND (a.ALERT_TYPE = ACTION_TYPE OR ACTION_TYPE = 'A' AND a.ALERT_TYPE = 'R')$$
+  AND a.ALERT_TYPE IN (IF(ACTION_TYPE = 'P', 'C', 'R'), IF(ACTION_TYPE = 'P', 'C', 'A'))$$
 
 DROP PROCEDURE IF EXISTS SEL_ALERT_FORDOCRVW_NOPENDING$$
 -- The user's 'C' alerts: the author answered his comments once no review was pending.

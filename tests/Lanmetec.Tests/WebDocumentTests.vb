@@ -188,7 +188,17 @@ Public Class WebDocumentTests
         rd.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
         rd.Post(F("drpAction", "D", "btnSave", "Save"))
         Assert.Equal({"Approved", "Deferred"}, Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("STATUS").ToString()))
-        Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(ids(0), no, "A"))
+        Dim common As New MM_CommonFunctions.CommonFunctions(P, Cn)
+        Assert.Equal({False, False}, ids.Select(Function(i) common.SERVICE_RECORD_EXISTS_IN_MMALERT(i, "R", no)))
+    End Sub
+
+    <Fact>
+    Public Sub AuthorsAnswer_RemovesTheCommentsReturnedAlertThatTheServiceGaveHim()
+        Dim no = CreateAndCheckIn(NewNode(), NewClass(), "V" & Tag, TextFile("v.txt", "commented"))
+        Doc.SERVICE_WATCH_DOC_INS_MMALERT(Author, no, "Comments returned on latest version of document", "1.1", "C")   ' the service's alert
+        Web.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=C")
+        Web.Post(F("btnSave", "Save"))
+        Assert.False(New MM_CommonFunctions.CommonFunctions(P, Cn).SERVICE_RECORD_EXISTS_IN_MMALERT(Author, "C", no))
     End Sub
 
     <Fact>
