@@ -468,6 +468,15 @@ CREATE PROCEDURE SVR_APPROV_DOC_SEL_DOCRVW()
     AND (r.STATUS IS NULL OR r.STATUS IN ('P', 'D', 'A', 'R', 'C'))
   ORDER BY r.DOC_NO, r.USER_ID$$
 
+-- Only a row with APPROVE = 'Y' goes on to approval: when the service ends the review (the given
+-- SERVICE_DOC_APPROV_UPD_MMDOCRVW sets every row of the document to 'P', next action 'A'), another row keeps its answer
+-- and is done with, so the service neither asks it to approve nor waits on it.
+DROP TRIGGER IF EXISTS MMDOCREVIEW_TO_APPROVE$$
+CREATE TRIGGER MMDOCREVIEW_TO_APPROVE BEFORE UPDATE ON MMDOCREVIEW FOR EACH ROW
+  IF NEW.NEXT_ACTION = 'A' AND NOT NEW.APPROVE <=> 'Y' THEN
+    SET NEW.STATUS = OLD.STATUS, NEW.NEXT_ACTION = OLD.NEXT_ACTION, NEW.SERVICE_DONE = NOW();
+  END IF$$
+
 DROP PROCEDURE IF EXISTS SVR_APPROV_DOC_UPD_DOCRVW$$
 CREATE PROCEDURE SVR_APPROV_DOC_UPD_DOCRVW(IN USER_ID int, IN DOC_NO int)
   UPDATE MMDOCREVIEW r SET r.SERVICE_DONE = NOW() WHERE r.DOC_NO = DOC_NO AND r.USER_ID = USER_ID$$

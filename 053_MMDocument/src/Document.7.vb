@@ -282,8 +282,9 @@ Partial Public NotInheritable Class Document
         Dim num As Integer
 
 
-        ' Resets every review row for this DOC_NO to STATUS 'P' and NEXT_ACTION 'A', and clears
-        ' SERVICE_DONE. The update runs immediately, unlike the overload that only queues.
+        ' Puts the review rows of this DOC_NO up for approval (STATUS 'P', NEXT_ACTION 'A', SERVICE_DONE
+        ' cleared); the database keeps a row without APPROVE = 'Y' as it was. The update runs immediately,
+        ' unlike the overload that only queues.
         sSql = "UPDATE MMDOCREVIEW SET STATUS='P',NEXT_ACTION='A',SERVICE_DONE=NULL where DOC_NO=" & DOC_NO
 
         objRequest.RequestCommand = sSql

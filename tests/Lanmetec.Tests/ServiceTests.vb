@@ -124,7 +124,7 @@ Public Class ServiceTests
     End Sub
 
     ' A document at Stage with the review rows that DocumentReviewApproval writes (user, review, approve, next action),
-    ' one cycle to announce them, the first user's Approve as DocumentRejectionApproval writes it, and the next cycle.
+    ' one cycle to announce them, the Approve of each user asked at Stage as DocumentRejectionApproval writes it, and the next cycle.
     Private Function Answered(Stage As String, Author As Integer, ParamArray Rows As Object()()) As Integer
         Dim No = NewDoc("I", Author), Work As New ArrayList
         For Each R In Rows
@@ -133,21 +133,30 @@ Public Class ServiceTests
         Doc.UPD_MMDOCUMEMT_FOR_APPROVAL_REVIEW(Work, Stage, No, True)
         Doc.ExecuteTransactionsForDocApproveReview(Work)
         Run(Svc, "DocumentApprovers")
-        Work = New ArrayList
-        Doc.UPDATE_MMDOCREVIEW_FOR_DOC_REVIEW(Work, No, Rows(0)(0), "A", True)
-        Doc.ExecuteTransactionListForDOCRvw(Work)
+        For Each R In Rows.Where(Function(x) Stage.Equals(x(3)))
+            Work = New ArrayList
+            Doc.UPDATE_MMDOCREVIEW_FOR_DOC_REVIEW(Work, No, R(0), "A", True)
+            Doc.ExecuteTransactionListForDOCRvw(Work)
+        Next
         Run(Svc, "DocumentApprovers")
         Return No
     End Function
 
     <Fact>
     Public Sub DocumentApprovers_SendsAReviewedDocumentOnToItsApprover()
-        Dim Author = NewUser("s"), Approver = NewUser("a")
-        Dim No = Answered("R", Author, {NewUser("r"), "Y", "N", "R"}, {Approver, "N", "Y", Nothing})
+        Dim Author = NewUser("s"), Approver = NewUser("a"), Reviewers = {NewUser("r1"), NewUser("r2")}
+        Dim No = Answered("R", Author, {Reviewers(0), "Y", "N", "R"}, {Approver, "N", "Y", Nothing}, {Reviewers(1), "Y", "N", "R"})
         Assert.Equal("A", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.StartsWith("Document has been reviewed and has been submitted for approval.", Alert(Author, "D"))
         Run(Svc, "DocumentApprovers")
         Assert.StartsWith("Document needs your APPROVAL.", Alert(Approver, "A"))
+        Assert.Equal({0L, 0L}, Reviewers.Select(Function(R) Alerts(R, "A")))
+        Dim Work As New ArrayList
+        Doc.UPDATE_MMDOCREVIEW_FOR_DOC_REVIEW(Work, No, Approver, "A", True)
+        Doc.ExecuteTransactionListForDOCRvw(Work)
+        Run(Svc, "DocumentApprovers")
+        Assert.Equal("C", Exec("SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.StartsWith("Document has been approved and completed.", Alert(Author, "D"))
     End Sub
 
     <Fact>
