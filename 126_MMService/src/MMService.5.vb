@@ -23,12 +23,10 @@ Partial Public Class MMService
             MMDataDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMDATA
             Scope = 3
             If Not MMDataDT Is Nothing Then
-                TransForItem = New ArrayList
                 Scope = 4
                 For Each DR As DataRow In MMDataDT.Rows
-                    ' ToBeGen counts rows visited, so it equals the row count only on the
-                    ' final row; that is the only pass that flags a call True and runs the
-                    ' queued batch.
+                    ' One list per row, run in the pass that mails the row's alert.
+                    TransForItem = New ArrayList
                     ToBeGen = ToBeGen + 1
                     Scope = 5
                     ' A null DONE_MARKER becomes "", so the row counts as unfinished.
@@ -69,16 +67,13 @@ Partial Public Class MMService
                                 End If
                                 Scope = 12
                                 If Not UserDT Is Nothing Then
-                                    If UserDT.Rows(0).Item("USER_ACTIVE") <> "Y" And ToBeGen = MMDataDT.Rows.Count Then
+                                    If UserDT.Rows(0).Item("USER_ACTIVE") <> "Y" Then
                                         Scope = 13
                                         ' The alert key is TABLENO^TIMEPERIOD^ID, the same key
                                         ' built for the new alert below, so an earlier alert
                                         ' for the item is removed before one is added.
                                         objAdminDB.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, DR.Item("TABLENO") & "^" & DR.Item("TIMEPERIOD") & "^" & _
                                         DR.Item("ID"), CInt(DRT.Item("TABLE_OWNER")), ALERT_TYPE, True)
-                                        ' This runs every statement queued in TransForItem
-                                        ' since the loop began, including deletes and inserts
-                                        ' from earlier rows.
                                         RetTrans = objAdminDB.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
                                         Scope = 14
                                     Else
@@ -96,14 +91,8 @@ Partial Public Class MMService
                                         ALERT_DESC = "Allocated data task should have been completed on " & DR.Item("SCHEDULED_FINISH") & " according to event table " & _
                                         DRT.Item("TABLE_NAME") & ". ID is " & DR.Item("ID") & " and name of " & DR.Item("NAME") & "."
                                         Scope = 18
-                                        ' Inserts from earlier rows stay queued until this
-                                        ' final-row pass executes the whole batch.
-                                        If ToBeGen = MMDataDT.Rows.Count Then
-                                            objAdminDB.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CInt(DRT.Item("TABLE_OWNER")), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
-                                            RetTrans = objAdminDB.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
-                                        Else
-                                            objAdminDB.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CInt(DRT.Item("TABLE_OWNER")), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, False)
-                                        End If
+                                        objAdminDB.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CInt(DRT.Item("TABLE_OWNER")), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
+                                        RetTrans = objAdminDB.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
                                         Scope = 19
                                         Scope = 20
                                         If Not IsDBNull(UserDT.Rows(0).Item("EMAIL")) Then

@@ -188,8 +188,8 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub CompleteItemMMData_AlertsAndMailsTheTableOwner()
-        Dim Owner = NewUser("o")
-        NewItem(Owner, DBNull.Value)
+        Dim Owner = NewUser("o"), T = NewItem(Owner, DBNull.Value)
+        Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, SCHEDULED_FINISH) VALUES (@p0, 'I', '8', @p1)", T, Now.AddDays(7))   ' the last row, due next week
         Run(Svc, "CompleteItemMMData")
         Assert.EndsWith("ID is 7 and name of Item.", Alert(Owner, "Q"))
         Assert.True(Mailed(Tag & "o@example.com", "Allocated data task should have been completed on "))
