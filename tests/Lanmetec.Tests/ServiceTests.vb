@@ -322,4 +322,15 @@ Public Class ServiceTests
         Assert.Equal("Value feed into table " & Tag & "on ID " & T & " is not numeric.", Alert(Owner, "E"))
         Assert.True(Mailed(Tag & "o@example.com", "Value feed into table " & Tag))
     End Sub
+
+    <Fact>
+    Public Sub WatchedNodes_AnnouncesATableWhoseRefreshReportsAnErrorOnlyOnce()
+        Dim Owner = NewUser("o"), T = OdbcTable(Owner, "SELECT 'n/a' AS QTY", "(@p0, 'VALUE1', 'QTY')")
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) SELECT @p0, 'N', NODE_NO, 'V' FROM MMTABLEDEF WHERE TABLENO = @p1", Owner, T)
+        Run(Svc, "WatchedNodes")
+        Assert.Equal(1L, Alerts(Owner, "T"))
+        Run(Svc, "External_Data_Refersh")   ' its error deletes every alert of the table, the announcement too
+        Run(Svc, "WatchedNodes")
+        Assert.Equal(0L, Alerts(Owner, "T"))
+    End Sub
 End Class
