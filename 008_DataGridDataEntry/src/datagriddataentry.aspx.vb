@@ -1321,12 +1321,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
 
         Next
 
-        'Check if there is any delete row
+        'A blank row (ArrayDeleteRow) is not stored: the rows stay in step with the cells and the store passes it by
         If strValidMessage = "" Then
             If strCellVal.Length > 0 Then
-                For intDel As Integer = ArrayDeleteRow.Count - 1 To 1 Step -1
-                    SharedValues.SharedDgDe.Rows(ArrayDeleteRow(intDel) - 1).Delete()
-                Next
 
                 'Creating validation for entry if value blank then it raise no record in 
                 Dim PseduoDt As DataTable
@@ -1422,6 +1419,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 Next
 
                 For i = 0 To SharedValues.SharedDgDe.Rows.Count - 1
+                    If ArrayDeleteRow.Contains(i + 1) Then Continue For
                     'If ID= MMDATA ID  and TMPERIOD = MMDATA Timeperiod
                     'Updated for executing Update Query
                     If Not IsDBNull(SharedValues.SharedDgDe.Rows(i)("TAB_ID")) And Not IsDBNull(SharedValues.SharedDgDe.Rows(i)("TAB_TIMEPERIOD")) Then

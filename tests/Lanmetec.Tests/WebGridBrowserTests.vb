@@ -122,6 +122,19 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub Save_OfANewRowWithNoCellTyped_StoresNoRow()
+        Dim M = NewTable("Totals " & Tag, "M")
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@0, 'VALUE1', 'Amount', 10, 'AMT'), " &
+            "(@0, 'VALUE2', 'Cost', 10, 'CST')", M)   ' read only
+        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & M & "&NodeNo=" & Node)
+        B.Find("btnNewRow").Click()
+        B.Find("btnSave").Click()
+        Assert.Equal(0, CInt(Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
+            .RequestCommand = "SELECT COUNT(*) FROM MMDATA WHERE TABLENO = " & M}).Rows(0)(0)))
+        Assert.Empty(B.Errors.Concat(B.Dialogs))
+    End Sub
+
+    <Fact>
     Public Sub CalculatedCell_IsFilledAsTheRowChanges_AndSaved()
         OpenEntry()
         TypeRow(GridRow("Apple"), "Apple", "6")
