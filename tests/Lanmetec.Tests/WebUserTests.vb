@@ -139,6 +139,31 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
+    Public Sub AddNewUser_InABrowser_CreatesTwoUsersAndChangesAPassword_AfterReportingAnEmptyCode()
+        Using b As New Browser("1")
+            For Each code In {"", "C" & Tag, "K" & Tag}
+                b.Open("User/AddNewUser.aspx")
+                b.Type("txtUserCode", code)
+                b.Type("txtUserName", "Name " & code)
+                b.Type("txtUserPassword", "pw1")
+                b.Type("txtVerifyPassword", "pw1")
+                b.ClickAndWait(b.Find("btnSave"))
+                If code = "" Then Assert.Contains("Enter User code", b.Text)
+            Next
+            Dim id = Common.GRANT_GET_USERID("K" & Tag)
+            b.Open("User/AddNewUser.aspx?uid=" & id)
+            b.Type("txtUserPassword", "pw2")
+            b.Type("txtVerifyPassword", "pw2")
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.EndsWith("/User/UserList.aspx", b.Driver.Url)
+            Assert.Empty(b.Errors)
+        End Using
+        Dim auth As New MM_User.Authentication(P, Cn)
+        Assert.True(auth.AuthenticateUser("C" & Tag, "PW1") > 0)
+        Assert.Equal(Common.GRANT_GET_USERID("K" & Tag), auth.AuthenticateUser("K" & Tag, "PW2"))
+    End Sub
+
+    <Fact>
     Public Sub UserList_ListsEveryUserWithALinkToEditIt()
         Dim id = NewUser("L")
         Dim web As New Site("1")

@@ -666,6 +666,7 @@ Public Class user_addnewuser_aspx
         parameterContainer.Controls(6).RenderControl(__w)
         __w.Write(vbCrLf & "                                                 <!--" & vbCrLf & "                                                ")
         parameterContainer.Controls(7).RenderControl(__w)
+        __w.Write("-->")
         Me.WriteUTF8ResourceString(__w, 4172, 378, True)
         parameterContainer.Controls(8).RenderControl(__w)
         __w.Write("</td>" & vbCrLf & "                                            </tr>" & vbCrLf & "                                             ")
