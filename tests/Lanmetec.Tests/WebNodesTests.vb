@@ -182,6 +182,27 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub NodeStatusReporting_InABrowser_SavesAStatusAndExportsItToWord()
+        Dim n = NewNode("B"), dir = IO.Path.Combine(IO.Path.GetTempPath(), "word" & Tag), doc = IO.Path.Combine(dir, "NodeStatusDetail.doc")
+        Using b As New Browser(CStr(Me1))
+            b.Open("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
+            b.Type("txtNodeStatus", "saved " & Tag)
+            b.ClickAndWait(b.Find("btnSave"))
+            b.Open("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
+            b.Driver.ExecuteCdpCommand("Page.setDownloadBehavior", New Dictionary(Of String, Object) From {{"behavior", "allow"}, {"downloadPath", dir}})
+            b.Find("btnExportToWord").Click()
+            Dim limit = Now.AddMinutes(1)
+            While Not IO.File.Exists(doc) AndAlso Now < limit
+                Threading.Thread.Sleep(200)
+            End While
+            Assert.Empty(b.Errors)
+        End Using
+        Assert.Equal("saved " & Tag, Nodes.GET_NODE_STATUS_FOR_NODE(n).Rows(0)("STATUS"))
+        Assert.Contains("saved " & Tag, IO.File.ReadAllText(doc))
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub MyAction_ShowsTheNodeAndItsChildrenAndKeepsItForTheNextPage()
         Dim n = NewNode("N"), k = Nodes.CREATENODEANDRELATION(n, "K" & Tag, "PRJ", Me1, Me1, Now)
         Assert.Contains(">General<", Web.Get("FavouritesNodes/MyAction.aspx"))

@@ -280,10 +280,11 @@ Public Class nodes_nodestatusreporting_aspx
         parameterContainer.Controls(3).RenderControl(__w)
         Me.WriteUTF8ResourceString(__w, 13228, 572, True)
         parameterContainer.Controls(4).RenderControl(__w)
-        ' This literal opens an HTML comment right before the sub-node status box is rendered. The
-        ' browser shows that box only if the comment is closed before it.
+        ' This literal opens an HTML comment around the old sub-node status box (MasterDiv shows
+        ' the sub-node status); the comment is closed after it.
         __w.Write(vbCrLf & "        </td>" & vbCrLf & "    </tr>" & vbCrLf & "    <!--" & vbCrLf & "    <tr>" & vbCrLf & "       <td colspan=""2"" style=""width:100%; vertical-align:top"">")
         parameterContainer.Controls(5).RenderControl(__w)
+        __w.Write("-->")
         Me.WriteUTF8ResourceString(__w, 13800, 294, True)
         ' Controls(6) is Save, and it is written out only when the session UserType is "A" or "C".
         ' Or does not short-circuit, so Session is read for both tests. A missing UserType
