@@ -247,6 +247,20 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub NodalDocuments_InABrowser_AreMaximisedAndRestored()
+        Dim node = NewNode()
+        Using b As New Browser(CStr(Author))
+            b.Open("NodalDisplay.aspx?Nodal_ID=" & node)
+            b.ClickAndWait(b.Find("DataMaxImage"))
+            Assert.EndsWith("/MaxNodalDoc.aspx?FEV=DOC&Nodal_ID=" & node, b.Driver.Url)
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("img[alt='Click to restore']")))
+            Assert.EndsWith("/NodalDisplay.aspx?Nodal_ID=" & node, b.Driver.Url)
+            Assert.DoesNotContain("16"">", b.Text)
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DocumentProperties_SavesANewDocumentEditsItAndDeletesIt()
         Dim node = NewNode(), cls = NewClass(), ref = "S" & Tag
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)

@@ -588,12 +588,14 @@ Public Class nodal_display_documents_ascx
             Me.WriteUTF8ResourceString(__w, 2299, 337, True)
             ' NodalID goes straight into the link markup. The next literal begins by closing that
             ' attribute and tag.
+            __w.Write("<a href=""NodalDisplay.aspx?Nodal_ID=")
             __w.Write(NodalID)
             __w.Write("""><img src=""images/Max_Icon.gif""   width=""16"" height=""13"" style=""border:0;""  alt=""Click to restore"" /></a></td>" & vbCrLf & "                                 ")
         Else
             ' The normal view writes the slice from 2636 instead and skips the 2299 slice. Both
             ' branches rejoin at 3818.
             Me.WriteUTF8ResourceString(__w, 2636, 1182, True)
+            __w.Write("<td><a href=""MaxNodalDoc.aspx?FEV=DOC&amp;Nodal_ID=")
             __w.Write(NodalID)
             __w.Write("""> <img src=""images/Close_Icon.gif"" id=""DataMaxImage"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to maximize"" /></a></td>" & vbCrLf & "                                 ")
         End If
