@@ -60,6 +60,24 @@ Public Class WebLinkTests
         Assert.Contains("id=""ListDriver""", Web.Html)
     End Sub
 
+    <Fact>
+    Public Sub DsnWizard_InABrowser_ShowsTheSavedDsnInPlaceOfTheForm()
+        Using b As New Browser("1")
+            b.Open("Table/CreatNewDsn.aspx")
+            b.ClickAndWait(b.Find("btnnext1"))
+            b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("#ListDriver option[value=DSQL]")).Click()
+            b.ClickAndWait(b.Find("btnnext2"))
+            b.Type("txtDSNname", "Dsn" & Tag)
+            b.Type("txtDSNDesc", "lanmetec")
+            b.Type("txtserver", "127.0.0.1")
+            b.ClickAndWait(b.Find("btnok"))
+            Assert.Contains("DSN create successfully!!!", b.Text)
+            Assert.False(b.Find("btnok").Displayed)
+            Assert.True(b.Find("btnclose").Displayed)
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
     ''' <summary>Creates a system DSN "SQL Server" on the wizard's page; gives its name.</summary>
     Private Function NewDsn() As String
         Wizard("DSQL")
