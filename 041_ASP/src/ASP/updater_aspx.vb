@@ -99,6 +99,8 @@ Namespace ASP
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 457, True))
             notesBox = Me.__BuildControltxtReleaseNotes()
             parser.AddParsedSubObject(notesBox)
+            ' The buttons that take or reject the waiting release (their markup is not in the repository).
+            parser.AddParsedSubObject(New System.Web.UI.LiteralControl("<br /><input type=""button"" id=""btnDownload"" value=""Update"" onclick=""Updater.Downloader();window.close()"" /> <input type=""button"" id=""btnReject"" value=""Reject"" onclick=""Updater.Rejecter();window.close()"" />"))
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(457, 529, True))
             Return ctrl
         End Function
