@@ -745,7 +745,7 @@ Partial Public Class Graph_MMNodalGraph
 
         ' The Cancel button is part of the same markup, so it is rebuilt below the charts on every
         ' redraw.
-        strbhtml.Append("<br><table><tr><td align='right'><input type='button' class='gButton' value='Cancel' onclick='javascript:location.href(""../home.aspx"")' /></td></tr></table><br>")
+        strbhtml.Append("<br><table><tr><td align='right'><input type='button' class='gButton' value='Cancel' onclick='javascript:location.href=""../home.aspx""' /></td></tr></table><br>")
 
         MainDiv.InnerHtml = strbhtml.ToString
 
@@ -1807,7 +1807,7 @@ Partial Public Class Graph_MMNodalGraph
                 End If
             End If
         Next
-        strbhtml.Append("<br><table><tr><td align='right'><input type='button' onclick='javascript:location.href(""../home.aspx"")' class='gButton' value='Cancel' /></td></tr></table><br>")
+        strbhtml.Append("<br><table><tr><td align='right'><input type='button' onclick='javascript:location.href=""../home.aspx""' class='gButton' value='Cancel' /></td></tr></table><br>")
         MainDiv.InnerHtml = strbhtml.ToString
 
 

@@ -215,4 +215,18 @@ Public Class WebMiscTests
         clerk.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
         Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
     End Sub
+
+    <Fact>
+    Public Sub Graph_CancelGoesHome()
+        Dim a = NewNode("G" & Tag)
+        Query("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'Q', 'Y', 1)", Tag, a)
+        Dim t = CInt(Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag).Rows(0)(0))
+        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1)", t)
+        Using b As New Browser()
+            b.Open("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("input[value=Cancel]")))
+            Assert.EndsWith("/home.aspx", b.Driver.Url)
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
 End Class
