@@ -702,7 +702,7 @@ Public Class Nodes_AddNewNode
 
             ' The page goes home through a client script after the response is rendered, not
             ' through a server redirect.
-            Page.ClientScript.RegisterStartupScript(Me.GetType(), "CWindow", "window.location.href='../home.aspx'", True)
+            Page.ClientScript.RegisterStartupScript(Me.GetType(), "CWindow", "window.location.href='../home.aspx';", True)
 
         End If
     End Sub

@@ -103,6 +103,21 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub AddNewNode_SavedInTheBrowser_GoesHome()
+        Dim type = NewType()
+        Using b As New Browser(CStr(Me1))
+            b.Open("Nodes/AddNewNode.aspx")
+            b.Type("txtDescription", "Home" & Tag)
+            b.Script("arguments[0].value = arguments[1]", b.Find("drpNodeType"), type)
+            b.ClickAndWait(b.Find("btnSave"))
+            Dim limit = Now.AddMinutes(1)
+            Do Until b.Driver.Url.EndsWith("/home.aspx") OrElse Now > limit : Threading.Thread.Sleep(100) : Loop
+            Assert.EndsWith("/home.aspx", b.Driver.Url)
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewChildNode_AddsChildrenThatAreSavedWithTheNewNode()
         Dim type = NewType(), p = NewNode("P")
         Web.Get("Nodes/AddNewNode.aspx")
