@@ -459,13 +459,8 @@ Public Class Nodal_Display_Alerts
     ''' </summary>
     Protected Sub grd_ICommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs)
         If e.Item.ItemType = ListItemType.Item Or e.Item.ItemType = ListItemType.AlternatingItem Then
-            Dim ImageURL As String
             If e.Item.DataItem(2).ToString.ToUpper = "D" Or e.Item.DataItem(2).ToString.ToUpper = "N" Or e.Item.DataItem(2).ToString.ToUpper = "T" Or e.Item.DataItem(2).ToString.ToUpper = "R" Or e.Item.DataItem(2).ToString.ToUpper = "A" Or _
                 e.Item.DataItem(2).ToString.ToUpper = "P" Or e.Item.DataItem(2).ToString.ToUpper = "I" Then
-                ' The client script returns the result of OpenNewWindow, which decides whether the
-                ' button still posts back.
-                ImageURL = "javascript: return OpenNewWindow('Alert/WatchDocument.aspx?Type=D&RefNo=" & CInt(e.Item.DataItem(0)) & "')"
-                CType(e.Item.Controls(5).Controls(0), ImageButton).Attributes.Add("OnClick", ImageURL)
                 ' When the user already has a watch, only the icon and tooltip change. The ID
                 ' stays MMBlueEyeImg, so a server click still takes the watch branch.
                 If (oCommon.CheckDocHasWatch(UserID, e.Item.DataItem(2).ToString, CInt(e.Item.DataItem(1).ToString))) Then

@@ -206,8 +206,6 @@ function DeleteReviewCommentRow(c) {
         LanmetecQuery('DOC_NO'), '', LanmetecQuery('Version'), LanmetecValue('hdnGridModeType')));
 }
 
-// A node's alerts: the watch button opens the watch page in a popup instead of posting back.
-function OpenNewWindow(page) { LanmetecPopup(page, 'MMWatch', 600, 400); return false; }
 // A datasheet cell left takes back the colour its focus changed.
 function OnMouseOutStyle(box) { box.style.background = '#ffffff'; }
 

@@ -126,6 +126,21 @@ Public Class WebAlertTests
         Assert.Equal({"elsewhere" & Tag}, Alerts())
     End Sub
 
+    <Fact>
+    Public Sub NodalAlerts_EyeOpensTheWatchOfTheAlertsOwnItem()
+        Dim n = NewNode(), d = NewDoc(n)
+        Alert("D", d, "doc", 2) : Alert("P", n, "node", 1)
+        Using b As New Browser(CStr(Me1))
+            For Each item In {("doc", "Type=D&RefNo=" & d, "Doc " & Tag), ("node", "Type=P&RefNo=" & n, "Node" & Tag)}
+                b.Open("NodalDisplay.aspx?Nodal_ID=" & n)
+                b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.XPath("//td[normalize-space()='" & item.Item1 & Tag & "']/..//input[contains(@id,'MMBlueEyeImg')]")))
+                Assert.Contains("Alert/WatchDocument.aspx?NodalRequest=Y&" & item.Item2, b.Driver.Url)
+                Assert.Contains(item.Item3, b.Text)
+            Next
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
     ''' <summary>Sets a watch through the page as its user does: the status to watch for, notified by message.</summary>
     Private Sub SetWatch(type As String, item As Integer, status As String)
         Web.Get("Alert/WatchDocument.aspx?Type=" & type & "&RefNo=" & item)
