@@ -229,4 +229,13 @@ Public Class WebMiscTests
             Assert.Empty(b.Errors)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Pages_AreReadAsUTF8()
+        Using b As New Browser()
+            b.Open("Common/Grant.aspx?GrantType=N&GrantRef=" & NewNode("C" & Tag))
+            Assert.Contains("User List:", b.Text)
+            Assert.DoesNotContain("Â", b.Text)
+        End Using
+    End Sub
 End Class
