@@ -156,13 +156,22 @@ Public Class WebMiscTests
         Dim dir = IO.Path.Combine(SiteFolder(), "MMupdater")
         IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "a.txt"), "Notes " & Tag)
         IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "a.msi"), "msi")
-        Assert.Contains("Notes " & Tag, Web.Get("Updater.aspx"))
-        Assert.Contains("""Success""", Ajax("Updater", "Downloader"))
-        Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "a.ms2")))
-        Assert.Contains("Notes " & Tag, Web.Get("UpdateNotes.aspx"))
-        IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "b.txt"), "Other")
-        Ajax("Updater", "Rejecter")
-        Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "b.rtxt")))
+        Using b As New Browser()
+            b.Open("User/UserList.aspx")   ' the header opens the updater popup while a release waits
+            b.SwitchWindow()
+            Assert.Equal("Notes " & Tag, b.Find("txtReleaseNotes").GetAttribute("value"))
+            b.Find("btnDownload").Click()
+            b.SwitchWindow(True)
+            Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "a.ms2")))
+            Assert.Contains("Notes " & Tag, Web.Get("UpdateNotes.aspx"))
+            IO.File.WriteAllText(IO.Path.Combine(dir, Tag & "b.txt"), "Other")
+            b.Script("MMUPDATER()")
+            b.SwitchWindow()
+            b.Find("btnReject").Click()
+            b.SwitchWindow(True)
+            Assert.True(IO.File.Exists(IO.Path.Combine(dir, Tag & "b.rtxt")))
+            Assert.Empty(b.Errors)
+        End Using
         Assert.DoesNotContain("Other", Web.Get("Updater.aspx"))
         IO.File.Delete(IO.Path.Combine(dir, "Releasenotes.nte"))   ' the notes taken: every user's header would open them
     End Sub
@@ -205,5 +214,28 @@ Public Class WebMiscTests
         Assert.Contains("ctl00_ContentPlaceHolder1_DataSheetDataEntry1", clerk.Html)
         clerk.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
         Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
+    End Sub
+
+    <Fact>
+    Public Sub Graph_CancelGoesHome()
+        Dim a = NewNode("G" & Tag)
+        Query("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'Q', 'Y', 1)", Tag, a)
+        Dim t = CInt(Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag).Rows(0)(0))
+        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1)", t)
+        Using b As New Browser()
+            b.Open("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("input[value=Cancel]")))
+            Assert.EndsWith("/home.aspx", b.Driver.Url)
+            Assert.Empty(b.Errors)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Pages_AreReadAsUTF8()
+        Using b As New Browser()
+            b.Open("Common/Grant.aspx?GrantType=N&GrantRef=" & NewNode("C" & Tag))
+            Assert.Contains("User List:", b.Text)
+            Assert.DoesNotContain("Â", b.Text)
+        End Using
     End Sub
 End Class
