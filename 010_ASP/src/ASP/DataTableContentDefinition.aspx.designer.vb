@@ -927,18 +927,6 @@ Public Class table_datatablecontentdefinition_aspx
     End Function
 
     <DebuggerNonUserCode()> _
-    Private Function __BuildControlbtnRemove() As HtmlInputButton
-        Dim ctrl As New HtmlInputButton()
-        ctrl.TemplateControl = Me
-        ctrl.ID = "btnRemove"
-        CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
-        CType(ctrl, IAttributeAccessor).SetAttribute("class", "gButton")
-        ctrl.Value = "Remove"
-        CType(ctrl, IAttributeAccessor).SetAttribute("onclick", "Removerow();")
-        Return ctrl
-    End Function
-
-    <DebuggerNonUserCode()> _
     Private Function __BuildControlbtnDisplayLayout() As Button
         Dim ctrl As New Button()
         Me.btnDisplayLayout = ctrl
@@ -1097,8 +1085,7 @@ Public Class table_datatablecontentdefinition_aspx
         parser.AddParsedSubObject(Me.__BuildControlButton1())
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(58506, 539, True))
         parser.AddParsedSubObject(Me.__BuildControlButton2())
-        parser.AddParsedSubObject(New LiteralControl(" "))
-        parser.AddParsedSubObject(Me.__BuildControlbtnRemove())
+        parser.AddParsedSubObject(New LiteralControl(" <input type=""button"" id=""btnRemove"" class=""gButton"" value=""Remove"" onclick=""Removerow();"" />"))
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(59045, 321, True))
         parser.AddParsedSubObject(Me.__BuildControlbtnDisplayLayout())
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
