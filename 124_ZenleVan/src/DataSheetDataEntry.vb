@@ -251,7 +251,7 @@ Public Class DataSheetDataEntry
 
                                 If validTable > 0 Then
                                     TblTpriod = oTable.Select_Column_MMTableDef(CInt(validTable))
-                                    vTimePeriod = DInfo.Rows(0)("TIME_PERIOD").ToString()
+                                    vTimePeriod = TblTpriod.Rows(0)("TIME_PERIOD").ToString()
                                     ColString = Valid_Column
 
                                     ' The first display column is the sort key. Example:
@@ -474,7 +474,7 @@ Public Class DataSheetDataEntry
 
                         If validTable1 > 0 Then
                             TblTpriod1 = oTable.Select_Column_MMTableDef(CInt(validTable1))
-                            vTimePeriod1 = DInfo.Rows(0)("TIME_PERIOD").ToString()
+                            vTimePeriod1 = TblTpriod1.Rows(0)("TIME_PERIOD").ToString()
                             ColString1 = Valid_Column1
 
                             ' As in the grouped section: orderby1 keeps an earlier field's

@@ -239,7 +239,7 @@ Public Property TableNo() As Integer
                                 If validTable > 0 Then
 
                                     TblTpriod = oTable.Select_Column_MMTableDef(validTable)
-                                    vTimePeriod = DInfo.Rows(0)("TIME_PERIOD").ToString()
+                                    vTimePeriod = TblTpriod.Rows(0)("TIME_PERIOD").ToString()
 
                                     ColString = Valid_Column
 
@@ -493,7 +493,7 @@ Public Property TableNo() As Integer
                         If validTable1 > 0 Then
 
                             TblTpriod1 = oTable.Select_Column_MMTableDef(validTable1)
-                            vTimePeriod1 = DInfo.Rows(0)("TIME_PERIOD").ToString()
+                            vTimePeriod1 = TblTpriod1.Rows(0)("TIME_PERIOD").ToString()
 
                             ColString1 = Valid_Column1
 

@@ -342,7 +342,7 @@ Public Property NODE_NO() As Integer
                                 If validTable > 0 Then
 
                                     TblTpriod = oTable.Select_Column_MMTableDef(validTable)
-                                    vTimePeriod = DInfo.Rows(0)("TIME_PERIOD").ToString
+                                    vTimePeriod = TblTpriod.Rows(0)("TIME_PERIOD").ToString
                                     ColString = Valid_Column
                                     If Valid_Display <> "" Then
                                         Dim spChar As Array = Valid_Display.ToString.Split(",")
@@ -667,7 +667,7 @@ Public Property NODE_NO() As Integer
 
                         If validTable1 > 0 Then
                             TblTpriod1 = oTable.Select_Column_MMTableDef(validTable1)
-                            vTimePeriod1 = DInfo.Rows(0)("TIME_PERIOD").ToString
+                            vTimePeriod1 = TblTpriod1.Rows(0)("TIME_PERIOD").ToString
                             ColString1 = Valid_Column1
                             If Valid_Display1 <> "" Then
                                 Dim spChar As Array = Valid_Display1.ToString.Split(",")

@@ -164,7 +164,7 @@ Public Class SummaryFilter
                         If validTable > 0 Then
 
                             TblTpriod = oTable.Select_Column_MMTableDef(validTable)
-                            vTimePeriod = DInfo.Rows(0).Item("TIME_PERIOD").ToString
+                            vTimePeriod = TblTpriod.Rows(0).Item("TIME_PERIOD").ToString
                             ColString = Valid_Column
                             If Not Valid_Display = "" Then
                                 Dim vValidatn As Array = Valid_Display.ToString.Split(",")

@@ -159,6 +159,25 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub LookupLists_OfAnIndefiniteValidTable_HoldItsValues_OnTheSummaryFilterAndDatasheets()
+        Dim colours = NewTable("Colours " & Tag, "I")
+        Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
+        Col(T, "STATUS2", "Colour", validTable:=colours) : Col(T, "STATUS3", "Shade", validTable:=colours)
+        Sql("INSERT INTO MMTABLELAYOUT (TABLENO, COLUMN_NAME, GROUP_NAME, GROUP_ORDER, PROMPT_ORDER) VALUES (@0, 'STATUS2', 'Look', 1, 1)", T)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        Sql("UPDATE MMDATA SET STATUS2 = 'Red', STATUS3 = 'Blue' WHERE TABLENO = @0 AND ID = 'r2'", T)
+        For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T}
+            B.Open(page)
+            For Each c In If(page.StartsWith("Data"), {"STATUS2"}, {"STATUS2", "STATUS3"})
+                Assert.Equal("|Blue|Red", B.Script("return [].map.call(arguments[0].options, function (o) { return o.value; }).join('|')", B.Find(c)))
+            Next
+        Next
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=" & Period & "&NodeNo=" & Node)
+        Assert.Equal("Red,Blue", B.Find("STATUS2").GetAttribute("value") & "," & B.Find("STATUS3").GetAttribute("value"))
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
     Public Sub EntryDelete_RemovesTheTickedRows()
         OpenEntry()
         GridRow("Pear").FindElement(By.CssSelector("input[type=checkbox]")).Click()
