@@ -127,7 +127,7 @@ Public Class RowCalculation
                     For i_main = 0 To DtMMColcalc.Rows.Count - 1
                         strColumnName = CStr(DtMMColcalc.Rows(i_main).Item(0))
                         strColumnCalc = CStr(DtMMColcalc.Rows(i_main).Item(1))
-                        strColumnValue = CStr(DtMMColcalc.Rows(i_main).Item(2))
+                        strColumnValue = DtMMColcalc.Rows(i_main).Item(2).ToString
                         ColValue = ExpressionCalculation(TableNo, ID, Timeprd, strColumnCalc)
 
                         If String.Compare(strColumnName, "TIMEPERIOD") = 0 Then

@@ -68,6 +68,7 @@ Public Class WebDatasheetBrowserTests
 
     <Fact>
     Public Sub RowCalculation_UsesTheTypedValue()
+        Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = NULL WHERE TABLENO = @0", T)   ' as the column page stores a column with no format
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
         TypeAndLeave("VALUE2", "10")
         Assert.Equal("Apple,1.00,10.00,12.00", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
