@@ -838,6 +838,7 @@ function KeyCheck(code) {
 function checkTable() { if (LanmetecControl('chkTablesData').checked) LanmetecControl('chkTables').checked = true; }
 function checkTableData() { if (!LanmetecControl('chkTables').checked) LanmetecControl('chkTablesData').checked = false; }
 function showDates(id) {
+    if (typeof id != 'string') id = id.id;
     var h = LanmetecControl(id.split('_').pop().replace(/^txt/, 'hdn'));
     if (h) h.value = document.getElementById(id).value;
 }

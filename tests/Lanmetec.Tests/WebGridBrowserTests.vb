@@ -178,6 +178,18 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub DateBoxes_OfTheSummaryFilterAndDatasheets_TakeAChange_WithNoScriptError()
+        Col(T, "DATE1", "Due")
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T,
+                          "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=" & Period & "&NodeNo=" & Node}
+            B.Open(page)
+            B.Find("DATE1").SendKeys("05/12/2026" & Keys.Tab)
+        Next
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
     Public Sub EntryDelete_RemovesTheTickedRows()
         OpenEntry()
         GridRow("Pear").FindElement(By.CssSelector("input[type=checkbox]")).Click()

@@ -77,6 +77,7 @@ Namespace ASP
             __parser.AddParsedSubObject(__ctrl2)
             
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 4724, true))
+            __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             
             Return ctrl
         End Function
