@@ -325,10 +325,16 @@ Public Class WebDocumentTests
     <Fact>
     Public Sub DocumentClass_IsCreatedListedEditedAndRefusedTwiceOrWithoutDescription()
         Dim code = "C" & Tag
-        Web.Get("Document/AddNewDocumentClass.aspx")
-        Web.Post(F("txtClassCode", code.ToLower(), "txtDescription", "Specs " & Tag, "drpDocumentType", "10", "btnSave", "Save"))
-        Assert.EndsWith("Document/ListDocumentClass.aspx", Web.Url)
-        Assert.Contains(">Specs " & Tag & "<", Web.Html)
+        Using b As New Browser(CStr(Author))
+            b.Open("Document/ListDocumentClass.aspx")
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.LinkText("Add New Document Class")))
+            b.Type("txtClassCode", code.ToLower())
+            b.Type("txtDescription", "Specs " & Tag)
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.EndsWith("Document/ListDocumentClass.aspx", b.Driver.Url)
+            Assert.Contains("Specs " & Tag, b.Text)
+            Assert.Empty(b.Errors)
+        End Using
         Web.Get("Document/AddNewDocumentClass.aspx")
         Web.Post(F("txtClassCode", code, "txtDescription", "Again", "btnSave", "Save"))
         Assert.Contains("Duplicate Class Code.", Web.Html)

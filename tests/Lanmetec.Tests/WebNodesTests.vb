@@ -73,9 +73,17 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub NodeType_IsCreatedListedEditedAndRefusedTwice()
-        Dim code = NewType()
-        Assert.EndsWith("Nodes/ListNodeType.aspx", Web.Url)
-        Assert.Contains(">Type " & Tag & "<", Web.Html)
+        Dim code = "T" & Tag
+        Using b As New Browser(CStr(Me1))
+            b.Open("Nodes/ListNodeType.aspx")
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.LinkText("Add New Node Type")))
+            b.Type("txtNodeTypeCode", code)
+            b.Type("txtDescription", "Type " & Tag)
+            b.ClickAndWait(b.Find("btnSave"))
+            Assert.EndsWith("Nodes/ListNodeType.aspx", b.Driver.Url)
+            Assert.Contains("Type " & Tag, b.Text)
+            Assert.Empty(b.Errors)
+        End Using
         Web.Get("Nodes/AddNewNodeType.aspx?TypeCode=" & code)
         Assert.Contains("value=""Type " & Tag & """", Web.Html)
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Edited " & Tag}, {C & "drpNodeActive", "N"}, {C & "btnSave", "Save"}})

@@ -142,7 +142,8 @@ Public Class WebUserTests
     Public Sub AddNewUser_InABrowser_CreatesTwoUsersAndChangesAPassword_AfterReportingAnEmptyCode()
         Using b As New Browser("1")
             For Each code In {"", "C" & Tag, "K" & Tag}
-                b.Open("User/AddNewUser.aspx")
+                b.Open("User/UserList.aspx")
+                b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.LinkText("Add New User")))
                 b.Type("txtUserCode", code)
                 b.Type("txtUserName", "Name " & code)
                 b.Type("txtUserPassword", "pw1")

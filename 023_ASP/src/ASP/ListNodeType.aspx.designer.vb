@@ -184,6 +184,7 @@ Namespace ASP
             Dim grid As DataGrid
             Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 3559, True))
+            __parser.AddParsedSubObject(New LiteralControl("<a href=""AddNewNodeType.aspx"">Add New Node Type</a><br />"))
             label = Me.__BuildControllblNoNodeType()
             __parser.AddParsedSubObject(label)
             __parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                </tr>" & vbCrLf & "                                <tr>" & vbCrLf & "                                    <td colspan=""2"" valign=""top"">" & vbCrLf & "                                        "))

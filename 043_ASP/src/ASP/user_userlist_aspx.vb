@@ -198,6 +198,7 @@ Namespace ASP
             ' Literal markup is read from stringResource by offset and length: 0 plus 2657, then
             ' 2657 plus 1255 ends at 3912, where the last block of 1665 starts.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 2657, True))
+            parser.AddParsedSubObject(New System.Web.UI.LiteralControl("<a href=""AddNewUser.aspx"">Add New User</a><br />"))
             userCountLabel = BuildControlLblUserCount()
             parser.AddParsedSubObject(userCountLabel)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2657, 1255, True))

@@ -176,6 +176,7 @@ Namespace ASP
         Private Sub __BuildControlContentID(ByVal __ctrl As Control)
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 3562, True))
+            parser.AddParsedSubObject(New LiteralControl("<a href=""AddNewDocumentClass.aspx"">Add New Document Class</a><br />"))
             Dim label As Label = Me.__BuildControllblNoDocClass()
             parser.AddParsedSubObject(label)
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                </tr>" & vbCrLf & "                                <tr>" & vbCrLf & "                                    <td colspan=""2"" valign=""top"">" & vbCrLf & "                                        "))
