@@ -38,6 +38,7 @@ Public Class Table_CreatNewDsn
     End Property
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not IsPostBack Then NDSN2.Visible = False : NDSN3.Visible = False
 
 
     End Sub

@@ -63,8 +63,11 @@ Public Class WebLinkTests
     <Fact>
     Public Sub DsnWizard_InABrowser_ShowsTheSavedDsnInPlaceOfTheForm()
         Using b As New Browser("1")
-            b.Open("Table/CreatNewDsn.aspx")
+            b.Open("Table/CreatNewDsn.aspx")   ' step 1 alone, its old Back button commented out
+            Assert.Equal(1, b.Driver.FindElements(OpenQA.Selenium.By.CssSelector("#NDSN1,#NDSN2,#NDSN3,#btnback1")).Count)
+            Assert.DoesNotContain("-->", b.Text)
             b.ClickAndWait(b.Find("btnnext1"))
+            Assert.Equal(1, b.Driver.FindElements(OpenQA.Selenium.By.CssSelector("#NDSN1,#NDSN2 table table #ListDriver,#NDSN3")).Count)
             b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("#ListDriver option[value=DSQL]")).Click()
             b.ClickAndWait(b.Find("btnnext2"))
             b.Type("txtDSNname", "Dsn" & Tag)

@@ -186,6 +186,7 @@ Namespace ASP
             ' 261 = 2670, 2670 + 281 = 2951, 2951 + 261 = 3212. Changing the markup shifts every
             ' later offset, so all of these calls must change together.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2030, 379, True))
+            parser.AddParsedSubObject(New LiteralControl("<!--"))
             parser.AddParsedSubObject(__BuildControlbtnback1())
             parser.AddParsedSubObject(New LiteralControl("-->" & vbCrLf & "                       "))
             parser.AddParsedSubObject(__BuildControlbtnnext1())
@@ -315,8 +316,10 @@ Namespace ASP
             DirectCast(panel, IAttributeAccessor).SetAttribute("style", PanelStyle)
             Dim parser As IParserAccessor = panel
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2409, 261, True))
+            parser.AddParsedSubObject(New LiteralControl("<table style=""width:100%""><tr><td colspan=""2"">"))
             parser.AddParsedSubObject(__BuildControlImage2())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2670, 281, True))
+            parser.AddParsedSubObject(New LiteralControl("</td><td width=""70%""><table style=""width:100%""><tr><td>"))
             parser.AddParsedSubObject(__BuildControlListDriver())
             parser.AddParsedSubObject(New LiteralControl("</td></tr>" & vbCrLf & "                       </table>" & vbCrLf & "              </td></tr>" & vbCrLf & "              <tr><td colspan=2></td><td>" & vbCrLf & "                  &nbsp; &nbsp; &nbsp; &nbsp; &nbsp; &nbsp;&nbsp;" & vbCrLf & "                   "))
             parser.AddParsedSubObject(__BuildControlbtnback2())
@@ -398,8 +401,10 @@ Namespace ASP
             DirectCast(panel, IAttributeAccessor).SetAttribute("style", PanelStyle)
             Dim parser As IParserAccessor = panel
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2951, 261, True))
+            parser.AddParsedSubObject(New LiteralControl("<table style=""width:100%""><tr><td colspan=""2"">"))
             parser.AddParsedSubObject(__BuildControlImage4())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(3212, 454, True))
+            parser.AddParsedSubObject(New LiteralControl("</td><td width=""70%""><table style=""width:100%""><tr><td>"))
             parser.AddParsedSubObject(__BuildControlDSnFile())
             parser.AddParsedSubObject(New LiteralControl("</td></tr>" & vbCrLf & "                        <tr><td colspan=2></td><td>" & vbCrLf & "                       </table>" & vbCrLf & "              </td></tr>" & vbCrLf & "              <tr><td colspan=2></td><td>" & vbCrLf & "                  &nbsp; &nbsp; &nbsp; &nbsp; &nbsp; &nbsp;&nbsp;" & vbCrLf & "                   "))
             parser.AddParsedSubObject(__BuildControlbtnback3())
