@@ -403,6 +403,15 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Return StrFormat
     End Function
 
+    'A date or time typed in its column's VALID_FORMAT (DD/MM/YYYY where the column has none), as the data pages show it
+    Public Shared Function DatePattern(ByVal format As String) As String
+        Return If(format = "", "dd/MM/yyyy", format.ToUpper.Replace("DD", "dd").Replace("YY", "yy").Replace(":MM", ":mm").Replace("SS", "ss"))
+    End Function
+
+    Public Shared Function TypedDate(ByVal txt As String, ByVal format As String) As Date
+        Return Date.ParseExact(txt.Trim, DatePattern(format), System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Function MandatoryList(ByVal TableNo As Integer, ByVal ColumnName As String) As String
         Dim StrMand As String
         StrMand = ""
@@ -630,6 +639,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                             ElseIf FormatArray(j + 1).ToString.ToUpper = "HH:MM" Then
                                 strResultTextC = Format(DataTab.Rows(i)(j), "hh:mm")
                             End If
+                        ElseIf FieldTypeArray(j + 1) = "D" Then
+                            strResultTextC = Format(DataTab.Rows(i)(j), "dd/MM/yyyy")
                         End If
                     ElseIf FieldTypeArray(j + 1) = "FT" And FormatArray(j + 1) <> "" Then
                         strResultTextC = DataTab.Rows(i)(j)
@@ -1192,7 +1203,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
 
                     For Colno = 0 To SharedValues.SharedDgDe.Columns.Count - 4
 
-                        If varArray(Colno).ToString <> "" Then
+                        If varArray(Colno).ToString <> "" And strFieldTypeList.Split(",")(Colno + 1) = "D" Then
+                            SharedValues.SharedDgDe.Rows(SharedValues.SharedDgDe.Rows.Count - 1)(Colno) = TypedDate(varArray(Colno), strFormatList.Split("^")(Colno + 1))
+                        ElseIf varArray(Colno).ToString <> "" Then
                             SharedValues.SharedDgDe.Rows(SharedValues.SharedDgDe.Rows.Count - 1)(Colno) = varArray(Colno).ToString
                         End If
                     Next
@@ -1354,11 +1367,10 @@ Public Class DataGridDataEntry_DataGridDataEntry
                             CellVal = StrArray(IntC).ToString()
                             If CellVal <> "" Then
                                 If FieldArray(j + 1) = "D" Or FieldArray(j + 1) = "T" Then
-
-                                    Dim arraydate As System.Array
-                                    arraydate = CellVal.ToString().Split("/")
-                                    CellVal = arraydate(1) & "/" & arraydate(0) & "/" & arraydate(2)
-                                    CellVal = CDate(CellVal).ToString("dd MMM yyyy")
+                                    CellVal = TypedDate(CellVal, FormatArray(j + 1)).ToString("dd MMM yyyy HH:mm:ss")
+                                ElseIf FieldArray(j + 1) = "F" And (CellVal = "Yes" Or CellVal = "No") Then
+                                    'a flag shown as Yes/No is stored as Y/N
+                                    CellVal = Left(CellVal, 1)
                                 ElseIf FieldArray(j + 1) = "FT" Then
                                     'Avoid Data that have format with alphabates
                                     If FormatArray(j + 1) <> "" Then

@@ -281,6 +281,8 @@ Partial Public Class DataGridDataEntry_DataSummary
                                 ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "HH:MM") Then
                                     FieldData = Format(DataTab.Rows(intkji)(intjki), "HH:mm")
                                 End If
+                            ElseIf FieldTypeAll(intjki + 1) = "D" Then
+                                FieldData = Format(DataTab.Rows(intkji)(intjki), "dd/MM/yyyy")
                             End If
                         ElseIf (FieldTypeAll(intjki + 1) = "FT" And (FieldDataAll(intjki + 1) <> "")) Then
                             FieldData = DataTab.Rows(intkji)(intjki)
@@ -724,6 +726,8 @@ Partial Public Class DataGridDataEntry_DataSummary
                     Dim strFilterValue As String = strValueList(intij).ToString.Replace("'", "''")
                     If strFieldList(intij).ToString.Contains("DATE") Then
                         If strValueList(intij).ToString.Trim.Length > 0 Then
+                            'read in the column's format
+                            strFilterValue = DataGridDataEntry_DataGridDataEntry.TypedDate(strFilterValue, FormatList.Split("^")(Array.IndexOf(ColumnList.Split(","), strFieldList(intij)) + 1)).ToString("dd MMM yyyy")
                             FilterString = FilterString & " AND " & strFieldList(intij) & " = " & "CAST('" & strFilterValue & "' AS DATETIME)"
                         End If
                     ElseIf strFieldList(intij).ToString.Contains("FLAG") Then

@@ -233,8 +233,8 @@ Partial Public Class Table_TestforDatasheet
     End Function
     Public Function CheckDateAndTime(ByVal txt As String, ByVal format As String) As Boolean
         Dim blnValid As Boolean = False
-        ' IsDate parses using the current culture's date conventions.
-        If IsDate(txt) Then
+        ' read in the column's format, as Column_Validation returns it
+        If Date.TryParseExact(txt, DataGridDataEntry_DataGridDataEntry.DatePattern(format), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, Nothing) Then
             blnValid = True
         End If
         Return blnValid

@@ -174,7 +174,7 @@ Partial Public Class Table_TestforDatasheet
                     i = i + 2
                 End If
             Next
-            Return CDate(CtrlText).ToString(MyFormat)
+            Return DataGridDataEntry_DataGridDataEntry.TypedDate(CtrlText, vValid_Format).ToString(MyFormat)
         End If
         If CheckTextFreeEntry(CtrlText, vValid_Format) = False Then
             Column_Validation = "Error: Entry does not match format  (" & CtrlText & "), Where  " & vValid_Format & "  is the format recorded in VALID_FORMAT "
@@ -354,6 +354,9 @@ Partial Public Class Table_TestforDatasheet
         Values("ASSIGNED_USER_ID") = Me.Page.User.Identity.Name
         For i As Integer = 0 To Arr.Count - 1
             Values(Arr(i)(0).ToString) = Arr(i)(1).ToString
+            'a date is read in its column's format, as the sheet shows it
+            If Arr(i)(0).ToString.Contains("DATE") And Arr(i)(1).ToString <> "" Then Values(Arr(i)(0).ToString) = DataGridDataEntry_DataGridDataEntry.TypedDate(Arr(i)(1).ToString,
+                New BrateZo.Data_Grid_Data_Entry(Provider, Connection).FORMAT_MMCOLUMNDEF(tableno, Arr(i)(0).ToString)).ToString("dd MMM yyyy")
         Next
         oTable.INSERT_DATASHEET_INTO_MMDATA(Values)
         Call New BrateZo.Data_Grid_Data_Entry(Provider, Connection).UPDATE_RECALC(tableno)

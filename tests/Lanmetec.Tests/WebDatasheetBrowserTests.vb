@@ -87,4 +87,16 @@ Public Class WebDatasheetBrowserTests
         Assert.Contains("DataSummary.aspx?TabNo=" & T, B.Driver.Url)
         Assert.Equal("Kiwi,5.00,3.00,13.00,I," & Node, Query("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
     End Sub
+    <Fact>
+    Public Sub NewRowSheet_KeepsADateTypedInItsColumnsFormat()
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, VALID_FORMAT) VALUES (@0, 'DATE1', 'Due', 'Due', 10, 'DD/MM/YYYY')", T)
+        B.Open("Table/TestforDatasheet.aspx?TableNo=" & T)
+        B.Find("DrpDataNode").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Node & "']")).Click()
+        TypeAndLeave("NAME", "Kiwi")
+        TypeAndLeave("DATE1", "15/12/2026")
+        Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("15,12,2026", Query("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Assert.Empty(B.Dialogs)
+    End Sub
 End Class

@@ -144,6 +144,33 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub DatesAndFlag_StayAsTyped_AfterNewRowAndTwoSaves_AndTheFilterFindsADate()
+        Dim D = NewTable("Dates " & Tag, "M")
+        Col(D, "NAME", "Name") : Col(D, "DATE1", "Due", format:="DD/MM/YYYY") : Col(D, "DATE2", "Paid", format:="MM/DD/YYYY")
+        Col(D, "DATE3", "Seen") : Col(D, "FLAGS1", "Done")
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0 AND COLUMN_NAME = 'DATE1'", D)
+        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & D & "&NodeNo=" & Node)
+        B.Find("btnNewRow").Click()
+        TypeRow(GridRow(""), "01/12/2026", "01/12/2026", "09/12/2026", "N", "A")
+        B.Find("btnNewRow").Click()
+        Assert.Contains("|01/12/2026|01/12/2026|09/12/2026|No|A;", Grid())
+        TypeRow(GridRow(""), "15/12/2026", "12/22/2026", "22/12/2026", "Y", "B")
+        For Each i In {1, 2}
+            B.Find("btnSave").Click()
+            Assert.Equal("|Due|Paid|Seen|Done|Name;|01/12/2026|01/12/2026|09/12/2026|No|A;|15/12/2026|12/22/2026|22/12/2026|Yes|B", Grid())
+            Assert.Equal("2026-12-01,2026-01-12,2026-12-09,N,A;2026-12-15,2026-12-22,2026-12-22,Y,B", String.Join(";",
+                Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text, .RequestCommand = "SELECT DATE1, DATE2, DATE3, " &
+                "FLAGS1, NAME FROM MMDATA WHERE TABLENO = " & D & " ORDER BY NAME"}).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",",
+                r.ItemArray.Select(Function(v) If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd"), v))))))
+        Next
+        Assert.Empty(B.Dialogs)
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & D)
+        B.Type("DATE1", "15/12/2026")
+        B.Find("btnFilter").Click()
+        Assert.Equal("|Due|Paid|Seen|Done|Name;|15/12/2026|12/22/2026|22/12/2026|Yes|B", Grid())
+    End Sub
+
+    <Fact>
     Public Sub Lookup_SavePutsThePickedValueInTheCell()
         Dim colours = NewTable("Colours " & Tag, "I")
         Col(colours, "NAME", "Name") : Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
