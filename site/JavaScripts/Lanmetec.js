@@ -139,7 +139,7 @@ function txtValid(col, box) {
     if (!LanmetecAjax('Column_Validation')) return;
     var r = LanmetecAjax('Column_Validation').Column_Validation(LanmetecValue('hdnTableNo'), col, box.value);
     if (r.error) alert(r.error.Message);
-    else if (r.value.indexOf('Error:') == 0) alert(r.value);
+    else if (/^error:/i.test(r.value)) alert(r.value);
     else if (r.value != '') box.value = r.value;
 }
 // The new row's datasheet (Table/TestforDatasheet.aspx) keeps its row in the page (MakeEditPage), which gives the

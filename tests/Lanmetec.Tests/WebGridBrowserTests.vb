@@ -210,6 +210,17 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub SummaryFilterBoxes_LeftEmpty_StayEmpty_AndFilterListsTheRows()
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        B.Find("NAME").SendKeys(Keys.Tab & Keys.Tab)
+        Assert.Equal("", B.Find("NAME").GetAttribute("value") & B.Find("VALUE1").GetAttribute("value"))
+        Assert.Equal("ERROR: Mandatory error !!!", Assert.Single(B.Dialogs))
+        B.Find("btnFilter").Click()
+        Assert.Equal("|Name|Qty|Price|Total;|Apple|1.00|2|4.00;|Pear|3.00|1|7.00", Grid())
+    End Sub
+
+    <Fact>
     Public Sub SummaryDelete_RemovesTheTickedRows()
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         GridRow("Apple").FindElement(By.CssSelector("input[type=checkbox]")).Click()
