@@ -280,6 +280,7 @@ function doOnLoad() {
             td.appendChild(e);
         }
     }
+    if (LanmetecAjax('Ajax_OpenDataSheetPanel')) t.onclick = LanmetecOpenDataSheet;
     box.innerHTML = '';
     box.appendChild(t);
 }
@@ -405,6 +406,16 @@ function TrapLinkedDocClick(kind) {
     if (kind == 'A') window.location.href = LanmetecRoot + 'Document/DefineDataDocument.aspx?TABNO=' + a[0] + '&TP=' + a[1] + '&ID=' + encodeURIComponent(a[2]);
     else LanmetecPopup(kind == 'S' ? 'Document/OpenDataDocBlobContent.aspx?TABNO=' + a[0] + '&TP=' + a[1] + '&ID=' + encodeURIComponent(a[2])
         : 'Document/DataDocTab.aspx?TableNo=' + a[0] + '&TimePeriod=' + a[1] + '&ID=' + encodeURIComponent(a[2]), 'MMDataDoc', 600, 400);
+}
+// A summary row's text cell clicked: its datasheet (its place in the whole list gives table[#]period[#]id[#]node).
+function LanmetecOpenDataSheet(e) {
+    var td = e.target, r, a;
+    if (td.tagName != 'TD' || td.parentNode.parentNode.parentNode != this || td.children.length || !td.parentNode.rowIndex) return;
+    r = LanmetecAjax('Ajax_OpenDataSheetPanel').Ajax_OpenDataSheetPanel(LanmetecValue('hdnTableNo'),
+        (LanmetecValue('hdnCurPage') - 1) * LanmetecValue('hdnPageSize') + td.parentNode.rowIndex - 1);
+    if (r.error) { alert(r.error.Message); return; }
+    a = r.value.split('[#]');
+    window.location.href = LanmetecRoot + 'Table/Editdatasheet.aspx?TableNo=' + a[0] + '&NodeNo=' + a[3] + '&TimePeriod=' + a[1] + '&ID=' + encodeURIComponent(a[2]);
 }
 // A new row: the datasheet that makes one from the table number.
 function OpenNewTable() { window.location.href = LanmetecRoot + 'Table/TestforDatasheet.aspx?TableNo=' + LanmetecValue('hdnTableNo'); }

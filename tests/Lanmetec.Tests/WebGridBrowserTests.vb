@@ -221,6 +221,15 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub SummaryRow_OpensItsDatasheet()
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        B.ClickAndWait(GridRow("Pear").FindElements(By.TagName("td"))(1))
+        Assert.Contains("Table/Editdatasheet.aspx?TableNo=" & T & "&NodeNo=" & Node & "&TimePeriod=" & Period & "&ID=r2", B.Driver.Url)
+        Assert.Equal("3.00", B.Find("VALUE1").GetAttribute("value"))
+        Assert.Empty(B.Errors)
+    End Sub
+
+    <Fact>
     Public Sub SummaryDelete_RemovesTheTickedRows()
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         GridRow("Apple").FindElement(By.CssSelector("input[type=checkbox]")).Click()
