@@ -166,7 +166,7 @@ Partial Class AddNewUser
             End If
             Result = oUser.UPDATE_MMUSER(UserID, UserCode, UserName, Department, Password, Status, UserType, Email)
             If Not (Result = -1) Then
-                Result = oAudit.INSERT_AUDIT(UserID, Now(), "U", UserCode, "User amend - changed are: " + audittext, "", "", "", "A")
+                Result = oAudit.INSERT_AUDIT(LoggedInUser, Now(), "U", UserCode, "User amend - changed are: " + audittext, "", "", "", "A")
                 If Result = -1 Then
                     lblError.Text = "Error occured while processing audit information."
                     lblError.Visible = True
@@ -182,7 +182,7 @@ Partial Class AddNewUser
             Else
                 Result = oUser.INSERT_MMUSER(UserCode, UserName, Department, Password, Status, Now(), LoggedInUser, UserType, Email)
                 If Not (Result = -1) Then
-                    Result = oAudit.INSERT_AUDIT(UserID, Now(), "U", UserCode, "User " + UserName + " created.", "", "", "", "C")
+                    Result = oAudit.INSERT_AUDIT(LoggedInUser, Now(), "U", UserCode, "User " + UserName + " created.", "", "", "", "C")
                     If Result = -1 Then
                         lblError.Text = "Error occured while processing audit information."
                         lblError.Visible = True

@@ -103,7 +103,7 @@ Public Class WebUserTests
         Assert.Contains("href=""AddNewUser.aspx?uid=" & id & """>New " & Tag & "<", web.Html)
         Dim row = Users.GetUserDetailsUserID(id).Rows(0)
         Assert.Equal({"D" & Tag, "W", "n@localhost"}, {row("DEPARTMENT"), row("USER_TYPE"), row("EMAIL")})
-        Assert.Equal(1, Query("SELECT * FROM MMAUDIT WHERE ITEM_REF = @p0 AND DESCRIPTION = @p1", "N" & Tag, "User New " & Tag & " created.").Rows.Count)
+        Assert.Equal(1, Query("SELECT * FROM MMAUDIT WHERE ITEM_REF = @p0 AND DESCRIPTION = @p1 AND USER_ID = 1", "N" & Tag, "User New " & Tag & " created.").Rows.Count)
         web.Get("User/AddNewUser.aspx")
         web.Post(fields)
         Assert.Contains(">User code already exists. Please choose another.<", web.Html)
@@ -120,7 +120,7 @@ Public Class WebUserTests
         Dim row = Users.GetUserDetailsUserID(id).Rows(0)
         Assert.Equal({"Renamed " & Tag, "N", "PW"}, {row("USER_NAME"), row("USER_ACTIVE"), New LANMETEC.ENCRYPTION.Encryption().DecodeEncryption(row("USER_PASSWORD").ToString())})
         Assert.Equal("User amend - changed are: Name from 'E" & Tag & "' to 'Renamed " & Tag & "', Status from 'Y' to 'N', ",
-                     Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = @p0", "E" & Tag).Rows(0)(0))
+                     Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = @p0 AND USER_ID = 1", "E" & Tag).Rows(0)(0))
     End Sub
 
     <Fact>
@@ -139,7 +139,7 @@ Public Class WebUserTests
     End Sub
 
     <Fact>
-    Public Sub AddNewUser_InABrowser_CreatesTwoUsersAndChangesAPassword_AfterReportingAnEmptyCode()
+    Public Sub AddNewUser_InABrowser_CreatesTwoUsersAndChangesAPassword_AfterReportingAnEmptyCode_AuditedUnderTheAdministrator()
         Using b As New Browser("1")
             For Each code In {"", "C" & Tag, "K" & Tag}
                 b.Open("User/AddNewUser.aspx")
@@ -152,10 +152,17 @@ Public Class WebUserTests
             Next
             Dim id = Common.GRANT_GET_USERID("K" & Tag)
             b.Open("User/AddNewUser.aspx?uid=" & id)
+            b.Type("txtUserName", "Amended " & Tag)
             b.Type("txtUserPassword", "pw2")
             b.Type("txtVerifyPassword", "pw2")
             b.ClickAndWait(b.Find("btnSave"))
             Assert.EndsWith("/User/UserList.aspx", b.Driver.Url)
+            b.Open("Admin/AuditEnq.aspx")
+            b.Find("drpUser").SendKeys("Administrator")
+            b.Type("txtSearchTerm", Tag)
+            b.ClickAndWait(b.Find("btnenquiry"))
+            Assert.Contains("Administrator U C" & Tag & " User Name C" & Tag & " created.", b.Text)
+            Assert.Contains("Administrator U K" & Tag & " User amend - changed are: Name from 'Name K" & Tag, b.Text)
             Assert.Empty(b.Errors)
         End Using
         Dim auth As New MM_User.Authentication(P, Cn)
