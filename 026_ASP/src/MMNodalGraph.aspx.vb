@@ -241,13 +241,12 @@ Partial Public Class Graph_MMNodalGraph
                                         colname1 = obj_Matrix.NodeDesc(graphrowmm(j).Item(0)).Substring(0, 12) + ".."
                                     End If
                                 Else
-                                    ' Mid is 1-based, so this skips the first 6 + Len(SHOW_X) +
-                                    ' Len(first column) characters. With SHOW_X "DATE" and a first
-                                    ' column of "15", the label starts at character 13.
-                                    colname1 = Mid(graphrowmm(j).Item("ID"), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999)
+                                    ' The label is the key after the "=" of the ID that the service
+                                    ' writes, *META*<node>*<SHOW_X><type>=<key>.
+                                    colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999)
 
                                     If colname1.Length > 12 Then
-                                        colname1 = Mid(graphrowmm(j).Item(0), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) + ".."
+                                        colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 12) + ".."
                                     End If
                                 End If
 
@@ -402,7 +401,7 @@ Partial Public Class Graph_MMNodalGraph
                                     ' the 21st slice on, every slice is the same blue.
                                     strbhtml_T.Append("<set name=""" & obj_Matrix.NodeDesc(graphrowmm(i1).Item(0)) & "-" & IIf(CurTP = "'I'", "", CurTP) & """ value=""" & graphrowmm(i1).Item(j + 1) & """ color=""" & FindColor(i1 + 1) & """ />")
                                 Else
-                                    colname1 = Mid(graphrowmm(i1).Item("ID"), 6 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999)
+                                    colname1 = Mid(graphrowmm(i1).Item("ID"), InStr(graphrowmm(i1).Item("ID"), "=") + 1, 999)
                                     strbhtml_T.Append("<set name=""" & colname1 & "-" & IIf(CurTP = "'I'", "", CurTP) & """ value=""" & graphrowmm(i1).Item(j + 1) & """ color=""" & FindColor(i1 + 1) & """ />")
                                 End If
 
@@ -484,11 +483,11 @@ Partial Public Class Graph_MMNodalGraph
                                     End If
                                     strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(graphrowmm(j).Item(0)) & """ />" & vbNewLine)
                                 Else
-                                    colname1 = Mid(graphrowmm(j).Item("ID"), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999)
+                                    colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999)
                                     If colname1.Length > 12 Then
-                                        colname1 = Mid(graphrowmm(j).Item(0), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) + ".."
+                                        colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 12) + ".."
                                     End If
-                                    strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & Mid(graphrowmm(j).Item(0), 9 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) & """ />" & vbNewLine)
+                                    strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999) & """ />" & vbNewLine)
                                 End If
 
                             Next
@@ -593,7 +592,7 @@ Partial Public Class Graph_MMNodalGraph
                                 If strCurTP = "NODE_NO" Then
                                     strbhtml.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & obj_Matrix.NodeDesc(graphrowmm(j).Item(0)) & "</font></td>")
                                 Else
-                                    strbhtml.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & Mid(graphrowmm(j).Item("ID"), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) & "</font></td>")
+                                    strbhtml.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999) & "</font></td>")
                                 End If
 
 
@@ -683,11 +682,11 @@ Partial Public Class Graph_MMNodalGraph
                                     End If
                                     strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(graphrowmm(j).Item(0)) & """ />" & vbNewLine)
                                 Else
-                                    colname1 = Mid(graphrowmm(j).Item("ID"), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999)
+                                    colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999)
                                     If colname1.Length > 12 Then
-                                        colname1 = Mid(graphrowmm(j).Item(0), 7 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) + ".."
+                                        colname1 = Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 12) + ".."
                                     End If
-                                    strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & Mid(graphrowmm(j).Item(0), 9 + Len(strCurTP) + Len(graphrowmm(j).Item(0)), 999) & """ />" & vbNewLine)
+                                    strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & Mid(graphrowmm(j).Item("ID"), InStr(graphrowmm(j).Item("ID"), "=") + 1, 999) & """ />" & vbNewLine)
                                 End If
 
                             Next

@@ -247,12 +247,12 @@ Public Class Controls_Metrics
 
                                 XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(obj_Matrix.NodeDesc(CInt(drhold(i)(0)))) & """ />" & vbCrLf)
                             Else
-                                CategoryValue = Mid(drhold(i)("ID"), 7 + Len(chartcol) + Len(drhold(i)(0)), 999)
+                                CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)
                                 If CategoryValue.Length > 12 Then
-                                    CategoryValue = Mid(drhold(i)(0), 7 + Len(chartcol) + Len(drhold(i)(0)), 999) & ".."
+                                    CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 12) & ".."
                                 End If
 
-                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)(0), 9 + Len(chartcol) + Len(drhold(i)(0)), 999)) & """ />" & vbCrLf)
+                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)) & """ />" & vbCrLf)
                             End If
                         Next
                         XMLDataFile.Append("</categories>" & vbCrLf)
@@ -400,7 +400,7 @@ Public Class Controls_Metrics
                                 ' slices all get the default blue.
                                 XMLDataFile.Append("<set name=""" & XmlText(obj_Matrix.NodeDesc(CInt(drhold(i)(0)))) & "-" & IIf(CurTP = "'I'", "", CurTP) & """ value=""" & XmlText(drhold(i)(j + 1)) & """ color=""" & FindColor(i + 1) & """ />")
                             Else
-                                CategoryValue = Mid(drhold(i)("ID"), 6 + Len(chartcol) + Len(drhold(i)(0)), 999)
+                                CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)
 
                                 XMLDataFile.Append("<set name=""" & XmlText(CategoryValue) & "-" & IIf(CurTP = "'I'", "", CurTP) & """ value=""" & XmlText(drhold(i)(j + 1)) & """ color=""" & FindColor(i + 1) & """ />")
                             End If
@@ -478,11 +478,11 @@ Public Class Controls_Metrics
 
                                 XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(obj_Matrix.NodeDesc(CInt(drhold(i)(0)))) & """ />" & vbCrLf)
                             Else
-                                CategoryValue = Mid(drhold(i)("ID"), 7 + Len(chartcol) + Len(drhold(i)(0)), 999)
+                                CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)
                                 If CategoryValue.Length > 12 Then
-                                    CategoryValue = Mid(drhold(i)(0), 7 + Len(chartcol) + Len(drhold(i)(0)), 999) & ".."
+                                    CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 12) & ".."
                                 End If
-                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)(0), 9 + Len(chartcol) + Len(drhold(i)(0)), 999)) & """ />" & vbCrLf)
+                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)) & """ />" & vbCrLf)
                             End If
                         Next
                         XMLDataFile.Append("</categories>" & vbCrLf)
@@ -587,7 +587,7 @@ Public Class Controls_Metrics
                             If chartcol = "NODE_NO" Then
                                 NewXMLDataFile.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & HtmlText(obj_Matrix.NodeDesc(CInt(drhold(j)(0)))) & "</font></td>")
                             Else
-                                NewXMLDataFile.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & HtmlText(Mid(drhold(j)("ID"), 7 + Len(chartcol) + Len(drhold(j)(0)), 999)) & "</font></td>")
+                                NewXMLDataFile.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & HtmlText(Mid(drhold(j)("ID"), InStr(drhold(j)("ID"), "=") + 1, 999)) & "</font></td>")
                             End If
 
 
@@ -675,11 +675,11 @@ Public Class Controls_Metrics
 
                                 XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(obj_Matrix.NodeDesc(CInt(drhold(i)(0)))) & """ />" & vbCrLf)
                             Else
-                                CategoryValue = Mid(drhold(i)("ID"), 7 + Len(chartcol) + Len(drhold(i)(0)), 999)
+                                CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)
                                 If CategoryValue.Length > 12 Then
-                                    CategoryValue = Mid(drhold(i)(0), 7 + Len(chartcol) + Len(drhold(i)(0)), 999) & ".."
+                                    CategoryValue = Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 12) & ".."
                                 End If
-                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)(0), 9 + Len(chartcol) + Len(drhold(i)(0)), 999)) & """ />" & vbCrLf)
+                                XMLDataFile.Append("<category label=""" & XmlText(CategoryValue) & """ toolText=""" & XmlText(Mid(drhold(i)("ID"), InStr(drhold(i)("ID"), "=") + 1, 999)) & """ />" & vbCrLf)
                             End If
                         Next
                         XMLDataFile.Append("</categories>" & vbCrLf)

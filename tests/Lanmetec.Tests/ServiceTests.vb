@@ -217,6 +217,44 @@ Public Class ServiceTests
         Next
     End Sub
 
+    ' Labels come from the key after the ID's prefix *META*<node>*<SHOW_X>=, whatever the node number's length; a key
+    ' over 12 characters is cut, with "..", and toolText keeps it whole. Nodes 3 and 123 are taken as they are or made.
+    <Fact>
+    Public Sub RecalculationMetaTotals_KeysLabelTheMetricsOnHomeAndTheGraph_ForNodesOfOneAndThreeDigits()
+        Dim Owner = NewUser("o"), Key = "R4P " & Tag.Substring(3), Graphs As New List(Of String), Home = "", Graph = ""
+        Exec("UPDATE MMUSER SET USER_TYPE = 'C' WHERE USER_ID = @p0", Owner)
+        For Each Node In {3, 123}
+            Exec("INSERT INTO MMNODES (NODE_NUM, NODE_DESC, NODE_TYPE, NODE_STATUS, OWNED_BY) VALUES (@p0, @p1, 'PRJ', 'A', @p2) ON DUPLICATE KEY UPDATE OWNED_BY = @p2", Node, Tag, Owner)
+            Dim T = NewTable(Owner, Node)
+            For G = 1 To 5   ' one meta group of each chart type
+                Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE, SHOW_X) VALUES (@p0, @p1, @p1, @p2, @p2, 'NAME')", T, "VALUE" & G, G)
+            Next
+            Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO, VALUE1, VALUE2, VALUE3, VALUE4, VALUE5) VALUES (@p0, 'I', '1', @p1, @p2, 2, 2, 2, 2, 2), (@p0, 'I', '2', @p3, @p2, 3, 3, 3, 3, 3)", T, Key, Node, Key & " pears")
+            Graphs.Add("Graph/MMNodalGraph.aspx?ID=Sta_1_" & T & "&Nodal_ID=" & Node)
+        Next
+        Run(Svc, "RecalculationMetaTotals")
+        Using b As New Browser(CStr(Owner))
+            ' The page's text and the XML files that its charts load.
+            Dim Shown = Function() String.Join(vbLf, b.Driver.FindElements(OpenQA.Selenium.By.TagName("embed")).Select(Function(e) CStr(b.Script(
+                "var x = new XMLHttpRequest(); x.open('GET', arguments[0].split('dataURL=')[1], false); x.send(); return x.responseText", e.GetAttribute("flashvars"))))) & vbLf & b.Text & vbLf
+            b.Open("home.aspx")
+            Home = Shown()
+            For Each Url In Graphs
+                b.Open(Url)
+                Graph &= Shown()
+                For Each Type In {"2", "3", "4", "5"}
+                    b.ClickAndWait(b.Find("ddDisplayType").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Type & "']")))
+                    Graph &= Shown()
+                Next
+            Next
+            Assert.Empty(b.Errors)
+        End Using
+        Dim Forms = {"label=""{0}""", "label=""{0} p..""", "toolText=""{0} pears""", "<set name=""{0}-""", "<set name=""{0} pears-""", vbLf & "{0}" & vbLf}
+        Dim Counts = Function(Text As String) Forms.Select(Function(F) (Text.Length - Text.Replace(String.Format(F, Key), "").Length) \ String.Format(F, Key).Length)
+        Assert.Equal({6, 6, 6, 2, 2, 2}, Counts(Home))   ' bar, stacked bar and line charts, pie and grid of each table
+        Assert.Equal({6, 6, 4, 2, 2, 2}, Counts(Graph))  ' the graph's stacked bar has the node as toolText
+    End Sub
+
     <Fact>
     Public Sub TextExtracter_StoresTheTextAndSynopsisOfADocument()
         IO.Directory.CreateDirectory(Environment.SystemDirectory & "\Lanmetec\Temp")
