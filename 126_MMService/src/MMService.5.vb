@@ -66,6 +66,7 @@ Partial Public Class MMService
                                     UserDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMUSER(CInt(DRT.Item("TABLE_OWNER")))
                                 End If
                                 Scope = 12
+                                ALERT_TYPE = "Q"
                                 If Not UserDT Is Nothing Then
                                     If UserDT.Rows(0).Item("USER_ACTIVE") <> "Y" Then
                                         Scope = 13
@@ -84,7 +85,6 @@ Partial Public Class MMService
                                     End If
                                     If UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
                                         Scope = 17
-                                        ALERT_TYPE = "Q"
                                         ' Example: TABLENO 7, TIMEPERIOD 3 and ID 42 give
                                         ' "7^3^42".
                                         ALERT_REF = CStr(CInt(DR.Item("TABLENO")) & "^" & DR.Item("TIMEPERIOD") & "^" & DR.Item("ID"))

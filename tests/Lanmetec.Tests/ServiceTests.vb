@@ -196,6 +196,18 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub CompleteItemMMData_KeepsOneAlertForAnOverdueItemAfterThreeCycles()
+        Dim Owner = NewUser("o"), T = NewItem(Owner, DBNull.Value), Node = CInt(Exec("SELECT NODE_NO FROM MMTABLEDEF WHERE TABLENO = @p0", T))
+        Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'N', @p1, 'V')", Owner, Node)
+        For Cycle = 1 To 3
+            NewDoc("I", Owner, Node)   ' WatchedNodes alerts the new document ("D") before the item's job runs
+            Run(Svc, "WatchedNodes")
+            Run(Svc, "CompleteItemMMData")
+        Next
+        Assert.Equal(1L, Alerts(Owner, "Q"))
+    End Sub
+
+    <Fact>
     Public Sub RevisitedItemMMData_AlertsTheNodeOwnerOfAnUnassignedItem()
         Dim Owner = NewUser("o")
         NewItem(Owner, DBNull.Value)
