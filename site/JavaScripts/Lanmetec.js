@@ -858,11 +858,16 @@ function Purge1() {
 }
 
 // Link forms (Table/ODBCLinkForm, ExcelLinkForm, MSProjectLinkForm): a tested source goes to the table definition
-// that opened the form (DATA_CONNECT_PARAM: connection, document number or file; DATA_CONNECT_SELECT: query or range).
+// that opened the form (DATA_CONNECT_PARAM: connection, document number or file; DATA_CONNECT_SELECT: query or range),
+// with the refresh interval in minutes and the refresh type (0 overwrite, 1 new rows, 2 merge, 3 merge and a new day table).
 var FileName = '', LanmetecBuilder = null;
 function LanmetecLink(param, select) {
+    var t = LanmetecValue('txtRefreshTime');
+    if (!/^\d+$/.test(t)) { alert('Enter the refresh interval in minutes.'); return; }
     window.opener.LanmetecControl('hdnDATACONNECTPARAM').value = param;
     if (select != null) window.opener.LanmetecControl('hdnDATACONNECTSELECT').value = select;
+    window.opener.LanmetecControl('hdnDATACONNECTREFRESHTIME').value = t;
+    window.opener.LanmetecControl('hdnDATACONNECTREFRESHTYPE').value = LanmetecValue('drpRefreshType');
     window.close();
 }
 function LanmetecEnable(ids, on) {

@@ -264,6 +264,61 @@ Public Class ServiceTests
         Assert.Equal(1L, Exec("SELECT COUNT(*) FROM MMDATA WHERE TABLENO = @p0", T))
     End Sub
 
+    ' Issue 41: an ODBC table (a DSN made on the wizard's page, its query typed in the query builder) and an MS Project table
+    ' (a stored plan of the node), linked in the browser through their link forms with a refresh interval and type.
+    <Fact>
+    Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
+        Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)
+        Dim Plan = NewDoc("I", Owner, Node, "plan.xml", "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks>" &
+                          "<Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
+        Exec("UPDATE MMDOCUMENT SET DOC_TYPE = 5 WHERE DOC_NO = @p0; UPDATE MMUSER SET USER_TYPE = 'C' WHERE USER_ID = @p1", Plan, Owner)
+        Web.Get("Table/CreatNewDsn.aspx")
+        Web.Post(New Dictionary(Of String, String), "btnnext1")
+        Web.Post(New Dictionary(Of String, String) From {{"ListDriver", "DSQL"}}, "btnnext2")
+        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", Tag}, {"txtDSNDesc", New SqlConnectionStringBuilder(Cn).InitialCatalog},
+                 {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
+        Using B As New Browser(CStr(Owner))
+            For Each Type In {"ODBC", "Project"}
+                B.Open("Table/AddNewTableDefinition.aspx")
+                B.Type("txtDescription", Type & Tag)
+                B.Find("drpNode").SendKeys(Tag)
+                B.Find("drpType").SendKeys(Type)
+                B.Find("btnConType").Click()
+                B.SwitchWindow()
+                If Type = "ODBC" Then
+                    B.Find("drpDataSource").SendKeys(Tag)
+                    B.Type("txtUserName", "lanmetec")
+                    B.Type("txtPassword", "lanmetec")
+                    B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Filter")).Click()
+                    B.Find("btnFilterBuild").Click()
+                    B.SwitchWindow()
+                    B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = " & Owner)
+                    B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
+                    B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Refresh")).Click()
+                Else
+                    B.Find("radImportedDocument").Click()
+                    B.Find("drpImportedDocument").SendKeys("Spec")
+                End If
+                B.Type("txtRefreshTime", "0")
+                B.Find("drpRefreshType").SendKeys("Merge")
+                B.Find("btnOK").Click()
+                B.SwitchWindow(first:=True)
+                B.ClickAndWait(B.Find("btnContent"))
+                Tables.Add(CInt(Text.RegularExpressions.Regex.Match(B.Driver.Url, "RefNo=(\d+)").Groups(1).Value))
+                B.Open("Table/AddNewTableDefinition.aspx?RefNo=" & Tables.Last)
+                Assert.Contains(", refresh every 0 minutes.", B.Text)
+            Next
+            Assert.Empty(B.Errors)
+        End Using
+        Assert.Equal("0,2;0,2", String.Join(";", Tables.Select(Function(T) CStr(Exec("SELECT CONCAT(DATA_CONNECT_REFRESH_TIME, ',', DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0", T)))))
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME'), (@p1, 'NAME', 'Name')", Tables(0), Tables(1))
+        Threading.Thread.Sleep(1000)   ' a refresh time later than the tables' creation
+        Run(Svc, "External_Data_Refersh")
+        Assert.Equal(Tag & "o", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", Tables(0), Tag & "o"))
+        Assert.Equal("Design", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", Tables(1)))
+        Assert.Equal(2L, Exec("SELECT COUNT(*) FROM MMTABLEDEF WHERE TABLENO IN (@p0, @p1) AND DATA_CONNECT_LAST_REFRESH > CREATE_DATE", Tables(0), Tables(1)))
+    End Sub
+
     ' A cycle's jobs with several watchers, rows or refreshes.
     Private Function WatchedNode(ParamArray Watchers As Integer()) As Integer
         Dim Node = NewNode(Watchers(0))

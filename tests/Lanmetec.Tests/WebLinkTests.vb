@@ -156,8 +156,8 @@ Public Class WebLinkTests
     End Sub
 
     <Fact>
-    Public Sub ExcelLink_TestWithNothingChosen_IsReported_AndHandsNothingBack()
-        NewDoc(2, Workbook())
+    Public Sub ExcelLink_TestWithNothingChosen_IsReported_AChosenRangeIsHandedBackWithItsRefresh()
+        Dim Doc = NewDoc(2, Workbook())
         Using B As New Browser("1")
             B.Open("Table/AddNewTableDefinition.aspx")
             B.Find("drpNode").SendKeys(Tag)
@@ -169,6 +169,16 @@ Public Class WebLinkTests
             Assert.Equal(2, B.Driver.WindowHandles.Count)
             B.SwitchWindow(first:=True)
             Assert.Equal("", B.Find("hdnDATACONNECTPARAM").GetAttribute("value"))
+            B.SwitchWindow()
+            B.Find("radImportedDocument").Click()
+            B.Find("drpImportedDocument").SendKeys(Tag)
+            B.Find("Button1").Click()
+            B.Find("drpRange").SendKeys("Dates")
+            B.Type("txtRefreshTime", "15")
+            B.Find("drpRefreshType").SendKeys("New rows")
+            B.Find("btnOK").Click()
+            B.SwitchWindow(first:=True)
+            Assert.Equal({CStr(Doc(1)), "Dates", "15", "1"}, {"PARAM", "SELECT", "REFRESHTIME", "REFRESHTYPE"}.Select(Function(F) B.Find("hdnDATACONNECT" & F).GetAttribute("value")))
         End Using
     End Sub
 

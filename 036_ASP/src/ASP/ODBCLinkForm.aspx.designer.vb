@@ -384,6 +384,7 @@ Namespace ASP
             Dim lastRefreshText As HtmlInputText
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1916, 876, True))
+            parser.AddParsedSubObject(New LiteralControl("<table><tr><td class=""gBoldBlackText"">Refresh every <input type=""text"" id=""txtRefreshTime"" class=""gText"" style=""width:40px"" value=""60"" /> minutes</td></tr>" & vbCrLf & "       <tr><td class=""gBoldBlackText"">Refresh by <select id=""drpRefreshType"" class=""gText""><option value=""0"">Overwrite</option><option value=""1"">New rows</option><option value=""2"">Merge</option><option value=""3"">Merge, new day table</option></select></td></tr>" & vbCrLf & "       <tr><td class=""gBoldBlackText"">Last refresh: "))
             lastRefreshText = Me.__BuildControllastrefresh()
             parser.AddParsedSubObject(lastRefreshText)
             parser.AddParsedSubObject(New LiteralControl("</td></tr>" & vbCrLf & "       </table>" & vbCrLf & "       "))

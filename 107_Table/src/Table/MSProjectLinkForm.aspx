@@ -53,6 +53,11 @@
                                 style="background-position: left center; background-image: url(../images/GreenLight.ico);
                                 background-repeat: no-repeat" /></td>
                     </tr>
+                    <tr>
+                        <td class="gBoldBlackText">Refresh every <input type="text" id="txtRefreshTime" class="gText" style="width:40px" value="60" /> minutes by
+                            <select id="drpRefreshType" class="gText"><option value="0">Overwrite</option><option value="1">New rows</option>
+                            <option value="2">Merge</option><option value="3">Merge, new day table</option></select></td>
+                    </tr>
                 </table>
             </div>
             <div id="PanelButton">

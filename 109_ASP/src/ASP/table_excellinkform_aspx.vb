@@ -234,6 +234,7 @@ Namespace ASP
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1152, 1450, True))
             testButton = __BuildControlbtnTestConnection()
             parser.AddParsedSubObject(testButton)
+            parser.AddParsedSubObject(New LiteralControl("<p class=""gBoldBlackText"">Refresh every <input type=""text"" id=""txtRefreshTime"" class=""gText"" style=""width:40px"" value=""60"" /> minutes by <select id=""drpRefreshType"" class=""gText""><option value=""0"">Overwrite</option><option value=""1"">New rows</option><option value=""2"">Merge</option><option value=""3"">Merge, new day table</option></select></p>"))
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                    </tr>" & vbCrLf & "                </table>" & vbCrLf & "            "))
             Return ctrl
         End Function
