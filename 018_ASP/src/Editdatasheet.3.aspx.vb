@@ -96,6 +96,9 @@ Partial Class Table_Editdatasheet
         Values("ID") = tid
         For i As Integer = 0 To Arr.Count - 1
             Values(Arr(i)(0).ToString) = Arr(i)(1).ToString
+            'a date is read in its column's format, as the sheet shows it
+            If Arr(i)(0).ToString.Contains("DATE") And Arr(i)(1).ToString <> "" Then Values(Arr(i)(0).ToString) = DataGridDataEntry_DataGridDataEntry.TypedDate(Arr(i)(1).ToString,
+                New BrateZo.Data_Grid_Data_Entry(Provider, Connection).FORMAT_MMCOLUMNDEF(tabno, Arr(i)(0).ToString)).ToString("dd MMM yyyy")
         Next
         oTable.UPDATE_DATASHEET_INTO_MMDATA(Values)
         For Each dr As DataRow In SubGridTD.Rows

@@ -245,11 +245,12 @@ Partial Public Class Table_Editdatasheet
                     Trim(ColumnFormat) = "MM DDD YYYY" Then
 
 
-                    If IsDate(CtrlText) = False Then
+                    Dim tempDate As Date
+                    ' read in the column's format, as the datasheet shows it
+                    If Not Date.TryParseExact(CtrlText, DataGridDataEntry_DataGridDataEntry.DatePattern(ColumnFormat), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, tempDate) Then
                         strreturn = "Error: Entry is not a valid date."
                     Else
 
-                        Dim tempDate As Date = CtrlText
                         If Trim(ColumnFormat.ToString) = "MM/DD/YY" Then
                             DateStr = Format((tempDate), "MM/dd/yy")
                         End If

@@ -98,6 +98,14 @@ Public Class WebDatasheetBrowserTests
         Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("15,12,2026", Query("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        ' the stored row's datasheet shows it and takes another date in the same format
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=" & Query("SELECT ID FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'") & "&TimePeriod=I&NodeNo=" & Node)
+        Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
+        B.Find("DATE1").SendKeys(Keys.Control & "a")   ' typed over (an emptied optional date box answers an error)
+        B.Find("DATE1").SendKeys("09/12/2026" & Keys.Tab)
+        Assert.Equal("09/12/2026", B.Find("DATE1").GetAttribute("value"))
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("9,12,2026", Query("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
         Assert.Empty(B.Dialogs)
     End Sub
 End Class
