@@ -31,14 +31,6 @@ Public Class WebAlertTests
         Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", node, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
     End Function
 
-    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter("p" & i, values(i))
-        Next
-        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
-    End Function
-
     ''' <summary>The user's watch on the item as STATUS|SEND_TYPE|EXTERNAL_EMAIL, or "" if none.</summary>
     Private Function Watch(type As String, item As Integer) As String
         Dim dt = Query("SELECT CONCAT(STATUS_TO_SEND, '|', SEND_TYPE, '|', COALESCE(EXTERNAL_EMAIL, '')) AS W FROM MMWATCHES WHERE USER_ID = @p0 AND WATCH_TYPE = @p1 AND ITEM_NO = @p2", Me1, type, item)

@@ -9,26 +9,17 @@ Public Class WebDataEntryTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
-    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
     Private ReadOnly User As Integer, Node As Integer, T As Integer, Web As Site
 
     Public Sub New()
-        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "DE" & Tag)
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p0, 'Y', 'C')", "DE" & Tag)
         User = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("DE" & Tag)
         Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
         T = NewTable("Stock " & Tag)
         Col(T, "NAME", "Name") : Col(T, "VALUE1", "Qty", mandatory:="Y") : Col(T, "VALUE2", "Price") : Col(T, "VALUE3", "Total", "VALUE1 * 2 + VALUE2")
         Row(T, "r1", "Apple", 1, 2, 4) : Row(T, "r2", "Pear", 3, 1, 7)
         Web = New Site(CStr(User))
-    End Sub
-
-    Private Sub Sql(text As String, ParamArray values As Object())
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter(CStr(i), values(i))
-        Next
-        Db.ExecuteNonQuery(r)
     End Sub
 
     Private Function NewTable(name As String) As Integer
@@ -38,18 +29,16 @@ Public Class WebDataEntryTests
 
     Private Sub Col(table As Integer, name As String, label As String, Optional calc As String = "", Optional mandatory As String = "N", Optional validTable As Object = Nothing)
         Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, COLUMN_MANDATORY, VALID_TABLE, VALID_COLUMN, VALID_DISPLAY) " &
-            "VALUES (@0, @1, @2, @2, 10, @3, '', @4, @5, 'NAME', 'STATUS1')", table, name, label, calc, mandatory, If(validTable, DBNull.Value))
+            "VALUES (@p0, @p1, @p2, @p2, 10, @p3, '', @p4, @p5, 'NAME', 'STATUS1')", table, name, label, calc, mandatory, If(validTable, DBNull.Value))
     End Sub
 
     Private Sub Row(table As Integer, id As String, name As String, ParamArray v As Object())
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@0, 'I', @1, @2, @3, @4, @5, @6, @7)",
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@p0, 'I', @p1, @p2, @p3, @p4, @p5, @p6, @p7)",
             table, id, name, v(0), v(1), v(2), name.ToLower(), Node)
     End Sub
 
     Private Function Rows() As String
-        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
-            .RequestCommand = "SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T & " ORDER BY NAME"})
-        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+        Return QueryText("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = @p0 ORDER BY NAME", T)
     End Function
 
     ''' <summary>Calls an AjaxMethod as the page's browser proxy does (ajaxpro/Type,App.ashx, JSON in and out; a string "[...]" goes as an array).</summary>
@@ -126,7 +115,7 @@ Public Class WebDataEntryTests
 
     <Fact>
     Public Sub RowDocument_AddedFromTheDatasheet_IsListedAndOpenedFromTheRow()
-        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@0, @1, 'Invoices', 'Y', '10')", T, "I" & Tag)
+        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@p0, @p1, 'Invoices', 'Y', '10')", T, "I" & Tag)
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "note.txt")
         IO.File.WriteAllText(file, "delivery note " & Tag)
         Dim sheet = "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node

@@ -10,12 +10,11 @@ Public Class WebDatasheetBrowserTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
-    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
     Private ReadOnly Node As Integer, T As Integer, Child As Integer, B As Browser
 
     Public Sub New()
-        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "DS" & Tag)
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p0, 'Y', 'C')", "DS" & Tag)
         Dim user = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("DS" & Tag)
         Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, user, user, Nothing, Nothing)
         Dim table = Function(name As String) New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing,
@@ -23,30 +22,17 @@ Public Class WebDatasheetBrowserTests
         T = table("Stock " & Tag) : Child = table("Shop " & Tag)
         For Each c In {"NAME,,", "VALUE1,,", "VALUE2,,M" & Tag, "VALUE3,VALUE1 * 2 + VALUE2,"}.Select(Function(s) s.Split(","c))
             Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, META_LINK_DOWN) " &
-                "VALUES (@0, @1, @1, @1, 10, @2, '', @3)", T, c(0), c(1), c(2))
+                "VALUES (@p0, @p1, @p1, @p1, 10, @p2, '', @p3)", T, c(0), c(1), c(2))
         Next
-        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@0, 'VALUE1', 'Qty', 'Qty', 10, @1)", Child, "M" & Tag)
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, NODE_NO) VALUES (@0, 'I', 'r1', 'Apple', 1, 2, 4, @1)", T, Node)
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@0, 'I', 'c1', 4, @1)", Child, Node)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, 'VALUE1', 'Qty', 'Qty', 10, @p1)", Child, "M" & Tag)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, NODE_NO) VALUES (@p0, 'I', 'r1', 'Apple', 1, 2, 4, @p1)", T, Node)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'c1', 4, @p1)", Child, Node)
         B = New Browser(CStr(user))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         B.Dispose()
     End Sub
-
-    Private Sub Sql(text As String, ParamArray values As Object())
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter(CStr(i), values(i))
-        Next
-        Db.ExecuteNonQuery(r)
-    End Sub
-
-    Private Function Query(text As String) As String
-        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text, .RequestCommand = text})
-        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
-    End Function
 
     Private Sub TypeAndLeave(id As String, text As String)
         B.Type(id, text)
@@ -60,18 +46,18 @@ Public Class WebDatasheetBrowserTests
         TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("Apricot", B.Find("NAME").GetAttribute("value"))
-        Assert.Equal("Apricot,1.00,2.00,4.00", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
-        Assert.Equal("9.00", Query("SELECT VALUE1 FROM MMDATA WHERE TABLENO = " & Child))
+        Assert.Equal("Apricot,1.00,2.00,4.00", QueryText("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Equal("9.00", QueryText("SELECT VALUE1 FROM MMDATA WHERE TABLENO = " & Child))
         Assert.Empty(B.Errors)
         Assert.Empty(B.Dialogs)
     End Sub
 
     <Fact>
     Public Sub RowCalculation_UsesTheTypedValue()
-        Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = NULL WHERE TABLENO = @0", T)   ' as the column page stores a column with no format
+        Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = NULL WHERE TABLENO = @p0", T)   ' as the column page stores a column with no format
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
         TypeAndLeave("VALUE2", "10")
-        Assert.Equal("Apple,1.00,10.00,12.00", Query("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Equal("Apple,1.00,10.00,12.00", QueryText("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
         Assert.Empty(B.Errors)
     End Sub
 
@@ -86,26 +72,26 @@ Public Class WebDatasheetBrowserTests
         Assert.Empty(B.Errors)
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Contains("DataSummary.aspx?TabNo=" & T, B.Driver.Url)
-        Assert.Equal("Kiwi,5.00,3.00,13.00,I," & Node, Query("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Assert.Equal("Kiwi,5.00,3.00,13.00,I," & Node, QueryText("SELECT NAME, VALUE1, VALUE2, VALUE3, TIMEPERIOD, NODE_NO FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
     End Sub
     <Fact>
     Public Sub NewRowSheet_KeepsADateTypedInItsColumnsFormat()
-        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, VALID_FORMAT) VALUES (@0, 'DATE1', 'Due', 'Due', 10, 'DD/MM/YYYY')", T)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, VALID_FORMAT) VALUES (@p0, 'DATE1', 'Due', 'Due', 10, 'DD/MM/YYYY')", T)
         B.Open("Table/TestforDatasheet.aspx?TableNo=" & T)
         B.Find("DrpDataNode").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Node & "']")).Click()
         TypeAndLeave("NAME", "Kiwi")
         TypeAndLeave("DATE1", "15/12/2026")
         Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
         B.ClickAndWait(B.Find("btnSave"))
-        Assert.Equal("15,12,2026", Query("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Assert.Equal("15,12,2026", QueryText("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
         ' the stored row's datasheet shows it and takes another date in the same format
-        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=" & Query("SELECT ID FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'") & "&TimePeriod=I&NodeNo=" & Node)
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=" & QueryText("SELECT ID FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'") & "&TimePeriod=I&NodeNo=" & Node)
         Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
         B.Find("DATE1").SendKeys(Keys.Control & "a")   ' typed over (an emptied optional date box answers an error)
         B.Find("DATE1").SendKeys("09/12/2026" & Keys.Tab)
         Assert.Equal("09/12/2026", B.Find("DATE1").GetAttribute("value"))
         B.ClickAndWait(B.Find("btnSave"))
-        Assert.Equal("9,12,2026", Query("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Assert.Equal("9,12,2026", QueryText("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
         Assert.Empty(B.Dialogs)
     End Sub
 End Class

@@ -10,13 +10,12 @@ Public Class WebGridBrowserTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
-    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
     Private ReadOnly Period As String = Now.ToString("MM-yyyy")
     Private ReadOnly User As Integer, Node As Integer, T As Integer, B As Browser
 
     Public Sub New()
-        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "GB" & Tag)
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p0, 'Y', 'C')", "GB" & Tag)
         User = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("GB" & Tag)
         Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
         T = NewTable("Stock " & Tag, "M")
@@ -30,14 +29,6 @@ Public Class WebGridBrowserTests
         B.Dispose()
     End Sub
 
-    Private Sub Sql(text As String, ParamArray values As Object())
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter(CStr(i), values(i))
-        Next
-        Db.ExecuteNonQuery(r)
-    End Sub
-
     Private Function NewTable(name As String, period As String) As Integer
         Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
             period, Nothing, "Y", Now, User, User, 0, Nothing, Nothing)
@@ -46,18 +37,16 @@ Public Class WebGridBrowserTests
     Private Sub Col(table As Integer, name As String, label As String, Optional calc As String = "", Optional mandatory As String = "N",
                     Optional format As String = "", Optional validTable As Object = Nothing)
         Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, COLUMN_MANDATORY, VALID_TABLE, VALID_COLUMN, VALID_DISPLAY) " &
-            "VALUES (@0, @1, @2, @2, 10, @3, @4, @5, @6, 'NAME', 'STATUS1')", table, name, label, calc, format, mandatory, If(validTable, DBNull.Value))
+            "VALUES (@p0, @p1, @p2, @p2, 10, @p3, @p4, @p5, @p6, 'NAME', 'STATUS1')", table, name, label, calc, format, mandatory, If(validTable, DBNull.Value))
     End Sub
 
     Private Sub Row(table As Integer, period As String, id As String, name As String, ParamArray v As Object())
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@0, @1, @2, @3, @4, @5, @6, @7, @8)",
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, STATUS1, NODE_NO) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
             table, period, id, name, v(0), v(1), v(2), name.ToLower(), Node)
     End Sub
 
     Private Function Rows() As String
-        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
-            .RequestCommand = "SELECT TIMEPERIOD, NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T & " ORDER BY NAME"})
-        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+        Return QueryText("SELECT TIMEPERIOD, NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = @p0 ORDER BY NAME", T)
     End Function
 
     Private Sub OpenEntry()
@@ -124,13 +113,12 @@ Public Class WebGridBrowserTests
     <Fact>
     Public Sub Save_OfANewRowWithNoCellTyped_StoresNoRow()
         Dim M = NewTable("Totals " & Tag, "M")
-        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@0, 'VALUE1', 'Amount', 10, 'AMT'), " &
-            "(@0, 'VALUE2', 'Cost', 10, 'CST')", M)   ' read only
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, 'VALUE1', 'Amount', 10, 'AMT'), " &
+            "(@p0, 'VALUE2', 'Cost', 10, 'CST')", M)   ' read only
         B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & M & "&NodeNo=" & Node)
         B.Find("btnNewRow").Click()
         B.Find("btnSave").Click()
-        Assert.Equal(0, CInt(Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text,
-            .RequestCommand = "SELECT COUNT(*) FROM MMDATA WHERE TABLENO = " & M}).Rows(0)(0)))
+        Assert.Equal("0", QueryText("SELECT COUNT(*) FROM MMDATA WHERE TABLENO = @p0", M))
         Assert.Empty(B.Errors.Concat(B.Dialogs))
     End Sub
 
@@ -148,7 +136,7 @@ Public Class WebGridBrowserTests
         Dim D = NewTable("Dates " & Tag, "M")
         Col(D, "NAME", "Name") : Col(D, "DATE1", "Due", format:="DD/MM/YYYY") : Col(D, "DATE2", "Paid", format:="MM/DD/YYYY")
         Col(D, "DATE3", "Seen") : Col(D, "FLAGS1", "Done")
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0 AND COLUMN_NAME = 'DATE1'", D)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0 AND COLUMN_NAME = 'DATE1'", D)
         B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & D & "&NodeNo=" & Node)
         B.Find("btnNewRow").Click()
         TypeRow(GridRow(""), "01/12/2026", "01/12/2026", "09/12/2026", "N", "A")
@@ -159,8 +147,7 @@ Public Class WebGridBrowserTests
             B.Find("btnSave").Click()
             Assert.Equal("|Due|Paid|Seen|Done|Name;|01/12/2026|01/12/2026|09/12/2026|No|A;|15/12/2026|12/22/2026|22/12/2026|Yes|B", Grid())
             Assert.Equal("2026-12-01,2026-01-12,2026-12-09,N,A;2026-12-15,2026-12-22,2026-12-22,Y,B", String.Join(";",
-                Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text, .RequestCommand = "SELECT DATE1, DATE2, DATE3, " &
-                "FLAGS1, NAME FROM MMDATA WHERE TABLENO = " & D & " ORDER BY NAME"}).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",",
+                Query("SELECT DATE1, DATE2, DATE3, FLAGS1, NAME FROM MMDATA WHERE TABLENO = @p0 ORDER BY NAME", D).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",",
                 r.ItemArray.Select(Function(v) If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd"), v))))))
         Next
         Assert.Empty(B.Dialogs)
@@ -190,9 +177,9 @@ Public Class WebGridBrowserTests
         Dim colours = NewTable("Colours " & Tag, "I")
         Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
         Col(T, "STATUS2", "Colour", validTable:=colours) : Col(T, "STATUS3", "Shade", validTable:=colours)
-        Sql("INSERT INTO MMTABLELAYOUT (TABLENO, COLUMN_NAME, GROUP_NAME, GROUP_ORDER, PROMPT_ORDER) VALUES (@0, 'STATUS2', 'Look', 1, 1)", T)
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
-        Sql("UPDATE MMDATA SET STATUS2 = 'Red', STATUS3 = 'Blue' WHERE TABLENO = @0 AND ID = 'r2'", T)
+        Sql("INSERT INTO MMTABLELAYOUT (TABLENO, COLUMN_NAME, GROUP_NAME, GROUP_ORDER, PROMPT_ORDER) VALUES (@p0, 'STATUS2', 'Look', 1, 1)", T)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
+        Sql("UPDATE MMDATA SET STATUS2 = 'Red', STATUS3 = 'Blue' WHERE TABLENO = @p0 AND ID = 'r2'", T)
         For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T}
             B.Open(page)
             For Each c In If(page.StartsWith("Data"), {"STATUS2"}, {"STATUS2", "STATUS3"})
@@ -207,7 +194,7 @@ Public Class WebGridBrowserTests
     <Fact>
     Public Sub DateBoxes_OfTheSummaryFilterAndDatasheets_TakeAChange_WithNoScriptError()
         Col(T, "DATE1", "Due")
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
         For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T,
                           "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=" & Period & "&NodeNo=" & Node}
             B.Open(page)
@@ -256,7 +243,7 @@ Public Class WebGridBrowserTests
 
     <Fact>
     Public Sub SummaryFilterBoxes_TakeGoodValues_AndReportABadOne()
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         B.Find("NAME").SendKeys("Apple" & Keys.Tab)
         B.Find("VALUE2").SendKeys("2" & Keys.Tab)
@@ -269,7 +256,7 @@ Public Class WebGridBrowserTests
 
     <Fact>
     Public Sub SummaryFilterBoxes_LeftEmpty_StayEmpty_AndFilterListsTheRows()
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @0", T)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         B.Find("NAME").SendKeys(Keys.Tab & Keys.Tab)
         Assert.Equal("", B.Find("NAME").GetAttribute("value") & B.Find("VALUE1").GetAttribute("value"))
@@ -298,7 +285,7 @@ Public Class WebGridBrowserTests
 
     <Fact>
     Public Sub SummaryRowDocuments_AddOpenAndListTheRowsDocuments()
-        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@0, @1, 'Invoices', 'Y', '10')", T, "I" & Tag)
+        Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@p0, @p1, 'Invoices', 'Y', '10')", T, "I" & Tag)
         Dim docs = New BrateZo.DocumentData(P, Cn), note = System.Text.Encoding.ASCII.GetBytes("note " & Tag)
         For Each d In {"r1:Note A", "r2:Note B", "r2:Note C"}
             Call New MM_Document.Document(P, Cn).Insert_MMDocBLOB(docs.INS_DOCUMENT_FOR_DATA(T, d.Split(":"c)(0), Period, "I" & Tag, d.Split(":"c)(1),

@@ -22,14 +22,6 @@ Public Class WebMiscTests
         Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", "{}")
     End Function
 
-    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter("p" & i, values(i))
-        Next
-        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
-    End Function
-
     Private Function NewUser(type As String) As Integer
         Query("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p1, 'Y', @p2)", Tag, "Name" & Tag, type)
         Return CInt(Query("SELECT USER_ID FROM MMUSER WHERE USER_CODE = @p0", Tag).Rows(0)(0))

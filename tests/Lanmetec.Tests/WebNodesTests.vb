@@ -51,14 +51,6 @@ Public Class WebNodesTests
     End Function
 
     ''' <summary>Runs SQL with parameters @p0, @p1, ... through the program's data helper; gives back the rows.</summary>
-    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter("p" & i, values(i))
-        Next
-        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
-    End Function
-
     ''' <summary>Clicks an image button of a node's row in the nodes grid of the current page.</summary>
     Private Sub ClickRow(node As Integer, button As String, Optional fields As Dictionary(Of String, String) = Nothing)
         Dim name = Text.RegularExpressions.Regex.Match(Web.Html, ">" & node & "</td>.*?name=""([^""]*\$" & button & ")""", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value

@@ -25,14 +25,6 @@ Public Class WebPageScriptTests
         Return Nodes.INSERT_MMNODES_GET_IDENTITY(desc & Tag, "PRJ", "syn", "A", Now, Me1, Me1, Nothing, Nothing)
     End Function
 
-    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter("p" & i, values(i))
-        Next
-        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
-    End Function
-
     Private Shared Sub Until(condition As Func(Of Boolean))
         Dim limit = Now.AddMinutes(1)
         While Not condition() AndAlso Now < limit

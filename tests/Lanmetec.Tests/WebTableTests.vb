@@ -9,36 +9,22 @@ Public Class WebTableTests
     Private Const P As String = "SqlServer", C As String = "ctl00$ContentPlaceHolder1$"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
-    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
     Private ReadOnly User As Integer, Node As Integer, Web As Site
 
     Public Sub New()
-        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@0, @0, 'Y', 'C')", "TD" & Tag)
+        Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p0, 'Y', 'C')", "TD" & Tag)
         User = New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_GET_USERID("TD" & Tag)
         Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
         Web = New Site(CStr(User))
     End Sub
-
-    Private Sub Sql(text As String, ParamArray values As Object())
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = text, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter(CStr(i), values(i))
-        Next
-        Db.ExecuteNonQuery(r)
-    End Sub
-
-    Private Function Query(text As String) As String
-        Dim dt = Db.ExecuteDataTable(New PrivaNor.DataRequest(P) With {.RequestCommandType = CommandType.Text, .RequestCommand = text})
-        Return String.Join(";", dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
-    End Function
 
     ''' <summary>A table of the node with the columns NAME (meta name M+tag) and VALUE1, as the column page saves them.</summary>
     Private Function NewTable(Optional columns As Integer = 2) As Integer
         Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Tab " & Tag, "syn", "Y", "N", Node, 3, Nothing, Nothing, Nothing, Nothing, Nothing,
             Nothing, "I", Nothing, "Y", Now, User, User, 0, Nothing, Nothing)
         For Each col In {"NAME", "VALUE1"}.Take(columns)
-            Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@0, @1, @1, @1, 10, @2)",
+            Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, @p1, @p1, @p1, 10, @p2)",
                 t, col, If(col = "NAME", "M" & Tag, Nothing))
         Next
         Return t
@@ -65,14 +51,14 @@ Public Class WebTableTests
             b.ClickAndWait(b.Find("btnContent"))
             Dim t = CInt(Regex.Match(b.Driver.Url, "DataTableContentDefinition.aspx\?RefNo=(\d+)").Groups(1).Value)
             Assert.Contains(" " & t & " ( Tab " & Tag & " )", b.Text)
-            Assert.Equal(Node & "," & User, Query("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
+            Assert.Equal(Node & "," & User, QueryText("SELECT NODE_NO, TABLE_OWNER FROM MMTABLEDEF WHERE TABLENO = " & t))
             b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
             b.Type("txtDescription", "Sales " & Tag)
             b.ClickAndWait(b.Find("btnSave"))
-            Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
+            Assert.Contains("Description from 'Tab " & Tag & "' to 'Sales " & Tag & "'", QueryText("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
             b.Open("Table/AddNewTableDefinition.aspx?RefNo=" & t)
             b.ClickAndWait(b.Find("BtnDelete"))
-            Assert.Equal("", Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
+            Assert.Equal("", QueryText("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO = " & t))
             Assert.Empty(b.Errors)
         End Using
     End Sub
@@ -103,15 +89,15 @@ Public Class WebTableTests
             b.ClickAndWait(b.Find("btnSave"))
             Assert.Empty(b.Errors)
         End Using
-        Assert.Equal("VALUE1*VALUE2", Query("SELECT COLUMN_CALC FROM MMCOLUMNDEF WHERE TABLENO = " & t & " AND COLUMN_NAME = 'VALUE3'"))
+        Assert.Equal("VALUE1*VALUE2", QueryText("SELECT COLUMN_CALC FROM MMCOLUMNDEF WHERE TABLENO = " & t & " AND COLUMN_NAME = 'VALUE3'"))
     End Sub
 
     <Fact>
     Public Sub LookupColumn_WithItsDisplayColumnChosen_ListsTheValidTablesValuesInDataEntry()
         Dim t = NewTable(1), valid = NewTable(0)
-        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@0, 'NAME', 'Name', 'Name', 10), (@0, 'STATUS1', 'Shade', 'Shade', 10)", valid)
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, STATUS1) VALUES (@0, 'I', 'c1', 'Red', 'dark'), (@0, 'I', 'c2', 'Blue', 'light')", valid)
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@0, 'I', 'r1', 'Apple', @1)", t, Node)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@p0, 'NAME', 'Name', 'Name', 10), (@p0, 'STATUS1', 'Shade', 'Shade', 10)", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, STATUS1) VALUES (@p0, 'I', 'c1', 'Red', 'dark'), (@p0, 'I', 'c2', 'Blue', 'light')", valid)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO) VALUES (@p0, 'I', 'r1', 'Apple', @p1)", t, Node)
         Using b As New Browser(CStr(User))
             b.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
             Pick(b, "drpValidTable", valid)
@@ -136,7 +122,7 @@ Public Class WebTableTests
     <Fact>
     Public Sub ATableHoldingRows_IsOfferedForNoDelete()
         Dim t = NewTable()
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME) VALUES (@0, 'I', 'r1', 'Apple')", t)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME) VALUES (@p0, 'I', 'r1', 'Apple')", t)
         Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
         Assert.Contains("Data Table Definition : " & t, Web.Html)
         Assert.DoesNotContain("BtnDelete", Web.Html)
@@ -156,8 +142,8 @@ Public Class WebTableTests
         Assert.Contains("VALUE1 l", Ajax("Table_DataTableContentDefinition", "Ins_Temp", args("VALUE1", "")))
         Web.Post(New Dictionary(Of String, String) From {{C & "btnSave", "Save"}})
         Assert.Equal("NAME,NAME d,NAME l,M" & Tag & ",20;VALUE1,VALUE1 d,VALUE1 l,,20",
-            Query("SELECT COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, META_NAME, COLUMN_MAXLEN FROM MMCOLUMNDEF WHERE TABLENO = " & t & " ORDER BY 1"))
-        Assert.Contains("Column NAME added to table definition", Query("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
+            QueryText("SELECT COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, META_NAME, COLUMN_MAXLEN FROM MMCOLUMNDEF WHERE TABLENO = " & t & " ORDER BY 1"))
+        Assert.Contains("Column NAME added to table definition", QueryText("SELECT DESCRIPTION FROM MMAUDIT WHERE ITEM_REF = " & t))
     End Sub
 
     <Fact>
@@ -182,7 +168,7 @@ Public Class WebTableTests
             Assert.Equal("NAME", rows())
             Assert.Empty(B.Errors)
         End Using
-        Assert.Equal("NAME", Query("SELECT COLUMN_NAME FROM MMCOLUMNDEF WHERE TABLENO = " & t))
+        Assert.Equal("NAME", QueryText("SELECT COLUMN_NAME FROM MMCOLUMNDEF WHERE TABLENO = " & t))
     End Sub
 
     <Fact>
@@ -191,7 +177,7 @@ Public Class WebTableTests
             ";User=lanmetec;Password=lanmetec"
         Using B As New Browser(CStr(User))
             For Each q In {"SELECT TABLENO, TABLE_NAME FROM MMTABLEDEF", "SELECT NOPE FROM MMTABLEDEF"}
-                Sql("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @0, DATA_CONNECT_SELECT = @1 WHERE TABLENO = @2", source, q, t)
+                Sql("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @p0, DATA_CONNECT_SELECT = @p1 WHERE TABLENO = @p2", source, q, t)
                 B.Open("Table/DataTableContentDefinition.aspx?RefNo=" & t)
                 Assert.Equal(If(q.Contains("NOPE"), "", "TABLENO,TABLE_NAME"),
                     B.Script("return [].map.call(LanmetecControl('drpDataSource').options, function (o) { return o.text; }).join()"))
@@ -228,7 +214,7 @@ Public Class WebTableTests
         Assert.Contains("""value"":""1""", group("VALUE1", "Body", 2))
         Web.Get("Table/TableLayoutDefinition.aspx?Layout=1&TabNo=" & t & "&newgroup=1")
         Web.Post(New Dictionary(Of String, String) From {{"btnLayoutSave", "Save"}})
-        Assert.Equal("NAME,Head,1;VALUE1,Body,2", Query("SELECT COLUMN_NAME, GROUP_NAME, GROUP_ORDER FROM MMTABLELAYOUT WHERE TABLENO = " & t & " ORDER BY 1"))
+        Assert.Equal("NAME,Head,1;VALUE1,Body,2", QueryText("SELECT COLUMN_NAME, GROUP_NAME, GROUP_ORDER FROM MMTABLELAYOUT WHERE TABLENO = " & t & " ORDER BY 1"))
         Web.Get("Table/DisplayLayout.aspx?TableNo=" & t)
         Assert.Matches("Head.*NAME.*Body.*VALUE1", Regex.Replace(Web.Html, "\s+", " "))
     End Sub
@@ -248,7 +234,7 @@ Public Class WebTableTests
         Dim row = Regex.Match(Web.Html, "DataSummary.aspx\?TabNo=" & t & """>Tab " & Tag & "</a>.*?name=""([^""]*ImgTableDelete)""", RegexOptions.Singleline)
         Assert.True(row.Success)
         Web.Post(New Dictionary(Of String, String) From {{row.Groups(1).Value & ".x", "1"}, {row.Groups(1).Value & ".y", "1"}})
-        Assert.Equal(CStr(other), Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO IN (" & t & "," & other & ")"))
+        Assert.Equal(CStr(other), QueryText("SELECT TABLENO FROM MMTABLEDEF WHERE TABLENO IN (" & t & "," & other & ")"))
     End Sub
 
     <Fact>
@@ -304,7 +290,7 @@ Public Class WebTableTests
         Assert.Contains("Duplicate document class.", save("INV" & Tag, "Again"))
         Web.Get("Table/AddDataTableDocClass.aspx?TABLENO=" & t & "&DOCCLASS=INV" & Tag)
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Invoices paid"}, {C & "btnSave", "Save"}})
-        Assert.Equal("INV" & Tag & ",Invoices paid,Y,2," & User, Query("SELECT DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE, CREATED_BY FROM MMTABLEDOCCLASS WHERE TABLENO = " & t))
+        Assert.Equal("INV" & Tag & ",Invoices paid,Y,2," & User, QueryText("SELECT DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE, CREATED_BY FROM MMTABLEDOCCLASS WHERE TABLENO = " & t))
     End Sub
 
     <Fact>
@@ -327,7 +313,7 @@ Public Class WebTableTests
         Dim check = Function(meta As String) Ajax("Table_DataTableContentDefinition", "checkMetaname", "metaname", meta, "COL_NAME", "VALUE1", "Table_No", t)
         Assert.Contains("""value"":[""True"","""",""""]", check("N" & Tag))
         Assert.Contains("""value"":[""False"",""NAME"",""Tab " & Tag & """]", check("M" & Tag))
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@0, 'I', 'r1', 'Apple', 2)", t)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@p0, 'I', 'r1', 'Apple', 2)", t)
         Dim changed = Function(arr As String) Ajax("Table_Editdatasheet", "CheckDataChangeinDataSheet", "TABLENO", t, "TIMEPERIOD", "I", "ID", "r1", "Arr", arr)
         Assert.Contains("""Changed""", changed("[[""name"",""Apple""],[""VALUE1"",""3""]]"))
         Assert.Contains("""Not Changed""", changed("[[""name"",""Apple""],[""VALUE1"",""2.0""]]"))

@@ -37,14 +37,6 @@ Public Class WebUserTests
         Return w.UploadString(Site.BaseUrl & "ajaxpro/" & type & ",App.ashx", json)
     End Function
 
-    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
-        Dim r As New PrivaNor.DataRequest(P) With {.RequestCommand = sql, .RequestCommandType = CommandType.Text}
-        For i = 0 To values.Length - 1
-            r.AddParameter("p" & i, values(i))
-        Next
-        Return New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}.ExecuteDataTable(r)
-    End Function
-
     Private Shared Function SmtpLog() As String
         Return IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.run/smtp.log"))
     End Function
