@@ -191,6 +191,8 @@ Public Class WebMiscTests
         Assert.Contains("ctl00_form1", Web.Get("Nodes/TestContextMenu.aspx"))
         Assert.Contains("ctl00_form1", Web.Get("testpage.aspx"))
         Assert.Contains("ctl00_ContentPlaceHolder1_drpDataNode", Web.Get("test/Test.aspx"))
+        ' WebForm1 shows table 39 (fixed in its code), whichever test made it: its columns get the label and length it reads
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_LABEL = IFNULL(COLUMN_LABEL, COLUMN_NAME), COLUMN_MAXLEN = IFNULL(COLUMN_MAXLEN, 10) WHERE TABLENO = 39")
         Assert.Contains("PHeader_txtSearch", Web.Get("test/WebForm1.aspx"))
         Assert.Contains("txtSearchText", Web.Get("Searches/SearchText.aspx"))
         Assert.Contains("MMDataTable1", Web.Get("Table/ForcheckColumn.aspx"))
