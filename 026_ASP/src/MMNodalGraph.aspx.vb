@@ -1299,7 +1299,7 @@ Partial Public Class Graph_MMNodalGraph
         tabNo = arrGraphId(2)
         MetaGroup = arrGraphId(1)
         strCurTP = ""
-        tblid = ""
+        tblid = SharedValues.ShIDList
 
         strbhtml.Append("<table>")
 

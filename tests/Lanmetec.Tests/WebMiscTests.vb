@@ -210,15 +210,27 @@ Public Class WebMiscTests
         Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
     End Sub
 
+    ' Two quarters other than the current one, chosen in the Time Period list: the stacked bar's XML, then the grid's rows.
     <Fact>
-    Public Sub Graph_CancelGoesHome()
-        Dim a = NewNode("G" & Tag)
+    Public Sub Graph_DrawsTheChosenTimePeriodAndCancelGoesHome()
+        Dim a = NewNode("G" & Tag), n = NewNode("H" & Tag)
+        Dim Qs = {1, 2, 3, 4}.Where(Function(q) q <> (Now.Month - 1) \ 3 + 1).Select(Function(q) "Q" & q & "-" & Now.Year).ToArray()
         Query("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'Q', 'Y', 1)", Tag, a)
         Dim t = CInt(Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag).Rows(0)(0))
         Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1)", t)
+        Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, @p1, '1', @p3, 120), (@p0, @p1, '2', @p4, 60), " &
+              "(@p0, @p2, '3', @p3, 7), (@p0, @p2, '4', @p4, 9)", t, Qs(0), Qs(1), a, n)
         Using b As New Browser()
             b.Open("home.aspx")   ' the home page's metrics list the tables that the graph page draws from
             b.Open("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
+            b.ClickAndWait(b.Find("ddTimePeriod").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Qs(0) & "']")))
+            Dim Xml = CStr(b.Script("var x = new XMLHttpRequest(); x.open('GET', document.querySelector('embed').getAttribute('flashvars').split('dataURL=')[1], false); x.send(); return x.responseText")).Replace(vbCr, "")
+            Assert.Contains("caption=""" & Qs(0) & """", Xml)
+            Assert.Contains("toolText=""G" & Tag & """ />" & vbLf & "<category label=""H" & Tag & """", Xml)
+            Assert.Contains("<set value=""120""/>" & vbLf & "<set value=""60""/>", Xml)
+            b.ClickAndWait(b.Find("ddDisplayType").FindElement(OpenQA.Selenium.By.CssSelector("option[value='5']")))
+            b.ClickAndWait(b.Find("ddTimePeriod").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Qs(1) & "']")))
+            Assert.Contains(Qs(1) & vbLf & "  Sales" & vbLf & "G" & Tag & " 7" & vbLf & "H" & Tag & " 9" & vbLf & "16", b.Text)
             b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("input[value=Cancel]")))
             Assert.EndsWith("/home.aspx", b.Driver.Url)
             Assert.Empty(b.Errors)
