@@ -921,7 +921,7 @@ Partial Public Class DataGridDataEntry_DataSummary
 
         End If
 
-        If FormatString <> "" Then
+        If FormatString <> "" And CtrlText <> "" Then
             If FormatString IsNot DBNull.Value Then
                 If Trim(FormatString.ToString) = "MM/DD/YY" Or Trim(FormatString) = "MM/DD/YYYY" Or Trim(FormatString) = "DD/MM/YY" Or Trim(FormatString) = "DD/MM/YYYY" Or Trim(FormatString) = "HH:MM" Or Trim(FormatString) = "HH:MM:SS" Or Trim(FormatString) = "DD MMM YY" Or Trim(FormatString) = "DD MMM YYYY" Or Trim(FormatString) = "MM DDD YY" Or Trim(FormatString) = "MM DDD YYYY" Then
                     If Not CheckDateAndTime(CtrlText, FormatString) Then

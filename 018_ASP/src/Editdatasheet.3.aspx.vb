@@ -99,6 +99,8 @@ Partial Class Table_Editdatasheet
             'a date is read in its column's format, as the sheet shows it
             If Arr(i)(0).ToString.Contains("DATE") And Arr(i)(1).ToString <> "" Then Values(Arr(i)(0).ToString) = DataGridDataEntry_DataGridDataEntry.TypedDate(Arr(i)(1).ToString,
                 New BrateZo.Data_Grid_Data_Entry(Provider, Connection).FORMAT_MMCOLUMNDEF(tabno, Arr(i)(0).ToString)).ToString("dd MMM yyyy")
+            'an emptied date is stored empty, as a sub-grid cell is (UPD_MMDATA would store '' as 01/01/1900)
+            If Arr(i)(0).ToString.Contains("DATE") And Arr(i)(1).ToString = "" Then Values.Remove(Arr(i)(0).ToString) : oTable.UPDATE_SUBGRID(tabno, tid, TP, Arr(i)(0).ToString, "")
         Next
         oTable.UPDATE_DATASHEET_INTO_MMDATA(Values)
         For Each dr As DataRow In SubGridTD.Rows

@@ -229,7 +229,7 @@ Partial Public Class Table_Editdatasheet
 
             strreturn = "Error: Entry exceeds maximum length of " & ColMin & "characters -entry truncated."
 
-        ElseIf ColumnFormat <> "" Then
+        ElseIf ColumnFormat <> "" And CtrlText <> "" Then
 
             If ColumnFormat IsNot System.DBNull.Value Then
 

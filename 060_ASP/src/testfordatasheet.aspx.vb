@@ -115,7 +115,7 @@ Partial Public Class Table_TestforDatasheet
             Exit Function
         End If
 
-        If vValid_Format = "" Then Exit Function
+        If vValid_Format = "" Or CtrlText = "" Then Exit Function
         If vValid_Format Is DBNull.Value Then Exit Function
         If Trim(vValid_Format.ToString()) = "DD/MM/YY" Or Trim(vValid_Format) = "DD/MM/YYYY" Or
            Trim(vValid_Format) = "HH:MM" Or Trim(vValid_Format) = "HH:MM:SS" Or

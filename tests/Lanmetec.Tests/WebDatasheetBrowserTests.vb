@@ -87,11 +87,36 @@ Public Class WebDatasheetBrowserTests
         ' the stored row's datasheet shows it and takes another date in the same format
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=" & QueryText("SELECT ID FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'") & "&TimePeriod=I&NodeNo=" & Node)
         Assert.Equal("15/12/2026", B.Find("DATE1").GetAttribute("value"))
-        B.Find("DATE1").SendKeys(Keys.Control & "a")   ' typed over (an emptied optional date box answers an error)
-        B.Find("DATE1").SendKeys("09/12/2026" & Keys.Tab)
+        TypeAndLeave("DATE1", "09/12/2026")
         Assert.Equal("09/12/2026", B.Find("DATE1").GetAttribute("value"))
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("9,12,2026", QueryText("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
         Assert.Empty(B.Dialogs)
+    End Sub
+
+    <Fact>
+    Public Sub EmptiedOptionalDate_IsNoError_AndIsStoredEmpty_OnBothDatasheets_WhereAMandatoryOneAnswers()
+        For Each c In {"DATE1,N", "DATE2,Y"}.Select(Function(s) s.Split(","c))
+            Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, VALID_FORMAT, COLUMN_MANDATORY) VALUES (@p0, @p1, @p1, @p1, 10, 'DD/MM/YYYY', @p2)", T, c(0), c(1))
+        Next
+        B.Open("Table/TestforDatasheet.aspx?TableNo=" & T)
+        B.Find("DrpDataNode").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Node & "']")).Click()
+        TypeAndLeave("NAME", "Kiwi")
+        TypeAndLeave("DATE1", "15/12/2026")
+        TypeAndLeave("DATE1", "")
+        TypeAndLeave("DATE2", "")
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("Kiwi,", QueryText("SELECT NAME, DATE1 FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
+        Sql("UPDATE MMDATA SET DATE1 = '2026-12-15' WHERE TABLENO = @p0 AND ID = 'r1'", T)
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        TypeAndLeave("DATE1", "")
+        TypeAndLeave("DATE2", "")
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("", B.Find("DATE1").GetAttribute("value"))
+        Assert.Equal("r1,", QueryText("SELECT ID, DATE1 FROM MMDATA WHERE TABLENO = " & T & " AND ID = 'r1'"))
+        Assert.Contains("Error: Mandatory error !!!", B.Dialogs)   ' the new row's sheet, then the stored row's
+        Assert.Contains("Error: Mandatory Error !!!", B.Dialogs)
+        Assert.All(B.Dialogs, Sub(d) Assert.Contains("Mandatory", d))
+        Assert.Empty(B.Errors)
     End Sub
 End Class

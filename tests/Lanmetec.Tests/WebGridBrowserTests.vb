@@ -256,13 +256,16 @@ Public Class WebGridBrowserTests
 
     <Fact>
     Public Sub SummaryFilterBoxes_LeftEmpty_StayEmpty_AndFilterListsTheRows()
+        Col(T, "DATE1", "Due", format:="DD/MM/YYYY") : Col(T, "DATE2", "Paid", format:="DD/MM/YYYY")
         Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         B.Find("NAME").SendKeys(Keys.Tab & Keys.Tab)
-        Assert.Equal("", B.Find("NAME").GetAttribute("value") & B.Find("VALUE1").GetAttribute("value"))
+        B.Find("DATE1").SendKeys(Keys.Tab)   ' to the other empty date box and on (optional dates: no format error)
+        B.Find("DATE2").SendKeys(Keys.Tab)
+        Assert.Equal("", B.Find("NAME").GetAttribute("value") & B.Find("VALUE1").GetAttribute("value") & B.Find("DATE1").GetAttribute("value"))
         Assert.Equal("ERROR: Mandatory error !!!", Assert.Single(B.Dialogs))
         B.Find("btnFilter").Click()
-        Assert.Equal("|Name|Qty|Price|Total;|Apple|1.00|2|4.00;|Pear|3.00|1|7.00", Grid())
+        Assert.Equal("|Due|Paid|Name|Qty|Price|Total;|||Apple|1.00|2|4.00;|||Pear|3.00|1|7.00", Grid())
     End Sub
 
     <Fact>
