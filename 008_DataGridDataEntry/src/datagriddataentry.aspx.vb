@@ -1563,6 +1563,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         End If
                         If blnID = False Then
                             strColNames = strColNames & "," & "ID"
+                            ' The pause keeps the millisecond stamps of the rows of one Save apart.
+                            System.Threading.Thread.Sleep(1)
                             strID = Now.Day & "-" & Now.Month & "-" & Now.Year & "-" & Now.Hour & ":" & Now.Minute & ":" & Now.Second & ":" & Now.Millisecond
                             strValue = strValue & "," & "'" & strID & "'"
                         End If

@@ -296,7 +296,7 @@ Public Class DataSheetDataEntry
                                             ' Fills in a calendar pattern when none is stored.
                                             ' The value is passed as-is to displayCalendar.
                                             If Valid_Format = "" Then
-                                                Valid_Format = "MM/DD/YYYY"
+                                                Valid_Format = "DD/MM/YYYY"
                                             End If
                                             ' A fresh random number ties the calendar icon's id
                                             ' and name together.
@@ -509,7 +509,7 @@ Public Class DataSheetDataEntry
                             For index As Integer = 0 To DATE_ColumnsArry.Length - 1
                                 If Col_Name1 = DATE_ColumnsArry(index) Then
                                     If Valid_Format1 = "" Then
-                                        Valid_Format1 = "MM/DD/YYYY"
+                                        Valid_Format1 = "DD/MM/YYYY"
                                     End If
                                     i = ra.Next()
                                     CtrlType = CtrlDateTextBox(writer, ProtectedPrompts1, 30, col, Col_Name1, dvDY.ToTable)

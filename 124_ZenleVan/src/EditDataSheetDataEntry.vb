@@ -399,10 +399,10 @@ Public Property NODE_NO() As Integer
                                     For k As Integer = 0 To dateArray.Length - 1
                                         If Col_Name = dateArray(k) Then
                                             If Valid_Format = "" Then
-                                                ' Dates without a format fall back to MM/DD/YYYY, so
-                                                ' the text box and the calendar popup use the same
-                                                ' pattern.
-                                                Valid_Format = "MM/DD/YYYY"
+                                                ' Dates without a format fall back to DD/MM/YYYY, so
+                                                ' the text box and the calendar popup use the pattern
+                                                ' the sheet reads a typed date in.
+                                                Valid_Format = "DD/MM/YYYY"
                                             End If
                                             If storeVals.Contains("" & "" & Col_Name & "") Then
                                                 Col_Name_Value = storeVals("" & "" & Col_Name & "").ToString
@@ -717,7 +717,7 @@ Public Property NODE_NO() As Integer
                             For k As Integer = 0 To dateArray.Length - 1
                                 If Col_Name1 = dateArray(k) Then
                                     If Valid_Format1 = "" Then
-                                        Valid_Format1 = "MM/DD/YYYY"
+                                        Valid_Format1 = "DD/MM/YYYY"
                                     End If
                                     res = rGen.Next
                                     If storeVals.Contains("" & "" & Col_Name1 & "") Then

@@ -94,4 +94,18 @@ Public Class WebDatasheetBrowserTests
         Assert.Equal("9,12,2026", QueryText("SELECT DAY(DATE1), MONTH(DATE1), YEAR(DATE1) FROM MMDATA WHERE TABLENO = " & T & " AND NAME = 'Kiwi'"))
         Assert.Empty(B.Dialogs)
     End Sub
+
+    <Fact>
+    Public Sub StoredRowSheet_ShowsADateWithNoFormatDayFirst_AndStoresAChangeAsTyped()
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@p0, 'DATE1', 'Due', 'Due', 10), (@p0, 'DATE2', 'Paid', 'Paid', 10)", T)
+        Sql("UPDATE MMDATA SET DATE1 = '2026-03-05', DATE2 = '2026-12-22' WHERE TABLENO = @p0", T)
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        B.Find("DATE2").SendKeys(Keys.Tab)
+        Assert.Equal("05/03/2026,22/12/2026", B.Find("DATE1").GetAttribute("value") & "," & B.Find("DATE2").GetAttribute("value"))
+        B.Find("DATE1").SendKeys(Keys.Control & "a")
+        B.Find("DATE1").SendKeys("06/03/2026" & Keys.Tab)
+        B.ClickAndWait(B.Find("btnSave"))
+        Assert.Equal("6,3,22,12", QueryText("SELECT DAY(DATE1), MONTH(DATE1), DAY(DATE2), MONTH(DATE2) FROM MMDATA WHERE TABLENO = " & T))
+        Assert.Empty(B.Errors.Concat(B.Dialogs))
+    End Sub
 End Class

@@ -99,6 +99,21 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
+    Public Sub NewRows_SavedTogether_GetIDsOfTheirOwn_AndStayApartAfterASecondSave()
+        Dim colours = NewTable("Colours " & Tag, "I")
+        Col(colours, "NAME", "Name")
+        B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & colours & "&NodeNo=" & Node)
+        For Each c In {"Red", "Green", "Blue", "Cyan", "Pink", "Gold", "Grey", "Teal"}   ' eight: rows are stored about 1 ms apart here
+            B.Find("btnNewRow").Click()
+            TypeRow(GridRow(""), c)
+        Next
+        B.Find("btnSave").Click()
+        B.Find("btnSave").Click()
+        Assert.Equal("8,8", QueryText("SELECT COUNT(DISTINCT ID), COUNT(DISTINCT NAME) FROM MMDATA WHERE TABLENO = @p0", colours))
+        Assert.Empty(B.Errors.Concat(B.Dialogs))
+    End Sub
+
+    <Fact>
     Public Sub Save_ReportsAnEmptyRequiredCellAndAWrongNumber_AndStoresNothing()
         OpenEntry()
         B.Find("btnNewRow").Click()
