@@ -917,7 +917,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         If CtrlText = "" And MsgStr = "Y" Then
             Return "ERROR: Mandatory error !!!"
         ElseIf Not CtrlText.Length <= Maxlen Then
-            Return " Entry exceeds maximum length of " & Maxlen & "characters -entry truncated."
+            Return "Error: Entry exceeds maximum length of " & Maxlen & "characters -entry truncated."
 
         End If
 

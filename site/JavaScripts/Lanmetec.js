@@ -380,8 +380,8 @@ function OnFilter() {
     return false;
 }
 function ShowAll() {
-    var all = LanmetecControl('divFilter').getElementsByTagName('input');
-    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox') all[i].checked = false; else if (all[i].type == 'text') all[i].value = '';
+    var all = LanmetecControl('divFilter').getElementsByTagName('*');
+    for (var i = 0; i < all.length; i++) if (all[i].type == 'checkbox') all[i].checked = false; else if (/^(text|select-one)$/.test(all[i].type)) all[i].value = '';
     return OnFilter();
 }
 // Page links (F first, P previous, N next, L last, or a page number): the page gives that page's links and rows.

@@ -173,7 +173,7 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub LookupLists_OfAnIndefiniteValidTable_HoldItsValues_OnTheSummaryFilterAndDatasheets()
+    Public Sub LookupLists_OfAnIndefiniteValidTable_HoldItsValues_OnTheSummaryFilterAndDatasheets_AndShowAllClearsTheFilter()
         Dim colours = NewTable("Colours " & Tag, "I")
         Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
         Col(T, "STATUS2", "Colour", validTable:=colours) : Col(T, "STATUS3", "Shade", validTable:=colours)
@@ -188,6 +188,12 @@ Public Class WebGridBrowserTests
         Next
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=" & Period & "&NodeNo=" & Node)
         Assert.Equal("Red,Blue", B.Find("STATUS2").GetAttribute("value") & "," & B.Find("STATUS3").GetAttribute("value"))
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        B.Find("STATUS2").SendKeys("red")
+        B.Find("btnFilter").Click()
+        Assert.Equal(2, Grid().Split(";"c).Length)
+        B.Find("btnShowAll").Click()
+        Assert.Equal(3, Grid().Split(";"c).Length)
         Assert.Empty(B.Errors)
     End Sub
 
@@ -242,15 +248,19 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub SummaryFilterBoxes_TakeGoodValues_AndReportABadOne()
+    Public Sub SummaryFilterBoxes_TakeGoodValues_AndReportABadOneAndATooLongOne()
+        Col(T, "DATE1", "Due")
         Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         B.Find("NAME").SendKeys("Apple" & Keys.Tab)
         B.Find("VALUE2").SendKeys("2" & Keys.Tab)
         Assert.Empty(B.Dialogs)
+        B.Find("DATE1").SendKeys("18/12/2026 10:00" & Keys.Tab)
+        Assert.Equal("18/12/2026 10:00", B.Find("DATE1").GetAttribute("value"))
         B.Type("VALUE2", "abc")
         B.Find("VALUE2").SendKeys(Keys.Tab)
-        Assert.StartsWith("Error: Entry does not match format  abc", Assert.Single(B.Dialogs))
+        Assert.Equal("Error: Entry exceeds maximum length of 10characters -entry truncated.", B.Dialogs(0))
+        Assert.StartsWith("Error: Entry does not match format  abc", B.Dialogs(1))
         Assert.Empty(B.Errors)
     End Sub
 
