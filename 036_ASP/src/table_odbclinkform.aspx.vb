@@ -114,7 +114,7 @@ Public Class Table_ODBCLinkForm
             Next
 
 
-            drpDataSource.SelectedValue = Request.QueryString.Item("hdnDATACONNECTPARAM")
+            drpDataSource.SelectedValue = hdnDsnName.Value
 
 
             drpDataSource.Enabled = True
@@ -153,7 +153,25 @@ Public Class Table_ODBCLinkForm
 
 
     Private Sub PopulateExistingData(ByVal TableId As Integer)
-
+        Dtable = oTables.Select_Column_MMTableDef(TableId)
+        If IsDBNull(Dtable.Rows(0).Item("DATA_CONNECT_PARAM")) Then Exit Sub
+        'the connection as the form's OK wrote it: DSN= or a connection string, then UID=, PWD=, DATABASE=
+        constr = ""
+        For Each Part As String In CStr(Dtable.Rows(0).Item("DATA_CONNECT_PARAM")).Split(";")
+            Select Case Part.Split("=")(0)
+                Case "DSN" : hdnDsnName.Value = Part.Substring(4)
+                Case "UID" : txtUserName.Value = Part.Substring(4)
+                Case "PWD" : hdnPwd.Value = Part.Substring(4)
+                Case "DATABASE" : hdnDatabase.Value = Part.Substring(9)
+                Case Else : constr = constr & IIf(constr = "", "", ";") & Part
+            End Select
+        Next
+        If hdnDsnName.Value = "" Then
+            radDataSource.Checked = False
+            radConnectionString.Checked = True
+            txtConnection.Text = constr
+        End If
+        lastrefresh.Value = Dtable.Rows(0).Item("DATA_CONNECT_LAST_REFRESH").ToString
     End Sub
 
 End Class

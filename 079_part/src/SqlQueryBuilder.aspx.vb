@@ -24,6 +24,7 @@ Public Class SqlQueryBuilder
         Dim strUID As String = Request.QueryString("UID")
         Dim strPwd As String = Request.QueryString("Pwd")
         Dim strDatabase As String = Request.QueryString("Database")
+        sql.Value = Request.QueryString("SQL")
         Dim clientMachine As String = Request.ServerVariables("SERVER_NAME")
         Dim objRegistry As Microsoft.Win32.RegistryKey
         Dim objRegistrySubKey As Microsoft.Win32.RegistryKey

@@ -880,6 +880,15 @@ function LanmetecLink(param, select) {
     window.opener.LanmetecControl('hdnDATACONNECTREFRESHTYPE').value = LanmetecValue('drpRefreshType');
     window.close();
 }
+// A link form opened again starts from what the table definition holds: its refresh interval and type, and the ODBC
+// log-on's password (a password box renders no value, the form hands it in hdnPwd).
+function LanmetecStoredLink() {
+    var o = window.opener, p = LanmetecControl('hdnPwd');
+    if (p) LanmetecControl('txtPassword').value = p.value;
+    if (!o || !o.LanmetecValue('hdnDATACONNECTREFRESHTIME')) return;
+    LanmetecControl('txtRefreshTime').value = o.LanmetecValue('hdnDATACONNECTREFRESHTIME');
+    LanmetecControl('drpRefreshType').value = o.LanmetecValue('hdnDATACONNECTREFRESHTYPE');
+}
 function LanmetecEnable(ids, on) {
     for (var i = 0; i < ids.length; i++) if (LanmetecControl(ids[i])) LanmetecControl(ids[i]).disabled = !on;
 }
@@ -892,7 +901,8 @@ function ShowPanels(name) {
     LanmetecShow(['ConnectionPanel', 'RefreshPanel', 'FilterPanel'], false);
     LanmetecShow([name + 'Panel'], true);
 }
-// ODBC: the DSN or connection string with the log-on and catalog; the query is the query builder's (else the stored one).
+// ODBC: the DSN or connection string with the log-on and catalog; the query is the query builder's, which opens on the
+// stored one (else the stored one).
 function LanmetecOdbcConn() {
     var c = LanmetecControl('radDataSource').checked ? 'DSN=' + LanmetecValue('drpDataSource') : LanmetecValue('txtConnection');
     var u = LanmetecValue('txtUserName'), p = LanmetecValue('txtPassword'), db = LanmetecValue('hdnDatabase');
@@ -931,7 +941,7 @@ function ForQueryBuilder() {
 }
 function CheckPage() {
     if (!LanmetecControl('radDataSource').checked) { alert('Choose a data source name to build the query on.'); return; }
-    var p = ['DSN', 'drpDataSource', 'UID', 'txtUserName', 'Pwd', 'txtPassword', 'Database', 'hdnDatabase'], q = [];
+    var p = ['DSN', 'drpDataSource', 'UID', 'txtUserName', 'Pwd', 'txtPassword', 'Database', 'hdnDatabase'], q = ['SQL=' + encodeURIComponent(LanmetecOdbcSql())];
     for (var i = 0; i < p.length; i += 2) q.push(p[i] + '=' + encodeURIComponent(LanmetecValue(p[i + 1])));
     LanmetecBuilder = LanmetecPopup('Table/SqlQueryBuilder.aspx?' + q.join('&'), 'SqlQueryBuilder', 780, 520);
 }

@@ -304,6 +304,8 @@ Public Class ServiceTests
 
     ' Issue 41: an ODBC table (a DSN made on the wizard's page, its query typed in the query builder) and an MS Project table
     ' (a stored plan of the node), linked in the browser through their link forms with a refresh interval and type.
+    ' Issue 45: the link form opened again from the table page shows the stored link and refresh, and OK keeps them; the
+    ' ODBC query changed there in the query builder is the one the service refreshes by.
     <Fact>
     Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
         Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)
@@ -330,7 +332,7 @@ Public Class ServiceTests
                     B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Filter")).Click()
                     B.Find("btnFilterBuild").Click()
                     B.SwitchWindow()
-                    B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = " & Owner)
+                    B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = 0")
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
                     B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Refresh")).Click()
                 Else
@@ -345,6 +347,27 @@ Public Class ServiceTests
                 Tables.Add(CInt(Text.RegularExpressions.Regex.Match(B.Driver.Url, "RefNo=(\d+)").Groups(1).Value))
                 B.Open("Table/AddNewTableDefinition.aspx?RefNo=" & Tables.Last)
                 Assert.Contains(", refresh every 0 minutes.", B.Text)
+                Dim Param = Exec("SELECT DATA_CONNECT_PARAM FROM MMTABLEDEF WHERE TABLENO = @p0", Tables.Last)
+                B.Find("btnConType").Click()
+                B.SwitchWindow()
+                Assert.Equal({"0", "2"}, {"txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+                If Type = "ODBC" Then
+                    Assert.Equal({Tag, "lanmetec", "lanmetec"}, {"drpDataSource", "txtUserName", "txtPassword"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+                    B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1)).Close()   ' the first link's query builder
+                    B.SwitchWindow()
+                    B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Filter")).Click()
+                    B.Find("btnFilterBuild").Click()
+                    B.SwitchWindow()
+                    Assert.Equal("SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = 0", B.Find("sql").GetAttribute("value"))
+                    B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = " & Owner)
+                    B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
+                Else
+                    B.Find("drpImportedDocument").SendKeys("Spec")
+                End If
+                B.Find("btnOK").Click()
+                B.SwitchWindow(first:=True)
+                B.ClickAndWait(B.Find("btnContent"))
+                Assert.Equal(Param, Exec("SELECT DATA_CONNECT_PARAM FROM MMTABLEDEF WHERE TABLENO = @p0", Tables.Last))
             Next
             Assert.Empty(B.Errors)
         End Using

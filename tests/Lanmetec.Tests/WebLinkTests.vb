@@ -159,7 +159,7 @@ Public Class WebLinkTests
     End Sub
 
     <Fact>
-    Public Sub ExcelLink_TestWithNothingChosen_IsReported_AChosenRangeIsHandedBackWithItsRefresh()
+    Public Sub ExcelLink_TestWithNothingChosen_IsReported_AChosenRangeIsHandedBackWithItsRefresh_ShownAgainOnReopening()
         Dim Doc = NewDoc(2, Workbook())
         Using B As New Browser("1")
             B.Open("Table/AddNewTableDefinition.aspx")
@@ -182,6 +182,9 @@ Public Class WebLinkTests
             B.Find("btnOK").Click()
             B.SwitchWindow(first:=True)
             Assert.Equal({CStr(Doc(1)), "Dates", "15", "1"}, {"PARAM", "SELECT", "REFRESHTIME", "REFRESHTYPE"}.Select(Function(F) B.Find("hdnDATACONNECT" & F).GetAttribute("value")))
+            B.Find("btnConType").Click()   ' opened again, the form starts from the refresh it handed back
+            B.SwitchWindow()
+            Assert.Equal({"15", "1"}, {"txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
         End Using
     End Sub
 

@@ -576,7 +576,7 @@ Namespace ASP
             parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             formCtrl = Me.__BuildControlform1()
             parser.AddParsedSubObject(formCtrl)
-            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<script type=""text/javascript"">LanmetecStoredLink();</script>" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>

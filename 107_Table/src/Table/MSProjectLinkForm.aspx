@@ -82,5 +82,6 @@
         </div>
         <input type="hidden" id="hdnRes" />
     </form>
+    <script type="text/javascript">LanmetecStoredLink();</script>
 </body>
 </html>

@@ -350,9 +350,8 @@ Namespace ASP
             parser.AddParsedSubObject(New LiteralControl("<script type=""text/javascript"" src=""../JavaScripts/Lanmetec.js""></script>"))
             form = __BuildControlform1()
             parser.AddParsedSubObject(form)
-            ' The script block is empty. EnableOptions, SetRangeOnOptions, fillInfo and Show_Help
-            ' are not defined in it.
-            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <script language=""javascript"" type=""text/javascript"" >" & vbCrLf & "    " & vbCrLf & "    </script>" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
+            ' The script block starts the refresh boxes from the table definition's (Lanmetec.js).
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <script language=""javascript"" type=""text/javascript"" >" & vbCrLf & "    LanmetecStoredLink();" & vbCrLf & "    </script>" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
