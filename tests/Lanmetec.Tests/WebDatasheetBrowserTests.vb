@@ -127,10 +127,11 @@ Public Class WebDatasheetBrowserTests
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
         B.Find("DATE2").SendKeys(Keys.Tab)
         Assert.Equal("05/03/2026,22/12/2026", B.Find("DATE1").GetAttribute("value") & "," & B.Find("DATE2").GetAttribute("value"))
-        B.Find("DATE1").SendKeys(Keys.Control & "a")
-        B.Find("DATE1").SendKeys("06/03/2026" & Keys.Tab)
+        B.Script("window.__prompt = '06/03/2026'")   ' the date picked through the box's calendar
+        B.Driver.FindElement(OpenQA.Selenium.By.CssSelector("img[onclick*='aspnetForm.DATE1,']")).Click()
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("6,3,22,12", QueryText("SELECT DAY(DATE1), MONTH(DATE1), DAY(DATE2), MONTH(DATE2) FROM MMDATA WHERE TABLENO = " & T))
-        Assert.Empty(B.Errors.Concat(B.Dialogs))
+        Assert.Equal({"Date (DD/MM/YYYY)"}, B.Dialogs)
+        Assert.Empty(B.Errors)
     End Sub
 End Class

@@ -167,7 +167,8 @@ Public Class WebGridBrowserTests
         Next
         Assert.Empty(B.Dialogs)
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & D)
-        B.Type("DATE1", "15/12/2026")
+        B.Script("window.__prompt = '15/12/2026'")   ' the date picked through the box's calendar
+        B.Driver.FindElement(OpenQA.Selenium.By.CssSelector("img[onclick*='aspnetForm.DATE1,']")).Click()
         B.Find("btnFilter").Click()
         Assert.Equal("|Due|Paid|Seen|Done|Name;|15/12/2026|12/22/2026|22/12/2026|Yes|B", Grid())
     End Sub
