@@ -1362,7 +1362,8 @@ Partial Public Class Graph_MMNodalGraph
                             dr_newtpdef(0) = ArrayNodeNo(num)
                             ' Node numbers go into the filter unquoted, so they must be numeric.
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
-                            For num2 As Integer = 1 To tbvalue.Columns.Count - 1
+                            ' The value columns lie between NODE_NO and the last column, ID.
+                            For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
                                     ' startTP is an Integer, so the running sum is rounded to a
                                     ' whole number at each addition. Node 5 with rows (10, 2) and
@@ -1391,12 +1392,12 @@ Partial Public Class Graph_MMNodalGraph
                             strbhtml_T.Append("<chart palette=""2"" caption=""" & IIf(CurTP = "'I'", "", CurTP) & """ shownames=""1"" showvalues=""0""  showSum=""1"" decimals=""0"" useRoundEdges=""1"">" & vbNewLine)
                             strbhtml_T.Append("-<categories>" & vbNewLine)
                             For j = 0 To dt_tpdef.Rows.Count - 1
-                                colname1 = obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0))
+                                colname1 = obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0))
                                 If colname1.Length > 12 Then
-                                    colname1 = obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0)).Substring(0, 12) + ".."
+                                    colname1 = obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0)).Substring(0, 12) + ".."
                                 End If
 
-                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0)) & """ />" & vbNewLine)
+                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0)) & """ />" & vbNewLine)
 
                             Next
                             strbhtml_T.Append("</categories>" & vbNewLine)
@@ -1459,7 +1460,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim dr_newtpdef As DataRow = dt_tpdef.NewRow
                             dr_newtpdef(0) = ArrayNodeNo(num)
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
-                            For num2 As Integer = 1 To tbvalue.Columns.Count - 1
+                            For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
                                     startTP += tpdef_rows(num3).Item(num2)
                                 Next
@@ -1536,7 +1537,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim dr_newtpdef As DataRow = dt_tpdef.NewRow
                             dr_newtpdef(0) = ArrayNodeNo(num)
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
-                            For num2 As Integer = 1 To tbvalue.Columns.Count - 1
+                            For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
                                     startTP += tpdef_rows(num3).Item(num2)
                                 Next
@@ -1557,11 +1558,11 @@ Partial Public Class Graph_MMNodalGraph
                             strbhtml_T.Append("<chart palette=""2"" bgcolor=""FFFFFF"" outCnvBaseFont=""Verdana"" outCnvbaseFontSize=""8"" caption=""" & CurTP & """ labelDisplay=""Rotate"" slantLabels=""1"">" & vbNewLine)
                             strbhtml_T.Append("-<categories>" & vbNewLine)
                             For j = 0 To dt_tpdef.Rows.Count - 1
-                                colname1 = obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0))
+                                colname1 = obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0))
                                 If colname1.Length > 12 Then
-                                    colname1 = obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0)).Substring(0, 12) + ".."
+                                    colname1 = obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0)).Substring(0, 12) + ".."
                                 End If
-                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0)) & """ />" & vbNewLine)
+                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(dt_tpdef.Rows(j).Item(0)) & """ />" & vbNewLine)
 
                             Next
                             strbhtml_T.Append("</categories>" & vbNewLine)
@@ -1634,7 +1635,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim dr_newtpdef As DataRow = dt_tpdef.NewRow
                             dr_newtpdef(0) = ArrayNodeNo(num)
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
-                            For num2 As Integer = 1 To tbvalue.Columns.Count - 1
+                            For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
                                     ' Null values count as 0, in this branch only.
                                     startTP += IIf(IsDBNull(tpdef_rows(num3).Item(num2)), 0, tpdef_rows(num3).Item(num2))

@@ -210,27 +210,54 @@ Public Class WebMiscTests
         Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
     End Sub
 
-    ' Two quarters other than the current one, chosen in the Time Period list: the stacked bar's XML, then the grid's rows.
+    ' Issue 48: a monthly table with a meta column totalled by NAME; rows typed for two nodes on the new row's datasheet, and
+    ' on the entry grid (Sales, a meta column, is read only there: typed on the row's datasheet), then the service's meta
+    ' totals, written on the table's node G (ids *META*G*NAME=..). Another month, then this one, chosen in the Time Period
+    ' list for the stacked bar, bar and grid: G sums its row and the meta rows (120 + 120 + 60 + 9), H its two rows (60 + 9).
     <Fact>
     Public Sub Graph_DrawsTheChosenTimePeriodAndCancelGoesHome()
-        Dim a = NewNode("G" & Tag), n = NewNode("H" & Tag)
-        Dim Qs = {1, 2, 3, 4}.Where(Function(q) q <> (Now.Month - 1) \ 3 + 1).Select(Function(q) "Q" & q & "-" & Now.Year).ToArray()
-        Query("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'Q', 'Y', 1)", Tag, a)
-        Dim t = CInt(Query("SELECT TABLENO FROM MMTABLEDEF WHERE TABLE_NAME = @p0", Tag).Rows(0)(0))
-        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1)", t)
-        Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, @p1, '1', @p3, 120), (@p0, @p1, '2', @p4, 60), " &
-              "(@p0, @p2, '3', @p3, 7), (@p0, @p2, '4', @p4, 9)", t, Qs(0), Qs(1), a, n)
+        Dim a = NewNode("G" & Tag), n = NewNode("H" & Tag), Period = Now.ToString("MM-yyyy"), Other = If(Now.Month = 1, "02-", "01-") & Now.Year, Charts As New List(Of String)
+        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(Tag, "syn", "Y", "N", a, 3, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "M",
+            Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME, META_GROUP, SHOW_TYPE, SHOW_X) VALUES " &
+              "(@p0, 'NAME', 'Name', 10, NULL, NULL, NULL, NULL), (@p0, 'VALUE1', 'Sales', 10, 'Sales', 1, 1, 'NAME')", t)
         Using b As New Browser()
+            Dim Opt = Function(list As String, value As Object) b.Find(list).FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & value & "']"))
+            For Each r In {New Object() {a, "East", 120}, New Object() {n, "West", 60}}
+                b.Open("Table/TestforDatasheet.aspx?TableNo=" & t)
+                Opt("DrpDataNode", r(0)).Click()
+                b.Type("NAME", r(1) & OpenQA.Selenium.Keys.Tab) : b.Type("VALUE1", r(2) & OpenQA.Selenium.Keys.Tab)
+                b.ClickAndWait(b.Find("btnSave"))
+            Next
+            b.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & t & "&NodeNo=" & a)
+            Opt("drpDataNode", n).Click()
+            b.Find("btnNewRow").Click()
+            b.Driver.FindElement(OpenQA.Selenium.By.XPath("//div[@id='gridbox']/table/tbody/tr[last()]/td[2]/input")).SendKeys("North")
+            b.Find("btnSave").Click()
+            b.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & t)
+            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.XPath("//div[@id='gridbox']//td[.='North']")))
+            b.Type("VALUE1", "9" & OpenQA.Selenium.Keys.Tab)
+            b.ClickAndWait(b.Find("btnSave"))
+            Sql("UPDATE MMTABLEDEF SET RECALC_NEEDED = 'N' WHERE TABLENO <> @p0", t)   ' the service's job on this table alone
+            Dim Svc As New MM_Service.MMService
+            For Each Job In {"SetServiceProperties", "RecalculationMetaTotals"}
+                GetType(MM_Service.MMService).GetMethod(Job, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).Invoke(Svc, Nothing)
+            Next
             b.Open("home.aspx")   ' the home page's metrics list the tables that the graph page draws from
             b.Open("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
-            b.ClickAndWait(b.Find("ddTimePeriod").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Qs(0) & "']")))
-            Dim Xml = CStr(b.Script("var x = new XMLHttpRequest(); x.open('GET', document.querySelector('embed').getAttribute('flashvars').split('dataURL=')[1], false); x.send(); return x.responseText")).Replace(vbCr, "")
-            Assert.Contains("caption=""" & Qs(0) & """", Xml)
-            Assert.Contains("toolText=""G" & Tag & """ />" & vbLf & "<category label=""H" & Tag & """", Xml)
-            Assert.Contains("<set value=""120""/>" & vbLf & "<set value=""60""/>", Xml)
-            b.ClickAndWait(b.Find("ddDisplayType").FindElement(OpenQA.Selenium.By.CssSelector("option[value='5']")))
-            b.ClickAndWait(b.Find("ddTimePeriod").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Qs(1) & "']")))
-            Assert.Contains(Qs(1) & vbLf & "  Sales" & vbLf & "G" & Tag & " 7" & vbLf & "H" & Tag & " 9" & vbLf & "16", b.Text)
+            For Each Type In {"1", "3", "5"}
+                If Type <> "1" Then b.ClickAndWait(Opt("ddDisplayType", Type))
+                b.ClickAndWait(Opt("ddTimePeriod", Other))
+                b.ClickAndWait(Opt("ddTimePeriod", Period))
+                Assert.DoesNotContain("Exception.aspx", b.Driver.Url)
+                Charts.AddRange(b.Driver.FindElements(OpenQA.Selenium.By.TagName("embed")).Select(Function(e) CStr(b.Script("var x = new XMLHttpRequest(); " &
+                    "x.open('GET', arguments[0].split('dataURL=')[1], false); x.send(); return x.responseText", e.GetAttribute("flashvars"))).Replace(vbCr, "")))
+            Next
+            Assert.Equal(2, Charts.Count)   ' the stacked bar, then the bar chart: each node once, with its sum
+            Assert.All(Charts, Sub(x) Assert.Contains("caption=""" & Period & """", x))
+            Assert.All(Charts, Sub(x) Assert.Contains("<category label=""G" & Tag & """ toolText=""G" & Tag & """ />" & vbLf & "<category label=""H" & Tag &
+                """ toolText=""H" & Tag & """ />" & vbLf & "</categories>" & vbLf & "-<dataset seriesName=""Sales"" >" & vbLf & "<set value=""309""/>" & vbLf & "<set value=""69""/>", x))
+            Assert.Contains(Period & vbLf & "  Sales" & vbLf & "G" & Tag & " 309" & vbLf & "H" & Tag & " 69" & vbLf & "378", b.Text)
             b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("input[value=Cancel]")))
             Assert.EndsWith("/home.aspx", b.Driver.Url)
             Assert.Empty(b.Errors)
