@@ -1367,8 +1367,8 @@ Partial Public Class Graph_MMNodalGraph
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
                                     ' startTP is an Integer, so the running sum is rounded to a
                                     ' whole number at each addition. Node 5 with rows (10, 2) and
-                                    ' (30, 4) becomes one row (40, 6).
-                                    startTP += tpdef_rows(num3).Item(num2)
+                                    ' (30, 4) becomes one row (40, 6); a null value counts as 0.
+                                    startTP += IIf(IsDBNull(tpdef_rows(num3).Item(num2)), 0, tpdef_rows(num3).Item(num2))
                                 Next
                                 dr_newtpdef(num2) = startTP
                                 startTP = 0
@@ -1462,7 +1462,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
                             For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
-                                    startTP += tpdef_rows(num3).Item(num2)
+                                    startTP += IIf(IsDBNull(tpdef_rows(num3).Item(num2)), 0, tpdef_rows(num3).Item(num2))
                                 Next
                                 dr_newtpdef(num2) = startTP
                                 startTP = 0
@@ -1539,7 +1539,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
                             For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
-                                    startTP += tpdef_rows(num3).Item(num2)
+                                    startTP += IIf(IsDBNull(tpdef_rows(num3).Item(num2)), 0, tpdef_rows(num3).Item(num2))
                                 Next
                                 dr_newtpdef(num2) = startTP
                                 startTP = 0
@@ -1637,7 +1637,7 @@ Partial Public Class Graph_MMNodalGraph
                             Dim tpdef_rows As DataRow() = tbvalue.Select("NODE_NO=" & ArrayNodeNo(num))
                             For num2 As Integer = 1 To tbvalue.Columns.Count - 2
                                 For num3 As Integer = 0 To tpdef_rows.Length - 1
-                                    ' Null values count as 0, in this branch only.
+                                    ' Null values count as 0.
                                     startTP += IIf(IsDBNull(tpdef_rows(num3).Item(num2)), 0, tpdef_rows(num3).Item(num2))
                                 Next
                                 dr_newtpdef(num2) = startTP

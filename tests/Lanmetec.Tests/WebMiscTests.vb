@@ -211,9 +211,9 @@ Public Class WebMiscTests
     End Sub
 
     ' Issue 48: a monthly table with a meta column totalled by NAME; rows typed for two nodes on the new row's datasheet, and
-    ' on the entry grid (Sales, a meta column, is read only there: typed on the row's datasheet), then the service's meta
-    ' totals, written on the table's node G (ids *META*G*NAME=..). Another month, then this one, chosen in the Time Period
-    ' list for the stacked bar, bar and grid: G sums its row and the meta rows (120 + 120 + 60 + 9), H its two rows (60 + 9).
+    ' on the entry grid (Sales, a meta column, is read only there and stays empty), then the service's meta totals, written
+    ' on the table's node G (ids *META*G*NAME=..). Another month, then this one, chosen in the Time Period list for the
+    ' stacked bar, bar and grid: G sums its row and the meta rows (120 + 120 + 60), H its two rows (60 + an empty value).
     <Fact>
     Public Sub Graph_DrawsTheChosenTimePeriodAndCancelGoesHome()
         Dim a = NewNode("G" & Tag), n = NewNode("H" & Tag), Period = Now.ToString("MM-yyyy"), Other = If(Now.Month = 1, "02-", "01-") & Now.Year, Charts As New List(Of String)
@@ -234,10 +234,6 @@ Public Class WebMiscTests
             b.Find("btnNewRow").Click()
             b.Driver.FindElement(OpenQA.Selenium.By.XPath("//div[@id='gridbox']/table/tbody/tr[last()]/td[2]/input")).SendKeys("North")
             b.Find("btnSave").Click()
-            b.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & t)
-            b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.XPath("//div[@id='gridbox']//td[.='North']")))
-            b.Type("VALUE1", "9" & OpenQA.Selenium.Keys.Tab)
-            b.ClickAndWait(b.Find("btnSave"))
             Sql("UPDATE MMTABLEDEF SET RECALC_NEEDED = 'N' WHERE TABLENO <> @p0", t)   ' the service's job on this table alone
             Dim Svc As New MM_Service.MMService
             For Each Job In {"SetServiceProperties", "RecalculationMetaTotals"}
@@ -256,8 +252,8 @@ Public Class WebMiscTests
             Assert.Equal(2, Charts.Count)   ' the stacked bar, then the bar chart: each node once, with its sum
             Assert.All(Charts, Sub(x) Assert.Contains("caption=""" & Period & """", x))
             Assert.All(Charts, Sub(x) Assert.Contains("<category label=""G" & Tag & """ toolText=""G" & Tag & """ />" & vbLf & "<category label=""H" & Tag &
-                """ toolText=""H" & Tag & """ />" & vbLf & "</categories>" & vbLf & "-<dataset seriesName=""Sales"" >" & vbLf & "<set value=""309""/>" & vbLf & "<set value=""69""/>", x))
-            Assert.Contains(Period & vbLf & "  Sales" & vbLf & "G" & Tag & " 309" & vbLf & "H" & Tag & " 69" & vbLf & "378", b.Text)
+                """ toolText=""H" & Tag & """ />" & vbLf & "</categories>" & vbLf & "-<dataset seriesName=""Sales"" >" & vbLf & "<set value=""300""/>" & vbLf & "<set value=""60""/>", x))
+            Assert.Contains(Period & vbLf & "  Sales" & vbLf & "G" & Tag & " 300" & vbLf & "H" & Tag & " 60" & vbLf & "360", b.Text)
             b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.CssSelector("input[value=Cancel]")))
             Assert.EndsWith("/home.aspx", b.Driver.Url)
             Assert.Empty(b.Errors)
