@@ -940,8 +940,8 @@ function ForQueryBuilder() {
     LanmetecControl('hdnDatabase').value = v == '-1' ? '' : v;
 }
 function CheckPage() {
-    if (!LanmetecControl('radDataSource').checked) { alert('Choose a data source name to build the query on.'); return; }
-    var p = ['DSN', 'drpDataSource', 'UID', 'txtUserName', 'Pwd', 'txtPassword', 'Database', 'hdnDatabase'], q = ['SQL=' + encodeURIComponent(LanmetecOdbcSql())];
+    var p = ['UID', 'txtUserName', 'Pwd', 'txtPassword', 'Database', 'hdnDatabase'], q = ['SQL=' + encodeURIComponent(LanmetecOdbcSql())];
+    if (LanmetecControl('radDataSource').checked) p.push('DSN', 'drpDataSource');
     for (var i = 0; i < p.length; i += 2) q.push(p[i] + '=' + encodeURIComponent(LanmetecValue(p[i + 1])));
     LanmetecBuilder = LanmetecPopup('Table/SqlQueryBuilder.aspx?' + q.join('&'), 'SqlQueryBuilder', 780, 520);
 }

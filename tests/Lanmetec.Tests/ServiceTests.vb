@@ -306,6 +306,7 @@ Public Class ServiceTests
     ' (a stored plan of the node), linked in the browser through their link forms with a refresh interval and type.
     ' Issue 45: the link form opened again from the table page shows the stored link and refresh, and OK keeps them; the
     ' ODBC query changed there in the query builder is the one the service refreshes by.
+    ' Issue 48: an ODBC table linked by a connection string gets its query from the query builder too.
     <Fact>
     Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
         Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)
@@ -318,19 +319,26 @@ Public Class ServiceTests
         Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", Tag}, {"txtDSNDesc", New SqlConnectionStringBuilder(Cn).InitialCatalog},
                  {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
         Using B As New Browser(CStr(Owner))
-            For Each Type In {"ODBC", "Project"}
+            For Each Type In {"ODBC", "Project", "String"}
+                Dim Odbc = Type <> "Project"
                 B.Open("Table/AddNewTableDefinition.aspx")
                 B.Type("txtDescription", Type & Tag)
                 B.Find("drpNode").SendKeys(Tag)
-                B.Find("drpType").SendKeys(Type)
+                B.Find("drpType").SendKeys(If(Odbc, "ODBC", Type))
                 B.Find("btnConType").Click()
                 B.SwitchWindow()
-                If Type = "ODBC" Then
-                    B.Find("drpDataSource").SendKeys(Tag)
-                    B.Type("txtUserName", "lanmetec")
-                    B.Type("txtPassword", "lanmetec")
+                If Odbc Then
+                    If Type = "ODBC" Then
+                        B.Find("drpDataSource").SendKeys(Tag)
+                        B.Type("txtUserName", "lanmetec")
+                        B.Type("txtPassword", "lanmetec")
+                    Else
+                        B.Find("radConnectionString").Click()
+                        B.Type("txtConnection", OdbcConnection)
+                    End If
                     B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Filter")).Click()
                     B.Find("btnFilterBuild").Click()
+                    Assert.Empty(B.Dialogs)
                     B.SwitchWindow()
                     B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = 0")
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
@@ -351,8 +359,8 @@ Public Class ServiceTests
                 B.Find("btnConType").Click()
                 B.SwitchWindow()
                 Assert.Equal({"0", "2"}, {"txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
-                If Type = "ODBC" Then
-                    Assert.Equal({Tag, "lanmetec", "lanmetec"}, {"drpDataSource", "txtUserName", "txtPassword"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+                If Type = "ODBC" Then Assert.Equal({Tag, "lanmetec", "lanmetec"}, {"drpDataSource", "txtUserName", "txtPassword"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+                If Odbc Then
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1)).Close()   ' the first link's query builder
                     B.SwitchWindow()
                     B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Filter")).Click()
@@ -368,16 +376,18 @@ Public Class ServiceTests
                 B.SwitchWindow(first:=True)
                 B.ClickAndWait(B.Find("btnContent"))
                 Assert.Equal(Param, Exec("SELECT DATA_CONNECT_PARAM FROM MMTABLEDEF WHERE TABLENO = @p0", Tables.Last))
+                For Each W In B.Driver.WindowHandles.Skip(1) : B.Driver.SwitchTo().Window(W).Close() : Next   ' the query builder
+                B.SwitchWindow(first:=True)
             Next
             Assert.Empty(B.Errors)
         End Using
-        Assert.Equal("0,2;0,2", String.Join(";", Tables.Select(Function(T) CStr(Exec("SELECT CONCAT(DATA_CONNECT_REFRESH_TIME, ',', DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0", T)))))
-        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME'), (@p1, 'NAME', 'Name')", Tables(0), Tables(1))
+        Assert.Equal("0,2;0,2;0,2", String.Join(";", Tables.Select(Function(T) CStr(Exec("SELECT CONCAT(DATA_CONNECT_REFRESH_TIME, ',', DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0", T)))))
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME'), (@p1, 'NAME', 'Name'), (@p2, 'ID', 'USER_CODE'), (@p2, 'NAME', 'USER_NAME')", Tables(0), Tables(1), Tables(2))
         Threading.Thread.Sleep(1000)   ' a refresh time later than the tables' creation
         Run(Svc, "External_Data_Refersh")
-        Assert.Equal(Tag & "o", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", Tables(0), Tag & "o"))
+        Assert.Equal({Tag & "o", Tag & "o"}, {Tables(0), Tables(2)}.Select(Function(T) Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", T, Tag & "o")))
         Assert.Equal("Design", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", Tables(1)))
-        Assert.Equal(2L, Exec("SELECT COUNT(*) FROM MMTABLEDEF WHERE TABLENO IN (@p0, @p1) AND DATA_CONNECT_LAST_REFRESH > CREATE_DATE", Tables(0), Tables(1)))
+        Assert.Equal(3L, Exec("SELECT COUNT(*) FROM MMTABLEDEF WHERE TABLENO IN (@p0, @p1, @p2) AND DATA_CONNECT_LAST_REFRESH > CREATE_DATE", Tables(0), Tables(1), Tables(2)))
     End Sub
 
     ' A cycle's jobs with several watchers, rows or refreshes.
@@ -428,11 +438,12 @@ Public Class ServiceTests
     End Sub
 
     ' A table refreshed from the test database through ODBC, Link mapping its columns to those of Query.
+    Private Shared ReadOnly OdbcConnection As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" &
+        New SqlConnectionStringBuilder(Cn).InitialCatalog & ";User=lanmetec;Password=lanmetec"
     Private Function OdbcTable(Owner As Integer, Query As String, Link As String) As Integer
         Dim T = NewTable(Owner, NewNode(Owner))
         Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_SELECT = @p2, DATA_CONNECT_REFRESH_TIME = 0, " &
-             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" &
-             New SqlConnectionStringBuilder(Cn).InitialCatalog & ";User=lanmetec;Password=lanmetec", Query)
+             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, OdbcConnection, Query)
         Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES " & Link, T)
         Run(Svc, "External_Data_Refersh")
         Return T
