@@ -880,11 +880,18 @@ function LanmetecLink(param, select) {
     window.opener.LanmetecControl('hdnDATACONNECTREFRESHTYPE').value = LanmetecValue('drpRefreshType');
     window.close();
 }
-// A link form opened again starts from what the table definition holds: its refresh interval and type, and the ODBC
-// log-on's password (a password box renders no value, the form hands it in hdnPwd).
+// A link form opened again starts from what the table definition holds: its refresh interval and type, the ODBC
+// log-on's password (a password box renders no value, the form hands it in hdnPwd), and the Excel and MS Project
+// source (DocNo): the imported document selected, or the external file kept (a file box takes no value) and shown
+// beside its radio, with Excel's range.
 function LanmetecStoredLink() {
-    var o = window.opener, p = LanmetecControl('hdnPwd');
+    var o = window.opener, p = LanmetecControl('hdnPwd'), d = LanmetecControl('drpImportedDocument'), x = LanmetecControl('radExternalProjectPlan');
+    var r = LanmetecControl('drpRange'), s = o ? o.LanmetecValue('hdnDATACONNECTSELECT') : '';
     if (p) LanmetecControl('txtPassword').value = p.value;
+    if (d) d.value = LanmetecQuery('DocNo');
+    if (d && d.selectedIndex < 0) d.selectedIndex = 0;
+    if (x && x.checked && LanmetecQuery('DocNo')) x.insertAdjacentText('afterend', ' ' + (FileName = LanmetecQuery('DocNo')) + ' ');
+    if (r && s) r.options.add(new Option(s, s));
     if (!o || !o.LanmetecValue('hdnDATACONNECTREFRESHTIME')) return;
     LanmetecControl('txtRefreshTime').value = o.LanmetecValue('hdnDATACONNECTREFRESHTIME');
     LanmetecControl('drpRefreshType').value = o.LanmetecValue('hdnDATACONNECTREFRESHTYPE');
@@ -962,7 +969,7 @@ function SetRangeOnOptions() {
 }
 function LanmetecDocTest() {
     var excel = !!LanmetecControl('drpRange'), imp = LanmetecControl('radImportedDocument').checked, r;
-    var doc = imp ? LanmetecValue('drpImportedDocument') : excel ? FileName : LanmetecValue('externalFile');
+    var doc = imp ? LanmetecValue('drpImportedDocument') : LanmetecValue('externalFile') || FileName;
     var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
     r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
     if (r.error) { alert(r.error.Message); return null; }

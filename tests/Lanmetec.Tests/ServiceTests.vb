@@ -362,7 +362,7 @@ Public Class ServiceTests
                     B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = " & Owner)
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
                 Else
-                    B.Find("drpImportedDocument").SendKeys("Spec")
+                    Assert.Equal(CStr(Plan), B.Find("drpImportedDocument").GetAttribute("value"))
                 End If
                 B.Find("btnOK").Click()
                 B.SwitchWindow(first:=True)

@@ -160,9 +160,10 @@ Public Class WebLinkTests
 
     <Fact>
     Public Sub ExcelLink_TestWithNothingChosen_IsReported_AChosenRangeIsHandedBackWithItsRefresh_ShownAgainOnReopening()
-        Dim Doc = NewDoc(2, Workbook())
+        Dim File = Workbook(), Doc = NewDoc(2, File), Link = "SELECT CONCAT_WS('|', DATA_CONNECT_PARAM, DATA_CONNECT_SELECT, DATA_CONNECT_REFRESH_TIME, DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0"
         Using B As New Browser("1")
             B.Open("Table/AddNewTableDefinition.aspx")
+            B.Type("txtDescription", "Excel" & Tag)
             B.Find("drpNode").SendKeys(Tag)
             B.Find("drpType").SendKeys("Excel")
             B.Find("btnConType").Click()
@@ -182,9 +183,31 @@ Public Class WebLinkTests
             B.Find("btnOK").Click()
             B.SwitchWindow(first:=True)
             Assert.Equal({CStr(Doc(1)), "Dates", "15", "1"}, {"PARAM", "SELECT", "REFRESHTIME", "REFRESHTYPE"}.Select(Function(F) B.Find("hdnDATACONNECT" & F).GetAttribute("value")))
-            B.Find("btnConType").Click()   ' opened again, the form starts from the refresh it handed back
+            B.Find("btnConType").Click()   ' opened again, the form starts from the document, range and refresh it handed back
             B.SwitchWindow()
-            Assert.Equal({"15", "1"}, {"txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+            Assert.Equal({CStr(Doc(1)), "Dates", "15", "1"}, {"drpImportedDocument", "drpRange", "txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+            B.Find("radExternalProjectPlan").Click()   ' an external workbook, its path asked, saved with the table
+            B.Script("window.__prompt = arguments[0]", File)
+            B.Find("Button1").Click()
+            B.Find("drpRange").SendKeys("Costs")
+            B.Type("txtRefreshTime", "7")
+            B.Find("drpRefreshType").SendKeys("Merge")
+            B.Find("btnOK").Click()
+            B.SwitchWindow(first:=True)
+            B.ClickAndWait(B.Find("btnContent"))
+            Dim Table = CInt(Regex.Match(B.Driver.Url, "RefNo=(\d+)").Groups(1).Value)
+            Assert.Equal(File & "|Costs|7|2", Exec(Link, Table))
+            B.Open("Table/AddNewTableDefinition.aspx?RefNo=" & Table)   ' reopened from the saved table: the workbook kept and shown
+            B.Find("btnConType").Click()
+            B.SwitchWindow()
+            Assert.True(B.Find("radExternalProjectPlan").Selected)
+            Assert.Contains(File, B.Text)
+            Assert.Equal({"Costs", "7", "2"}, {"drpRange", "txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+            B.Find("btnOK").Click()
+            B.SwitchWindow(first:=True)
+            B.ClickAndWait(B.Find("btnContent"))
+            Assert.Equal(File & "|Costs|7|2", Exec(Link, Table))
+            Assert.Empty(B.Errors)
         End Using
     End Sub
 
