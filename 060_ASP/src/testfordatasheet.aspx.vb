@@ -353,9 +353,11 @@ Partial Public Class Table_TestforDatasheet
         Values("NODENO") = NodeNo
         Values("ASSIGNED_USER_ID") = Me.Page.User.Identity.Name
         For i As Integer = 0 To Arr.Count - 1
+            'an empty cell is stored as the entry grid stores it: a text '', a number or date NULL
+            If Arr(i)(1).ToString = "" And Not Regex.IsMatch(Arr(i)(0).ToString, "^(NAME|ADDRESS|COUNTRY|URL|EMAIL|FAX|PHONE|MOBILE|VERSION|STATUS|NOTES)\d*$") Then Continue For
             Values(Arr(i)(0).ToString) = Arr(i)(1).ToString
             'a date is read in its column's format, as the sheet shows it
-            If Arr(i)(0).ToString.Contains("DATE") And Arr(i)(1).ToString <> "" Then Values(Arr(i)(0).ToString) = DataGridDataEntry_DataGridDataEntry.TypedDate(Arr(i)(1).ToString,
+            If Arr(i)(0).ToString.Contains("DATE") Then Values(Arr(i)(0).ToString) = DataGridDataEntry_DataGridDataEntry.TypedDate(Arr(i)(1).ToString,
                 New BrateZo.Data_Grid_Data_Entry(Provider, Connection).FORMAT_MMCOLUMNDEF(tableno, Arr(i)(0).ToString)).ToString("dd MMM yyyy")
         Next
         oTable.INSERT_DATASHEET_INTO_MMDATA(Values)

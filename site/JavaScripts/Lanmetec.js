@@ -164,13 +164,14 @@ function LanmetecEdited(e) {
     return e.selectedIndex != i;
 }
 // Save Data: the cells changed (ids are column names) go to the page's SaveDataSheet, which stores the row (with the
-// sub-grid cells the page keeps) and is reloaded; the new row's datasheet stores a row of the node chosen and goes to the summary.
+// sub-grid cells the page keeps) and is reloaded; the new row's datasheet also sends its empty cells, stores a row of the
+// node chosen and goes to the summary.
 function SaveAllData() {
     var all = LanmetecControl('controldiv').getElementsByTagName('*'), arr = [], page = LanmetecAjax('SaveDataSheet'), edit = LanmetecControl('hdnid'), e, r;
     if (LanmetecValue('hdnProtected')) { alert(LanmetecValue('hdnProtected')); return false; }
     for (var i = 0; i < all.length; i++) {
         e = all[i];
-        if (/^(INPUT|SELECT|TEXTAREA)$/.test(e.tagName) && /^\w+$/.test(e.id) && LanmetecEdited(e)) arr.push([e.id, e.type == 'checkbox' ? (e.checked ? 'Y' : 'N') : e.value]);
+        if (/^(INPUT|SELECT|TEXTAREA)$/.test(e.tagName) && /^\w+$/.test(e.id) && (LanmetecEdited(e) || !edit && e.value == '')) arr.push([e.id, e.type == 'checkbox' ? (e.checked ? 'Y' : 'N') : e.value]);
     }
     r = edit ? page.SaveDataSheet(LanmetecValue('hdnTableNo'), edit.value, LanmetecValue('hdntimeperiod'), arr) : page.SaveDataSheet(LanmetecValue('hdnTableNo'), LanmetecValue('DrpDataNode'), arr);
     if (r.error) alert(r.error.Message);
@@ -969,7 +970,7 @@ function SetRangeOnOptions() {
 }
 function LanmetecDocTest() {
     var excel = !!LanmetecControl('drpRange'), imp = LanmetecControl('radImportedDocument').checked, r;
-    var doc = imp ? LanmetecValue('drpImportedDocument') : LanmetecValue('externalFile') || FileName;
+    var doc = imp ? LanmetecValue('drpImportedDocument') : FileName = FileName || (excel ? '' : prompt('Path of the MS Project plan:', '') || '');
     var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
     r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
     if (r.error) { alert(r.error.Message); return null; }

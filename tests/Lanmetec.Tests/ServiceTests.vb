@@ -229,6 +229,27 @@ Public Class ServiceTests
         Next
     End Sub
 
+    ' Issue 51: a row saved on the new row's datasheet with its NAME and VALUE1 left empty is stored as the entry grid stores
+    ' it, '' and NULL, and the meta totals by NAME are written for its table and the next.
+    <Fact>
+    Public Sub RecalculationMetaTotals_TakesANewRowSavedOnItsDatasheetWithItsCellsLeftEmpty()
+        Dim Owner = NewUser("o"), Node = NewNode(Owner), Tables = {NewTable(Owner, Node), NewTable(Owner, Node)}
+        Exec("UPDATE MMUSER SET USER_TYPE = 'C' WHERE USER_ID = @p0", Owner)
+        For Each T In Tables
+            Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME, SHOW_X) VALUES (@p0, 'NAME', 'Name', 10, NULL, NULL), (@p0, 'VALUE1', 'Sales', 10, 'Sales', 'NAME')", T)
+            Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, NODE_NO, VALUE1) VALUES (@p0, 'I', '1', 'East', @p1, 2)", T, Node)
+        Next
+        Using B As New Browser(CStr(Owner))
+            B.Open("Table/TestforDatasheet.aspx?TableNo=" & Tables(0))
+            B.Find("DrpDataNode").FindElement(OpenQA.Selenium.By.CssSelector("option[value='" & Node & "']")).Click()
+            B.ClickAndWait(B.Find("btnSave"))
+            Assert.Empty(B.Errors)
+        End Using
+        Assert.Equal(1L, Exec("SELECT COUNT(*) FROM MMDATA WHERE TABLENO = @p0 AND NAME = '' AND VALUE1 IS NULL", Tables(0)))
+        Run(Svc, "RecalculationMetaTotals")
+        Assert.All(Tables, Sub(T) Assert.Equal(2.0, Val(Exec("SELECT VALUE1 FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", T, "*META*" & Node & "*NAME=East"))))
+    End Sub
+
     ' Labels come from the key after the ID's prefix *META*<node>*<SHOW_X>=, whatever the node number's length; a key
     ' over 12 characters is cut, with "..", and toolText keeps it whole. Nodes 3 and 123 are taken as they are or made.
     <Fact>
@@ -307,24 +328,27 @@ Public Class ServiceTests
     ' Issue 45: the link form opened again from the table page shows the stored link and refresh, and OK keeps them; the
     ' ODBC query changed there in the query builder is the one the service refreshes by.
     ' Issue 48: an ODBC table linked by a connection string gets its query from the query builder too.
+    ' Issue 51: an MS Project table linked to an external plan, its path asked as the Excel form asks it.
     <Fact>
     Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
         Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)
         Dim Plan = NewDoc("I", Owner, Node, "plan.xml", "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks>" &
                           "<Task><UID>1</UID><ID>1</ID><Name>Design</Name></Task></Tasks></Project>")
         Exec("UPDATE MMDOCUMENT SET DOC_TYPE = 5 WHERE DOC_NO = @p0; UPDATE MMUSER SET USER_TYPE = 'C' WHERE USER_ID = @p1", Plan, Owner)
+        Dim External = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "-ext-plan.mpp")
+        IO.File.WriteAllText(External, "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks><Task><UID>1</UID><ID>1</ID><Name>Build</Name></Task></Tasks></Project>")
         Web.Get("Table/CreatNewDsn.aspx")
         Web.Post(New Dictionary(Of String, String), "btnnext1")
         Web.Post(New Dictionary(Of String, String) From {{"ListDriver", "DSQL"}}, "btnnext2")
         Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", Tag}, {"txtDSNDesc", New SqlConnectionStringBuilder(Cn).InitialCatalog},
                  {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
         Using B As New Browser(CStr(Owner))
-            For Each Type In {"ODBC", "Project", "String"}
-                Dim Odbc = Type <> "Project"
+            For Each Type In {"ODBC", "Project", "String", "Plan"}
+                Dim Odbc = Type = "ODBC" OrElse Type = "String"
                 B.Open("Table/AddNewTableDefinition.aspx")
                 B.Type("txtDescription", Type & Tag)
                 B.Find("drpNode").SendKeys(Tag)
-                B.Find("drpType").SendKeys(If(Odbc, "ODBC", Type))
+                B.Find("drpType").SendKeys(If(Odbc, "ODBC", "Project"))
                 B.Find("btnConType").Click()
                 B.SwitchWindow()
                 If Odbc Then
@@ -343,9 +367,12 @@ Public Class ServiceTests
                     B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = 0")
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
                     B.Driver.FindElement(OpenQA.Selenium.By.LinkText("Refresh")).Click()
-                Else
+                ElseIf Type = "Project" Then
                     B.Find("radImportedDocument").Click()
                     B.Find("drpImportedDocument").SendKeys("Spec")
+                Else
+                    B.Find("radExternalProjectPlan").Click()
+                    B.Script("window.__prompt = arguments[0]", External)
                 End If
                 B.Type("txtRefreshTime", "0")
                 B.Find("drpRefreshType").SendKeys("Merge")
@@ -369,8 +396,11 @@ Public Class ServiceTests
                     Assert.Equal("SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = 0", B.Find("sql").GetAttribute("value"))
                     B.Type("sql", "SELECT USER_CODE, USER_NAME FROM MMUSER WHERE USER_ID = " & Owner)
                     B.Driver.SwitchTo().Window(B.Driver.WindowHandles(1))
-                Else
+                ElseIf Type = "Project" Then
                     Assert.Equal(CStr(Plan), B.Find("drpImportedDocument").GetAttribute("value"))
+                Else
+                    Assert.Equal({"True", External}, {CStr(B.Find("radExternalProjectPlan").Selected), Param})
+                    Assert.Contains(External, B.Text)
                 End If
                 B.Find("btnOK").Click()
                 B.SwitchWindow(first:=True)
@@ -381,13 +411,13 @@ Public Class ServiceTests
             Next
             Assert.Empty(B.Errors)
         End Using
-        Assert.Equal("0,2;0,2;0,2", String.Join(";", Tables.Select(Function(T) CStr(Exec("SELECT CONCAT(DATA_CONNECT_REFRESH_TIME, ',', DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0", T)))))
-        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME'), (@p1, 'NAME', 'Name'), (@p2, 'ID', 'USER_CODE'), (@p2, 'NAME', 'USER_NAME')", Tables(0), Tables(1), Tables(2))
+        Assert.Equal("0,2;0,2;0,2;0,2", String.Join(";", Tables.Select(Function(T) CStr(Exec("SELECT CONCAT(DATA_CONNECT_REFRESH_TIME, ',', DATA_CONNECT_REFRESH_TYPE) FROM MMTABLEDEF WHERE TABLENO = @p0", T)))))
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'ID', 'USER_CODE'), (@p0, 'NAME', 'USER_NAME'), (@p1, 'NAME', 'Name'), (@p2, 'ID', 'USER_CODE'), (@p2, 'NAME', 'USER_NAME'), (@p3, 'NAME', 'Name')", Tables(0), Tables(1), Tables(2), Tables(3))
         Threading.Thread.Sleep(1000)   ' a refresh time later than the tables' creation
         Run(Svc, "External_Data_Refersh")
         Assert.Equal({Tag & "o", Tag & "o"}, {Tables(0), Tables(2)}.Select(Function(T) Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0 AND ID = @p1", T, Tag & "o")))
-        Assert.Equal("Design", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", Tables(1)))
-        Assert.Equal(3L, Exec("SELECT COUNT(*) FROM MMTABLEDEF WHERE TABLENO IN (@p0, @p1, @p2) AND DATA_CONNECT_LAST_REFRESH > CREATE_DATE", Tables(0), Tables(1), Tables(2)))
+        Assert.Equal({"Design", "Build"}, {Tables(1), Tables(3)}.Select(Function(T) Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", T)))
+        Assert.Equal(4L, Exec("SELECT COUNT(*) FROM MMTABLEDEF WHERE TABLENO IN (@p0, @p1, @p2, @p3) AND DATA_CONNECT_LAST_REFRESH > CREATE_DATE", Tables(0), Tables(1), Tables(2), Tables(3)))
     End Sub
 
     ' A cycle's jobs with several watchers, rows or refreshes.
