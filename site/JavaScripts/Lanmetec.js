@@ -954,12 +954,13 @@ function CheckPage() {
     LanmetecBuilder = LanmetecPopup('Table/SqlQueryBuilder.aspx?' + q.join('&'), 'SqlQueryBuilder', 780, 520);
 }
 // Excel and MS Project: an imported document (its number) or an external file; Excel adds the named range.
+// An external file's path, asked once and kept in FileName (a browser's file box gives no path).
+function LanmetecExternalPath(what) { return FileName = FileName || prompt('Path of the ' + what + ':', '') || ''; }
 function SetRangeOnOptions() {
     var l = LanmetecControl('drpRange'), r, n;
     if (LanmetecControl('radImportedDocument').checked) r = LanmetecAjax('CreateExcelDoc').CreateExcelDoc(LanmetecValue('drpImportedDocument'));
     else {
-        FileName = FileName || prompt('Path of the Excel workbook:', '') || '';
-        if (!FileName) return;
+        if (!LanmetecExternalPath('Excel workbook')) return;
         r = LanmetecAjax('GetRangeNamesForExtDoc').GetRangeNamesForExtDoc(FileName);
     }
     if (r.error) { alert(r.error.Message); return; }
@@ -970,7 +971,7 @@ function SetRangeOnOptions() {
 }
 function LanmetecDocTest() {
     var excel = !!LanmetecControl('drpRange'), imp = LanmetecControl('radImportedDocument').checked, r;
-    var doc = imp ? LanmetecValue('drpImportedDocument') : FileName = FileName || (excel ? '' : prompt('Path of the MS Project plan:', '') || '');
+    var doc = imp ? LanmetecValue('drpImportedDocument') : excel ? FileName : LanmetecExternalPath('MS Project plan');
     var m = excel ? (imp ? 'ExcelTestConnection' : 'TestExcelConnection') : (imp ? 'ProjectTestConnection' : 'ProjectTestExtDoc');
     r = excel ? LanmetecAjax(m)[m](doc, LanmetecValue('drpRange')) : LanmetecAjax(m)[m](doc);
     if (r.error) { alert(r.error.Message); return null; }
