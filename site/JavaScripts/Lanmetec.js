@@ -954,8 +954,9 @@ function CheckPage() {
     LanmetecBuilder = LanmetecPopup('Table/SqlQueryBuilder.aspx?' + q.join('&'), 'SqlQueryBuilder', 780, 520);
 }
 // Excel and MS Project: an imported document (its number) or an external file; Excel adds the named range.
-// An external file's path, asked once and kept in FileName (a browser's file box gives no path).
-function LanmetecExternalPath(what) { return FileName = FileName || prompt('Path of the ' + what + ':', '') || ''; }
+// An external file's path (a browser's file box gives none), asked each time it is needed, offering the one held in
+// FileName (the stored path on a reopened form, the last one typed otherwise) to keep or change; cancel keeps it.
+function LanmetecExternalPath(what) { var p = prompt('Path of the ' + what + ':', FileName); return p == null ? '' : FileName = p; }
 function SetRangeOnOptions() {
     var l = LanmetecControl('drpRange'), r, n;
     if (LanmetecControl('radImportedDocument').checked) r = LanmetecAjax('CreateExcelDoc').CreateExcelDoc(LanmetecValue('drpImportedDocument'));

@@ -329,6 +329,7 @@ Public Class ServiceTests
     ' ODBC query changed there in the query builder is the one the service refreshes by.
     ' Issue 48: an ODBC table linked by a connection string gets its query from the query builder too.
     ' Issue 51: an MS Project table linked to an external plan, its path asked as the Excel form asks it.
+    ' Issue 54: a mistyped path is asked again.
     <Fact>
     Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
         Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)
@@ -372,6 +373,9 @@ Public Class ServiceTests
                     B.Find("drpImportedDocument").SendKeys("Spec")
                 Else
                     B.Find("radExternalProjectPlan").Click()
+                    B.Script("window.__prompt = arguments[0]", External & ".none")   ' a mistyped path, then asked again
+                    B.Find("btnOK").Click()
+                    Assert.Equal({"Path of the MS Project plan:", "Test connection failed: choose a document."}, B.Dialogs.Reverse().Take(2).Reverse())
                     B.Script("window.__prompt = arguments[0]", External)
                 End If
                 B.Type("txtRefreshTime", "0")

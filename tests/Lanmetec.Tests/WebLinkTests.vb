@@ -203,6 +203,12 @@ Public Class WebLinkTests
             Assert.True(B.Find("radExternalProjectPlan").Selected)
             Assert.Contains(File, B.Text)
             Assert.Equal({"Costs", "7", "2"}, {"drpRange", "txtRefreshTime", "drpRefreshType"}.Select(Function(F) B.Find(F).GetAttribute("value")))
+            B.Script("window.__prompt = arguments[0]", File & ".none")   ' the stored workbook can be changed: a mistyped path, then the right one
+            B.Find("Button1").Click()
+            Assert.Contains("Path of the Excel workbook:", B.Dialogs)
+            B.Script("window.__prompt = arguments[0]", File)
+            B.Find("Button1").Click()
+            B.Find("drpRange").SendKeys("Costs")
             B.Find("btnOK").Click()
             B.SwitchWindow(first:=True)
             B.ClickAndWait(B.Find("btnContent"))
