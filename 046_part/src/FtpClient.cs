@@ -27,12 +27,14 @@ public class FtpClient
 		    uint ulFlags, uint ulInetFals, uint ulContext);
 	[DllImport("wininet.dll", CharSet = CharSet.Auto)]
 	public extern static IntPtr FtpFindFirstFile(IntPtr ulSession, 
-		string strPath, [Out,In]FileData dirData, ulong ulFlags,
-		ulong ulContext);
+		string strPath, [Out,In]FileData dirData, uint ulFlags,
+		IntPtr ulContext);
 	[DllImport("wininet.dll", CharSet = CharSet.Ansi)]
-	public extern static bool InternetFindNextFile(ulong ulFindFirst, [Out,In]FileData dirData);
+	public extern static bool InternetFindNextFile(IntPtr ulFindFirst, [Out,In]FileData dirData);
 	[DllImport("wininet.dll", CharSet = CharSet.Auto)]
 	public extern static bool FtpGetCurrentDirectory(IntPtr ulSession, string strPath, ulong ulBuffLength);
+	[DllImport("wininet.dll", CharSet = CharSet.Auto, EntryPoint = "FtpGetCurrentDirectory")]
+	private extern static bool FtpGetCurrentDirectoryBuf(IntPtr ulSession, System.Text.StringBuilder strPath, ref uint ulBuffLength);
 	[DllImport("wininet.dll", CharSet = CharSet.Ansi)]
 	protected extern static bool InternetCloseHandle(IntPtr aHandle);
 
@@ -136,7 +138,12 @@ public class FtpClient
 			Connected = true; 
 			
 		
-				GetFileImpl("E:/MMUpdater1.23.0.0.msi", "October 26,2007/Installer/MMUpdater1.23.0.0.msi");
+			foreach(string localFile in localFiles)
+			{
+				System.IO.FileInfo fileInfo = 
+					new System.IO.FileInfo(localFile);
+				GetFileImpl(localFile, fileInfo.Name);
+			}
 		}
 		finally
 		{
@@ -240,8 +247,11 @@ public class FtpClient
 	/// </summary>
 	protected virtual void GetFileImpl(string localFile, string remoteFile)
 	{
-		FtpGetFile(this.hConnection, remoteFile, localFile,
-			false, 0, 0, 0);
+		if (!FtpGetFile(this.hConnection, remoteFile, localFile,
+			false, 0, 0, 0))
+		{
+			HandleWinInetError("FtpGetFile failed");
+		}
 	}
 	
 	public string funFTPFirstFile(string strPath)
@@ -250,7 +260,7 @@ public class FtpClient
 		string ss="";
 		try
 		{
-			FtpFindFirstFile(this.hConnection, strPath, myFileData,0,0);
+			FtpFindFirstFile(this.hConnection, strPath, myFileData,0,IntPtr.Zero);
 
 			ss=myFileData.fileName;
 		
@@ -269,7 +279,7 @@ public class FtpClient
 		string ss="";
 		try
 		{
-			InternetFindNextFile(strPath,myFileData);
+			InternetFindNextFile((IntPtr)(long)strPath,myFileData);
 			ss= myFileData.fileName; 
 		
 		}
@@ -286,7 +296,9 @@ public class FtpClient
 		try
 		{
 		
-			bool s=FtpGetCurrentDirectory(this.hConnection, strDir,256);
+			System.Text.StringBuilder sbDir = new System.Text.StringBuilder(256);
+			uint dirLen = 256;
+			bool s=FtpGetCurrentDirectoryBuf(this.hConnection, sbDir, ref dirLen);
 		
 		
 		}
