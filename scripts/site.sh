@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Lays out the precompiled web site in .run/site (PLAN.md item 3) from the build output, site/ and the parts'
+# Lays out the precompiled web site in .run/site from the build output, site/ and the parts'
 # markup, then starts it: fastcgi-mono-server4 on 127.0.0.1:9000 behind nginx on http://127.0.0.1:8080/Lanmetec/.
 #   site.sh layout | start | stop        (SITE_TEST=1: the test site, with the test-only sign-in module)
 set -u
@@ -15,7 +15,7 @@ layout() {
   # Mono's CreateObject finds a ProgId's class beside its caller or in the web root, not in bin/ (shadow-copied one
   # assembly per folder): the classes it makes (Excel/MS Project, script control, mail) go in the web root too.
   cp 001_ASP/src/bin/Debug/{Office,MSScriptControl,MMMail}.dll "$site/"
-  if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module (PLAN.md item 12)
+  if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module
     cp tests/SignInModule/bin/Debug/SignInModule.dll "$site/bin/"
     sed -i 's#<system.web>#<system.web><httpModules><add name="TestSignIn" type="Lanmetec.Tests.SignInModule, SignInModule"/></httpModules>#' "$site/web.config"
   fi

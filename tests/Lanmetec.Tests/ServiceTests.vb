@@ -229,7 +229,7 @@ Public Class ServiceTests
         Next
     End Sub
 
-    ' Issue 51: a row saved on the new row's datasheet with its NAME and VALUE1 left empty is stored as the entry grid stores
+    ' A row saved on the new row's datasheet with its NAME and VALUE1 left empty is stored as the entry grid stores
     ' it, '' and NULL, and the meta totals by NAME are written for its table and the next.
     <Fact>
     Public Sub RecalculationMetaTotals_TakesANewRowSavedOnItsDatasheetWithItsCellsLeftEmpty()
@@ -323,13 +323,13 @@ Public Class ServiceTests
         Assert.Equal(1L, Exec("SELECT COUNT(*) FROM MMDATA WHERE TABLENO = @p0", T))
     End Sub
 
-    ' Issue 41: an ODBC table (a DSN made on the wizard's page, its query typed in the query builder) and an MS Project table
+    ' An ODBC table (a DSN made on the wizard's page, its query typed in the query builder) and an MS Project table
     ' (a stored plan of the node), linked in the browser through their link forms with a refresh interval and type.
-    ' Issue 45: the link form opened again from the table page shows the stored link and refresh, and OK keeps them; the
+    ' The link form opened again from the table page shows the stored link and refresh, and OK keeps them; the
     ' ODBC query changed there in the query builder is the one the service refreshes by.
-    ' Issue 48: an ODBC table linked by a connection string gets its query from the query builder too.
-    ' Issue 51: an MS Project table linked to an external plan, its path asked as the Excel form asks it.
-    ' Issue 54: a mistyped path is asked again.
+    ' An ODBC table linked by a connection string gets its query from the query builder too.
+    ' An MS Project table linked to an external plan, its path asked as the Excel form asks it.
+    ' A mistyped path is asked again.
     <Fact>
     Public Sub ExternalDataRefresh_RefreshesTablesLinkedThroughTheLinkForms()
         Dim Owner = NewUser("o"), Node = NewNode(Owner), Web As New Site(CStr(Owner)), Tables As New List(Of Integer)

@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Issue 16, alerts and watches, over HTTP through the test site, each test signed in as a user of its own.
+' Alerts and watches, over HTTP through the test site, each test signed in as a user of its own.
 <Collection("Service")>
 Public Class WebAlertTests
     Private Const P As String = "SqlServer"

@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Issue 18, data entry, summaries, datasheets, calculations and row documents, over HTTP through the test site. Each
+' Data entry, summaries, datasheets, calculations and row documents, over HTTP through the test site. Each
 ' test signs in as its own user, owner of a node and of a data table (NAME, VALUE1 mandatory, VALUE2, VALUE3 =
 ' VALUE1 * 2 + VALUE2) holding the rows Apple 1 2 4 and Pear 3 1 7.
 Public Class WebDataEntryTests

@@ -2,7 +2,7 @@ Imports System.Data
 Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 26, the datasheets (Table/Editdatasheet.aspx, the new row's Table/TestforDatasheet.aspx) in a real browser. Each test
+' The datasheets (Table/Editdatasheet.aspx, the new row's Table/TestforDatasheet.aspx) in a real browser. Each test
 ' signs in as its own user, owner of a node and of a data table (NAME, VALUE1, VALUE2, VALUE3 = VALUE1 * 2 + VALUE2)
 ' holding the row Apple 1 2 4, and of a second table whose VALUE1 (Apple's VALUE2 links down to it) holds 4 on the node.
 Public Class WebDatasheetBrowserTests

@@ -1,7 +1,7 @@
 Imports System.Data
 Imports Xunit
 
-' Issue 15, the document jobs, over HTTP through the test site, signed in as the seeded administrator (user 1).
+' The document jobs, over HTTP through the test site, signed in as the seeded administrator (user 1).
 Public Class WebDocumentTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),

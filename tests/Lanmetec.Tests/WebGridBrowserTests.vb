@@ -2,7 +2,7 @@ Imports System.Data
 Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 26, the data entry and data summary grids in a real browser. Each test signs in as its own user, owner of a node
+' The data entry and data summary grids in a real browser. Each test signs in as its own user, owner of a node
 ' and of a monthly data table (NAME mandatory, VALUE1, VALUE2 in the format #,###, VALUE3 = VALUE1 * 2 + VALUE2) holding
 ' the rows Apple 1 2 4 and Pear 3 1 7 of this month.
 Public Class WebGridBrowserTests

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 28 in a real browser on the test site: a page that its script draws, and AjaxPro methods whose answers the
+' In a real browser on the test site: a page that its script draws, and AjaxPro methods whose answers the
 ' pages' scripts take.
 Public Class WebJobsBrowserTests
     Private Const P As String = "SqlServer"

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Issue 19, the DSN wizard, the ODBC, Excel and MS Project links and the query builder, over HTTP through the test site
+' The DSN wizard, the ODBC, Excel and MS Project links and the query builder, over HTTP through the test site
 ' (user 1). DSNs go to the site's registry and, for unixODBC, to odbc.ini; "SQL Server" is the MariaDB driver (start.sh).
 Public Class WebLinkTests
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),

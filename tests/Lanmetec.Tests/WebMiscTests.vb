@@ -3,7 +3,7 @@ Imports System.Net
 Imports Microsoft.Win32
 Imports Xunit
 
-' Issue 20, over HTTP through the test site: searches, audit enquiry, SMTP settings, updater and release notes,
+' Over HTTP through the test site: searches, audit enquiry, SMTP settings, updater and release notes,
 ' image and error pages, test pages. Signed in as the seeded administrator (user 1) unless a test says otherwise.
 Public Class WebMiscTests
     Private Const P As String = "SqlServer"
@@ -210,7 +210,7 @@ Public Class WebMiscTests
         Assert.Contains("DataSummary.aspx?TabNo=2", clerk.Url)
     End Sub
 
-    ' Issue 48: a monthly table with a meta column totalled by NAME; rows typed for two nodes on the new row's datasheet, and
+    ' A monthly table with a meta column totalled by NAME; rows typed for two nodes on the new row's datasheet, and
     ' on the entry grid (Sales, a meta column, is read only there and stays empty), then the service's meta totals, written
     ' on the table's node G (ids *META*G*NAME=..). Another month, then this one, chosen in the Time Period list for the
     ' stacked bar, bar and grid: G sums its row and the meta rows (120 + 120 + 60), H its two rows (60 + an empty value).

@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Net
 Imports Xunit
 
-' Issue 14, the node jobs, over HTTP through the test site, each test signed in as a user of its own.
+' The node jobs, over HTTP through the test site, each test signed in as a user of its own.
 Public Class WebNodesTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),

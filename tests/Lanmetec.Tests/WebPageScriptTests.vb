@@ -2,7 +2,7 @@ Imports System.Data
 Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 27 in a real browser: the page scripts that controls call (grant flow, node panels' Del, grid panels, meta
+' In a real browser: the page scripts that controls call (grant flow, node panels' Del, grid panels, meta
 ' fields, department box) and the group and out-of-office popups' forms. Each test signs in as a user of its own.
 Public Class WebPageScriptTests
     Private Const P As String = "SqlServer"

@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports OpenQA.Selenium
 Imports Xunit
 
-' Issue 17, data table definitions, columns, layouts and table document classes, over HTTP through the test site and in a real browser.
+' Data table definitions, columns, layouts and table document classes, over HTTP through the test site and in a real browser.
 ' Each test signs in as its own user, owner of a node; most work on a new table of that node with two columns.
 Public Class WebTableTests
     Private Const P As String = "SqlServer", C As String = "ctl00$ContentPlaceHolder1$"
@@ -305,7 +305,7 @@ Public Class WebTableTests
         Assert.Matches("DOCCLASS=INV" & Tag & """>INV" & Tag & "<.*Invoices.*Yes.*DOCCLASS=OLD" & Tag & """>OLD" & Tag & "<.*Old notes.*No", Regex.Replace(Web.Html, "\s+", " "))
     End Sub
 
-    ' Issue 10: AjaxPro methods run through the handler as the browser's proxy calls them.
+    ' AjaxPro methods run through the handler as the browser's proxy calls them.
     <Fact>
     Public Sub AjaxPro_ArraysGoBothWays_AndAnExceptionComesBackAsError()
         Dim t = NewTable()

@@ -3,7 +3,7 @@ Imports System.Net
 Imports Microsoft.Win32
 Imports Xunit
 
-' Issue 13 over HTTP through the site: the licence pages and sign-in, users, grants, out-of-office, and the header,
+' Over HTTP through the site: the licence pages and sign-in, users, grants, out-of-office, and the header,
 ' navigation bar and footer that every master page carries.
 Public Class WebUserTests
     Private Const P As String = "SqlServer"

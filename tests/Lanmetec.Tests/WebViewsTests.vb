@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Issue 21 over HTTP through the test site: the pages, masters and scripts that were missing their view.
+' Over HTTP through the test site: the pages, masters and scripts that were missing their view.
 Public Class WebViewsTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
