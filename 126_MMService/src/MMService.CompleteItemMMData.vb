@@ -11,7 +11,6 @@ Partial Public Class MMService
 #End Region
 
     Sub CompleteItemMMData()
-        Dim ToBeGen As Integer = 0
         ' Scope records the last step reached and is appended to the event log text on
         ' failure, to show where the exception occurred.
         Dim Scope As Object = ""
@@ -27,7 +26,6 @@ Partial Public Class MMService
                 For Each DR As DataRow In MMDataDT.Rows
                     ' One list per row, run in the pass that mails the row's alert.
                     TransForItem = New ArrayList
-                    ToBeGen = ToBeGen + 1
                     Scope = 5
                     ' A null DONE_MARKER becomes "", so the row counts as unfinished.
                     DONE_MARKER = IIf(Not IsDBNull(DR.Item("DONE_MARKER")), DR.Item("DONE_MARKER"), "")
