@@ -191,7 +191,6 @@ Partial Public Class MMService
 
     Private Sub ErrorsOnExtDataRefresh(ByVal Table_NO As Integer, ByVal USER_ID As String)
         Dim USER_MAILID As String = ""
-        Dim EMAIL_FROM As String = ""
         Dim Err_Msg As String = ""
         Dim body As String = ""
         Dim objMail As MM_Mail.Mail
