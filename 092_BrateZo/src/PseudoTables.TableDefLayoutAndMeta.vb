@@ -335,11 +335,10 @@ Partial Public Class PseudoTables : Implements IDisposable
         Dim dtSynopsis As DataTable = _Helper.ExecuteDataTable(objRequest)
         ' Rows(0) is read only after the table is known to exist and to hold at least one row.
         If Not dtSynopsis Is Nothing AndAlso dtSynopsis.Rows.Count > 0 Then
-            ' Check for DBNull value also ENH: 6909 (Issue: 1)
+            ' Check for DBNull value also
             If Not IsDBNull(dtSynopsis.Rows(0)("SYNOPSIS")) Then
                 ' The value is turned into text with ToString before the empty check.
                 GET_TABLE_SYNOPSIS_TAB = dtSynopsis.Rows(0)("SYNOPSIS").ToString
-                'End of ENH: 6909
                 If GET_TABLE_SYNOPSIS_TAB = "" Then
                     GET_TABLE_SYNOPSIS_TAB = "No Synopsis"
                 End If
