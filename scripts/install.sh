@@ -10,7 +10,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 export MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$PWD/.run/setup-registry}
 reg=$MONO_REGISTRY_PATH/LocalMachine/software
-[ -f 113_SQLDBGenerate/src/bin/Debug/SQLDBGenerate.dll ] || dotnet build 113_SQLDBGenerate/src/SQLDBGenerate.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
+[ -f SQLDBGenerate/src/bin/Debug/SQLDBGenerate.dll ] || dotnet build SQLDBGenerate/src/SQLDBGenerate.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
 mkdir -p "$reg/valrivan/lanmetec/smtp" "$reg/lanmetec" /Lanmetec/MMInstallTemp /Lanmetec/Temp
 printf '<values>\n<value name="Path" type="string">\\Lanmetec\\</value>\n</values>\n' > "$reg/lanmetec/values.xml"
 install -m 755 stubs/osql/osql /Lanmetec/MMInstallTemp/osql.exe
@@ -19,4 +19,4 @@ install -m 755 stubs/osql/osql /Lanmetec/MMInstallTemp/osql.exe
   cat db/schema.sql db/procs_*.sql db/seed*.sql; } > /Lanmetec/MMInstallTemp/MMDBScript2k5.sql
 cp /Lanmetec/MMInstallTemp/MMDBScript2k5.sql /Lanmetec/MMInstallTemp/MMDBScript2k.sql
 run=; [ -n "${DISPLAY:-}" ] || run="xvfb-run -a"
-$run mono /usr/lib/mono/4.5/installutil.exe 113_SQLDBGenerate/src/bin/Debug/SQLDBGenerate.dll
+$run mono /usr/lib/mono/4.5/installutil.exe SQLDBGenerate/src/bin/Debug/SQLDBGenerate.dll

@@ -33,7 +33,7 @@ layout() {
   done
   # The art and style sheets that the pages link to are not in the repository: blank placeholders (a 1x1 GIF).
   mkdir -p "$site/images" "$site/includes" "$site/test"
-  grep -rhoiE '[A-Za-z0-9_-]+\.(gif|jpg|ico)\b' --include=*.vb --include=*.aspx --include=*.ascx --include=*.js [0-9]*_*/src site |
+  grep -rhoiE '[A-Za-z0-9_-]+\.(gif|jpg|ico)\b' --include=*.vb --include=*.aspx --include=*.ascx --include=*.js */src site |
     sort -u | while read -r f; do printf 'GIF89a\1\0\1\0\200\0\0\0\0\0\377\377\377!\371\4\1\0\0\0\0,\0\0\0\0\1\0\1\0\0\2\2D\1\0;' > "$site/images/$f"; done
   touch "$site/includes/style.css" "$site/includes/calendar.css" "$site/test/dhtmlXGrid.css"
   mkdir -p "$site/ajaxpro/temp" "$site/temp" "$site/MMupdater" "$site/Exceptions" "$site/Controls/XMLReport"

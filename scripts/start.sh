@@ -59,8 +59,8 @@ start_deps() {
 start_service() {
   source scripts/service-settings.sh
   export MONO_EVENTLOG_TYPE=local:$PWD/.run/eventlog
-  local exe=126_MMService/src/bin/Debug/MMService.exe
-  [ -f $exe ] || dotnet build 126_MMService/src/MMService.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || return 1
+  local exe=MMService/src/bin/Debug/MMService.exe
+  [ -f $exe ] || dotnet build MMService/src/MMService.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || return 1
   [ -f .run/service.lock ] && kill -0 "$(cat .run/service.lock)" 2>/dev/null && { echo "service: already running"; return 0; }
   mono-service -l:$PWD/.run/service.lock -d:$PWD $exe && echo "service: started (lock file .run/service.lock)"
 }
