@@ -274,12 +274,12 @@ public class FtpClient
 
 	
 	}
-	public string funFTPNextFile(ulong strPath)
+	public string funFTPNextFile(ulong hFind)
 	{
 		string ss="";
 		try
 		{
-			InternetFindNextFile((IntPtr)(long)strPath,myFileData);
+			InternetFindNextFile((IntPtr)(long)hFind,myFileData);
 			ss= myFileData.fileName; 
 		
 		}
