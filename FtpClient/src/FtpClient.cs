@@ -32,9 +32,7 @@ public class FtpClient
 	[DllImport("wininet.dll", CharSet = CharSet.Ansi)]
 	public extern static bool InternetFindNextFile(IntPtr ulFindFirst, [Out,In]FileData dirData);
 	[DllImport("wininet.dll", CharSet = CharSet.Auto)]
-	public extern static bool FtpGetCurrentDirectory(IntPtr ulSession, string strPath, ulong ulBuffLength);
-	[DllImport("wininet.dll", CharSet = CharSet.Auto, EntryPoint = "FtpGetCurrentDirectory")]
-	private extern static bool FtpGetCurrentDirectoryBuf(IntPtr ulSession, System.Text.StringBuilder strPath, ref uint ulBuffLength);
+	public extern static bool FtpGetCurrentDirectory(IntPtr ulSession, System.Text.StringBuilder strPath, ref uint ulBuffLength);
 	[DllImport("wininet.dll", CharSet = CharSet.Ansi)]
 	protected extern static bool InternetCloseHandle(IntPtr aHandle);
 
@@ -298,7 +296,7 @@ public class FtpClient
 		
 			System.Text.StringBuilder sbDir = new System.Text.StringBuilder(256);
 			uint dirLen = 256;
-			bool s=FtpGetCurrentDirectoryBuf(this.hConnection, sbDir, ref dirLen);
+			bool s=FtpGetCurrentDirectory(this.hConnection, sbDir, ref dirLen);
 		
 		
 		}
