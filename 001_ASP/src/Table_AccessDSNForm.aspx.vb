@@ -120,18 +120,19 @@ Public Class Table_AccessDSNForm
                 drive = "C:\Windows NT"
             End If
 
-            dsn = txtDSNname.Text.Trim.Replace("'", "''")
+            dsn = txtDSNname.Text.Trim
 
             desc = txtserver.Text.Replace("'", "''")
             DNamekey = Registry.LocalMachine
             SvrPath = "SOFTWARE\ODBC\ODBC.INI\"
             RegKeySvrSettings = Registry.LocalMachine.OpenSubKey(SvrPath)
+            If RegKeySvrSettings IsNot Nothing Then RegKeySvrSettings.Close()
             SvrSettings = "SOFTWARE\ODBC\ODBC.INI\" & dsn
             SvrEngineSettings = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
 
             newkey = DNamekey.CreateSubKey(SvrSettings)
             newkey.SetValue("DBQ", SVrMapeddbpath)
-            newkey.SetValue("Driver", drive & "\SYSTEM\odbcjt32.dll")
+            newkey.SetValue("Driver", Path.Combine(If(drive <> "", drive & "\System32", Environment.SystemDirectory), "odbcjt32.dll"))
             newkey.SetValue("Description", desc)
             newkey.SetValue("DriverId", 25, RegistryValueKind.DWord)
             newkey.SetValue("FIL", "MS Access;")
