@@ -365,12 +365,14 @@ Partial Class Searches_AdvanceSearch
                         If TypeList(j) = "Nodes" Then
                             dr.Item("Node_Type") = dt.Rows(i).Item("Node_Type")
                             dr.Item("Node_Synopsis") = dt.Rows(i).Item("Synopsis")
-                        ElseIf TypeList(j) = "Documents" Or TypeList(j) = "DocumentText" Or TypeList(j) = "AllDocumentText" Then
+                        ElseIf TypeList(j) = "Documents" Or TypeList(j) = "TableDocData" Or TypeList(j) = "DocumentText" Or TypeList(j) = "AllDocumentText" Then
                             dr.Item("Doc_Ref") = dt.Rows(i).Item("Doc_Ref")
                             dr.Item("Doc_Type") = dt.Rows(i).Item("Doc_Type")
                             dr.Item("Doc_Status") = dt.Rows(i).Item("Doc_Status")
                             dr.Item("Version") = dt.Rows(i).Item("Version")
                             dr.Item("Doc_Synopsis") = dt.Rows(i).Item("Synopsis")
+                            dr.Item("Submission_Date") = dt.Rows(i).Item("Submission_Date")
+                            dr.Item("TABLENO") = dt.Rows(i).Item("TABLENO")
                         ElseIf TypeList(j) = "Tables" Then
                             dr.Item("Multi_Rec") = dt.Rows(i).Item("Multi_Rec")
                             dr.Item("Sharable") = dt.Rows(i).Item("Sharable")
@@ -897,8 +899,8 @@ Partial Class Searches_AdvanceSearch
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Protected Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        ' A value of 1 means a search has run on this page.
-        If hdnCancel.Value = 1 Then
+        ' A posted value of 1 means a search had run on this page before this click.
+        If Request.Form(hdnCancel.UniqueID) = "1" Then
             Response.Redirect("AdvanceSearch.aspx")
         Else
             Response.Redirect("../home.aspx")
