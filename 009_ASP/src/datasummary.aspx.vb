@@ -140,6 +140,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                         If SharedValues.SharedDataSummary.Rows.Count < dtCheck.Rows.Count Then
                             lblmsg.Visible = True
                         End If
+                        RowCount = SharedValues.SharedDataSummary.Rows.Count
                     End If
                 Else
                     SharedValues.SharedDgDe = New DataTable
@@ -258,7 +259,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                                 FieldData = DataTab.Rows(intkji)(intjki)
                             End If
                         ElseIf FieldTypeAll(intjki + 1) = "D" Or FieldTypeAll(intjki + 1) = "T" Then
-
+                            FieldData = DataTab.Rows(intkji)(intjki)
                             If (FieldDataAll(intjki + 1) <> "") Then
                                 If (FieldDataAll(intjki + 1).ToString.ToUpper = "DD/MM/YY") Then
                                     FieldData = Format(DataTab.Rows(intkji)(intjki), "dd/MM/yy")
@@ -437,7 +438,7 @@ Partial Public Class DataGridDataEntry_DataSummary
             ColumnName = dtColumndef.Rows(intcol)("COLUMN_NAME").ToString
             If ColumnName = "TIMEPERIOD" Then
                 hdnTPColDefined.Value = 1
-            Else
+            ElseIf intcol = 0 Then
                 hdnTPColDefined.Value = 0
             End If
             If ColumnName = "NAME" Or ColumnName = "ID" Then
@@ -671,6 +672,10 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim separator As Char() = New [Char](0) {","}
         Dim strChk() As String = strDeleteRow.Split(separator)
         oDgDe = New BrateZo.Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
+        Dim intDelEditType As Integer = oDgDe.EDIT_TYPE_MMTABLEDEF(intTabNo)
+        If oDgDe.ACTIVE_MMTABLEDEF(intTabNo) = 0 Or intDelEditType = 0 Or (intDelEditType = 1 AndAlso oDgDe.OWNEDBY_MMNODES(intTabNo) <> CInt(HttpContext.Current.User.Identity.Name)) Then
+            Throw New UnauthorizedAccessException("This table is not editable by the current user.")
+        End If
         Dim InTable As Integer
         Dim rowno As Integer
         Dim i As Integer
@@ -880,7 +885,7 @@ Partial Public Class DataGridDataEntry_DataSummary
             If DtDoc.Rows.Count > 0 Then
                 If Not IsDBNull(DtDoc.Rows(0)("SUBMISSION_URL")) Then
                     strFormat = DtDoc.Rows(0)("SUBMISSION_URL").ToString
-                    strFormat = strFormat.Substring(strFormat.LastIndexOf("."), strFormat.Length - strFormat.LastIndexOf("."))
+                    strFormat = If(strFormat.LastIndexOf(".") >= 0, strFormat.Substring(strFormat.LastIndexOf("."), strFormat.Length - strFormat.LastIndexOf(".")), "")
                 End If
 
                 If Not IsNothing(strFormat) Then
@@ -909,11 +914,15 @@ Partial Public Class DataGridDataEntry_DataSummary
         oTable = New PseudoTables(Provider, connection)
 
         dr = oTable.SEL_DATA_FROM_MMCOLUMNDEF(tabNo, ColumnName)
-        dr.Read()
-        MsgStr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
-        Dim FormatString As String = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
-        Maxlen = IIf(IsDBNull(dr("Column_MaxLen")), "", dr("Column_MaxLen"))
-        dr.Dispose()
+        Dim FormatString As String = ""
+        Try
+            dr.Read()
+            MsgStr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
+            FormatString = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
+            Maxlen = IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen"))
+        Finally
+            dr.Dispose()
+        End Try
         If CtrlText = "" And MsgStr = "Y" Then
             Return "ERROR: Mandatory error !!!"
         ElseIf Not CtrlText.Length <= Maxlen Then
