@@ -182,7 +182,7 @@ Partial Class Document_DocumentReviewApproval
         End If
 
         SharedDocReviewApprovalDt = SharedValues.SharedDocReviewApprovalDt
-        SharedDocReviewApprovalDt.DefaultView.RowFilter = "USER_CODE='" & Replace(ReviewerCode, "'", "''") & "'"
+        SharedDocReviewApprovalDt.DefaultView.RowFilter = "USER_CODE='" & Replace(ReviewerCode, "'", "''") & "' AND RECORD_STATUS Not In ('D')"
         If SharedDocReviewApprovalDt.DefaultView.ToTable.Rows.Count > 0 Then
             strGridHtml = ""
             Return strGridHtml
@@ -438,6 +438,10 @@ Partial Class Document_DocumentReviewApproval
                             ReviewStatus = Nothing
                     End Select
                     UserId = objCommon.GRANT_GET_USERID(RowArray.Item("USER_CODE"))
+                    If ReviewApproveFor = "A" Or ReviewApproveFor = "R" Then
+                        ExpiryDate = Now.AddDays(txtDaysForAction.Text)
+                        ReviewedOn = Now
+                    End If
                     objDocument.UPD_MMDOCREVIEW(TransactionList, DocNo, UserId, ReviewValue, ApproveValue, ReviewStatus, ReviewedOn, ExpiryDate, Nothing, False)
                     If ReviewValue = "N" And ApproveValue = "N" Then
                         objDocument.DEL_MMDOCREVIEW(TransactionList, DocNo, UserId, False)
@@ -474,7 +478,9 @@ Partial Class Document_DocumentReviewApproval
         FillUserCodeNewRowDropDown()
         BindDocRiviewDataToGrid()
 
-        Response.Redirect("../home.aspx")
+        If lblError.Text.Length = 0 Then
+            Response.Redirect("../home.aspx")
+        End If
     End Sub
 
 #End Region
