@@ -45,7 +45,7 @@ Partial Public Class Table_Editdatasheet
             varCol = Arr(i)(1).ToString().ToUpper().Trim()
 
             If table.ContainsKey(varTable) Then
-                If varTable.IndexOf("VALUE") <> "-1" Then
+                If varTable.IndexOf("VALUE") <> "-1" AndAlso varCol <> "" Then
                     ' Columns named with VALUE compare as numbers, so "5.50" becomes "5.5" on both
                     ' sides. Non-numeric input makes CDbl throw.
                     varCol = CDbl(varCol)
