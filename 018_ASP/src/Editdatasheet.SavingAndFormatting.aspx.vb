@@ -131,6 +131,10 @@ Partial Class Table_Editdatasheet
                         rtnVaule = Newchar.ToString & rtnVaule
                         i -= 1
                     Loop
+                    If rtnVaule <> "" Then
+                        Colvalue = Colvalue.ToString().Replace(rtnVaule, "")
+                    End If
+                    rtnVaule = ""
             End Select
             i -= 1
         Loop
@@ -155,25 +159,25 @@ Partial Class Table_Editdatasheet
             Else
                 Select Case Valid_Format.ToUpper()
                     Case "DD/MM/YY"
-                        FmtStr = Format(CtrlText, "dd/MM/yy")
+                        FmtStr = Format(CDate(CtrlText), "dd/MM/yy")
                     Case "DD/MM/YYYY"
-                        FmtStr = Format(CtrlText, "dd/MM/yyyy")
+                        FmtStr = Format(CDate(CtrlText), "dd/MM/yyyy")
                     Case "MM/DD/YY"
-                        FmtStr = Format(CtrlText, "MM/dd/yy")
+                        FmtStr = Format(CDate(CtrlText), "MM/dd/yy")
                     Case "MM/DD/YYYY"
-                        FmtStr = Format(CtrlText, "MM/dd/yyyy")
+                        FmtStr = Format(CDate(CtrlText), "MM/dd/yyyy")
                     Case "DD MMM YY"
-                        FmtStr = Format(CtrlText, "dd MMM yy")
+                        FmtStr = Format(CDate(CtrlText), "dd MMM yy")
                     Case "DD MMM YYYY"
-                        FmtStr = Format(CtrlText, "dd MMM yyyy")
+                        FmtStr = Format(CDate(CtrlText), "dd MMM yyyy")
                     Case "MM DD YY"
-                        FmtStr = Format(CtrlText, "MM dd yy")
+                        FmtStr = Format(CDate(CtrlText), "MM dd yy")
                     Case "MM DD YYYY"
-                        FmtStr = Format(CtrlText, "MM dd yyyy")
+                        FmtStr = Format(CDate(CtrlText), "MM dd yyyy")
                     Case "HH:MM:SS"
-                        FmtStr = Format(CtrlText, "HH:mm:ss")
+                        FmtStr = Format(CDate(CtrlText), "HH:mm:ss")
                     Case "HH:MM"
-                        FmtStr = Format(CtrlText, "HH:mm")
+                        FmtStr = Format(CDate(CtrlText), "HH:mm")
                     Case Else
                         For FmtLen = Valid_Format.Length To 1 Step -1
                             If CtrlLen > 0 Then
@@ -188,7 +192,7 @@ Partial Class Table_Editdatasheet
                                 Case Chr(34)
                                     FmtLen -= 1
                                     Do While FmtLen > 0
-                                        If Format(FmtLen - 1, "").ToString = Chr(34) Then
+                                        If Valid_Format.Chars(FmtLen - 1).ToString = Chr(34) Then
                                             Exit Do
                                         End If
                                         FormatList(FmtLen) = ""
