@@ -180,8 +180,10 @@ Partial Public Class Table_Editdatasheet
             DrpDataNode.DataTextField = "Name"
             DrpDataNode.DataValueField = "ID"
             Try
-                DrpDataNode.SelectedValue = nodeno
                 DrpDataNode.DataBind()
+                If DrpDataNode.Items.FindByValue(CStr(nodeno)) IsNot Nothing Then
+                    DrpDataNode.SelectedValue = nodeno
+                End If
                 DOCXMLDataSource = Nothing
 
                 SubGridTD = New DataTable
@@ -214,13 +216,16 @@ Partial Public Class Table_Editdatasheet
         oTable = New PseudoTables(Provider, Connection)
 
         dr = oTable.SEL_DATA_FROM_MMCOLUMNDEF(tabNo, ColumnName)
-        dr.Read()
+        Dim ColumnFormat As String = ""
+        Try
+            dr.Read()
 
-        retstr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
-        Dim ColumnFormat As String = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
-        ColMin = CInt(IIf(IsDBNull(dr("Column_MaxLen")), "", dr("Column_MaxLen")))
-
-        dr.Dispose()
+            retstr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
+            ColumnFormat = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
+            ColMin = CInt(IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen")))
+        Finally
+            dr.Dispose()
+        End Try
 
         If CtrlText = "" And retstr = "Y" Then
             strreturn = "Error: Mandatory Error !!!"
@@ -337,6 +342,8 @@ Partial Public Class Table_Editdatasheet
                         End If
                     Case "-"
                         txt2 = txt2 & "[-]{0,1}"
+                    Case " ", ".", "/"
+                        txt2 = txt2 & Regex.Escape(format.Chars(i).ToString)
                     Case """"
                         strRegex = "("
                         For m = i + 1 To format.Length - 1
