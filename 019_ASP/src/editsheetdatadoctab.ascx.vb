@@ -67,7 +67,7 @@ Partial Public Class Controls_EditSheetDataDocTab
             _oMenu.Attributes.Add("onClick", "javascript:return CheckDataChangeInEditDataSheet();")
             AddHandler _oMenu.MenuItemClick, AddressOf _oMenu_MenuItemClick
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -116,6 +116,7 @@ Partial Public Class Controls_EditSheetDataDocTab
 
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -153,7 +154,7 @@ Partial Public Class Controls_EditSheetDataDocTab
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -169,15 +170,23 @@ Partial Public Class Controls_EditSheetDataDocTab
                 DOcNO = CInt(e.Item.Cells(0).Text)
                 reader = _ObjDatadoc.GetImageFromDB(DOcNO)
                 If Not IsNothing(reader) Then
-                    While reader.Read()
-                        If Not IsDBNull(reader("DOC_BLOB")) Then
-                            blob = CType(reader("DOC_BLOB"), Byte())
-                        End If
-                        If Not IsDBNull(reader("SUBMISSION_URL")) Then
-                            data_extension = reader("SUBMISSION_URL").ToString()
-                            data_extension = data_extension.Substring(data_extension.LastIndexOf("."), data_extension.Length - data_extension.LastIndexOf("."))
-                        End If
-                    End While
+                    Try
+                        While reader.Read()
+                            If Not IsDBNull(reader("DOC_BLOB")) Then
+                                blob = CType(reader("DOC_BLOB"), Byte())
+                            End If
+                            If Not IsDBNull(reader("SUBMISSION_URL")) Then
+                                data_extension = reader("SUBMISSION_URL").ToString()
+                                If data_extension.LastIndexOf(".") >= 0 Then
+                                    data_extension = data_extension.Substring(data_extension.LastIndexOf("."), data_extension.Length - data_extension.LastIndexOf("."))
+                                Else
+                                    data_extension = String.Empty
+                                End If
+                            End If
+                        End While
+                    Finally
+                        reader.Close()
+                    End Try
                 End If
                 If Not IsNothing(blob) AndAlso Not IsNothing(data_extension) Then
                     If (String.Compare(data_extension, ".jpg", True) <> 0 And String.Compare(data_extension, ".jpeg", True) <> 0 And String.Compare(data_extension, ".bmp", True) <> 0 And String.Compare(data_extension, ".gif", True) <> 0 And String.Compare(data_extension, ".tif", True) <> 0) And String.Compare(data_extension, ".tiff", True) <> 0 Then
@@ -197,13 +206,17 @@ Partial Public Class Controls_EditSheetDataDocTab
                             myImage = bitmap1
                             FileName = Page.User.Identity.Name & "_" & TabID & TimePeriod & CStr(DOcNO)
                             FileName = FileName.Replace(":", "").Replace(" ", "").Replace("-", "").Replace("/", "").Replace("\", "")
-                            If _ObjDatadoc.RemoveExistingImage(FileName, data_extension) = True Then
-                                myImage.Save(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & FileName & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
-                                '**** set the file attribute to temporary ************
-                                '**** this will prevent accumulation of files in the temp directory ***
-                                File.SetAttributes(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & FileName & ".bmp", FileAttributes.Temporary)
+                            Try
+                                If _ObjDatadoc.RemoveExistingImage(FileName, data_extension) = True Then
+                                    myImage.Save(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & FileName & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+                                    '**** set the file attribute to temporary ************
+                                    '**** this will prevent accumulation of files in the temp directory ***
+                                    File.SetAttributes(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & FileName & ".bmp", FileAttributes.Temporary)
 
-                            End If
+                                End If
+                            Finally
+                                bitmap1.Dispose()
+                            End Try
                             SharedValues.Content = data_extension
                             SharedValues.ImageData = ReadFileToByteArray(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & FileName & ".bmp")
                             PnlImage.Visible = True
@@ -219,7 +232,7 @@ Partial Public Class Controls_EditSheetDataDocTab
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
 
