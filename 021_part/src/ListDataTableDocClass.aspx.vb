@@ -62,6 +62,7 @@ Public Class Table_ListDataTableDocClass
             End If
 
         Catch ExpObj
+            Throw
         Finally
 
         End Try
