@@ -83,7 +83,7 @@ Partial Class Document_ListDoumentClassTemplate
             XMLDocClassTemplate = Nothing
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -113,7 +113,7 @@ Partial Class Document_ListDoumentClassTemplate
 
             ' With no rows the grid keeps its previous data, but GridVisibility hides it and shows
             ' the label.
-            If Not (DTM_DOC_TEMP Is Nothing) And (DTM_DOC_TEMP.Rows.Count > 0) Then
+            If Not (DTM_DOC_TEMP Is Nothing) AndAlso (DTM_DOC_TEMP.Rows.Count > 0) Then
                 GrdDocClassTemplate.DataSource = DTM_DOC_TEMP
                 GrdDocClassTemplate.DataBind()
 
@@ -122,13 +122,14 @@ Partial Class Document_ListDoumentClassTemplate
             GridVisibility(DTM_DOC_TEMP)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
 
     'this procedure makes the datagrid visibility true based on whether datatable has rows
     Private Sub GridVisibility(ByVal DTable As DataTable)
-        If DTable.Rows.Count > 0 Then
+        If DTable IsNot Nothing AndAlso DTable.Rows.Count > 0 Then
             GrdDocClassTemplate.Visible = True
             lblNoDocClassTemplate.Visible = False
         Else
