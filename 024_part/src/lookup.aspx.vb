@@ -80,7 +80,7 @@ Partial Class DataGridDataEntry_lookup
             drpLookup.DataTextField = "TEXT"
             drpLookup.DataBind()
 
-            drpLookup.SelectedValue = Request.QueryString("OriginalVal")
+            If drpLookup.Items.FindByValue(Request.QueryString("OriginalVal")) IsNot Nothing Then drpLookup.SelectedValue = Request.QueryString("OriginalVal")
 
         End If
     End Sub
