@@ -39,15 +39,15 @@ Public Class Nodal_Display_MyData
                 If Not ScriptManager.IsStartupScriptRegistered(Me.GetType(), _
                   "MinimizeWindowNodal") Then
                     ScriptManager.RegisterStartupScript(Me.GetType(), _
-                        "javascript:MinimizeWindowNodal('TDTable0','TDTable','TDTable2');", _
-                        Nothing)
+                        "MinimizeWindowNodal", _
+                        "MinimizeWindowNodal('TDTable0','TDTable','TDTable2');", True)
                 End If
             ElseIf Request.QueryString("DtM").ToString = "MAX" Then
                 If Not ScriptManager.IsStartupScriptRegistered(Me.GetType(), _
                   "FullWindowNodal") Then
                     ScriptManager.RegisterStartupScript(Me.GetType(), _
-                        "javascript:FullWindowNodal('Alerts','Data','Metrics','Nodes','Table');", _
-                        Nothing)
+                        "FullWindowNodal", _
+                        "FullWindowNodal('Alerts','Data','Metrics','Nodes','Table');", True)
                 End If
             End If
         End If
@@ -82,9 +82,8 @@ Public Class Nodal_Display_MyData
                 BindGrid_ComboSelectIndexChanged()
             Else
                 drpTableAccess.SelectedValue = "1"
-
+                DataForNode()
             End If
-            DataForNode()
         Else
             BindGrid_ComboSelectIndexChanged()
         End If
@@ -182,7 +181,7 @@ Public Class Nodal_Display_MyData
             TableDefTable.DefaultView.RowFilter = "TIME_PERIOD ='" & Type & "'"
             GrdDataTable.DataSource = TableDefTable.DefaultView.ToTable
             GrdDataTable.DataBind()
-            GridVisibility(TableDefTable)
+            GridVisibility(CType(GrdDataTable.DataSource, DataTable))
         End If
     End Sub
 
