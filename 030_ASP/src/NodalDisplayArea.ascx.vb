@@ -56,7 +56,8 @@ Public Class NodalDisplayArea
         Dim dr As IDataReader = oNodes.GetNodalDisplayInformationforNode(Nodal_ID)
 
         If dr IsNot Nothing Then
-                dr.Read()
+            Try
+                If dr.Read() Then
                 If Not IsDBNull(dr("Synopsis")) Then
                     ' Label writes Text as raw HTML, so the synopsis is encoded to make any markup
                     ' in it show as plain text.
@@ -84,6 +85,10 @@ Public Class NodalDisplayArea
                     ImgExist.Value = ""
                     dr.Close()
                 End If
+                End If
+            Finally
+                dr.Close()
+            End Try
         End If
 
     End Sub
