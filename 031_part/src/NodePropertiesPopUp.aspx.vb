@@ -139,9 +139,14 @@ Public Class Nodes_NodePropertiesPopUp
             Dim objFileStream As New System.IO.FileStream(FileSrc, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             intLength = objFileStream.Length
-            Dim dtFile As Byte() = New Byte(intLength) {}
+            Dim dtFile As Byte() = New Byte(intLength - 1) {}
             objFileStream.Read(dtFile, 0, intLength)
             objFileStream.Close()
+
+            Using objImageStream As New System.IO.MemoryStream(dtFile)
+                Using objImage As System.Drawing.Image = System.Drawing.Image.FromStream(objImageStream)
+                End Using
+            End Using
 
             SharedValues.Content = ContentType
             SharedValues.ImageData = dtFile
@@ -387,6 +392,7 @@ Public Class Nodes_NodePropertiesPopUp
         drpOwner.SelectedValue = CStr(Dtable.Rows(0).Item("OWNED_BY"))
         PrevOwner = CInt(Dtable.Rows(0).Item("OWNED_BY"))
         CreateDate = CDate(Dtable.Rows(0).Item("CREATE_DATE"))
+        ViewState("CreateDate") = CreateDate
 
         lblCreationDetailValue.Text = "Created By " & (Mid(drpOwner.SelectedItem.Text, (drpOwner.SelectedItem.Text.LastIndexOf(",") + 2), drpOwner.SelectedItem.Text.Length - drpOwner.SelectedItem.Text.LastIndexOf(",") + 1)) & " on " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "dd/MM/yyyy") & " at " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "HH:mm tt")
 
@@ -418,12 +424,13 @@ Public Class Nodes_NodePropertiesPopUp
         Dim nFileLen As Integer = FileUpd.PostedFile.ContentLength
         If nFileLen > 0 Then
             SharedValues.Content = FileUpd.PostedFile.ContentType
-            Dim myData(nFileLen) As Byte
+            Dim myData(nFileLen - 1) As Byte
             myStream.Read(myData, 0, nFileLen)
             SharedValues.ImageData = myData
             imgNode.ImageUrl = "../showimage.aspx"
         End If
         ObjNode.DeleteAddNodeStructure(SharedValues.NodeNum, CInt(User.Identity.Name), Format(Now, CStr(Multilingual.InsertDatePattern)), SharedValues.TempNodesTable, SharedValues.TempParentTable, SharedValues.TempSiblingTable, SharedValues.TempChildTable, SharedValues.TempAvailableParent, SharedValues.TempAvailableChild, SharedValues.TempAvailableSibling, CInt(drpOwner.SelectedValue), txtDescription.Text)
+        CreateDate = CDate(ViewState("CreateDate"))
         ObjNode.UPDATE_MMNODES(SharedValues.NodeNum, txtDescription.Text, drpNodeType.SelectedValue, drpStatus.SelectedValue, txtSynopsis.Text, CreateDate, CInt(drpOwner.SelectedValue), SharedValues.ImageData, SharedValues.Content)
         LoadParentChildSiblingNodes()
     End Sub
