@@ -322,6 +322,10 @@ Public Class Nodal_Display_Nodes
     End Sub
 
     Protected Sub NavigateToDelete(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+        Dim NodeRef As String = sender.NamingContainer.Controls(0).Text.ToString
+        If OCommon.Delete_DISPLAY_CONDITION(NodeRef, "N", UserID) <> True OrElse OCommon.Check_Node_For_Data(NodeRef) Then
+            Exit Sub
+        End If
         Dim str As Integer = oNodes.SELECT_PARENT_NODE(sender.NamingContainer.Controls(0).Text.ToString)
         DELETE_NODES(CInt(sender.NamingContainer.Controls(0).Text), sender.NamingContainer.Controls(0).Text.ToString, IIf(IsNothing(Request.QueryString("nodal_id")), str, CInt(Request.QueryString("nodal_id"))))
         If IsNothing(Request.QueryString("FEV")) Then
