@@ -284,6 +284,9 @@ Partial Class Controls_Nodes
 
     Protected Sub NavigateToDelete(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
         Dim iParentNode As Integer
+        If OCommon.Delete_DISPLAY_CONDITION(sender.NamingContainer.Controls(0).Text, "N", UserID) <> True OrElse OCommon.Check_Node_For_Data(sender.NamingContainer.Controls(0).Text) Then
+            Exit Sub
+        End If
         iParentNode = oNodes.SELECT_PARENT_NODE(sender.NamingContainer.Controls(0).Text.ToString())
         DELETE_NODES(sender.NamingContainer.Controls(0).Text, sender.NamingContainer.Controls(0).Text.ToString(), IIf(IsNothing(Request.QueryString("nodal_id")), iParentNode, CInt(Request.QueryString("nodal_id"))))
         If IsNothing(Request.QueryString("FEV")) Then
@@ -477,7 +480,7 @@ Partial Class Controls_Nodes
 
     Private Sub CreateTableStructure()
 
-        If NodeTable.Rows.Count > 0 Then
+        If NodeTable.Columns.Count > 0 Then
             NodeTable.Rows.Clear()
             NodeTable.Columns.Clear()
         End If
