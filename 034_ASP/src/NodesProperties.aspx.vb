@@ -375,6 +375,7 @@ Partial Class Nodes_NodesProperties
         ViewState("NODE_OWNER") = Dtable.Rows(0).Item("OWNED_BY")
         NodeOwnedBy = Dtable.Rows(0).Item("OWNED_BY")
         CreateDate = Dtable.Rows(0).Item("CREATE_DATE")
+        ViewState("CREATE_DATE") = CreateDate
         lblCreationDetailValue.Text = "Created By " & ObjUser.GetUserDetailsUserID(CInt(Dtable.Rows(0).Item("CREATE_BY"))).Rows(0).Item("USER_NAME") & " on " & _
              Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "dd/MM/yyyy") & " at " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "HH:mm tt")
         If Not IsDBNull(Dtable.Rows(0).Item("ICON")) Then
@@ -409,8 +410,13 @@ Partial Class Nodes_NodesProperties
         If length > 0 Then
             SharedValues.Content = FileUpd.PostedFile.ContentType
             Dim Image As Byte()
-            ReDim Image(length)
-            stream.Read(Image, 0, length)
+            ReDim Image(length - 1)
+            Dim offset As Integer = 0
+            Do While offset < length
+                Dim readCount As Integer = stream.Read(Image, offset, length - offset)
+                If readCount <= 0 Then Exit Do
+                offset += readCount
+            Loop
             SharedValues.ImageData = Image
             imgNode.ImageUrl = "../showimage.aspx"
         End If
@@ -424,6 +430,9 @@ Partial Class Nodes_NodesProperties
                 ObjNode.UPDATE_CHILDNODES_STATUS(CInt(dr("node_num")), drpStatus.SelectedValue)
             Next
 
+        End If
+        If Not IsNothing(ViewState("CREATE_DATE")) Then
+            CreateDate = CDate(ViewState("CREATE_DATE"))
         End If
         ObjNode.UPDATE_MMNODES(SharedValues.NodeNum, txtDescription.Text, drpNodeType.SelectedValue, drpStatus.SelectedValue, txtSynopsis.Text, CreateDate, drpOwner.SelectedValue, SharedValues.ImageData, SharedValues.Content)
         LoadParentChildSiblingNodes()
