@@ -58,13 +58,15 @@ Partial Public Class Nodes_NodeStatusReporting
                 txtNodeStatus.Text = LoadNodeStatus(ParamNodeNum)
                 Load_SubNodeStatus()
                 ViewState("ExportToWord") = ExportToWord
+                Session("ExportToWord" & ParamNodeNum) = ExportToWord
             End If
         End If
     End Sub
 
 
-    <AjaxPro.AjaxMethod()> _
+    <AjaxPro.AjaxMethod(AjaxPro.HttpSessionStateRequirement.ReadWrite)> _
     Public Function Ajax_ReloadGrid(ByVal ParamNodeNum As Integer, ByVal StatusDate As String, ByVal UserId As Integer) As String
+        UserId = CInt(HttpContext.Current.User.Identity.Name)
         ObjNode = New MM_Nodes.Nodes(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
         objCommonFunction = New CommonFunctions(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
         XMLDoc = New ControlsXMLDocument(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
@@ -75,7 +77,7 @@ Partial Public Class Nodes_NodeStatusReporting
         Dim CurrentDate As Array = StatusDate.Split("/")
         StatusFirstDate = CurrentDate(1) & "/" & CurrentDate(0) & "/" & CurrentDate(2)
         Dim SubNodeStatusBuffer As String = Show_SubNodeStatus(ParamNodeNum)
-        ViewState("ExportToWord") = ExportToWord
+        HttpContext.Current.Session("ExportToWord" & ParamNodeNum) = ExportToWord
         Return SubNodeStatusBuffer
     End Function
 
@@ -283,12 +285,12 @@ Partial Public Class Nodes_NodeStatusReporting
             If ChildNodeXMLDT.Rows.Count = 1 Then
                 NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & ChildNodeXMLDT.Rows(0)("NODE_TO") & "'")
                 If NodeAccessDR.Length > 0 Then
-                    ParentHeader = ParentHeader & "0.1"
+                    ParentHeader = ParentHeader & ".1"
                     NodeHeaderDtlList.Add(ChildNodeXMLDT.Rows(0)("NODE_TO") & "-->" & ParentHeader)
                     CreateHeaderRecursion(ChildNodeXMLDT.Rows(0)("NODE_TO"), ParentHeader)
                 End If
             Else
-                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & ChildNodeXMLDT.Rows(0)("NODE_TO") & "'")
+                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & NODE_NUM & "'")
                 If NodeAccessDR.Length > 0 Then
                     IsFirstChild = True
                     For Each dr As DataRow In ChildNodeXMLDT.Rows
@@ -387,6 +389,7 @@ Partial Public Class Nodes_NodeStatusReporting
     Private Sub ExportToMSWord()
         Dim StrExportContent As String
         StrExportContent = ViewState("ExportToWord").ToString
+        If Not Session("ExportToWord" & ParamNodeNum) Is Nothing Then StrExportContent = Session("ExportToWord" & ParamNodeNum).ToString
         StrExportContent = StrExportContent.Replace("<???????>", Space(3) & txtNodeStatus.Text.Trim)
         Response.Clear()
         Response.Buffer = False
