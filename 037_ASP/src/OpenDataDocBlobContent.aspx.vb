@@ -43,7 +43,7 @@ Public Class Document_OpenDataDocBlobContent
         UserID = Me.Page.User.Identity.Name
         _ObjDatadoc = New DocumentData(Provider, Connection)
 
-        TabNo = Request.QueryString("TABNO")
+        Integer.TryParse(Request.QueryString("TABNO"), TabNo)
         TabID = Request.QueryString("ID")
         TimePeriod = Request.QueryString("TP")
 
@@ -65,10 +65,11 @@ Public Class Document_OpenDataDocBlobContent
                         End If
                         If Not IsDBNull(CType(_dr, IDataRecord)("SUBMISSION_URL")) Then
                             Ext = CType(_dr, IDataRecord)("SUBMISSION_URL").ToString
-                            Ext = Ext.Substring(Ext.LastIndexOf("."), Ext.Length - Ext.LastIndexOf("."))
+                            If Ext.LastIndexOf(".") >= 0 Then Ext = Ext.Substring(Ext.LastIndexOf("."), Ext.Length - Ext.LastIndexOf("."))
                         End If
 
                     End While
+                    _dr.Close()
                 End If
                 If Not IsNothing(_Img) AndAlso Not IsNothing(Ext) Then
 
@@ -79,7 +80,7 @@ Public Class Document_OpenDataDocBlobContent
                         Dim Filnm As String = dt.Rows(0).Item("SUBMISSION_URL").ToString
                         Filnm = Filnm.Substring(Filnm.LastIndexOf("\") + 1)
 
-                        lnkDoc.Text = dt.Rows(0).Item("DOC_DESC") & "<br />" & "(Attached File:- " & Filnm & " )"
+                        lnkDoc.Text = HttpUtility.HtmlEncode(dt.Rows(0).Item("DOC_DESC").ToString()) & "<br />" & "(Attached File:- " & HttpUtility.HtmlEncode(Filnm) & " )"
                         lnkDoc.PostBackUrl = "../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" & DocNo
 
                         DivDoc.Visible = True
@@ -98,6 +99,7 @@ Public Class Document_OpenDataDocBlobContent
                             newbit.Save(AppDomain.CurrentDomain.BaseDirectory + "ajaxpro\temp\" + ImgName + ".bmp", ImageFormat.Bmp)
                             File.SetAttributes(AppDomain.CurrentDomain.BaseDirectory + "ajaxpro\temp\" + ImgName + ".bmp", FileAttributes.Temporary)
                         End If
+                        bit.Dispose()
                         SharedValues.Content = Ext
                         SharedValues.ImageData = ReadFileToByteArray(AppDomain.CurrentDomain.BaseDirectory + "ajaxpro\temp\" + ImgName + ".bmp")
 
