@@ -112,7 +112,7 @@ Namespace ASP
         Public Sub __DataBind__control12(ByVal sender As Object, ByVal e As EventArgs)
             Dim detailLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As DataGridItem = CType(detailLiteral.BindingContainer, DataGridItem)
-            detailLiteral.SetDataBoundString(0, Convert.ToString(DataBinder.Eval(container.DataItem, "UPLOAD_DOC_DETAIL"), CultureInfo.CurrentCulture))
+            detailLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(container.DataItem, "UPLOAD_DOC_DETAIL"), CultureInfo.CurrentCulture)))
         End Sub
 
         <DebuggerNonUserCode()>
