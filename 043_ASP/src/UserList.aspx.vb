@@ -39,6 +39,7 @@ Partial Public Class UserList
         If dsUser Is Nothing Then
             lblUserCount.Text = "0"
             lblNoUsers.Visible = True
+            DgUserList.Visible = False
         ElseIf dsUser.Tables(0).Rows.Count > 0 Then
             lblUserCount.Text = dsUser.Tables(0).Rows.Count.ToString
             DgUserList.DataSource = dsUser.Tables(0)
