@@ -143,6 +143,9 @@ Public Class WatchDocument
     End Function
 
     Protected Sub btnSaveAndWatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveAndWatch.Click
+        If drpNotificationType.SelectedValue = "E" AndAlso Not Page.IsValid Then
+            Exit Sub
+        End If
         Dim IntResult As Integer
 
         STATUS_TO_SEND = drpStatusToWatchFor.SelectedValue.ToString
@@ -192,6 +195,7 @@ Public Class WatchDocument
             Else
                 txtExternalAddress.Text = ""
             End If
+            drWatch.Close()
 
         End If
 
@@ -209,6 +213,7 @@ Public Class WatchDocument
         If IntResult = -1 Then
             lblError.Text = "Error occured while processing your request."
             lblError.Visible = True
+            Exit Sub
         End If
         If Not Session("NodalID") Is Nothing Then
             If Request.QueryString("FEV") <> "" Then
