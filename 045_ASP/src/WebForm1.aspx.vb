@@ -148,7 +148,7 @@ Partial Class test_WebForm1
                 ' A null still writes an empty cell, so each row keeps one cell per column and
                 ' positions stay aligned with the labels.
                 If Not IsDBNull(DataTab.Rows.Item(i).Item(j)) Then
-                    strBuilder.Append(("<cell>" & DataTab.Rows.Item(i).Item(j)) & "</cell>")
+                    strBuilder.Append(("<cell>" & System.Security.SecurityElement.Escape(CStr(DataTab.Rows.Item(i).Item(j)))) & "</cell>")
                 Else
                     strBuilder.Append("<cell></cell>")
                 End If
