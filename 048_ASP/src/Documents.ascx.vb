@@ -155,6 +155,8 @@ Public Class Controls_Documents
             drpDocumentClass.DataBind()
             drpDocumentClass.SelectedValue = "-1"
         Catch ex As Exception
+            drpDocumentClass.Items.Clear()
+            drpDocumentClass.Items.Add(New ListItem("All", "-1"))
         End Try
     End Sub
 
@@ -303,7 +305,7 @@ Public Class Controls_Documents
         NodesIAccess()
         ParentNode = drpDocumentAccess.SelectedValue
         dt = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(drpDocumentAccess.SelectedValue), Nothing, False)
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
 
             If dt.Rows.Count = 1 Then
                 NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & dt.Rows(0).Item("NODE_TO") & "'")
@@ -336,7 +338,7 @@ Public Class Controls_Documents
 
         Dim dt As DataTable
         dt = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(Node_Num, Nothing, False)
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             If dt.Rows.Count = 1 Then
                 NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & dt.Rows(0).Item("NODE_TO") & "'")
                 If NodeAccessDR.Length > 0 Then
@@ -403,7 +405,7 @@ Public Class Controls_Documents
 
     Private Sub ShowGrantedDocument()
 
-        Dim atLeastOneGranntedDocExists As Boolean = True
+        Dim atLeastOneGranntedDocExists As Boolean = False
         PopulateGrantedDocument()
         Dim dt As DataTable
         Dim DocGrid As DocGrid
@@ -416,7 +418,7 @@ Public Class Controls_Documents
                 If drpDocumentType.SelectedValue = "-1" Then
                     dt = oDocument.SEL_GRANTED_DOC_DETAIL(ArrayGranteDocList(i), Nothing, IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue))
                 Else
-                    dt = oDocument.Select_Document_On_Nodes(ArrayGranteDocList(i), drpDocumentType.SelectedValue, IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), "")
+                    dt = oDocument.SEL_GRANTED_DOC_DETAIL(ArrayGranteDocList(i), drpDocumentType.SelectedValue, IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue))
                 End If
                 SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dt)
                 DocGrid = New DocGrid
@@ -433,8 +435,6 @@ Public Class Controls_Documents
                     If dt.Rows.Count > 0 Then
                         SetActionImage(DocGrid, dt)
                         atLeastOneGranntedDocExists = True
-                    Else
-                        atLeastOneGranntedDocExists = False
                     End If
                 End If
             Next
@@ -956,7 +956,7 @@ Public Class Controls_Documents
             ViewState("DocumentNode") = drpDocumentAccess.SelectedValue
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -1179,7 +1179,7 @@ Public Class Controls_Documents
                         If Not Template Is Nothing Then
                             If Not Template.Length = 0 Then
                                 Dim strOnclick As String
-                                strOnclick = "javascript:checkDownload(" & Template.Length & ");javascript:return confirm('WARNING : Are you sure you want to check out " & e.Item.DataItem(2).ToString() & " - " & e.Item.DataItem(3).ToString() & "?');"
+                                strOnclick = "javascript:checkDownload(" & Template.Length & ");javascript:return confirm('WARNING : Are you sure you want to check out " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(2).ToString()) & " - " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(3).ToString()) & "?');"
                                 If IsNothing(Request.QueryString("FEV")) Then
                                     CType(e.Item.Controls(7).Controls(8), ImageButton).Attributes.Add("OnClick", strOnclick)
                                 Else
@@ -1209,7 +1209,7 @@ Public Class Controls_Documents
                         If Not Template Is Nothing Then
                             If Not Template.Length = 0 Then
                                 Dim strOnclick As String
-                                strOnclick = "javascript:checkDownload(" & Template.Length & ");javascript:return confirm('WARNING : Are you sure you want to check out " & e.Item.DataItem(2).ToString() & " - " & e.Item.DataItem(3).ToString() & "?');"
+                                strOnclick = "javascript:checkDownload(" & Template.Length & ");javascript:return confirm('WARNING : Are you sure you want to check out " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(2).ToString()) & " - " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(3).ToString()) & "?');"
                                 If IsNothing(Request.QueryString("FEV")) Then
                                     CType(e.Item.Controls(7).Controls(8), ImageButton).Attributes.Add("OnClick", strOnclick)
                                 Else
@@ -1272,6 +1272,10 @@ Public Class Controls_Documents
 
                 End If
             Catch ex As Exception
+                For Each ActionID As String In New String() {"MMDeleteEyeImg", "MMCheckInImg", "MMCheckOutImg"}
+                    Dim ActionCtrl As System.Web.UI.Control = e.Item.FindControl(ActionID)
+                    If Not ActionCtrl Is Nothing Then ActionCtrl.Visible = False
+                Next
             End Try
 
         End If
