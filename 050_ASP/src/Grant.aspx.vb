@@ -340,6 +340,7 @@ Partial Public Class Common_Grant
         DView.Table = SharedValues.TempMMGrant.Copy
         DView.RowFilter = "Status Not In ('D')"
         MMGrantGrid1 = New MMGrantGrid
+        UserId = CInt(System.Web.HttpContext.Current.User.Identity.Name)
         dtable = ouser.GetActiveUsers_Exclude_CurLogin(UserId)
         draw = dtable.NewRow
         draw("user_code") = "-1"
@@ -399,6 +400,7 @@ Partial Public Class Common_Grant
         Dim dtemp1 As DataTable = SharedValues.TempMMGrant
         dtemp1.DefaultView.RowFilter = "Status Not In ('D')"
         MMGrantGrid1 = New MMGrantGrid
+        UserId = CInt(System.Web.HttpContext.Current.User.Identity.Name)
         dtemp = ouser.GetActiveUsers_Exclude_CurLogin(UserId)
         draw = dtemp.NewRow
         draw("user_code") = "-1"
@@ -463,6 +465,7 @@ Partial Public Class Common_Grant
         DView.Table = SharedValues.TempMMGrant.Copy
         DView.RowFilter = "Status Not In ('D')"
         MMGrantGrid1 = New MMGrantGrid
+        UserId = CInt(System.Web.HttpContext.Current.User.Identity.Name)
         dtable = ouser.GetActiveUsers_Exclude_CurLogin(UserId)
         Dim draw As DataRow = dtable.NewRow
         draw("user_code") = "-1"
@@ -563,6 +566,7 @@ Partial Public Class Common_Grant
 
     Protected Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim index As Integer = 0
+        Dim saveFailed As Boolean = False
         Dim gset, ucode, ulevel, uflow, txtstring As String
         txtstring = ""
         If SharedValues.TempMMGrant.Rows.Count > 0 Then
@@ -589,6 +593,7 @@ Partial Public Class Common_Grant
                     If ocomfunction.ExecuteTransactionsForMMGrants(TransactionList) = -1 Then
                         lblError.Text = "Error while processing your request"
                         lblError.Visible = True
+                        saveFailed = True
                     End If
                 End If
 
@@ -604,6 +609,10 @@ Partial Public Class Common_Grant
         'Check To see if Startup javascript has been registered
         If cs.IsStartupScriptRegistered(Me.GetType(), "LoadControl") = False Then
             cs.RegisterStartupScript(Me.GetType(), "LoadControl", "javascript:LoadControl('" & EncodeJsString(GrantRef) & "','" & EncodeJsString(GrantType) & "','" & UserId & "');", True)
+        End If
+
+        If saveFailed Then
+            Exit Sub
         End If
 
         If Not Session("NodalID") Is Nothing Then
