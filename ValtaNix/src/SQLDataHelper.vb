@@ -276,7 +276,7 @@ Public NotInheritable Class SQLDataHelper
             End If
 
             'Now execute the reader using the command object
-            RequestReader = Command.ExecuteReader()
+            RequestReader = Command.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As SqlException
             request.RequestException = ex
             If Not (Connection.State = ConnectionState.Closed) Then
@@ -546,9 +546,9 @@ Public NotInheritable Class SQLDataHelper
             End If
 
         Catch ex As SqlException
-            ' This branch logs and rolls back but leaves request.RequestException unset, so -1 is
-            ' the only sign of failure the caller gets. The rollback runs only if a transaction
-            ' was begun.
+            ' This branch logs, sets request.RequestException and rolls back. The rollback runs
+            ' only if a transaction was begun.
+            request.RequestException = ex
             Error_.WriteErrorLog(ex, request)
             If request.RequestTransactional AndAlso RequestTransaction IsNot Nothing Then
                 RequestTransaction.Rollback()
@@ -623,7 +623,8 @@ Public NotInheritable Class SQLDataHelper
             End If
 
         Catch ex As SqlException
-            ' As in ExecuteNonQuery, RequestException stays unset in this branch.
+            ' As in ExecuteNonQuery, RequestException is set in this branch.
+            request.RequestException = ex
             Error_.WriteErrorLog(ex, request)
             If request.RequestTransactional AndAlso RequestTransaction IsNot Nothing Then
                 RequestTransaction.Rollback()
@@ -684,9 +685,10 @@ Public NotInheritable Class SQLDataHelper
             Command.CommandType = request.RequestCommandType
 
             'check to see if parameter as been detected
+            Command.Parameters.Clear()
             If request.RequestParameters.Count > 0 Then
-                ' Command.Parameters is not cleared between calls, so parameters added by earlier
-                ' requests in the same sequence stay on the shared command.
+                ' Command.Parameters is cleared before each call, so parameters added by earlier
+                ' requests in the same sequence do not stay on the shared command.
                 For Each Item As DataRequest.Parameter In request.RequestParameters
                     If Item.ParamValue Is Nothing Then
                         Command.Parameters.AddWithValue(Item.ParamName, CheckDatatype(Item.ParamType)).Value = EmptyDataValue(Item.ParamType)
@@ -723,7 +725,7 @@ Public NotInheritable Class SQLDataHelper
             request.RequestException = ex
             ' After this rollback the connection is closed below, so the sequence cannot continue
             ' and must be started again with RequestTransBegin.
-            If request.RequestTransactional Then
+            If request.RequestTransactional AndAlso Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
                 Transaction.Rollback()
             End If
             If Not (Connection.State = ConnectionState.Closed) Then
@@ -734,7 +736,7 @@ Public NotInheritable Class SQLDataHelper
 
         Catch ex As Exception
             request.RequestException = ex
-            If request.RequestTransactional Then
+            If request.RequestTransactional AndAlso Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
                 Transaction.Rollback()
             End If
             If Not (Connection.State = ConnectionState.Closed) Then
@@ -806,7 +808,9 @@ Public NotInheritable Class SQLDataHelper
 
             Next
         Catch ex As SqlException
-            Transaction.Rollback()
+            If Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
+                Transaction.Rollback()
+            End If
             intIdentityValue = -1
             ' Request still holds the item that was running when the failure occurred, so the log
             ' names that item. RequestException is not set on any item in this method.
@@ -815,7 +819,9 @@ Public NotInheritable Class SQLDataHelper
             Return intIdentityValue
         Catch ex As Exception
             Error_.WriteErrorLog(ex, Request)
-            Transaction.Rollback()      'Rollback
+            If Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
+                Transaction.Rollback()      'Rollback
+            End If
             intIdentityValue = -1
             Return intIdentityValue
         Finally
@@ -828,7 +834,9 @@ Public NotInheritable Class SQLDataHelper
             End If
 
             'dispose of objects
-            Command.Dispose()
+            If Command IsNot Nothing Then
+                Command.Dispose()
+            End If
             Connection.Dispose()
         End Try
         ' Returns the row count of the last command only, not a total: items affecting 3, 5 and 2
