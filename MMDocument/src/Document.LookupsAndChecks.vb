@@ -67,7 +67,7 @@ Partial Public NotInheritable Class Document
 
         dt = _Helper.ExecuteDataTable(getDataRequest)
 
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             If dt.Rows.Count > 0 Then
                 ' If several child links match, only the first row's NODE_TO is used.
                 Return CInt(dt.Rows(0).Item("NODE_TO"))
@@ -276,7 +276,7 @@ Partial Public NotInheritable Class Document
 
         dt = _Helper.ExecuteDataTable(dr)
 
-        If dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             ' The result has the form "<LAST_STATUS_DETAIL> by <USER_NAME>", from the first row
             ' only.
             Return dt.Rows(0).Item("LAST_STATUS_DETAIL") & " by " & dt.Rows(0).Item("USER_NAME")
@@ -300,7 +300,7 @@ Partial Public NotInheritable Class Document
 
         dt = _Helper.ExecuteDataTable(myDataRequest)
 
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             Return True
         End If
 
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class Document
 
         dt = _Helper.ExecuteDataTable(myDataRequest)
 
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             Return True
         End If
 
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class Document
 
         dt = _Helper.ExecuteDataTable(myDataRequest)
 
-        If Not dt Is Nothing And dt.Rows.Count > 0 Then
+        If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             Return True
         End If
 
@@ -419,7 +419,7 @@ Partial Public NotInheritable Class Document
         myDataTable = _Helper.ExecuteDataTable(myDataRequest)
 
 
-        If Not myDataTable Is Nothing And myDataTable.Rows.Count > 0 Then
+        If Not myDataTable Is Nothing AndAlso myDataTable.Rows.Count > 0 Then
             Return myDataTable
         End If
 
