@@ -156,6 +156,7 @@ Partial Public NotInheritable Class Document
             Return RowsAffected
 
         Catch exp As Exception
+            Return -1
         End Try
     End Function
 
@@ -179,7 +180,7 @@ Partial Public NotInheritable Class Document
 
             Return RowsAffected
         Catch exp As Exception
-
+            Return -1
         End Try
 
     End Function
