@@ -294,7 +294,6 @@ Partial Public NotInheritable Class Document
         RequestObj.RequestCommand = "SELECT DISTINCT DOC_NO FROM MMDOCREVIEW WHERE USER_ID = '" & Replace(USER_ID, "'", "''") & "'"
         RequestObj.RequestCommandType = CommandType.Text
 
-        RequestObj.AddParameter("DOC_NO", USER_ID, PrivaNor.DataRequest.datatype.number)
         RetData = _Helper.ExecuteDataTable(RequestObj)
 
         Return RetData
