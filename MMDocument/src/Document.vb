@@ -452,7 +452,12 @@ Partial Public NotInheritable Class Document
         obj.AddParameter("SUBMISSION_DATE", SUBMISSION_DATE, DataRequest.datatype.DateTime)
         obj.AddParameter("SUBMISSION_BY", SUBMISSION_BY, DataRequest.datatype.VarChar)
         obj.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.Number)
-        obj.AddParameter("DOC_BLOB", BLOB, DataRequest.datatype.Blob)
+        Dim BlobBytes() As Byte = Nothing
+        If Not (BLOB Is Nothing) Then
+            ReDim BlobBytes((BLOB.Length + 7) \ 8 - 1)
+            BLOB.CopyTo(BlobBytes, 0)
+        End If
+        obj.AddParameter("DOC_BLOB", BlobBytes, DataRequest.datatype.Blob)
         obj.RequestTransactional = False
 
         iRecordAffected = _Helper.ExecuteNonQuery(obj)
