@@ -72,6 +72,7 @@ Public Class ReadRegistrySetting
         Dim subkey As RegistryKey
         ' OpenSubKey returns Nothing for a missing key, so any later GetValue call on it throws.
         ' An absent value also throws, at ToString.
+        Try
         key = Registry.LocalMachine.OpenSubKey("Software\\ValriVan\\Lanmetec")
         subkey = Registry.LocalMachine.OpenSubKey("Software\\ValriVan\\Lanmetec\\SMTP")
         ' SLEEP_TIME is stored in seconds and turned into milliseconds, e.g. 5 gives 5000. CDbl
@@ -90,8 +91,10 @@ Public Class ReadRegistrySetting
         ' Values are joined as stored, with the provider kept apart. Example:
         ' Server=db1;UID=app;Password=pw;Initial catalog=Mail;
         _connection = "Server=" & _server & ";UID=" & _userid & ";Password=" & _password & ";Initial catalog=" & _database & ";"
-        key.Close()
-        subkey.Close()
+        Finally
+            If key IsNot Nothing Then key.Close()
+            If subkey IsNot Nothing Then subkey.Close()
+        End Try
     End Sub
   
 End Class
