@@ -174,8 +174,12 @@ Partial Public Class Searches_Searches
 
         For i = 0 To PhraseArrayList.Count - 1
             ' Quoted phrases are cut from str so their words are not scored again as single words.
-            ' Replace needs the exact text between the quotes, including case.
-            str = str.Replace("""" & PhraseArrayList(i) & """", "")
+            ' Outside Oracle the phrase is upper-cased to match str.
+            If Provider = "Oracle" Then
+                str = str.Replace("""" & PhraseArrayList(i) & """", "")
+            Else
+                str = str.Replace(("""" & PhraseArrayList(i) & """").ToUpper, "")
+            End If
 
         Next
 
@@ -584,7 +588,9 @@ Partial Public Class Searches_Searches
     Private Function DocumentType(ByVal Doc_Type As String) As String
         Dim str As String
         str = ""
-        If Doc_Type = 1 Then
+        If Doc_Type = "" Then
+            str = "ALL"
+        ElseIf Doc_Type = 1 Then
             str = "WORD"
         ElseIf Doc_Type = 2 Then
             str = "EXCEL"
@@ -665,6 +671,8 @@ Partial Public Class Searches_Searches
             str = "DatabaseTable.ico"
         ElseIf ResultType = "Nodes" Then
             str = "InsertColumn.ico"
+        ElseIf ResultType = "" Then
+            str = "Document.ico"
         ElseIf ResultType = 1 Then
             str = "WordExport.ico"
         ElseIf ResultType = 2 Then
