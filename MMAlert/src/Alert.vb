@@ -164,6 +164,7 @@ Public Class Alert
         End If
 
         dtProject = _Helper.ExecuteDataTable(request)
+        If dtProject Is Nothing Then Return Nothing
         DsProject.Tables.Add(dtProject)
         Return DsProject
     End Function
@@ -178,6 +179,7 @@ Public Class Alert
         request.AddParameter("NODE_NUM", NODE_NUM, PrivaNor.DataRequest.datatype.Int32)
         request.AddParameter("ALERT_TYPE", ALERT_TYPE, PrivaNor.DataRequest.datatype.VarChar)
         dtProject = _Helper.ExecuteDataTable(request)
+        If dtProject Is Nothing Then Return Nothing
         DsProject.Tables.Add(dtProject)
         Return DsProject
     End Function
