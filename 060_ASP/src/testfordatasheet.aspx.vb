@@ -101,11 +101,15 @@ Partial Public Class Table_TestforDatasheet
         Provider = ConfigurationManager.AppSettings("Provider")
         oTable = New BrateZo.PseudoTables(Provider, Connection)
         dr = oTable.SEL_DATA_FROM_MMCOLUMNDEF(tabNo, ColumnName)
-        dr.Read()
-        vColumn_Mandatory = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
-        Dim vValid_Format As String = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
-        vColumn_MaxLen = IIf(IsDBNull(dr("Column_MaxLen")), "", dr("Column_MaxLen"))
-        dr.Dispose()
+        Dim vValid_Format As String = ""
+        Try
+            dr.Read()
+            vColumn_Mandatory = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
+            vValid_Format = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
+            vColumn_MaxLen = IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen"))
+        Finally
+            dr.Dispose()
+        End Try
         If CtrlText = "" And vColumn_Mandatory = "Y" Then
             Column_Validation = "Error: Mandatory error !!!"
             Exit Function
@@ -149,14 +153,14 @@ Partial Public Class Table_TestforDatasheet
                     MyFormat = MyFormat & "yy"
                     i = i + 1
                 ElseIf Mid(vValid_Format.ToString(), i, 3) = "HH " Then
-                    MyFormat = MyFormat & "hh "
+                    MyFormat = MyFormat & "HH "
                     i = i + 2
                 ElseIf Mid(vValid_Format.ToString(), i, 3) = "HH:" Then
-                    MyFormat = MyFormat & "hh:"
-                    i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 2) = "SS" Then
-                    MyFormat = MyFormat & "ss"
+                    MyFormat = MyFormat & "HH"
                     i = i + 1
+                ElseIf Mid(vValid_Format.ToString(), i, 3) = ":SS" Then
+                    MyFormat = MyFormat & ":ss"
+                    i = i + 2
                 ElseIf Mid(vValid_Format.ToString(), i, 3) = " MM" Then
                     MyFormat = MyFormat & " MM"
                     i = i + 2
@@ -213,7 +217,7 @@ Partial Public Class Table_TestforDatasheet
                             j = j - 1
                             Do While j > 0
 
-                                If Format(j - 1).ToString() = """" Then
+                                If vValid_Format.Chars(j - 1).ToString() = """" Then
                                     Exit Do
                                 End If
                                 arFinal(j) = ""
@@ -318,23 +322,23 @@ Partial Public Class Table_TestforDatasheet
         Dim Update_Calc_return_Value As String
 
         For i = 0 To DtWCol.Rows.Count - 1
-            If DtWCol.Rows(i).Item("Column_Calc") <> "" Then
+            If DtWCol.Rows(i).Item("Column_Calc").ToString() <> "" Then
                 vColumnCalc = DtWCol.Rows(i).Item("Column_Calc").ToString()
                 ColumnName = DtWCol.Rows(i).Item("Column_Name").ToString()
-            End If
 
-            ArAllOperands = GetOperands()
+                ArAllOperands = GetOperands()
 
-            Update_Calc_return_Value = ExpressionCalculation(tableno, Id, Tp, vColumnCalc, ArAllOperands, TempTab)
-            If Update_Calc_return_Value <> "0" And ColumnName.Contains("DATE") = False Then
-                TempTab.Rows(0).Item(ColumnName) = Update_Calc_return_Value
-                TempTab.AcceptChanges()
-                If returnListText = "" Then
-                    returnListText = ColumnName & "#" & Update_Calc_return_Value
-                Else
-                    returnListText = returnListText & "##" & ColumnName & "#" & Update_Calc_return_Value
+                Update_Calc_return_Value = ExpressionCalculation(tableno, Id, Tp, vColumnCalc, ArAllOperands, TempTab)
+                If Update_Calc_return_Value <> "0" And ColumnName.Contains("DATE") = False Then
+                    TempTab.Rows(0).Item(ColumnName) = Update_Calc_return_Value
+                    TempTab.AcceptChanges()
+                    If returnListText = "" Then
+                        returnListText = ColumnName & "#" & Update_Calc_return_Value
+                    Else
+                        returnListText = returnListText & "##" & ColumnName & "#" & Update_Calc_return_Value
+                    End If
+
                 End If
-
             End If
         Next
         Session("TempTable") = TempTab
