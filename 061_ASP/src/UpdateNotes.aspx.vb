@@ -54,6 +54,7 @@ Public Class UpdateNotes
         ' The value is joined to the file name without a separator, so it must end in a backslash,
         ' e.g. "C:\Lanmetec\" gives "C:\Lanmetec\MMupdater\Releasenotes.nte".
         UpdatePath = Reg.GetValue("Path")
+        Reg.Close()
         Listing = New IO.StreamReader(UpdatePath & "MMupdater\Releasenotes.nte")
 
         strLine = Listing.ReadToEnd
