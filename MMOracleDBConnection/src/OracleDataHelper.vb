@@ -46,7 +46,7 @@ Public NotInheritable Class OracleDataHelper
     Public Function TestConnectionString(ByVal ConnString As String) As Boolean Implements IOracleDataHelper.TestConnectionString
 
         Dim retValue As Boolean = False
-        Dim Conn As New OracleConnection(OracleConnectionString)
+        Dim Conn As New OracleConnection(ConnString)
         Try
             Conn.Open()
             retValue = True
@@ -213,7 +213,7 @@ Public NotInheritable Class OracleDataHelper
             Command.Parameters.Add("RC1", OracleDbType.RefCursor)
             Command.Parameters("RC1").Direction = ParameterDirection.Output
 
-            DR = Command.ExecuteReader()
+            DR = Command.ExecuteReader(CommandBehavior.CloseConnection)
 
 
         Catch oraExp As OracleException
@@ -229,7 +229,6 @@ Public NotInheritable Class OracleDataHelper
             If Connection.State <> ConnectionState.Closed Then Connection.Close()
             Command.Dispose()
             Connection.Dispose()
-            MM_Exceptions.Error_.WriteErrorLog(ex, request)
         End Try
 
         Return DR
@@ -241,6 +240,7 @@ Public NotInheritable Class OracleDataHelper
     ''' </summary>
     Public Function ExecuteScalar(ByVal request As DataRequest) As Integer Implements IOracleDataHelper.ExecuteScalar
 
+        Transaction = Nothing
         Try
             Connection = New OracleConnection()
             Command = New OracleCommand()
@@ -271,14 +271,19 @@ Public NotInheritable Class OracleDataHelper
             If request.RequestTransactional = True Then
                 Transaction = Connection.BeginTransaction()
             End If
-            ' The Finally block still runs after this Return, so the commit and the close happen
-            ' before the caller gets the value.
-            Return Command.ExecuteScalar()
+            Dim scalarResult As Integer = Command.ExecuteScalar()
+            If scalarResult = -1 Then
+                scalarResult = 1
+            End If
+            If request.RequestTransactional = True Then Transaction.Commit()
+            ' The Finally block still runs after this Return, so the close happens before the
+            ' caller gets the value.
+            Return scalarResult
 
 
         Catch oraExp As OracleException
             request.RequestException = oraExp
-            If request.RequestTransactional = True Then Transaction.Rollback()
+            If request.RequestTransactional = True AndAlso Transaction IsNot Nothing Then Transaction.Rollback()
 
             ExecuteScalar = -1
 
@@ -286,16 +291,12 @@ Public NotInheritable Class OracleDataHelper
 
         Catch ex As Exception
             request.RequestException = ex
-            If request.RequestTransactional = True Then Transaction.Rollback()
+            If request.RequestTransactional = True AndAlso Transaction IsNot Nothing Then Transaction.Rollback()
 
             ExecuteScalar = -1
 
             MM_Exceptions.Error_.WriteErrorLog(ex, request)
         Finally
-            If ExecuteScalar = -1 Then
-                ExecuteScalar = 1
-            End If
-            If request.RequestTransactional = True Then Transaction.Commit()
             If Connection.State <> ConnectionState.Closed Then Connection.Close()
             Command.Dispose()
             Connection.Dispose()
@@ -479,6 +480,7 @@ Public NotInheritable Class OracleDataHelper
 
     Public Function ExecuteNonQuery(ByVal request As DataRequest) As Integer Implements IOracleDataHelper.ExecuteNonQuery
 
+        Transaction = Nothing
         Try
             Connection = New OracleConnection()
             Command = New OracleCommand()
@@ -509,13 +511,18 @@ Public NotInheritable Class OracleDataHelper
                 Transaction = Connection.BeginTransaction()
             End If
 
-            ' The Finally block still runs after this Return, so the commit and the close happen
-            ' before the caller gets the row count.
-            Return Command.ExecuteNonQuery()
+            Dim rowCount As Integer = Command.ExecuteNonQuery()
+            If rowCount = -1 Then
+                rowCount = 1
+            End If
+            If request.RequestTransactional = True Then Transaction.Commit()
+            ' The Finally block still runs after this Return, so the close happens before the
+            ' caller gets the row count.
+            Return rowCount
 
         Catch oraExp As OracleException
             request.RequestException = oraExp
-            If request.RequestTransactional = True Then Transaction.Rollback()
+            If request.RequestTransactional = True AndAlso Transaction IsNot Nothing Then Transaction.Rollback()
 
             ExecuteNonQuery = -1
 
@@ -523,17 +530,12 @@ Public NotInheritable Class OracleDataHelper
 
         Catch ex As Exception
             request.RequestException = ex
-            If request.RequestTransactional = True Then Transaction.Rollback()
+            If request.RequestTransactional = True AndAlso Transaction IsNot Nothing Then Transaction.Rollback()
 
             ExecuteNonQuery = -1
 
             MM_Exceptions.Error_.WriteErrorLog(ex, request)
         Finally
-            If ExecuteNonQuery = -1 Then
-                ExecuteNonQuery = 1
-            End If
-            If request.RequestTransactional = True Then Transaction.Commit()
-
             If Connection.State <> ConnectionState.Closed Then Connection.Close()
             Command.Dispose()
             Connection.Dispose()
@@ -582,11 +584,14 @@ Public NotInheritable Class OracleDataHelper
                 Connection = New OracleConnection()
                 Command = New OracleCommand()
                 Connection.ConnectionString = Me.ConnectionString
+                Transaction = Nothing
                 Connection.Open()
                 Transaction = Connection.BeginTransaction()
+                Command.Connection = Connection
             End If
 
             ' Parameters are added to the shared Command, which the opening request created.
+            Command.Parameters.Clear()
             Command.CommandText = request.RequestCommand
             Command.CommandType = request.RequestCommandType
             Command.BindByName = True
@@ -607,6 +612,7 @@ Public NotInheritable Class OracleDataHelper
             ' open for the next call.
             If request.RequestTransactional = True And request.RequestCommit = True Then
                 Transaction.Commit()
+                Transaction = Nothing
                 If Connection.State <> ConnectionState.Closed Then
                     Connection.Close()
                 End If
@@ -625,7 +631,7 @@ Public NotInheritable Class OracleDataHelper
             MM_Exceptions.Error_.WriteErrorLog(oraExp, request)
 
             ' The rollback needs the transaction begun by the opening request of this series.
-            If request.RequestTransactional Then
+            If request.RequestTransactional AndAlso Transaction IsNot Nothing Then
                 Transaction.Rollback()
             End If
 
@@ -637,7 +643,7 @@ Public NotInheritable Class OracleDataHelper
 
             MM_Exceptions.Error_.WriteErrorLog(ex, request)
 
-            If request.RequestTransactional Then
+            If request.RequestTransactional AndAlso Transaction IsNot Nothing Then
                 Transaction.Rollback()
             End If
 
@@ -660,6 +666,7 @@ Public NotInheritable Class OracleDataHelper
         ' A new connection object is created even when the list is empty. The connection string is
         ' only set when the first item is read.
         Connection = New OracleConnection()
+        Transaction = Nothing
 
         Try
             For i = 0 To TransactionItems.Count - 1
@@ -691,22 +698,24 @@ Public NotInheritable Class OracleDataHelper
                     Next
                 End If
                 result = Command.ExecuteNonQuery()
+                Command.Dispose()
                 ' A commit happens after any item with both RequestTransactional and RequestCommit
                 ' set, not only after the last one. Items after that point run with no new
                 ' transaction begun.
                 If (oRequest.RequestTransactional And oRequest.RequestCommit) Then
                     Transaction.Commit()
+                    Transaction = Nothing
                 End If
             Next
 
         Catch oraExp As OracleException
-            Transaction.Rollback()
+            If Transaction IsNot Nothing Then Transaction.Rollback()
             result = -1
             MM_Exceptions.Error_.WriteErrorLog(oraExp, oRequest)
             Return result
         Catch ex As Exception
             MM_Exceptions.Error_.WriteErrorLog(ex, oRequest)
-            Transaction.Rollback()
+            If Transaction IsNot Nothing Then Transaction.Rollback()
             result = -1
             Return result
         Finally
@@ -717,6 +726,7 @@ Public NotInheritable Class OracleDataHelper
                 Connection.Close()
                 TransactionItems = Nothing
             End If
+            Connection.Dispose()
         End Try
         Return result
     End Function
