@@ -19,6 +19,7 @@ Imports System.Data.OleDb
 Public Class Table_GroupOrderNo
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
+    Private Shared ReadOnly SharedTableLock As New Object()
     Protected ReadOnly Property Profile() As System.Web.Profile.DefaultProfile
         Get
             Return CType(Context.Profile, System.Web.Profile.DefaultProfile)
@@ -44,6 +45,7 @@ Public Class Table_GroupOrderNo
         Dim dr As DataRow
         Dim isdefined As Boolean
         isdefined = False
+        SyncLock SharedTableLock
         For count = 0 To SharedValues.SharedTableLayoutdt.Rows.Count - 1
             If Not IsDBNull(SharedValues.SharedTableLayoutdt.Rows(count).Item("GROUP_NAME")) Then
                 If SharedValues.SharedTableLayoutdt.Rows(count).Item("GROUP_NAME").ToString() <> Groupname And SharedValues.SharedTableLayoutdt.Rows(count).Item("GROUP_ORDER") = Grouporder Then
@@ -61,10 +63,20 @@ Public Class Table_GroupOrderNo
                 End If
             Next
             SharedValues.SharedTableLayoutdt.AcceptChanges()
-            dr = SharedValues.SharedGroupNamedt.NewRow
-            dr("GROUP_NAME") = Groupname
-            dr("GROUP_ORDER") = Grouporder
-            SharedValues.SharedGroupNamedt.Rows.Add(dr)
+            Dim groupExists As Boolean = False
+            For Each gr As DataRow In SharedValues.SharedGroupNamedt.Rows
+                If gr.Item("GROUP_NAME").ToString() = Groupname Then
+                    gr.Item("GROUP_ORDER") = Grouporder
+                    groupExists = True
+                    Exit For
+                End If
+            Next
+            If Not groupExists Then
+                dr = SharedValues.SharedGroupNamedt.NewRow
+                dr("GROUP_NAME") = Groupname
+                dr("GROUP_ORDER") = Grouporder
+                SharedValues.SharedGroupNamedt.Rows.Add(dr)
+            End If
             SharedValues.SharedGroupNamedt.AcceptChanges()
             '正常
             Return 1
@@ -72,5 +84,6 @@ Public Class Table_GroupOrderNo
             '既に使われている番号を使用しようとした
             Return 0
         End If
+        End SyncLock
     End Function
 End Class
