@@ -29,10 +29,9 @@ Public Class Item_Graph
         DocList = Matrix.FindData(Param)
         If DocList.Rows.Count > 0 Then
             For i As Integer = 0 To DocList.Rows.Count - 1
-                ' Columns 1 to 6 become Val1 to Val6 and column 0 becomes MetaName. ToString never
-                ' returns Nothing, so every value goes through CInt. A DBNull turns into an empty
-                ' string, and CInt throws on it.
-                m_ListGraph.Add(New SelectGraph(DocList.Rows(i)(1).ToString, DocList.Rows(i)(2).ToString, DocList.Rows(i)(3).ToString, DocList.Rows(i)(4).ToString, DocList.Rows(i)(5).ToString, DocList.Rows(i)(6).ToString, DocList.Rows(i)(0).ToString))
+                ' Columns 1 to 6 become Val1 to Val6 and column 0 becomes MetaName. A DBNull in
+                ' columns 1 to 6 is passed as Nothing, so that value is left unset and reads as 0.
+                m_ListGraph.Add(New SelectGraph(CellText(DocList.Rows(i)(1)), CellText(DocList.Rows(i)(2)), CellText(DocList.Rows(i)(3)), CellText(DocList.Rows(i)(4)), CellText(DocList.Rows(i)(5)), CellText(DocList.Rows(i)(6)), DocList.Rows(i)(0).ToString))
             Next
         End If
 
@@ -43,6 +42,11 @@ Public Class Item_Graph
     ''' </summary>
     Public Function Get_Graph_Item() As List(Of SelectGraph)
         Return m_ListGraph
+    End Function
+
+    Private Shared Function CellText(ByVal Value As Object) As Object
+        If Value Is DBNull.Value Then Return Nothing
+        Return Value.ToString
     End Function
 End Class
 
@@ -165,16 +169,18 @@ Public Module GenRequest
         ' GetResponse sends the request and blocks until a response arrives.
         Dim NewResponse As WebResponse = NewRequest.GetResponse()
 
-        Dim SR As StreamReader
-        SR = New StreamReader(NewResponse.GetResponseStream())
+        Dim SR As StreamReader = Nothing
+        Try
+            SR = New StreamReader(NewResponse.GetResponseStream())
 
-        Dim NewPageText As String
-        NewPageText = SR.ReadToEnd()
-
-        ' The reader is closed first, then the response, so the connection is released once the
-        ' body has been read.
-        SR.Close()
-        NewResponse.Close()
+            Dim NewPageText As String
+            NewPageText = SR.ReadToEnd()
+        Finally
+            ' The reader is closed first, then the response, so the connection is released
+            ' whether or not the body is read in full.
+            If SR IsNot Nothing Then SR.Close()
+            NewResponse.Close()
+        End Try
 
     End Sub
 End Module
