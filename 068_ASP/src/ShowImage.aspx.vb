@@ -13,6 +13,7 @@ Partial Public Class ShowImage
         ' With no stored image, only the content type is sent.
         If SharedValues.ImageData IsNot Nothing Then
             Response.BinaryWrite(SharedValues.ImageData)
+            Response.End()
         End If
     End Sub
 End Class
