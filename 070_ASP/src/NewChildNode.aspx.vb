@@ -50,9 +50,13 @@ Public Class Nodes_NewChildNode
         ' returned HTML already shows the new child.
         Dim Dt As DataTable = SharedValues.TempChildTable
         Dim Dr As DataRow = Dt.NewRow
-        ' "hh" is the 12-hour clock, so 14:05:09 gives "020509", which becomes -20509. Two adds in
-        ' the same second, or twelve hours apart to the second, get the same number.
-        Dr.Item("Node_Num") = CInt(Now.ToString("hhmmss")) * -1
+        ' "hh" is the 12-hour clock, so 14:05:09 gives "020509", which becomes -20509. If that
+        ' number is already in the table, the next lower free number is used.
+        Dim NodeNum As Integer = CInt(Now.ToString("hhmmss")) * -1
+        Do While Dt.Select("Node_Num = " & NodeNum.ToString(System.Globalization.CultureInfo.InvariantCulture)).Length > 0
+            NodeNum -= 1
+        Loop
+        Dr.Item("Node_Num") = NodeNum
         Dr.Item("Node_Desc") = Description
         Dr.Item("Node_Type") = NodeType
         Dr.Item("Create_Date") = Now
