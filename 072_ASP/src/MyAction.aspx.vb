@@ -41,11 +41,16 @@ Public Class FavouritesNodes_MyAction
             Dim oDR As IDataReader
             oDR = oNodes.GetNodalDisplayInformationforNode(Nodal_ID)
             If Not oDR Is Nothing Then
-                oDR.Read()
-                ' A null description keeps whatever heading was already set.
-                If Not IsDBNull(oDR("Node_Desc")) Then
-                    Me.sNodeName.InnerText = oDR("Node_Desc").ToString
-                End If
+                Try
+                    If oDR.Read() Then
+                        ' A null description keeps whatever heading was already set.
+                        If Not IsDBNull(oDR("Node_Desc")) Then
+                            Me.sNodeName.InnerText = oDR("Node_Desc").ToString
+                        End If
+                    End If
+                Finally
+                    oDR.Close()
+                End Try
             End If
 
 
