@@ -537,7 +537,7 @@ Namespace ASP
             __ctrl.ID = "btnNewDocumentReference"
             __ctrl.Text = "New"
             __ctrl.CssClass = "gButton"
-            __ctrl.OnClientClick = "return ValidateInput();return confirm('Do you want to generate the new reference no. for the selected Document Node and Document Class?'); "
+            __ctrl.OnClientClick = "if (!ValidateInput()) return false;return confirm('Do you want to generate the new reference no. for the selected Document Node and Document Class?'); "
             Return __ctrl
         End Function
 
