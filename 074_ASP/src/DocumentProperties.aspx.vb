@@ -97,6 +97,10 @@ Partial Class Document_DocumentProperties
             Dim strGrantType As String
             Dim intUserID As Integer = Session("userid")
 
+            DocumentDT = oDocument.GetDocumentDetailForDoc(DOC_NO)
+            If DocumentDT.Rows.Count > 0 AndAlso Not IsDBNull(DocumentDT.Rows(0).Item("CREATED_BY")) Then
+                DocOwnedBy = DocumentDT.Rows(0).Item("CREATED_BY")
+            End If
             If DocOwnedBy <> UserID Then
                 strGrantType = oCommonFunction.GET_GRANT_FOR_NODE(intUserID, "D", DOC_NO)
                 If Not strGrantType = "" Then
@@ -116,7 +120,6 @@ Partial Class Document_DocumentProperties
                     End If
                 End If
             End If
-            DocumentDT = oDocument.GetDocumentDetailForDoc(CInt(Request.Params("RefNo").ToString()))
             sMode = "E"
         Else
             sMode = "N"
@@ -181,7 +184,7 @@ Partial Class Document_DocumentProperties
             SUBMISSION_URL = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_URL")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_URL"))
             SUBMISSION_DATE = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_DATE")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_DATE"))
             SUBMISSION_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_BY")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_BY"))
-            DOC_STATUS_BY = IIf(IsDBNull("DOC_STATUS_BY"), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
+            DOC_STATUS_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("DOC_STATUS_BY")), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
             DOC_DATETIME = IIf(IsDBNull(DocumentDT.Rows(0).Item("DOC_DATETIME")), Nothing, DocumentDT.Rows(0).Item("DOC_DATETIME"))
             CREATE_DATE = IIf(IsDBNull(DocumentDT.Rows(0).Item("CREATE_DATE")), Nothing, DocumentDT.Rows(0).Item("CREATE_DATE"))
             CREATED_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("CREATED_BY")), Nothing, DocumentDT.Rows(0).Item("CREATED_BY"))
@@ -199,9 +202,12 @@ Partial Class Document_DocumentProperties
             SetDocumentNodeCombo(DOC_STATUS)
             GetNodeDescription(NODE_NUM)
             SetDocumentStatusAndAlert(DOC_NO)
-            GetLatestDocumentAndSetAlertPanel(SUBMISSION_URL, SUBMISSION_DATE, UserID)
+            GetLatestDocumentAndSetAlertPanel(SUBMISSION_URL, SUBMISSION_DATE, DOC_STATUS_BY)
 
         Catch EX As Exception
+            lblError.Text = "Error occured while loading the document"
+            lblError.Visible = True
+            btnSaveDocumentProperties.Visible = False
         End Try
     End Sub
 
@@ -562,7 +568,7 @@ Partial Class Document_DocumentProperties
                 SUBMISSION_URL = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_URL")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_URL"))
                 SUBMISSION_DATE = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_DATE")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_DATE"))
                 SUBMISSION_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_BY")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_BY"))
-                DOC_STATUS_BY = IIf(IsDBNull("DOC_STATUS_BY"), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
+                DOC_STATUS_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("DOC_STATUS_BY")), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
             End If
         End If
 
@@ -583,7 +589,8 @@ Partial Class Document_DocumentProperties
             DOC_STATUS = "N"
             AuditID = oDocument.INSERT_MMDOCUMENT(DOC_REF, DOC_DESC, DOC_TYPE, DOC_CLASS, VERSION, SYNOPSIS, CREATE_DATE, _
                                 CREATED_BY, SUBMISSION_URL, SUBMISSION_DATE, SUBMISSION_BY, DOC_STATUS, _
-                                DOC_DATETIME, DOC_STATUS_BY, NODE_NUM, SERVICE_DONE, False)
+                                DOC_DATETIME, DOC_STATUS_BY, NODE_NUM, SERVICE_DONE, True)
+            DOC_NO = AuditID
             If AuditID = -1 Then
                 lblError.Text = "Error occured while processing your request"
                 lblError.Visible = True
@@ -712,7 +719,7 @@ Partial Class Document_DocumentProperties
                 SUBMISSION_URL = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_URL")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_URL"))
                 SUBMISSION_DATE = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_DATE")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_DATE"))
                 SUBMISSION_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("SUBMISSION_BY")), Nothing, DocumentDT.Rows(0).Item("SUBMISSION_BY"))
-                DOC_STATUS_BY = IIf(IsDBNull("DOC_STATUS_BY"), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
+                DOC_STATUS_BY = IIf(IsDBNull(DocumentDT.Rows(0).Item("DOC_STATUS_BY")), Nothing, DocumentDT.Rows(0).Item("DOC_STATUS_BY"))
             End If
         End If
 
@@ -733,7 +740,7 @@ Partial Class Document_DocumentProperties
                                 CREATED_BY, SUBMISSION_URL, SUBMISSION_DATE, SUBMISSION_BY, DOC_STATUS, _
                                 DOC_DATETIME, DOC_STATUS_BY, NODE_NUM, SERVICE_DONE, True)
             DOC_NO = AuditID
-            If IsDBNull(AuditID) = True Then
+            If AuditID = -1 Then
                 lblError.Text = "Error occured while processing your request"
                 lblError.Visible = True
                 Exit Sub
@@ -1078,6 +1085,9 @@ Partial Class Document_DocumentProperties
     Private Sub DELETE_DOCUMENT(ByVal REFNUMBER As Integer)
         Dim resulst As Integer
         resulst = oDocument.Delete_MMDocument(REFNUMBER)
+        If resulst = -1 Then
+            Throw New ApplicationException("Document " & REFNUMBER & " could not be deleted.")
+        End If
     End Sub
 
     Private Function CanDeleteDocument(ByVal RefNo As Integer) As Boolean
