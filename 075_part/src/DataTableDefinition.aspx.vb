@@ -7,7 +7,7 @@ Partial Public Class Table_DataTableDefinition
     Protected ParamString As Integer
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        ParamString = CInt(IIf(Not (Request.Params("RefNo") Is Nothing), CInt(Request.Params("RefNo").ToString), ""))
+        If Not (Request.Params("RefNo") Is Nothing) Then ParamString = CInt(Request.Params("RefNo").ToString)
 
     End Sub
     ''' <summary>
