@@ -63,6 +63,7 @@ Public Class Nodes_AddNewNodeType
                     TypeCode = Request.QueryString("TypeCode")
                     LoadNodeTypeData(TypeCode)
                 Catch ex As Exception
+                    Throw
                 End Try
             End If
 
@@ -74,6 +75,7 @@ Public Class Nodes_AddNewNodeType
         Dim drNodeType As IDataReader
         drNodeType = oNodeType.SELECT_MMNODETYPE_FOR_NODETYPE(Type_Code)
         If Not drNodeType Is Nothing Then
+            Try
             drNodeType.Read()
 
 
@@ -82,10 +84,16 @@ Public Class Nodes_AddNewNodeType
             txtNodeTypeCode.ReadOnly = True
             txtNodeTypeCode.Text = drNodeType("TYPE_CODE").ToString
             txtDescription.Text = drNodeType("TYPE_DESC").ToString
+            ' The list holds only the classes of active types, so the stored class is added when missing.
+            If drpNodeTypeClass.Items.FindByValue(drNodeType("TYPE_CLASS").ToString) Is Nothing Then
+                drpNodeTypeClass.Items.Add(drNodeType("TYPE_CLASS").ToString)
+            End If
             drpNodeTypeClass.SelectedValue = drNodeType("TYPE_CLASS").ToString
             drpNodeActive.SelectedValue = drNodeType("Active").ToString
 
+            Finally
             drNodeType.Close()
+            End Try
         End If
     End Sub
 
@@ -172,6 +180,10 @@ Public Class Nodes_AddNewNodeType
             TypeClass = txtNodeTypeClass.Text
         Else
             TypeClass = drpNodeTypeClass.SelectedValue
+        End If
+
+        If Not IsValidInput() Then
+            Exit Sub
         End If
 
         If Not Request.QueryString("TypeCode") Is Nothing Then
