@@ -87,6 +87,7 @@ Public Module _Excel
         Dim ErrMsg As String
         Dim Document As MM_Document.Document
         Dim ExcelRange As Object
+        Dim ExcelWorkBook As Object, ExcelSheet As Object
         Dim sb As New System.Text.StringBuilder
         Document = New MM_Document.Document(Provider, ConnectionStr)
         Dim MyTable As DataTable = Document.GET_DOC_BLOB(DocNo)
