@@ -124,6 +124,7 @@ Public Module _Project
             ' success as well.
             GoTo ExitFunction
         Catch ex As Exception
+            Return ex.Message
         Finally
             msproject2 = Nothing
             msproject = Nothing
