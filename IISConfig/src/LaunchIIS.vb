@@ -10,8 +10,10 @@ Module LaunchIIS
         Console.Write("Reading Entry From Registry.............")
         Console.WriteLine("*")
         ' A missing key ends the program without any message.
-        If Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True) Is Nothing Then Exit Sub
-        Dim Key As Microsoft.Win32.RegistryKey
+        Dim Probe As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True)
+        If Probe Is Nothing Then Exit Sub
+        Probe.Close()
+        Dim Key As Microsoft.Win32.RegistryKey = Nothing
         Try
             Key = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True)
             Dim ApplicationName As String
@@ -40,6 +42,8 @@ Module LaunchIIS
             Process.Start("Explorer", "http://" & Environ("COMPUTERNAME") + "/" + ApplicationName + "/login.aspx")
         Catch ex As system.Exception
             Console.Write("Error Occured while loading the application. Error detail: " + ex.Message)
+        Finally
+            If Key IsNot Nothing Then Key.Close()
         End Try
     End Sub
 End Module
