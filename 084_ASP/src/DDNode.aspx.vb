@@ -72,7 +72,7 @@ Public Class Nodes_DDNode
         If ONodes.DD_GetNodeExistanceInStructure(TruncateString(NodeFrom), TruncateString(NodeTo)) > 0 Then
             Result = "NoChange"
         Else
-            ONodes.DD_CHANGEPARENTS(TruncateString(NodeFrom), TruncateString(NodeTo), User.Identity.Name).ToString()
+            Result = ONodes.DD_CHANGEPARENTS(TruncateString(NodeFrom), TruncateString(NodeTo), User.Identity.Name).ToString()
         End If
         Return (Result)
     End Function
