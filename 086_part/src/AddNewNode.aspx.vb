@@ -685,13 +685,20 @@ Public Class Nodes_AddNewNode
         Dim intLength As Integer = FileUpd.PostedFile.ContentLength
         If intLength > 0 Then
             SharedValues.Content = FileUpd.PostedFile.ContentType
-            ' A VB array bound is its upper index, so a 1000-byte upload gives a 1001-byte array.
-            Dim byteInput(intLength) As Byte
-            stream.Read(byteInput, 0, intLength)
-            ' With no upload, the image data and content type passed to the save are whatever
-            ' SharedValues already holds.
+            ' A VB array bound is its upper index, so the bound is one less than the upload length.
+            Dim byteInput(intLength - 1) As Byte
+            Dim intRead As Integer = 0
+            Do While intRead < intLength
+                Dim intCount As Integer = stream.Read(byteInput, intRead, intLength - intRead)
+                If intCount <= 0 Then Exit Do
+                intRead += intCount
+            Loop
+            ' With no upload, no image data or content type is passed to the save.
             SharedValues.ImageData = byteInput
             imgNode.ImageUrl = "../showimage.aspx"
+        Else
+            SharedValues.Content = Nothing
+            SharedValues.ImageData = Nothing
         End If
         ' The node is saved together with all four selection tables in one call. A result of -1
         ' skips the redirect and leaves the page as it is.
