@@ -128,7 +128,7 @@ Partial Public Class Searches_SpecificItemSearch
 
         WordArray(10) = "TO"
         WordArray(11) = "AS"
-        WordArray(11) = ""
+        WordArray(12) = ""
         Dim Number1 As Integer
         Dim Number2 As Integer
         Dim EndNumber As Integer
@@ -185,7 +185,7 @@ Partial Public Class Searches_SpecificItemSearch
         For EndNumber = 0 To arrayTemp.Length - 1
 
             For i = 0 To WordArray.Length - 1
-                ' The blank entries at the end of the list match the empty tokens that runs of
+                ' The blank entry at the end of the list matches the empty tokens that runs of
                 ' spaces produce, so those tokens are dropped as well.
                 If arrayTemp(EndNumber) = WordArray(i) Then
                     WordFound = True
@@ -439,6 +439,7 @@ Partial Public Class Searches_SpecificItemSearch
                     ElseIf Type = "NodeType" Then
                     ElseIf Type = "DocClassTemp" Then
                     ElseIf Type = "TableDocClass" Then
+                        WordData.Item("TableNo") = PhraseStringTable.Rows(a).Item("TABLENO")
                     ElseIf Type = "TablesData" Then
                         WordData.Item("Timeperiod") = PhraseStringTable.Rows(a).Item("Timeperiod")
                         WordData.Item("Id") = PhraseStringTable.Rows(a).Item("Id")
