@@ -47,12 +47,14 @@ Partial Public Class Admin_ConfigSMTP
         Catch ex As Exception
             lblError.Text = "Please check your registry setting."
             lblError.Visible = True
+        Finally
+            If MMSMTPRegKey IsNot Nothing Then MMSMTPRegKey.Close()
         End Try
     End Sub
     Private Sub ReadRegistryAndLoadSetting()
         Try
-            If Registry.LocalMachine.OpenSubKey(MM_SMTP_REG_PATH, True) IsNot Nothing Then
-                MMSMTPRegKey = Registry.LocalMachine.OpenSubKey(MM_SMTP_REG_PATH, True)
+            MMSMTPRegKey = Registry.LocalMachine.OpenSubKey(MM_SMTP_REG_PATH, True)
+            If MMSMTPRegKey IsNot Nothing Then
                 txtName.Text = MMSMTPRegKey.GetValue("SMTP_MAIL_SERVER_NAME").ToString
                 txtDescription.Text = MMSMTPRegKey.GetValue("SMTP_MAIL_SERVER_DESC").ToString
                 txtEmailPrefix.Text = MMSMTPRegKey.GetValue("SMTP_MAIL_SERVER_EMAIL_PREFIX").ToString
@@ -72,6 +74,9 @@ Partial Public Class Admin_ConfigSMTP
         Catch ex As Exception
             lblError.Text = "Please check your registry setting."
             lblError.Visible = True
+        Finally
+            If MMSMTPRegKey IsNot Nothing Then MMSMTPRegKey.Close()
+            If MMDBRegKey IsNot Nothing Then MMDBRegKey.Close()
         End Try
 
     End Sub
@@ -79,6 +84,7 @@ Partial Public Class Admin_ConfigSMTP
         Dim MMSMTPKey As RegistryKey
         MMSMTPKey = Registry.LocalMachine.CreateSubKey(MM_SMTP_REG_PATH, RegistryKeyPermissionCheck.ReadWriteSubTree)
         MMSMTPRegKey = Registry.LocalMachine.OpenSubKey(MM_SMTP_REG_PATH, True)
+        MMSMTPKey.Close()
         MMSMTPRegKey.SetValue("SMTP_MAIL_SERVER_NAME", "")
         MMSMTPRegKey.SetValue("SMTP_MAIL_SERVER_DESC", "")
         MMSMTPRegKey.SetValue("SMTP_MAIL_SERVER_EMAIL_PREFIX", "")
@@ -92,6 +98,7 @@ Partial Public Class Admin_ConfigSMTP
         Dim MMDBKey As RegistryKey
         MMDBKey = Registry.LocalMachine.CreateSubKey(MM_DB_REG_PATH, RegistryKeyPermissionCheck.ReadWriteSubTree)
         MMDBRegKey = Registry.LocalMachine.OpenSubKey(MM_DB_REG_PATH, True)
+        MMDBKey.Close()
         MMDBRegKey.SetValue("SLEEP_TIME", "1800") '= 30 Minutes 
         MMDBRegKey.SetValue("MAIL_FOLDER", "Temp")
         MMDBRegKey.SetValue("DB_PROVIDER", "SqlServer")
