@@ -56,9 +56,14 @@ Public Class Table_CreateNewDSN2
         Dim Last_User, Description, SERVER_NAME As String
         Dim Driver_Name As String = DVR
         Dim Driver_Path As String = "C:\Windows\System32\sqlsrv32.dll"
+        Dim Driver_Key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\ODBC\ODBCINST.INI\" + DVR)
+        If Driver_Key IsNot Nothing Then
+            Driver_Path = CStr(Driver_Key.GetValue("Driver", Driver_Path))
+            Driver_Key.Close()
+        End If
         Dim DESN As String
         Dim Database_Name As String = ""
-        Description = txtDSNDesc.Text.Replace("'", "''")
+        Description = txtDSNDesc.Text
         SERVER_NAME = txtserver.Text.Trim()
 
         Last_User = "DSN Description"
@@ -91,7 +96,7 @@ Public Class Table_CreateNewDSN2
                             ByVal Server_Name As String) As Boolean
 
         Dim ODBCSourcesKey, ODBCNewKey As String
-        Dim objSourceRegKey As RegistryKey
+        Dim objSourceRegKey As RegistryKey = Nothing
         Dim objNewRegKey As RegistryKey = Registry.LocalMachine
         ODBCNewKey = "SOFTWARE\ODBC\ODBC.INI\" + DSN
         ODBCSourcesKey = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
@@ -116,6 +121,8 @@ Public Class Table_CreateNewDSN2
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If objSourceRegKey IsNot Nothing Then objSourceRegKey.Close()
         End Try
     End Function
 
