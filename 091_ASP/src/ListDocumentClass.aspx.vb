@@ -69,6 +69,7 @@ Public Class Document_ListDocumentClass
 
             End If
         Catch ex As Exception
+            Throw
 
         End Try
 
