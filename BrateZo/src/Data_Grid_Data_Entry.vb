@@ -265,7 +265,9 @@ Public Class Data_Grid_Data_Entry
         Result = _Helper.ExecuteDataTable(req)
 
         If Result IsNot Nothing Then
-            If Not IsDBNull(Result.Rows(0).Item("LINK_COLUMN")) Then
+            If Result.Rows.Count = 0 Then
+                ReturnVal = 1
+            ElseIf Not IsDBNull(Result.Rows(0).Item("LINK_COLUMN")) Then
                 ReturnVal = IIf(Result.Rows(0).Item("LINK_COLUMN").ToString = "", 1, 0)
             Else
                 ReturnVal = 1
