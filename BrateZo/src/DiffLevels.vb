@@ -46,7 +46,7 @@ Public Class DiffLevels
         End Try
     End Function
 
-Private Function GetOperandValue(ByVal TableNo As Integer, ByVal ID As String, ByVal NodeNo As Integer, ByVal Column_Name As String) As Integer
+Private Function GetOperandValue(ByVal TableNo As Integer, ByVal ID As String, ByVal NodeNo As Integer, ByVal Column_Name As String) As Decimal
 Dim strValue As String
 Dim objRequest As New DataRequest(_Provider)
 Try
@@ -62,7 +62,7 @@ End If
 objRequest.RequestCommand = "Select " & dtColumns.Columns(Column_Name).ColumnName & " From MMData Where TableNo = " & TableNo & " And ID = '" & Replace(ID, "'", "''") & "'" & " And NODE_NO = " & NodeNo
 objRequest.RequestCommandType = CommandType.Text
 strValue = _Helper.ExecuteAndReadString(objRequest, Column_Name)
-' The text is converted to Integer on return. A value that cannot convert is
+' The text is converted to Decimal on return. A value that cannot convert is
 ' caught, and the function then returns 0.
 Return strValue
 Catch ex As Exception
