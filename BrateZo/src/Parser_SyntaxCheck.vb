@@ -194,7 +194,7 @@ Public Class Parser_SyntaxCheck
         MMPattern.AddPattern("DAY", "\bDAY\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
         MMPattern.AddPattern("MONTH", "\bMONTH\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
         MMPattern.AddPattern("YEAR", "\bYEAR\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
-        MMPattern.AddPattern("INT", "\bINT\([0-9]*.[0-9]+\)")
+        MMPattern.AddPattern("INT", "\bINT\([0-9]*\.?[0-9]+\)")
         ' The argument must be TIME1 to TIME5, NOW or DATETIME.
         MMPattern.AddPattern("HOUR", "\bHOUR\((?(?=\s*)\s*|^\s)(?(?=TIME([1-5]))TIME([1-5])|(?(?=NOW)NOW|DATETIME))(?(?=\s*)\s*|^\s)\)")
         MMPattern.AddPattern("MINUTE", "\bMINUTE\((?(?=\s*)\s*|^\s)(?(?=TIME([1-5]))TIME([1-5])|(?(?=NOW)NOW|DATETIME))(?(?=\s*)\s*|^\s)\)")
@@ -493,6 +493,7 @@ Public Class Parser_SyntaxCheck
         Next
         ' This is the last piece's outcome, so an empty text, or one ending in a separator, gives
         ' False.
+        If Regex.IsMatch(Trim(SplittedString), "^(NOW|TODAY|DATETIME)$") Then Return True
         Return myMatched
     End Function
 
