@@ -261,7 +261,7 @@ Partial Public Class PseudoTables : Implements IDisposable
         DataRequest.AddParameter("COLUMN_MANDATORY", COLUMN_MANDATORY, PrivaNor.DataRequest.datatype.schar)
         DataRequest.AddParameter("COLUMN_FILTER", COLUMN_FILTER, PrivaNor.DataRequest.datatype.schar)
         DataRequest.AddParameter("COLUMN_LIST", COLUMN_LIST, PrivaNor.DataRequest.datatype.schar)
-        _Helper.ExecuteNonQuery(DataRequest)
+        Return _Helper.ExecuteNonQuery(DataRequest)
 
     End Function
 
@@ -319,7 +319,7 @@ Partial Public Class PseudoTables : Implements IDisposable
         DataRequest.AddParameter("META_LINK_DOWN", META_LINK_DOWN, PrivaNor.DataRequest.datatype.sstring)
         DataRequest.AddParameter("META_LINK_DOWN_ID", META_LINK_DOWN_ID, PrivaNor.DataRequest.datatype.sstring)
         DataRequest.AddParameter("VALID_FORMAT", VALID_FORMAT, PrivaNor.DataRequest.datatype.sstring)
-        DataRequest.AddParameter("VALIDATION_LIST", VALIDATION_LIST, PrivaNor.DataRequest.datatype.sinteger)
+        DataRequest.AddParameter("VALIDATION_LIST", VALIDATION_LIST, PrivaNor.DataRequest.datatype.sstring)
         DataRequest.AddParameter("LINK_COLUMN", LINK_COLUMN, PrivaNor.DataRequest.datatype.sstring)
         DataRequest.AddParameter("VALID_TABLE", VALID_TABLE, PrivaNor.DataRequest.datatype.snumber)
         DataRequest.AddParameter("VALID_COLUMN", VALID_COLUMN, PrivaNor.DataRequest.datatype.sstring)
