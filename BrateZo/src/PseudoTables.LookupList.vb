@@ -98,7 +98,7 @@ Partial Public Class PseudoTables
                 ElseIf pieces(0) = "45" Or pieces(0) = "46" Or pieces(0) = "47" Or pieces(0) = "48" Then
                     sqlselect += " AND TIMEPERIOD='12-" & pieces(1) & "'"
                 ElseIf pieces(0) = "49" Or pieces(0) = "50" Or pieces(0) = "51" Or pieces(0) = "52" Then
-                    sqlselect += " AND TIMEPERIOD='04-" & pieces(1) & "'"
+                    sqlselect += " AND TIMEPERIOD='13-" & pieces(1) & "'"
                 End If
             End If
         ElseIf TimePeriod = "W" Then
