@@ -48,7 +48,7 @@ Partial Public Class PseudoTables
             End If
 
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
     Public Function SERVICE_DATA_ITEM_SEL_MMDATA(ByVal SCHEDULED As String) As DataTable
@@ -87,7 +87,7 @@ Partial Public Class PseudoTables
         objRequest.RequestCommand = "DEL_MMTABLEDEF"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("TABLENO", TABLENO, DataRequest.datatype.datatypeNumeric)
-        _Helper.ExecuteNonQuery(objRequest)
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     Public Function SERVICE_DATA_ITEM_SEL_MMTABLEDEF(ByVal TABLENO As Integer) As DataTable
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
@@ -195,7 +195,7 @@ Partial Public Class PseudoTables
     End Function
     Public Function SERVICE_INS_MMDATA_RECAL_META(ByRef TransactionList As ArrayList, ByVal Table_No As Integer, ByVal ID As String, ByVal TimePeriod As String, ByVal Node_No As Integer, ByVal ColList As String, ByVal ValList As String)
         Dim objRequest As New DataRequest(_Provider)
-        objRequest.RequestCommand = "INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,NODE_NO," & ColList & " )VALUES(" & Table_No & ",'" & TimePeriod & "','" & ID & "'," & Node_No & "," & ValList & ") "
+        objRequest.RequestCommand = "INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,NODE_NO," & ColList & " )VALUES(" & Table_No & ",'" & Replace(TimePeriod, "'", "''") & "','" & Replace(ID, "'", "''") & "'," & Node_No & "," & ValList & ") "
         objRequest.RequestCommandType = CommandType.Text
         TransactionList.Add(objRequest)
 
@@ -203,7 +203,7 @@ Partial Public Class PseudoTables
     End Function
     Public Function SERVICE_INS_MMDATA(ByRef TransactionList As ArrayList, ByVal Table_No As Integer, ByVal ID As String, ByVal TimePeriod As String, ByVal Node_No As Integer, ByVal ColList As String, ByVal ValList As String)
         Dim objRequest As New DataRequest(_Provider)
-        objRequest.RequestCommand = "INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,NODE_NO," & ColList & " )VALUES(" & Table_No & ",'" & TimePeriod & "','" & ID & "'," & Node_No & "," & ValList & ") "
+        objRequest.RequestCommand = "INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,NODE_NO," & ColList & " )VALUES(" & Table_No & ",'" & Replace(TimePeriod, "'", "''") & "','" & Replace(ID, "'", "''") & "'," & Node_No & "," & ValList & ") "
         objRequest.RequestCommandType = CommandType.Text
         _Helper.ExecuteNonQuery(objRequest)
         Return 0
@@ -302,7 +302,7 @@ Partial Public Class PseudoTables
     Public Function GetTblNAme(ByVal TABLE_OWNER As String, ByVal TABLENO As Integer) As DataTable
         Dim dttbl As New DataTable
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
-        objRequest.RequestCommand = "Select TABLENO,TABLE_NAME from MMTABLEDEF WHERE TABLE_OWNER=" & TABLE_OWNER & " AND ACTIVE='Y' AND TABLENO NOT IN(" & TABLENO & ")"
+        objRequest.RequestCommand = "Select TABLENO,TABLE_NAME from MMTABLEDEF WHERE TABLE_OWNER='" & Replace(TABLE_OWNER, "'", "''") & "' AND ACTIVE='Y' AND TABLENO NOT IN(" & TABLENO & ")"
         objRequest.RequestCommandType = CommandType.Text
         objRequest.RequestTransactional = False
         dttbl = _Helper.ExecuteDataTable(objRequest)
