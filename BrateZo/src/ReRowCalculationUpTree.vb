@@ -63,14 +63,15 @@ Public Class ReRowCalculationUpTree
 
                         Dim TableNoRef = CType(CStr(DtMetaRef.Rows(0)(0)), Integer)
                         Dim ColumnNameRef = CType(DtMetaRef.Rows(0)(1), String)
-                        Dim IdRef = CType(GetOperandValue(TableNo, ID, Meta_Link_up_ID), Integer)
+                        Dim IdRefValue As String = GetOperandValue(TableNo, ID, Meta_Link_up_ID)
                         Dim TimePeriodRef As String = CalcTimePeriod_Tree(TableNo, TableNoRef)
 
-                        If IsNothing(IdRef) Or CStr(IdRef) = "" Then
+                        If IsNothing(IdRefValue) Or IdRefValue = "" Then
 
                             MiscellaneousEntries(TableNo, ID, TimePeriodRef, Meta_Link_up_ID, "MissingID")
-
+                            Continue For
                         End If
+                        Dim IdRef = CType(IdRefValue, Integer)
 
                         'Fill Data in RowCalculation
                         ObjRowCalc.Fill_Data(TableNoRef, IdRef, TimePeriodRef)
@@ -85,7 +86,7 @@ Public Class ReRowCalculationUpTree
                                 MiscellaneousEntries(TableNo, ID, TimePeriodRef, Meta_Link_up_ID, "NotNumeric")
                             End If
 
-                            If IFEntryExists(TableNoRef, IdRef, ColumnNameRef) = True Then
+                            If IFEntryExists(TableNoRef, IdRef, ColumnNameRef, TimePeriodRef) = True Then
                                 Update_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
                             Else
                                 Insert_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
@@ -97,6 +98,7 @@ Public Class ReRowCalculationUpTree
 
                             NodeNos = GetNodeNo(TableNoRef, IdRef, TimePeriodRef)
 
+                            ArrLstNodeNum.Clear()
                             ArrLstNodeNum.Add(NodeNos)
                             FillAllParentNodes(NodeNos)
                             ObjDiffLevels = New DiffLevels(ConfigurationSettings.AppSettings("Provider"), ConfigurationSettings.AppSettings("ConnectionString"))
@@ -107,7 +109,7 @@ Public Class ReRowCalculationUpTree
                                 MiscellaneousEntries(TableNo, ID, TimePeriodRef, Meta_Link_up_ID, "NotNumeric")
                             End If
 
-                            If IFEntryExists(TableNoRef, IdRef, ColumnNameRef, "NULL", NodeNos) = True Then
+                            If IFEntryExists(TableNoRef, IdRef, ColumnNameRef, TimePeriodRef, NodeNos) = True Then
                                 Update_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
 
                             Else
@@ -125,7 +127,7 @@ Public Class ReRowCalculationUpTree
                 End If
             Next
         Catch ex As Exception
-
+            Throw
         Finally
             DtMetaRef.Dispose()
         End Try
@@ -139,7 +141,7 @@ Public Class ReRowCalculationUpTree
 
         Try
 
-            Request.RequestCommand = "Update MMData set " + ColumnName + " = '" + ColumnValue + "',TIMEPERIOD = '" + TimePeriod + "' Where TableNo = " & TableNo & " And ID = '" & ID & "'"
+            Request.RequestCommand = "Update MMData set " + ColumnName + " = '" + Replace(ColumnValue, "'", "''") + "' Where TableNo = " & TableNo & " And ID = '" & Replace(ID, "'", "''") & "' And TIMEPERIOD = '" & Replace(TimePeriod, "'", "''") & "'"
             Request.RequestCommandType = CommandType.Text
             ReturnValue = CType(_Helper.ExecuteNonQuery(Request), String)
 
@@ -163,7 +165,7 @@ Public Class ReRowCalculationUpTree
             NEXT_VISIT_DATE = Now.AddDays(CInt(VISIT_FREQ_DAYS))
             ColumnValue = GetNodeNo(Table_NO, ID, TimePrd)
 
-            If IsNothing(ColumnValue) Then
+            If ColumnValue = 0 Then
                 ColumnValue = Node_No
             End If
             Update_INFO(Table_NO, ID, TimePrd, VISIT_FREQ_DAYS, ASSIGNED_USER_ID, NEXT_VISIT_DATE, ColumnValue)
@@ -217,7 +219,7 @@ Public Class ReRowCalculationUpTree
 
         Try
 
-            Request.RequestCommand = "Update MMData set VISIT_FREQ_DAYS ='" + VISIT_FREQ_DAYS + "', ASSIGNED_USER_ID = '" + ASSIGNED_USER_ID + "', NEXT_VISIT_DATE = '" + NEXT_VISIT_DATE + "', NODENO = " & NODENO & " Where TableNo = " & Table_NO & " And ID = '" & ID & "' And TIMEPERIOD = '" & TimePrd & "'"
+            Request.RequestCommand = "Update MMData set VISIT_FREQ_DAYS ='" + VISIT_FREQ_DAYS + "', ASSIGNED_USER_ID = '" + ASSIGNED_USER_ID + "', NEXT_VISIT_DATE = '" + NEXT_VISIT_DATE + "', NODE_NO = " & NODENO & " Where TableNo = " & Table_NO & " And ID = '" & ID & "' And TIMEPERIOD = '" & TimePrd & "'"
             Request.RequestCommandType = CommandType.Text
             ReturnValue = CType(_Helper.ExecuteNonQuery(Request), String)
         Catch ex As Exception
@@ -233,7 +235,7 @@ Public Class ReRowCalculationUpTree
 
         Try
 
-            Request.RequestCommand = "Insert into MMData (TableNo, ID,TIMEPERIOD, " + ColumnName + ")VALUES (" & TableNo & ",'" + ID + "','" + TimePeriod + "','" + ColumnValue + "')"
+            Request.RequestCommand = "Insert into MMData (TableNo, ID,TIMEPERIOD, " + ColumnName + ")VALUES (" & TableNo & ",'" + Replace(ID, "'", "''") + "','" + Replace(TimePeriod, "'", "''") + "','" + Replace(ColumnValue, "'", "''") + "')"
             Request.RequestCommandType = CommandType.Text
             ReturnValue = _Helper.ExecuteNonQuery(Request)
 
@@ -287,16 +289,16 @@ Public Class ReRowCalculationUpTree
     Private Sub FindChildNode(ByVal ArrTemp As ArrayList)
 
         If ArrTemp.Count <> 0 Then
-            For j = 0 To ArrTemp.Count - 1
+            Do While ArrTemp.Count <> 0
                 Dim Node As Integer
                 Dim Index As Integer
                 If ArrTemp.Count <> 0 Then
-                    Node = CType(ArrTemp(j), Integer)
+                    Node = CType(ArrTemp(0), Integer)
                     Index = ArrTemp.IndexOf(CStr(Node))
                     ArrTemp.RemoveAt(Index)
                     FillAllParentNodes(Node)
                 End If
-            Next
+            Loop
         End If
 
     End Sub
@@ -440,17 +442,17 @@ Public Class ReRowCalculationUpTree
 
                 ElseIf TimePeriod_Main = "M" Then
                     If TimePeriod_Ref = "Y" Then
-                        Return mainvalue = Split(TimePeriod_Main, "-")(1)
+                        Return Split(TimePeriod_Main, "-")(1)
                     ElseIf TimePeriod_Ref = "Q" Then
                         refvalue = Split(TimePeriod_Main, "-")(1)
                         If TimePeriod_Main.Contains("01-") Or TimePeriod_Main.Contains("02-") Or TimePeriod_Main.Contains("03-") Then
-                            Return mainvalue = ("Q1" & "-" & refvalue)
+                            Return ("Q1" & "-" & refvalue)
                         ElseIf TimePeriod_Main.Contains("04-") Or TimePeriod_Main.Contains("05-") Or TimePeriod_Main.Contains("06-") Then
-                            Return mainvalue = "Q2" & "-" & refvalue
+                            Return "Q2" & "-" & refvalue
                         ElseIf TimePeriod_Main.Contains("07-") Or TimePeriod_Main.Contains("08-") Or TimePeriod_Main.Contains("09-") Then
-                            Return mainvalue = "Q3" & "-" & refvalue
+                            Return "Q3" & "-" & refvalue
                         ElseIf TimePeriod_Main.Contains("10-") Or TimePeriod_Main.Contains("11-") Or TimePeriod_Main.Contains("12-") Then
-                            Return mainvalue = "Q4" & "-" & refvalue
+                            Return "Q4" & "-" & refvalue
                         Else
                             Return mainvalue
                         End If
@@ -497,7 +499,7 @@ Public Class ReRowCalculationUpTree
                         Dim strDate As String = "01/01/" & refvalue
                         WeekDate = CDate(strDate)
                         Dim NoofDays As Integer = CInt(TP) * 7
-                        WeekDate.AddDays(NoofDays)
+                        WeekDate = WeekDate.AddDays(NoofDays)
                         Dim Month As Integer = WeekDate.Month
                         mainvalue = CStr(Month) + "-" + refvalue
                         Return mainvalue
@@ -609,6 +611,7 @@ Last:
             If If_EntryExists(CInt(ASSIGNED_USER_ID), AlertType, AlertRef) Then
 
                 SMTP_DELETE_MMALERT_FOR_USER(CInt(ASSIGNED_USER_ID), AlertRef)
+            End If
 
                 If GetUser_Active(CInt(ASSIGNED_USER_ID)) = "N" Then
                     Exit Sub
@@ -624,7 +627,6 @@ Last:
                     ObjMail = New MM_Mail.Mail
                     ObjMail.SendMailToMultipleReceipent(SMTPHost, AdminMailID, Emails, Nothing, ErrorSubject, ErrorBody, Nothing, CInt(25))
                 End If
-            End If
 
         Catch ex As Exception
 
