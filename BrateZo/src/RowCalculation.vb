@@ -68,10 +68,11 @@ Public Class RowCalculation
                         strDelimiters = FormChar.ToString() + strDelimiters.ToString()
                         intFormLength = intFormLength - 1
                     Loop
+                    If strDelimiters <> "" Then Colvalue = Colvalue.ToString.Replace(strDelimiters, "")
+                    strDelimiters = ""
                 End If
                 intFormLength = intFormLength - 1
             Loop
-            If strDelimiters <> "" Then Colvalue = Colvalue.ToString.Replace(strDelimiters, "")
 
         End If
         Return Colvalue
@@ -197,7 +198,7 @@ Public Class RowCalculation
                 Expression = Mid(Expression, 2, 9999)
             End If
 
-            For i As Integer = 0 To ArAllOperands.Count - 1
+            For i As Integer = ArAllOperands.Count - 1 To 0 Step -1
                 If Expression.Contains(CStr(ArAllOperands.Item(i))) Then
                     Operand = CStr(ArAllOperands.Item(i))
                     OperandValue = GetOperandValue(TableNo, Id, TimePeriod, Operand)
@@ -305,7 +306,7 @@ Public Class RowCalculation
             If Not IsColumnName(ColName) Then Return Nothing
             _DataRequest.RequestCommand = "Update  MMDATA set " + ColName + " = '" + SqlText(Value) + "' where TABLENO = " & TableNo & " And ID = '" & SqlText(ID) & "'And TIMEPERIOD = '" & SqlText(TimePeriod) + "'"
             _DataRequest.RequestCommandType = CommandType.Text
-            Return UpdateValue = _Helper.ExecuteNonQuery(_DataRequest)
+            Return _Helper.ExecuteNonQuery(_DataRequest)
         Catch ex As Exception
 
         End Try
@@ -398,7 +399,7 @@ Public Class RowCalculation
             strvalue = _Helper.ExecuteAndReadString(_DataRequest, operand)
             Return strvalue
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
@@ -443,29 +444,30 @@ Public Class RowCalculation
                     Return TimePrd
                 Case "Y"
                     If CInt(Month) >= Period_Yr_Start Then
-                        Exit Select
+                        TimePrd = Year1
+                        Return TimePrd
                     Else
                         TimePrd = CStr(CDbl(Year1) - 1)
                         TimePrd = Format(TimePrd, "yyyy")
                         Return TimePrd
                     End If
                 Case "Q"
-                    If Period_Yr_Start = 1 Or Period_Yr_Start = 2 Or Period_Yr_Start = 3 Then
+                    If CInt(Month) = 1 Or CInt(Month) = 2 Or CInt(Month) = 3 Then
                         TimePrd = "Q1" + Year1
                         TimePrd = Format(TimePrd, "yyyy")
                         Return TimePrd
                     End If
-                    If Period_Yr_Start = 4 Or Period_Yr_Start = 5 Or Period_Yr_Start = 6 Then
+                    If CInt(Month) = 4 Or CInt(Month) = 5 Or CInt(Month) = 6 Then
                         TimePrd = "Q2" + Year1
                         TimePrd = Format(TimePrd, "yyyy")
                         Return TimePrd
                     End If
-                    If Period_Yr_Start = 7 Or Period_Yr_Start = 8 Or Period_Yr_Start = 9 Then
+                    If CInt(Month) = 7 Or CInt(Month) = 8 Or CInt(Month) = 9 Then
                         TimePrd = "Q3" + Year1
                         TimePrd = Format(TimePrd, "yyyy")
                         Return TimePrd
                     End If
-                    If Period_Yr_Start = 10 Or Period_Yr_Start = 11 Or Period_Yr_Start = 12 Then
+                    If CInt(Month) = 10 Or CInt(Month) = 11 Or CInt(Month) = 12 Then
                         TimePrd = "Q4" + Year1
                         TimePrd = Format(TimePrd, "yyyy")
                         Return TimePrd
@@ -474,7 +476,7 @@ Public Class RowCalculation
                     TimePrd = Month + Year1
                     Return TimePrd
                 Case "W"
-                    DayofWeek = Weekday(Date_TP, FirstDayOfWeek.Sunday)
+                    DayofWeek = DatePart(DateInterval.WeekOfYear, Date_TP, FirstDayOfWeek.Sunday)
                     TimePrd = CStr(DayofWeek) + Year1
                     Return TimePrd
             End Select
@@ -601,7 +603,7 @@ Public Class RowCalculation
             Next
             Return True
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
