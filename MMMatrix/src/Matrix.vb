@@ -188,23 +188,23 @@ Public Class Matrix : Implements IDisposable
             Obj_Req.RequestCommand = "SELECT convert(varchar(20),N.NODE_DESC) as NodeDesc," _
             & "floor(avg(D.VALUE1)) val1," _
             & "floor(avg(D.VALUE2)) val2," _
-            & "floor(avg(D.VALUE3)) val3 " _
-            & "floor(avg(D.VALUE5)) val4 " _
-            & "floor(avg(D.VALUE5)) val5 " _
-            & "floor(avg(D.VALUE6)) val6 " _
-            & "floor(avg(D.VALUE7)) val7 " _
-            & "floor(avg(D.VALUE8)) val8 " _
-            & "floor(avg(D.VALUE9)) val9 " _
-            & "floor(avg(D.VALUE10)) val10 " _
-            & "floor(avg(D.VALUE11)) val11 " _
-            & "floor(avg(D.VALUE12)) val12 " _
-            & "floor(avg(D.VALUE13)) val13 " _
-            & "floor(avg(D.VALUE14)) val14 " _
-            & "floor(avg(D.VALUE15)) val15 " _
-            & "floor(avg(D.VALUE16)) val16 " _
-            & "floor(avg(D.VALUE17)) val17 " _
-            & "floor(avg(D.VALUE18)) val18 " _
-            & "floor(avg(D.VALUE19)) val19 " _
+            & "floor(avg(D.VALUE3)) val3," _
+            & "floor(avg(D.VALUE4)) val4," _
+            & "floor(avg(D.VALUE5)) val5," _
+            & "floor(avg(D.VALUE6)) val6," _
+            & "floor(avg(D.VALUE7)) val7," _
+            & "floor(avg(D.VALUE8)) val8," _
+            & "floor(avg(D.VALUE9)) val9," _
+            & "floor(avg(D.VALUE10)) val10," _
+            & "floor(avg(D.VALUE11)) val11," _
+            & "floor(avg(D.VALUE12)) val12," _
+            & "floor(avg(D.VALUE13)) val13," _
+            & "floor(avg(D.VALUE14)) val14," _
+            & "floor(avg(D.VALUE15)) val15," _
+            & "floor(avg(D.VALUE16)) val16," _
+            & "floor(avg(D.VALUE17)) val17," _
+            & "floor(avg(D.VALUE18)) val18," _
+            & "floor(avg(D.VALUE19)) val19," _
             & "floor(avg(D.VALUE20)) val20 " _
             & "FROM MMDATA D,MMNODES N WHERE D.NODE_NO = N.NODE_NUM and D.TABLENO in(" _
             & Str_TableNo & ") group by D.NODE_NO , N.NODE_NUM ,N.NODE_DESC "
@@ -228,11 +228,18 @@ Public Class Matrix : Implements IDisposable
             Dim Arr_TableNo As New ArrayList
             Arr_TableNo = FindTableNo(Arr_ParentNode) 'Find the Tables which are available in User's Nodes structure
 
-            Dim Arr_MetaGroup As New ArrayList
+            Dim Arr_MetaGroup As ArrayList = Arr_TableNo
 
             If Arr_MetaGroup.Count > 0 Then
                 If GetColumnValue(Arr_MetaGroup).Tables.Count > 0 Then
-                    Return GetColumnValue(Arr_MetaGroup).Tables(0)
+                    DT_Data = GetColumnValue(Arr_MetaGroup).Tables(0)
+                    ' A value column with no data averages to NULL; the graphs draw it as 0.
+                    For Each DR As DataRow In DT_Data.Rows
+                        For i As Integer = 1 To DT_Data.Columns.Count - 1
+                            If IsDBNull(DR(i)) Then DR(i) = 0
+                        Next
+                    Next
+                    Return DT_Data
                 Else
                     Return DT_Data
                 End If
@@ -304,7 +311,7 @@ Public Class Matrix : Implements IDisposable
         If DT_Data.Rows.Count > 0 Then
 
             For i = 0 To DT_Data.Columns.Count - 2
-                ArrList_MaxValue.Add(DT_Data.Compute("Max(" & DT_Data.Columns(i + 1).ColumnName & ")", "").ToString) 'Get max value for particular column(table-wise)
+                ArrList_MaxValue.Add(CInt(DT_Data.Compute("Max(" & DT_Data.Columns(i + 1).ColumnName & ")", ""))) 'Get max value for particular column(table-wise)
                 Value.Add(DT_Data.Columns(i + 1).ColumnName)
             Next
 
@@ -332,23 +339,25 @@ Public Class Matrix : Implements IDisposable
 
             For i = 0 To Value.Count - 1
 
-                Str_X = Arr_Color(i).Split(",") 'get X value
+                Str_X = Arr_Color(i Mod Arr_Color.Length).Split(",") 'get X value
 
                 Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
                 Dim n As New System.Drawing.SolidBrush(c)
 
                 g.FillRectangles(n, New Rectangle() {New Rectangle(iBmapWidth - 35, (10 * (i + 1)) + 10 + (i * 3), 10, 10)}) 'fill the rectangle
                 g.DrawString(Value(i), Font, Brushes.Black, iBmapWidth - 23, (10 * (i + 1)) + 10 + (i * 3))
+                n.Dispose()
             Next
 
             For x = 0 To DT_Data.Rows.Count - 1
 
                 For j = 0 To DT_Data.Columns.Count - 2
 
-                    Str_X = Arr_Color(j).Split(",") 'get X value
+                    Str_X = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get X value
                     Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
                     Dim n As New System.Drawing.SolidBrush(c)
                     g.FillRectangles(n, New Rectangle() {New Rectangle(Barx, iBmapHeight - 40 - CInt(DT_Data.Rows(x).Item(j + 1).ToString), 10, CInt(DT_Data.Rows(x).Item(j + 1).ToString))})
+                    n.Dispose()
                     Barx = Barx + 10
                 Next
                 If x = 0 Then
@@ -362,11 +371,15 @@ Public Class Matrix : Implements IDisposable
             Next
 
             oBmp.Save(Str_Stream, System.Drawing.Imaging.ImageFormat.Gif)
+            g.Dispose()
+            oBmp.Dispose()
+            Font.Dispose()
 
             Return Str_Stream
 
         End If
 
+        Font.Dispose()
         Return Str_Stream
 
     End Function
@@ -402,7 +415,7 @@ Public Class Matrix : Implements IDisposable
 
             For j = 0 To DT_Data.Columns.Count - 2
 
-                Dim Str_X() As String = Arr_Color(j).Split(",") 'get X value
+                Dim Str_X() As String = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get X value
                 Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
                 m_brush = New SolidBrush(c)
 
@@ -411,16 +424,20 @@ Public Class Matrix : Implements IDisposable
 
                 m_c = m_c + m_n
                 If m_c > m_p2 Then
-                    m_n = m_n - (m_c - m_p2)
+                    m_n = Math.Max(0, m_n - (m_c - m_p2))
                 End If
                 m_of = m_a * m_n
                 m_g.FillPie(m_brush, r2, r1, r0, r, m_start, m_of)
+                m_brush.Dispose()
                 m_start = m_start + m_a * m_n
             Next
 
             m_Bi.Save(Str_Stream, System.Drawing.Imaging.ImageFormat.Gif)
+            m_g.Dispose()
+            m_Bi.Dispose()
         End If
 
+        Font.Dispose()
         Return Str_Stream
 
     End Function
@@ -440,7 +457,7 @@ Public Class Matrix : Implements IDisposable
             Dim y1 As Integer = 0
             Dim i, j As Integer
             For i = 0 To DT_Data.Columns.Count - 2
-                ArrList_MaxValue.Add(DT_Data.Compute("Max(" & DT_Data.Columns(i + 1).ColumnName & ")", "").ToString)
+                ArrList_MaxValue.Add(CInt(DT_Data.Compute("Max(" & DT_Data.Columns(i + 1).ColumnName & ")", "")))
                 Value.Add(DT_Data.Columns(i + 1).ColumnName)
             Next
 
@@ -466,18 +483,20 @@ Public Class Matrix : Implements IDisposable
                 ArrSortData.Reverse() 'To make the accending to descending order
 
                 For j = 0 To ArrSortData.Count - 1
-                    Dim Str_X() As String = Arr_Color(j).Split(",")
+                    Dim Str_X() As String = Arr_Color(j Mod Arr_Color.Length).Split(",")
                     Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
                     Dim n As New System.Drawing.SolidBrush(c)
                     g.FillRectangles(n, New Rectangle() {New Rectangle(10, (10 * (i + 1)) + y1, CInt(ArrSortData(j)) + 2, 10)})
 
                 Next
 
-                Dim Str_X1() As String = Arr_Color(i).Split(",")
+                If i < Value.Count Then
+                Dim Str_X1() As String = Arr_Color(i Mod Arr_Color.Length).Split(",")
                 Dim c1 As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X1(0)), Convert.ToInt16(Str_X1(1)), Convert.ToInt16(Str_X1(2)))
                 Dim n1 As New System.Drawing.SolidBrush(c1)
                 g.FillRectangles(n1, New Rectangle() {New Rectangle(15 + iMaxValue, (10 * (i + 1)) + y1, 10, 10)}) 'fill the rectangle
                 g.DrawString(Value(i), Font, Brushes.Black, 25 + iMaxValue, (10 * (i + 1)) + y1)
+                End If
                 y1 = y1 + 2
 
             Next
@@ -534,7 +553,7 @@ Public Class Matrix : Implements IDisposable
             Next
 
             If _Provider = "Oracle" Then
-                Obj_Req.RequestCommand = "SELECT TABLENO,COLUMN_NAME,META_NAME,META_GROUP,SHOW_TYPE, ISNULL(SHOW_X,'NODE_NO') SHOW_X FROM MMCOLUMNDEF Where TABLENO in(" & Str_TableNo & ") AND META_NAME IS NOT NULL"
+                Obj_Req.RequestCommand = "SELECT TABLENO,COLUMN_NAME,META_NAME,META_GROUP,SHOW_TYPE, NVL(SHOW_X,'NODE_NO') SHOW_X FROM MMCOLUMNDEF Where TABLENO in(" & Str_TableNo & ") AND META_NAME IS NOT NULL"
             Else
                 Obj_Req.RequestCommand = "SELECT TABLENO,COLUMN_NAME,META_NAME,META_GROUP,SHOW_TYPE, ISNULL(SHOW_X,'NODE_NO') SHOW_X FROM MMCOLUMNDEF Where TABLENO in(" & Str_TableNo & ") AND META_NAME IS NOT NULL AND META_NAME <> ''"
             End If
