@@ -62,17 +62,20 @@ Partial Public Class Document_AddNewDocumentClass
         oReader = oDocClass.GetDocClassDataForClassCode(DOC_CLASS)
 
         If Not oReader Is Nothing Then
-            oReader.Read()
-            txtClassCode.Text = oReader("DOC_CLASS").ToString()
-            txtDescription.Text = oReader("CLASS_DESC").ToString()
-            drpStatus.SelectedValue() = oReader("CLASS_ACTIVE").ToString()
-            drpDocumentType.SelectedValue = oReader("DOC_TYPE").ToString()
+            Try
+                If oReader.Read() Then
+                    txtClassCode.Text = oReader("DOC_CLASS").ToString()
+                    txtDescription.Text = oReader("CLASS_DESC").ToString()
+                    drpStatus.SelectedValue() = oReader("CLASS_ACTIVE").ToString()
+                    drpDocumentType.SelectedValue = oReader("DOC_TYPE").ToString()
 
-            ' The code is locked in edit mode because the update saves the code read from this
-            ' box, so changing it would update a different row.
-            txtClassCode.ReadOnly = True
-
-            oReader.Close()
+                    ' The code is locked in edit mode because the update saves the code read from this
+                    ' box, so changing it would update a different row.
+                    txtClassCode.ReadOnly = True
+                End If
+            Finally
+                oReader.Close()
+            End Try
         End If
 
     End Sub
