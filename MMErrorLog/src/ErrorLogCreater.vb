@@ -27,8 +27,11 @@ Public NotInheritable Class ErrorLogCreater
 
         Finally
             ' Runs even when a write fails, so the file is not left open.
-            sw.Flush()
-            sw.Close()
+            Try
+                sw.Flush()
+            Finally
+                sw.Close()
+            End Try
         End Try
     End Sub
 End Class
