@@ -74,6 +74,7 @@ Public Class Controls_DataDocTabStrip
             _oSelectedItem = New MenuItem()
             AddHandler _oMenu.MenuItemClick, AddressOf _oMenu_MenuItemClick
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -157,6 +158,7 @@ Public Class Controls_DataDocTabStrip
                 Me.lblNoDocClass.Visible = True
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Protected Sub GridTab_ItemCommand(ByVal source As System.Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles GridTab.ItemCommand
@@ -175,6 +177,7 @@ Public Class Controls_DataDocTabStrip
 
                 IdrImgae = Me._ObjDatadoc.GetImageFromDB(Me.DOcNO)
                 If Not IsNothing(IdrImgae) Then
+                    Try
 
                     While IdrImgae.Read()
 
@@ -183,10 +186,17 @@ Public Class Controls_DataDocTabStrip
                         End If
                         If Not IsDBNull(IdrImgae("SUBMISSION_URL")) Then
                             imagetype = IdrImgae("SUBMISSION_URL").ToString
-                            imagetype = imagetype.Substring(imagetype.LastIndexOf("."), imagetype.Length - imagetype.LastIndexOf("."))
+                            If imagetype.LastIndexOf(".") >= 0 Then
+                                imagetype = imagetype.Substring(imagetype.LastIndexOf("."), imagetype.Length - imagetype.LastIndexOf("."))
+                            Else
+                                imagetype = String.Empty
+                            End If
                         End If
 
                     End While
+                    Finally
+                        IdrImgae.Close()
+                    End Try
                 End If
                 If Not IsNothing(bytImage) Then
 
@@ -198,7 +208,9 @@ Public Class Controls_DataDocTabStrip
                         ElseIf (String.Compare(imagetype, ".tif", True) = 0 Or String.Compare(imagetype, ".tiff", True) = 0) Then
 
                             imagetype = ".bmp"
-                            TiffImage = New Bitmap(New MemoryStream(bytImage, 0, bytImage.Length))
+                            Using TiffStream As New MemoryStream(bytImage, 0, bytImage.Length)
+                            TiffImage = New Bitmap(TiffStream)
+                            Using TiffImage
                             image = TiffImage
                             desttiff = Me.Page.User.Identity.Name & "_" & TabID & TimePeriod & DOcNO
                             desttiff = desttiff.Replace(":", "").Replace(" ", "").Replace("-", "").Replace("/", "").Replace("\", "")
@@ -208,6 +220,8 @@ Public Class Controls_DataDocTabStrip
                             End If
                             SharedValues.Content = imagetype
                             SharedValues.ImageData = ReadFileToByteArray(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & desttiff & ".bmp")
+                            End Using
+                            End Using
                             Me.PnlImage.Visible = True
 
                             Me.ImageFromDB.ImageUrl = "../showimage.aspx"
@@ -225,7 +239,7 @@ Public Class Controls_DataDocTabStrip
 
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Protected Sub GridTab_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridTab.SelectedIndexChanged
@@ -253,7 +267,7 @@ Public Class Controls_DataDocTabStrip
     Public Function ReadFileToByteArray(ByVal fileName As String) As Byte()
 
 
-        Dim fs As FileStream = New FileStream(fileName, FileMode.OpenOrCreate, FileAccess.Read)
+        Using fs As FileStream = New FileStream(fileName, FileMode.OpenOrCreate, FileAccess.Read)
         Dim lngfile As Long = fs.Length
         Dim fileData(CInt(lngfile) - 1) As Byte
 
@@ -262,6 +276,7 @@ Public Class Controls_DataDocTabStrip
         Dim vbMemStream As MemoryStream = New MemoryStream(fileData)
 
         Return vbMemStream.ToArray()
+        End Using
 
     End Function
     Protected Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs)
