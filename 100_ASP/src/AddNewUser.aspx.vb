@@ -37,9 +37,9 @@ Partial Class AddNewUser
         LoadCreationAndLogonDetails()
         If Not (Session("UserType") = Nothing) Then
             UserType = Session("UserType").ToString()
-            If IsNothing(Request.QueryString("Mode")) And Not (UserType.ToUpper() = "A") Then
-                Response.Redirect("../home.aspx", True)
-            End If
+        End If
+        If (IsNothing(Request.QueryString("Mode")) OrElse IsNothing(Request.QueryString("uid"))) AndAlso (UserType Is Nothing OrElse Not (UserType.ToUpper() = "A")) Then
+            Response.Redirect("../home.aspx", True)
         End If
         If Not (IsNothing(Request.QueryString("Mode"))) Then
             If Not (Request.QueryString("Mode").ToString() = "") Then
@@ -63,7 +63,7 @@ Partial Class AddNewUser
                     UserID = Integer.Parse(Request.QueryString("uid"))
                     LoadUserData(UserID)
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             End If
@@ -149,12 +149,14 @@ Partial Class AddNewUser
             If Department <> rs("DEPARTMENT").ToString() Then
                 audittext &= "Department from '" & rs("DEPARTMENT").ToString() & "' to '" & Department & "', "
             End If
-            If Password <> EncMgr.DecodeEncryption(rs("USER_PASSWORD").ToString()) Then
+            DBPassword = EncMgr.DecodeEncryption(rs("USER_PASSWORD").ToString())
+            rs.Close()
+            If Password <> DBPassword Then
                 audittext &= "Password changed"
             End If
             If Not (Request.QueryString("Mode") Is Nothing) Then
                 If Not (Request.QueryString("Mode").ToUpper() = "") Then
-                    If Not (OldPassword = EncMgr.DecodeEncryption(rs("USER_PASSWORD").ToString())) Then
+                    If Not (OldPassword = DBPassword) Then
                         lblError.Text = "Password doesn't match, please re-enter correct old password."
                         lblError.Visible = True
                         Exit Sub
@@ -173,6 +175,9 @@ Partial Class AddNewUser
                 Else
                     Response.Redirect("UserList.aspx")
                 End If
+            Else
+                lblError.Text = "Error occured while processing your request."
+                lblError.Visible = True
             End If
 
         Else
