@@ -67,6 +67,8 @@ Public Module Error_
         Dim mailserv As String = SMTPKey.GetValue("SMTP_HOST_NAME").ToString()
         Dim MailServerMailAddress As String = SMTPKey.GetValue("SMTP_MAIL_SERVER_MAIL_ADDRESS").ToString()
         Dim MailServerPort As String = SMTPKey.GetValue("SMTP_PORT").ToString()
+        SMTPKey.Close()
+        If Lanmeteckey IsNot Nothing Then Lanmeteckey.Close()
         Dim EMAIL_SUPPORT As String = "support@helpdesk.example"
 
 
@@ -87,12 +89,14 @@ Public Module Error_
                 ' Module-level, so this holds the last mailed text across all requests.
                 MailMsg = MailBody.ToString()
                 objmail = CreateObject("MM_Mail.Mail")
-                objmail.SendMailToMultipleReceipent(mailserv, MailServerMailAddress, Recipients, Nothing, MailSubject, Environment.NewLine + MailMsg, Nothing, MailServerPort)
+                objmail.SendMailToMultipleReceipent(mailserv, MailServerMailAddress, Recipients, Nothing, MailSubject, Environment.NewLine + MailBody, Nothing, MailServerPort)
 
             Finally
-                SReader.Close()
+                If SReader IsNot Nothing Then
+                    SReader.Close()
 
-                SReader.Dispose()
+                    SReader.Dispose()
+                End If
 
             End Try
         End If
