@@ -24,7 +24,7 @@ Public Class DataGridDataEntry_DownLoadData
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ObjPseudoTable = New BrateZo.PseudoTables(Connection.Provider, Connection.Strings)
         ' With no parameters nothing is exported and the empty page is returned.
-        If Request.Params.Count > 0 Then
+        If Request.QueryString.Count > 0 Or Request.Form.Count > 0 Then
             If Request.Params("TabNo") IsNot Nothing Then
                 TableNo = Request.Params("TabNo").ToString
             End If
@@ -88,7 +88,11 @@ Public Class DataGridDataEntry_DownLoadData
                 End If
             Else
                 If SplitData(c).Trim.Length > 0 Then
-                    Headers = Headers & "," & """" & SplitData(c) & """"
+                    If Headers.Trim.Length > 0 Then
+                        Headers = Headers & "," & """" & SplitData(c) & """"
+                    Else
+                        Headers = """" & SplitData(c) & """"
+                    End If
                 End If
             End If
         Next
@@ -106,13 +110,13 @@ Public Class DataGridDataEntry_DownLoadData
                     If IsDate(Row.Item(i)) Then
                         RowToWrite = """" & Format(CDate(Row.Item(i)), "dd/MM/yyyy") & """"
                     Else
-                        RowToWrite = """" & Row.Item(i).ToString & """"
+                        RowToWrite = """" & Row.Item(i).ToString.Replace("""", """""") & """"
                     End If
                 Else
                     If IsDate(Row.Item(i)) Then
                         RowToWrite = RowToWrite & "," & """" & Format(CDate(Row.Item(i)), "dd/MM/yyyy") & """"
                     Else
-                        RowToWrite = RowToWrite & "," & """" & Row.Item(i).ToString & """"
+                        RowToWrite = RowToWrite & "," & """" & Row.Item(i).ToString.Replace("""", """""") & """"
                     End If
                 End If
             Next
@@ -171,13 +175,13 @@ Public Class DataGridDataEntry_DownLoadData
                     If IsDate(Row.Item(i)) Then
                         RowToWrite = """" & Format(CDate(Row.Item(i)), "dd/MM/yyyy") & """"
                     Else
-                        RowToWrite = """" & Row.Item(i).ToString & """"
+                        RowToWrite = """" & Row.Item(i).ToString.Replace("""", """""") & """"
                     End If
                 Else
                     If IsDate(Row.Item(i)) Then
                         RowToWrite = RowToWrite & "," & """" & Format(CDate(Row.Item(i)), "dd/MM/yyyy") & """"
                     Else
-                        RowToWrite = RowToWrite & "," & """" & Row.Item(i).ToString & """"
+                        RowToWrite = RowToWrite & "," & """" & Row.Item(i).ToString.Replace("""", """""") & """"
                     End If
                 End If
             Next
