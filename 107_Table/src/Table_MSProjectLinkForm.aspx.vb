@@ -15,6 +15,7 @@ Partial Public Class Table_MSProjectLinkForm
     Dim ObjCommon As MM_CommonFunctions.CommonFunctions
     Dim Dtable As DataTable
     Dim DocumentTable As New DataTable
+    Private Shared ReadOnly ProjectLock As New Object
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
@@ -101,12 +102,14 @@ Partial Public Class Table_MSProjectLinkForm
     ''' </summary>
     <AjaxPro.AjaxMethod()> Public Function CreateProjectDoc(ByVal DocNo As Integer) As String
 
-        MM_External._Project.ConnectionStr = Connection.Strings
-        MM_External._Project.Provider = Connection.Provider
-        MM_External._Project.UserIdentity = User.Identity.Name
-
         Dim DocumentName As String
-        DocumentName = MM_External._Project.CreateProjectDoc(DocNo)
+        SyncLock ProjectLock
+            MM_External._Project.ConnectionStr = Connection.Strings
+            MM_External._Project.Provider = Connection.Provider
+            MM_External._Project.UserIdentity = User.Identity.Name
+
+            DocumentName = MM_External._Project.CreateProjectDoc(DocNo)
+        End SyncLock
 
         Return DocumentName
 
@@ -114,11 +117,13 @@ Partial Public Class Table_MSProjectLinkForm
 
     <AjaxPro.AjaxMethod()> Public Function ProjectTestConnection(ByVal DocNo As String) As String
 
-        MM_External._Project.ConnectionStr = Connection.Strings
-        MM_External._Project.Provider = Connection.Provider
-        MM_External._Project.UserIdentity = User.Identity.Name
+        SyncLock ProjectLock
+            MM_External._Project.ConnectionStr = Connection.Strings
+            MM_External._Project.Provider = Connection.Provider
+            MM_External._Project.UserIdentity = User.Identity.Name
 
-        Return MM_External._Project.ProjectTestConnection(DocNo)
+            Return MM_External._Project.ProjectTestConnection(DocNo)
+        End SyncLock
 
     End Function
 
@@ -126,11 +131,13 @@ Partial Public Class Table_MSProjectLinkForm
 
         Dim objDoc As New MMComLib11Vx.CommanClass_MMData
 
-        MM_External._Project.ConnectionStr = Connection.Strings
-        MM_External._Project.Provider = Connection.Provider
-        MM_External._Project.UserIdentity = User.Identity.Name
+        SyncLock ProjectLock
+            MM_External._Project.ConnectionStr = Connection.Strings
+            MM_External._Project.Provider = Connection.Provider
+            MM_External._Project.UserIdentity = User.Identity.Name
 
-        Return MM_External._Project.TestConnectionProject(DocNo)
+            Return MM_External._Project.TestConnectionProject(DocNo)
+        End SyncLock
     End Function
 
     ' This function performs test connection for MS Project
@@ -139,7 +146,7 @@ Partial Public Class Table_MSProjectLinkForm
         Dim azContent() As Byte = Nothing
         Dim strFileName As String
         Dim lonFileSize As Integer
-        Dim FStream As FileStream
+        Dim FStream As FileStream = Nothing
         Dim BWriter As BinaryWriter
         Dim I As Integer
         Dim PathofFile As String = ""
@@ -209,6 +216,9 @@ Partial Public Class Table_MSProjectLinkForm
         Finally
             objActiveProject = Nothing
             objProject = Nothing
+            If FStream IsNot Nothing Then
+                FStream.Close()
+            End If
             ' The temp file is removed on both success and failure.
             If IO.File.Exists(PathofFile) = True Then
                 IO.File.Delete(PathofFile)
