@@ -242,7 +242,7 @@ Partial Public Class Table_ExcelLinkForm
             Thread.Sleep(100)
             ExcelSheet = ExcelWorkBook.Worksheets
             If ExcelWorkBook.Names.Count = 0 Then
-                MsgBox("Error: No name ranges in this excel file", MsgBoxStyle.Critical, "Lanmetec")
+                System.Diagnostics.Trace.TraceWarning("Error: No name ranges in this excel file")
                 Return list.ToString()
             End If
             While Not i = ExcelWorkBook.Names.Count
@@ -254,7 +254,7 @@ Partial Public Class Table_ExcelLinkForm
                 i = i + 1
             End While
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "Lanmetec")
+            System.Diagnostics.Trace.TraceError(ex.Message)
             Return ""
         Finally
             If ExcelApp IsNot Nothing Then
@@ -298,15 +298,22 @@ Partial Public Class Table_ExcelLinkForm
             End If
             writeStream = New FileStream(filename, FileMode.CreateNew)
             writer = New BinaryWriter(writeStream)
-            bytes = CType(FileData.Rows(0)(1), Byte())
-            Dim i As Integer
-            For i = 0 To bytes.Length - 1
-                writer.Write(bytes(i))
-            Next i
-
-            writer.Close()
-            writeStream.Close()
-            writeStream.Dispose()
+            Try
+                bytes = CType(FileData.Rows(0)(1), Byte())
+                Dim i As Integer
+                For i = 0 To bytes.Length - 1
+                    writer.Write(bytes(i))
+                Next i
+            Catch
+                writer.Close()
+                writeStream.Close()
+                DeleteFile(filename)
+                Throw
+            Finally
+                writer.Close()
+                writeStream.Close()
+                writeStream.Dispose()
+            End Try
         End If
         Return (filename)
     End Function
