@@ -45,10 +45,12 @@ Public Class GenerateChartImage
             ' An empty stream writes no image, while a Nothing stream throws here and reaches
             ' Page_Error.
             If Stream.Length > 0 Then
-                Dim img As Bitmap = New Bitmap(Stream)
-                Response.ContentType = "image/gif"
-                img.Save(Response.OutputStream, ImageFormat.Gif)
+                Using img As Bitmap = New Bitmap(Stream)
+                    Response.ContentType = "image/gif"
+                    img.Save(Response.OutputStream, ImageFormat.Gif)
+                End Using
             End If
+            Stream.Dispose()
 
         End If
     End Sub
