@@ -82,7 +82,9 @@ Public Class Nodal_Display_Alerts
         ' unchanged; a changed selection is built by LoadAlertTypeSection.
         If Not Page.IsPostBack Then
             LoadAlertType()
-            ListAlertForNode()
+            If IsNothing(Request.QueryString("ATV")) Then
+                ListAlertForNode()
+            End If
         ElseIf Me.ViewState("AlertType").ToString = "0" And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
             ListAlertForNode()
         ElseIf Me.ViewState("AlertType").ToString = "1" And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
@@ -131,12 +133,15 @@ Public Class Nodal_Display_Alerts
         If Not IsNothing(Request.QueryString("ATV")) Then
             drpAlertType.SelectedValue = Request.QueryString("ATV").ToString
             If drpAlertType.SelectedItem.Value = "0" Then
-                ListAllAlertDateWise()
+                ListAlertForNode()
             End If
             If drpAlertType.SelectedItem.Value = "1" Then
+                ListAllAlertDateWise()
+            End If
+            If drpAlertType.SelectedItem.Value = "2" Then
                 ListAllAlertTypeDetails()
             End If
-            If Not drpAlertType.SelectedValue = "0" And Not drpAlertType.SelectedValue = "1" Then ''Details for the perticular alert
+            If Not drpAlertType.SelectedValue = "0" And Not drpAlertType.SelectedValue = "1" And Not drpAlertType.SelectedValue = "2" Then ''Details for the perticular alert
                 ListSelectedAlertType(UserID, drpAlertType.SelectedValue)
             End If
             Me.ViewState("AlertType") = drpAlertType.SelectedItem.Value
@@ -147,7 +152,7 @@ Public Class Nodal_Display_Alerts
     End Sub
     ''' <summary>
     ''' Runs after Page_Load when the selection changes. It clears the panel and builds the list for
-    ''' the new value. Any exception is swallowed, which can leave the panel empty.
+    ''' the new value. Any exception shows an error in the label, and the panel may stay empty.
     ''' </summary>
     Protected Sub LoadAlertTypeSection(ByVal sender As Object, ByVal e As System.EventArgs) Handles drpAlertType.SelectedIndexChanged
         Dim ds As New DataSet
@@ -171,6 +176,8 @@ Public Class Nodal_Display_Alerts
             End If
             Me.ViewState("AlertType") = drpAlertType.SelectedItem.Value
         Catch ex As Exception
+            lblNoAlert.Text = "Error while performing db operation"
+            lblNoAlert.Visible = True
         End Try
     End Sub
     Private Sub SetGridAttribute(ByVal grd As AlertGrid, Optional ByVal HeaderText As String = Nothing)
