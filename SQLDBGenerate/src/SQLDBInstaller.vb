@@ -32,9 +32,11 @@ Public Class SQLDBInstaller
         Dim boolOfficeFound As Integer = 0
         If Not objOfficeRegKey11 Is Nothing Then
             boolOfficeFound = 1
+            objOfficeRegKey11.Close()
         End If
         If Not objOfficeRegKey12 Is Nothing Then
             boolOfficeFound = 1
+            objOfficeRegKey12.Close()
         End If
         Dim SysDir As String = System.Environment.SystemDirectory.ToString
 
@@ -142,9 +144,10 @@ Public Class SQLDBInstaller
                     Threading.Thread.Sleep(40000)
 
                     'ShortCut
-                    If Not Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True) Is Nothing Then
-                        Dim objDIRRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True)
+                    Dim objDIRRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\LANMETEC", True)
+                    If Not objDIRRegKey Is Nothing Then
                         Dim DirPath As String = objDIRRegKey.GetValue("Path")
+                        objDIRRegKey.Close()
                         DirPath = Left(DirPath, DirPath.Length - 1)
 
                         Dim ShortcutName As String = Mid(DirPath, DirPath.LastIndexOf("\") + 2, DirPath.Length - DirPath.LastIndexOf("\"))
@@ -164,6 +167,7 @@ Public Class SQLDBInstaller
                     MyBase.Install(stateSaver)
                 Catch exp As Exception
                     MsgBox("Error performing Commit tasks - " + exp.ToString, MsgBoxStyle.Exclamation)
+                    Throw New InstallException("Error performing Commit tasks - " + exp.Message, exp)
                 End Try
             End If
         Else
@@ -211,11 +215,11 @@ Public Class SQLDBInstaller
         Dim objODBCDriverRegKey As RegistryKey = Nothing
         Dim objRegSecurity As New RegistrySecurity
         Try
-            objRegSecurity = New RegistrySecurity
             objTouchStoneRegKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\ValriVan", True)
             objODBCDriverRegKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\ODBC", True)
+            objRegSecurity = objTouchStoneRegKey.GetAccessControl()
             objRegSecurity.AddAccessRule(New RegistryAccessRule("everyone", _
-                                            RegistryRights.FullControl, _
+                                            RegistryRights.ReadKey Or RegistryRights.WriteKey, _
                                             InheritanceFlags.ContainerInherit, _
                                             PropagationFlags.None, _
                                             AccessControlType.Allow))
@@ -224,9 +228,18 @@ Public Class SQLDBInstaller
                                             PropagationFlags.None, _
                                             AccessControlType.Allow))
             objTouchStoneRegKey.SetAccessControl(objRegSecurity)
-            objODBCDriverRegKey.SetAccessControl(objRegSecurity)
+            Dim objODBCSecurity As RegistrySecurity = objODBCDriverRegKey.GetAccessControl()
+            objODBCSecurity.AddAccessRule(New RegistryAccessRule("everyone", RegistryRights.ReadKey Or RegistryRights.WriteKey, _
+                                            InheritanceFlags.ContainerInherit, _
+                                            PropagationFlags.None, _
+                                            AccessControlType.Allow))
+            objODBCDriverRegKey.SetAccessControl(objODBCSecurity)
 
         Catch exp As Exception
+            If Not Context Is Nothing Then Context.LogMessage("Registry permissions couldn't be set - " + exp.Message)
+        Finally
+            If Not objTouchStoneRegKey Is Nothing Then objTouchStoneRegKey.Close()
+            If Not objODBCDriverRegKey Is Nothing Then objODBCDriverRegKey.Close()
         End Try
     End Sub
 
