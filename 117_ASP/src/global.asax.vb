@@ -119,7 +119,9 @@ Public Class global_asax
         ' operations on them need no null check.
         SharedValues.SharedDDColumnContentList = ""
         SharedValues.SharedDDColumnNameList = ""
-        Response.Redirect("login.aspx", True)
+        If HttpContext.Current IsNot Nothing Then
+            Response.Redirect("login.aspx", True)
+        End If
 
     End Sub
 
