@@ -15,7 +15,7 @@ Partial Class login
     Protected Sub btlLogin_Click(sender As Object, e As ImageClickEventArgs) Handles btlLogin.Click
 
         If Request.QueryString("window") = "popup" Then
-            Response.Write("javascript:window.close();")
+            Response.Write("<script type=""text/javascript"">window.close();</script>")
         End If
         lblMsg.Text = ""
 
@@ -58,7 +58,7 @@ Partial Class login
                         If Not Request.QueryString("ReturnUrl").ToString.Contains("login.aspx") Then
                             Dim Pos As Integer = Request.RawUrl.IndexOf("=")
                             Dim shortcutURL As String = Request.RawUrl.Substring(Pos + 1, Request.RawUrl.Length - (Pos + 1))
-                            shortcutURL = shortcutURL.Replace("%2fLanmetec%2f", "").Replace("%2f", "/").Replace("%3f", "?").Replace("%3d", "&")
+                            shortcutURL = shortcutURL.Replace("%2fLanmetec%2f", "").Replace("%2f", "/").Replace("%3f", "?").Replace("%3d", "=")
                             If Not IsLocalUrl(shortcutURL) Then
                                 shortcutURL = "home.aspx"
                             End If
@@ -145,10 +145,10 @@ Partial Class login
             Else
                 ' INSERT into LOG FILE - Login Failed
                 returnValue = objAspAudit.INSERT_AUDIT(UserID, Now(), "L", userName, "Login failed", "", "", "", "F")
-                If returnValue = -1 Then
-                    lblMsg.Text = "An error occured while processing audit information."
-                End If
                 lblMsg.Text = "Invalid user credentials. Please try again"
+                If returnValue = -1 Then
+                    lblMsg.Text &= ". An error occured while processing audit information."
+                End If
                 lblMsg.Visible = True
                 txtUserName.Text = ""
                 txtUserPassword.Text = ""
@@ -190,7 +190,7 @@ Partial Class login
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
