@@ -102,7 +102,7 @@ Partial Class Document_DocumentTempalteDownload
             If TemplateName.Length > 0 Then
 
                 If objDocument.UpdateMMDocumentForCheckOut(CInt(Request.QueryString("DOC_NO")), "O", Page.User.Identity.Name, Now()) = -1 Then
-                    MsgBox("Error while processing your request for Check Out Process...")
+                    Throw New InvalidOperationException("Error while processing your request for Check Out Process...")
                     Exit Sub
                 Else
 
@@ -177,20 +177,25 @@ Partial Class Document_DocumentTempalteDownload
             Dim ext As String = ""
             Dim strname As String = ""
             Dim pos As Integer = FileName.LastIndexOf(".")
-            ext = Mid(FileName, pos + 1)
-            strname = Mid(FileName, 1, pos)
-            strname = strname.ToString.Replace(".", "-")
-            FileName = strname & ext
+            If pos >= 0 Then
+                ext = Mid(FileName, pos + 1)
+                strname = Mid(FileName, 1, pos)
+                strname = strname.ToString.Replace(".", "-")
+                FileName = strname & ext
+            End If
 
             Server.ScriptTimeout = 50000
             Response.AddHeader("Content-Disposition", "attachment;filename=" & FileName)
-            Response.AddHeader("Content-Length", FileData.Length)
+            If Not FileName.Contains(".xml") Then Response.AddHeader("Content-Length", FileData.Length)
             Response.ContentType = MimeType
 
 
             If (FileName.Contains(".xml")) Then
 
-                tempfilename = getxmlblob(Request.QueryString("DOC_NO"))
+                tempfilename = AppDomain.CurrentDomain.BaseDirectory + "temp\" & Rnd() & FileName
+                Dim xmlds As New DataSet()
+                xmlds.ReadXml(New MemoryStream(FileData))
+                xmlds.WriteXml(tempfilename)
                 Dim fs As FileStream
                 Dim MyData() As Byte
                 Dim sr As System.IO.StreamReader
@@ -206,6 +211,7 @@ Partial Class Document_DocumentTempalteDownload
                 sr = Nothing
                 fs = Nothing
                 MyData = System.Text.Encoding.UTF8.GetBytes(FileContent.ToCharArray(), 0, FileContent.Length)
+                Response.AddHeader("Content-Length", MyData.Length.ToString())
                 Response.OutputStream.Write(MyData, 0, MyData.Length)
 
                 Try
@@ -222,10 +228,13 @@ Partial Class Document_DocumentTempalteDownload
             Else
 
                 Response.OutputStream.Write(FileData, 0, FileData.Length)
+                Response.Flush()
+                Response.SuppressContent = True
 
 
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Function getxmlblob(ByVal docno) As String
@@ -269,7 +278,10 @@ Partial Class Document_DocumentTempalteDownload
             End If
             ds.WriteXml(FileContent)
         Catch
+            Throw
         Finally
+            If bw IsNot Nothing Then bw.Close()
+            If fs IsNot Nothing Then fs.Close()
             bw = Nothing
             fs = Nothing
         End Try
