@@ -415,7 +415,7 @@ Public Class Nodes : Implements IDisposable
         CreateTableStructure()
         ' Alerts are raised only when someone other than the acting user becomes owner. Rows(0)
         ' requires the owner to exist, and an empty user result throws.
-        If (User <> Owner) Then
+        If (Owner <> 0 AndAlso User <> Owner) Then
             Dim UseDetails As New DataTable
             UseDetails = objUser.GetUserDetailsUserID(Owner)
 
@@ -928,7 +928,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.RequestCommandType = CommandType.StoredProcedure
         myTable = _Helper.ExecuteDataTable(objRequest)
         ' An empty result returns Nothing, so callers test for Nothing instead of Rows.Count.
-        If Not myTable Is Nothing And myTable.Rows.Count > 0 Then
+        If Not myTable Is Nothing AndAlso myTable.Rows.Count > 0 Then
             Return myTable
         End If
         Return Nothing
@@ -1000,7 +1000,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("CREATED_BY", CREATED_BY, DataRequest.datatype.mmchar)
         objRequest.RequestTransactional = False
         intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn1
+        Return intReturn
     End Function
 
     ''' <summary>
@@ -1027,7 +1027,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.RequestTransactional = False
         objdatatable = _Helper.ExecuteDataTable(objRequest)
         ' An empty result returns Nothing instead of an empty table.
-        If Not objdatatable Is Nothing And objdatatable.Rows.Count > 0 Then
+        If Not objdatatable Is Nothing AndAlso objdatatable.Rows.Count > 0 Then
             Return objdatatable
         End If
         Return Nothing
