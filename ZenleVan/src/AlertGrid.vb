@@ -142,6 +142,7 @@ Public Class AlertGrid
         Try
             If _Binded = False Then
                 _Binded = True
+                RemoveHandler TempGrdView.ItemCreated, AddressOf ItemCreated
                 AddHandler TempGrdView.ItemCreated, AddressOf ItemCreated
                 TempGrdView.AutoGenerateColumns = False
                 TempGrdView.ShowHeader = VisibleGridHeader
@@ -172,6 +173,7 @@ Public Class AlertGrid
                 Me.Controls.Add(Panel)
             End If
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
