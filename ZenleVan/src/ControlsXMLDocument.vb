@@ -614,9 +614,9 @@ Public NotInheritable Class ControlsXMLDocument
                         Att.Value = ChildNodeID
                         fldnode.Attributes.Append(Att)
                         tmpRow("NODE_NUM") = ChildNodeID
-                        ' The row's NODE_DESC is set only in this branch and the column does
-                        ' not allow DBNull, so the row depends on the parent element being
-                        ' found here, which needs the parent to have been active.
+                        ' The column NODE_DESC does not allow DBNull. When the parent element
+                        ' is missing because the parent was inactive, the child keeps its
+                        ' plain name.
                         If root.GetElementsByTagName("Node" & MainNodeID).Count <> 0 Then
                             tablenode = root.GetElementsByTagName("Node" & MainNodeID)(0)
                             Att = XMLDoc.CreateAttribute("NON_FMT_DESCRITION")
@@ -624,6 +624,14 @@ Public NotInheritable Class ControlsXMLDocument
                             fldnode.Attributes.Append(Att)
                             Att = XMLDoc.CreateAttribute("NODE_DESC")
                             Att.Value = StringFormater(tablenode.Attributes("NODE_DESC").Value, tablenode.Attributes("NON_FMT_DESCRITION").Value) & "->" & ChildNodeName
+                            tmpRow("NODE_DESC") = Att.Value
+                            fldnode.Attributes.Append(Att)
+                        Else
+                            Att = XMLDoc.CreateAttribute("NON_FMT_DESCRITION")
+                            Att.Value = ChildNodeName
+                            fldnode.Attributes.Append(Att)
+                            Att = XMLDoc.CreateAttribute("NODE_DESC")
+                            Att.Value = ChildNodeName
                             tmpRow("NODE_DESC") = Att.Value
                             fldnode.Attributes.Append(Att)
                         End If
