@@ -471,8 +471,8 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			AddAllToNodes()
 		End If
 
-		' NodalId must be in NodeTable after the fill. Otherwise drMainNodes(0) throws, the
-		' exception is caught, and the method returns Nothing.
+		' NodalId must be in NodeTable after the fill. Otherwise drMainNodes(0) throws, and the
+		' exception is passed on to the caller.
 		Try
 			drMainNodes = NodeTable.Select("NodeID='" & NodalId & "'")
 			CreateXmlNodes(drMainNodes(0).Item("NodeName"), drMainNodes(0).Item("NodeID"))
@@ -482,6 +482,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			XMLDoc.AppendChild(root)
 			XMLString = XMLDoc.InnerXml.ToString
 		Catch ex As Exception
+			Throw
 		End Try
 		Return XMLString
 	End Function
@@ -609,11 +610,13 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 		' GrdTable is rebuilt on every call, so each call returns a new table.
 		CreateGrdTableStructure()
 		XMLDoc = New XmlDocument
+		' AddNodes skips any NodeID already present, so rows left from an earlier call are
+		' removed first.
+		NodeTable.Rows.Clear()
 		FillDataTableNodes(UserID, TypeCode)
 		XMLDoc.AppendChild(XMLDoc.CreateXmlDeclaration("1.0", "UTF-8", "no"))
 		root = XMLDoc.CreateNode(XmlNodeType.Element, "Head", "")
-		' The grid starts from the top-level nodes. NodeTable is not cleared here, so rows from
-		' earlier fills stay and are rendered again under their old parents.
+		' The grid starts from the top-level nodes.
 		RecursiveGrd(-1)
 		XMLDoc.AppendChild(root)
 		Src.Data = XMLDoc.InnerXml.ToString
