@@ -156,6 +156,7 @@ Public Class DocGrid
         Try
             If _Binded = False Then
                 _Binded = True
+                RemoveHandler TempGrdView.ItemCreated, AddressOf ItemCreated
                 AddHandler TempGrdView.ItemCreated, AddressOf ItemCreated
                 TempGrdView.AutoGenerateColumns = False
                 TempGrdView.ShowHeader = VisibleGridHeader
@@ -185,6 +186,7 @@ Public Class DocGrid
                 Me.Controls.Add(Panel)
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
