@@ -78,10 +78,12 @@ Public Class MetaGridControl
      Description("Grid Header")> _
         Public Property VisibleHeader() As Boolean
             Get
-                Dim HeaderVisible As Boolean
-                ' An unset entry converts from Nothing to False, so the title bar stays hidden
-                ' until this is set explicitly, whatever DefaultValue says.
-                HeaderVisible = ViewState("VisibleHeader")
+                Dim HeaderVisible As Boolean = True
+                ' An unset entry keeps the declared default of True, so the title bar shows
+                ' until this is set to False.
+                If ViewState("VisibleHeader") IsNot Nothing Then
+                    HeaderVisible = CType(ViewState("VisibleHeader"), Boolean)
+                End If
                 Return HeaderVisible
             End Get
             Set(ByVal Value As Boolean) ' Value is like a parameter
