@@ -45,7 +45,7 @@ Public Class MetaTreeView
             End Get
 
             Set(ByVal value As XmlDataSource)
-                ViewState("Prompt") = value
+                ViewState("_DataSource") = value
             End Set
 
         End Property
@@ -146,16 +146,17 @@ Public Class MetaTreeView
             Dim i As Integer
             For i = 0 To index.Length - 1 Step 1
                 MainNodeName = index(i)("NodeName")
-                If NodeTable.Select("PointTo='" & index(i)("ID") & "'").Length <> 0 Then
-
-                    ' Only the first child is nested under this row here. The recursive call
-                    ' passes that child's PointTo, which equals this row's ID, so all children of
-                    ' the row are visited next.
-                    CreateXmlNodes(MainNodeName, NodeTable.Select("PointTo='" & index(i)("ID") & "'")(0)("NodeName"))
-                    RecursiveMyTree(NodeTable.Select("PointTo='" & index(i)("ID") & "'")(0)("PointTo"))
-                Else
+                If index(i)("PointTo") = -1 Then
                     CreateXmlNodes(MainNodeName)
-
+                Else
+                    ' The row is nested under its parent, which is created before its children
+                    ' are visited.
+                    CreateXmlNodes(NodeTable.Select("ID=" & index(i)("PointTo"))(0)("NodeName"), MainNodeName)
+                End If
+                If NodeTable.Select("PointTo='" & index(i)("ID") & "'").Length <> 0 Then
+                    ' The recursive call passes this row's ID, so all children of the row are
+                    ' visited next.
+                    RecursiveMyTree(index(i)("ID"))
                 End If
                 MainNodeName = Nothing
             Next
@@ -182,15 +183,13 @@ Public Class MetaTreeView
 
                     If root.GetElementsByTagName(MainNodeName).Count = 0 Then
                         tablenode = myxmldoc.CreateNode(XmlNodeType.Element, MainNodeName, "")
+                        root.AppendChild(tablenode)
                     Else
 
                         tablenode = root.GetElementsByTagName(MainNodeName)(0)
                     End If
                     fldnode = myxmldoc.CreateNode(XmlNodeType.Element, ChildNodeName, "")
                     tablenode.AppendChild(fldnode)
-                    ' If tablenode is already in the tree, AppendChild moves it from its current
-                    ' position to the end of root.
-                    root.AppendChild(tablenode)
 
             End Select
         End Sub
