@@ -217,7 +217,7 @@ Public Property StyleClassForRows() As String
         writer.AddAttribute("ID", "MainTable")
         ' For example, TableHeight 200, TableWidth 400 and TableBorder 1 give "Height: 200px;
         ' Width:400px;border:1px solid #000000;".
-        writer.AddAttribute("style", "Height: " & CStr(TableHeight.ToString()) & "px; Width:" & CStr(TableWidth.ToString()) & "px;border:" & CStr(TableBorder) & "px solid #000000;")
+        writer.AddAttribute("style", "Height: " & CStr(TableHeight.ToString()) & "px; Width:" & CStr(TableWidth.ToString()) & "px;border:" & CStr(TableBorder) & "px solid " & If(String.IsNullOrEmpty(TableBorderColor), "#000000", TableBorderColor) & ";")
         writer.AddAttribute("cellpadding", "0")
         writer.AddAttribute("cellspacing", "0")
         ' The same TableBorder value drives both the CSS border above and the HTML Border
@@ -260,7 +260,6 @@ Public Property StyleClassForRows() As String
 
         writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
-        writer.AddAttribute("Align", "itemAlign")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Format")
         writer.RenderEndTag()
