@@ -146,9 +146,9 @@ Public Class MMFavouriteTree
             ElseIf a(0) = "Tables" Then
                 Child.NavigateUrl = "../FavouritesNodes/MyInformation.aspx?FEV=ACTH&Nodal_ID=" & Nodalid
             End If
-            ' Nparent_ is a top node, so its ValuePath is its value, which defaults to its
-            ' text.
-            FavouriteTree.FindNode(Nparent_.ValuePath).ChildNodes.Add(Child)
+            ' Nparent_ is the top node already in the tree, so the child is added to it
+            ' directly.
+            Nparent_.ChildNodes.Add(Child)
 
         End If
     End Sub
