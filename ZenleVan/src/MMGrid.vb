@@ -657,6 +657,7 @@ Public Class MMGrid
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
