@@ -193,8 +193,12 @@ Public Class NodeControls
     <Description("Drop Down Auto Post Back")> _
     Public Property DropDownAutoPostBack() As Boolean
         Get
-            ' Returns False until a value is set, whatever DefaultValue says.
-            Dim s As Boolean = CBool(ViewState("DropDownAutoPostBack"))
+            ' Returns True until a value is set, matching DefaultValue.
+            Dim o As Object = ViewState("DropDownAutoPostBack")
+            If (o Is Nothing) Then
+                Return True
+            End If
+            Dim s As Boolean = CBool(o)
             Return s
         End Get
         Set(ByVal Value As Boolean)
@@ -207,7 +211,7 @@ Public Class NodeControls
 
     ''' <summary>
     ''' Child controls are built only when the control has an ID. Any exception while building
-    ''' leaves the control with no children, and nothing is reported.
+    ''' is passed on to the caller.
     ''' </summary>
     Protected Overrides Sub CreateChildControls()
         If Not Me.ID Is Nothing Then
@@ -219,9 +223,9 @@ Public Class NodeControls
                 If Not ChildDataSource Is Nothing AndAlso ChildDataSource.Rows.Count > 0 Then
                     For intCounter As Integer = 0 To ChildDataSource.Rows.Count - 1
                         ' One suffix is shared by the text box, hidden field and button of a
-                        ' row so the three can be matched as a set. It is a fresh random value
-                        ' on every build, so the IDs change between requests.
-                        Dim RandNumber As String = Rnd()
+                        ' row so the three can be matched as a set. It is the row index, so
+                        ' the IDs stay the same between requests.
+                        Dim RandNumber As String = intCounter.ToString()
 
                         NodeText = New TextBox
                         NodeText.ID = "NodeText" & RandNumber
@@ -253,7 +257,11 @@ Public Class NodeControls
                 ' Setting DataSource does not fill the list. Items appear only when DataBind
                 ' runs on this control or the page.
                 NodeDropDown.DataSource = ParentDataSource
-                NodeDropDown.Width = System.Web.UI.WebControls.Unit.Pixel(180)
+                If DropDownWidth > 0 Then
+                    NodeDropDown.Width = System.Web.UI.WebControls.Unit.Pixel(DropDownWidth)
+                Else
+                    NodeDropDown.Width = System.Web.UI.WebControls.Unit.Pixel(180)
+                End If
                 NodeDropDown.CssClass = DropDownCSS
                 ' When AutoPostBack is on, a change raises SelectedIndexChanged on the server,
                 ' which is forwarded as ControlDropDownSelectIndexChange.
@@ -266,7 +274,7 @@ Public Class NodeControls
                 NodePanel.Controls.Add(NodeDropDown)
                 Me.Controls.Add(NodePanel)
             Catch ex As Exception
-
+                Throw
             End Try
         End If
 
