@@ -129,7 +129,9 @@ Public Class NodeHolderItems
         NodeToSearch.PXPos = XPos
         NodeToSearch.PYPos = YPos
         NodeToSearch.PBase = Base
-        Return m_ListNode.IndexOf(NodeToSearch)
+        Return m_ListNode.FindIndex(Function(n) n.PNodeNum = NodeToSearch.PNodeNum AndAlso _
+            n.PPointNode = NodeToSearch.PPointNode AndAlso n.PXPos = NodeToSearch.PXPos AndAlso _
+            n.PYPos = NodeToSearch.PYPos AndAlso n.PBase = NodeToSearch.PBase)
     End Function
 
 
