@@ -65,15 +65,19 @@ Public Class Mail
                 Dim mlAttachment As System.Net.Mail.Attachment
 
                 Dim i As Integer
-                If Not AttachmentList Is Nothing Then
-                    For i = 0 To AttachmentList.Count - 1
-                        mlAttachment = New System.Net.Mail.Attachment(AttachmentList(i))
-                        mlMessageEmail.Attachments.Add(mlAttachment)
-                    Next i
+                Try
+                    If Not AttachmentList Is Nothing Then
+                        For i = 0 To AttachmentList.Count - 1
+                            mlAttachment = New System.Net.Mail.Attachment(AttachmentList(i))
+                            mlMessageEmail.Attachments.Add(mlAttachment)
+                        Next i
 
-                End If
+                    End If
 
-                mlClientEMail.Send(mlMessageEmail)
+                    mlClientEMail.Send(mlMessageEmail)
+                Finally
+                    mlMessageEmail.Dispose()
+                End Try
                 Thread.Sleep(100)
             Next
 
@@ -148,13 +152,17 @@ FAIL_SEND:
 
             Dim i As Integer
 
-            For i = 0 To AttachmentList.Count - 1
-                mlAttachment = New System.Net.Mail.Attachment(AttachmentList(i))
-                mlMessageEmail.Attachments.Add(mlAttachment)
+            Try
+                For i = 0 To AttachmentList.Count - 1
+                    mlAttachment = New System.Net.Mail.Attachment(AttachmentList(i))
+                    mlMessageEmail.Attachments.Add(mlAttachment)
 
-            Next i
+                Next i
 
-            mlClientEMail.Send(mlMessageEmail)
+                mlClientEMail.Send(mlMessageEmail)
+            Finally
+                mlMessageEmail.Dispose()
+            End Try
 
 NEXT_SEND:
 10:         Thread.Sleep(1000)
@@ -292,12 +300,12 @@ FAIL_SEND:
                         System.IO.File.Delete(Filename)
                     End If
 
-                    Dim fs As New System.IO.FileStream(Filename, IO.FileMode.CreateNew)
-                    br = New System.IO.BinaryWriter(fs)
-
                     ' The blob is read from column 1 of the first row. A table with no rows
                     ' throws, and the empty list is returned.
                     data = CType(fileTable.Rows(0).Item(1), Byte())
+
+                    Dim fs As New System.IO.FileStream(Filename, IO.FileMode.CreateNew)
+                    br = New System.IO.BinaryWriter(fs)
 
                     Dim ctr As Integer
                     For ctr = 0 To data.Length - 1
