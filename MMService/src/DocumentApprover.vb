@@ -13,7 +13,7 @@ Module DocumentApprover
     Private DOC_DESC As String = ""
     Private DOC_REF As String = ""
     Private DOC_VERSION As String = ""
-    Private ObjEventLog As EventLog = New EventLog
+    Private ObjEventLog As EventLog = New EventLog("Application", ".", "DocumentApprover")
     Private objMail As MM_Mail.Mail = New MM_Mail.Mail
     ''' <summary>
     ''' Created once, with the database settings read when the module is first used.
@@ -165,6 +165,12 @@ Module DocumentApprover
                             ' While any reviewer is still pending, no completion alert is raised.
                             If App_rec.Length > 0 Then
                                 objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForApproveDoc, rowMM("DOC_NO"))
+                                retCode = objDocument.SERVICE_WATCH_NODE_EXECUTE_TRANS(TransForApproveDoc)
+
+                                If (retCode = FAILURE) Then
+                                    ObjEventLog.WriteEntry("Error occured while executing the pending transactions in Lanmetec DocumentApprover")
+                                    Exit Sub
+                                End If
                             Else
                                 ' Once no review is pending, any existing D alert for the
                                 ' submitter is removed before the completion alert is added.
@@ -183,7 +189,7 @@ Module DocumentApprover
                                     ALERT_TYPE = "D"
                                     USER_ID = SUBMISSION_BY
                                     ALERT_DESC = "Document review has been completed. Document is reference " & DOC_REF & " titled " & DOC_DESC & ""
-                                    objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForApproveDoc, rowMM("USER_ID"), rowMM("DOC_NO"), ALERT_DESC, DOC_VERSION, ALERT_TYPE)
+                                    objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForApproveDoc, USER_ID, rowMM("DOC_NO"), ALERT_DESC, DOC_VERSION, ALERT_TYPE)
 
                                     'UPDATE MMDOCUMENT TABLE
                                     objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForApproveDoc, rowMM("DOC_NO"))
@@ -212,7 +218,7 @@ Module DocumentApprover
                             ALERT_TYPE = "C"
                             USER_ID = SUBMISSION_BY
                             ALERT_DESC = "Comments returned on latest version of document. Document is reference " & DOC_REF & " titled " & DOC_DESC & ""
-                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForApproveDoc, rowMM("USER_ID"), rowMM("DOC_NO"), ALERT_DESC, DOC_VERSION, ALERT_TYPE)
+                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForApproveDoc, USER_ID, rowMM("DOC_NO"), ALERT_DESC, DOC_VERSION, ALERT_TYPE)
 
                             'UPDATE MMDOCUMENT TABLE
                             objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForApproveDoc, rowMM("DOC_NO"))
