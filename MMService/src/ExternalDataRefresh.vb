@@ -177,13 +177,13 @@ Module ExternalDataRefresh
                                         Else
                                             If SelectedData.Columns(FieldArray(i)).DataType.ToString = "System.Decimal" Or SelectedData.Columns(FieldArray(i)).DataType.ToString = "System.Int32" Then
                                                 If IsNumeric(DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i))) Then
-                                                    ValuesString = ValuesString & "," & "'" & DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i))
+                                                    ValuesString = ValuesString & "," & DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i))
                                                 Else
                                                     ValuesString = ValuesString & ",NULL"
                                                     DataErr = "Value feed into table " & MMRow("TABLE_NAME") & "on ID " & MMRow("TABLENO") & " is not numeric."
                                                 End If
                                             Else
-                                                If DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i)) = "" Then
+                                                If IsDBNull(DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i))) OrElse DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i)) = "" Then
                                                     ValuesString = ValuesString & ",NULL"
                                                 Else
                                                     ValuesString = ValuesString & "," & "'" & SqlText(DTSELECT.Rows(DTRcount).Item(LinkColArray.Item(i))) & "'"
@@ -217,7 +217,7 @@ Module ExternalDataRefresh
                                         Reporting_Year = Now.Year
                                         TIMEPERIOD = Reporting_Month & "-" & Reporting_Year
                                     ElseIf TIMEPERIOD = "W" Then
-                                        TIMEPERIOD = CInt(Now.DayOfWeek) & "-" & Now.Year
+                                        TIMEPERIOD = Format(Math.Ceiling(Now.DayOfYear / 7), "00") & "-" & Now.Year
                                     End If
 
                                     ''    INSERT VALUES IN MM_Data
@@ -242,7 +242,7 @@ Module ExternalDataRefresh
                                         stID = String.Concat(sti)
                                         RecExi = objCommonFunc.CheckRecordIsExist(CInt(MMRow("TABLENO")), TIMEPERIOD, stID)
 
-                                        If RecExi <> 1 Then
+                                        If RecExi <> 1 AndAlso err <> 1 Then
                                             SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, CInt(MMRow("TABLENO")), curNodeno, stID, TIMEPERIOD, DefaultReview, TABLE_OWNER, supdate)
                                             err = 0
                                         End If
@@ -256,15 +256,15 @@ Module ExternalDataRefresh
                                         stID = String.Concat(sti)
                                         RecExi = objCommonFunc.CheckRecordIsExist(CInt(MMRow("TABLENO")), TIMEPERIOD, stID)
 
-                                        If RecExi = 0 Then
+                                        If RecExi = 0 AndAlso err <> 1 Then
                                             SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, CInt(MMRow("TABLENO")), curNodeno, stID, TIMEPERIOD, DefaultReview, TABLE_OWNER, supdate)
                                             err = 0
-                                        Else
+                                        ElseIf err <> 1 Then
                                             SUCC = objCommonFunc.UpdateRecordInMMdata(LinkColumnNames, ValuesString, CInt(MMRow("TABLENO")), curNodeno, stID, TIMEPERIOD, DefaultReview, TABLE_OWNER, supdate)
                                             err = 0
                                         End If
 
-                                    ElseIf MMRow("DATA_CONNECT_REFRESH_TYPE") = 3 Then
+                                    ElseIf MMRow("DATA_CONNECT_REFRESH_TYPE") = 3 AndAlso err <> 1 Then
                                         SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, CInt(MMRow("TABLENO")), curNodeno, stID, TIMEPERIOD, DefaultReview, TABLE_OWNER, supdate)
                                         err = 0
                                     End If
@@ -284,16 +284,18 @@ Module ExternalDataRefresh
 
                     ElseIf MMRow("DATA_CONNECT_TYPE") = "P" Then
                         dtLinkCol = objCommonFunc.GetDataLinkCol(CInt(MMRow("TABLENO")))
-                        REFRESH_DATA(dtLinkCol, CInt(MMRow("TABLENO")), CStr(MMRow("TABLE_NAME")), CInt(MMRow("NODE_NO")), CStr(MMRow("TIME_PERIOD")), CInt(MMRow("DEFAULT_REVIEW")), CInt(MMRow("TABLE_OWNER")), CInt(MMRow("DATA_CONNECT_REFRESH_TYPE")), "P")
+                        REFRESH_DATA(dtLinkCol, CInt(MMRow("TABLENO")), CStr(MMRow("TABLE_NAME")), CInt(MMRow("NODE_NO")), CStr(MMRow("TIME_PERIOD")), DefaultReview, CInt(MMRow("TABLE_OWNER")), CInt(MMRow("DATA_CONNECT_REFRESH_TYPE")), "P")
 
                     ElseIf MMRow("DATA_CONNECT_TYPE") = "S" Then
                         dtLinkCol = objCommonFunc.GetDataLinkCol(CInt(MMRow("TABLENO")))
-                        REFRESH_DATA(dtLinkCol, CInt(MMRow("TABLENO")), CStr(MMRow("TABLE_NAME")), CInt(MMRow("NODE_NO")), CStr(MMRow("TIME_PERIOD")), CInt(MMRow("DEFAULT_REVIEW")), CInt(MMRow("TABLE_OWNER")), CInt(MMRow("DATA_CONNECT_REFRESH_TYPE")), "S")
+                        REFRESH_DATA(dtLinkCol, CInt(MMRow("TABLENO")), CStr(MMRow("TABLE_NAME")), CInt(MMRow("NODE_NO")), CStr(MMRow("TIME_PERIOD")), DefaultReview, CInt(MMRow("TABLE_OWNER")), CInt(MMRow("DATA_CONNECT_REFRESH_TYPE")), "S")
                     End If
 
                 End If
             Next
-            ExArrlist.Insert(count, "Error in Connection to Data Source")
+            If ExArrlist.Count > 0 Then
+                ExArrlist.Insert(count, "Error in Connection to Data Source")
+            End If
 
         End If
 
@@ -367,7 +369,7 @@ Module ExternalDataRefresh
                 If System.IO.File.Exists(FileName) = True Then
                     System.IO.File.Delete(FileName)
                 End If
-                If IsNothing(SelectedData) Or SelectedData.Rows.Count = 0 Then
+                If IsNothing(SelectedData) OrElse SelectedData.Rows.Count = 0 Then
 
                     ExArrlist.Insert(count, "Connection to Data Source for table  " & TableName & "fails")
                     Exit Sub
@@ -385,7 +387,7 @@ Module ExternalDataRefresh
                             If i = 0 Then
 
                                 ' checking that linkcolumn have colum_name in DataArraay
-                                If Not IsDBNull(MMData.Columns(FieldArray(i))) Then
+                                If Not IsNothing(MMData.Columns(FieldArray(i))) Then
                                     If MMData.Columns(FieldArray(i)).DataType.ToString = "System.Decimal" Or MMData.Columns(FieldArray(i)).DataType.ToString = "System.Int32" Then
                                         If IsNumeric(SelectedData.Rows(i2).Item(LinkColArray.Item(i))) Then
                                             ValuesString = ValuesString & SelectedData.Rows(i2).Item(LinkColArray.Item(i))
@@ -416,10 +418,10 @@ Module ExternalDataRefresh
                                 End If
 
                             Else
-                                If Not IsDBNull(MMData.Columns(FieldArray(i))) Then
+                                If Not IsNothing(MMData.Columns(FieldArray(i))) Then
                                     If MMData.Columns(FieldArray(i)).DataType.ToString = "System.Decimal" Or MMData.Columns(FieldArray(i)).DataType.ToString = "System.Int32" Then
                                         If IsNumeric(SelectedData.Rows(i2).Item(LinkColArray.Item(i))) Then
-                                            ValuesString = ValuesString & "," & "'" & SelectedData.Rows(i2).Item(LinkColArray.Item(i))
+                                            ValuesString = ValuesString & "," & SelectedData.Rows(i2).Item(LinkColArray.Item(i))
                                         Else
                                             ValuesString = ValuesString & ",NULL"
                                             DataErr = "Value feed into table " & TableName & "on ID " & TableNO & " is not numeric."
@@ -431,6 +433,7 @@ Module ExternalDataRefresh
                                             ValuesString = ValuesString & "," & "'" & SqlText(SelectedData.Rows(i2).Item(LinkColArray.Item(i))) & "'"
                                         End If
                                     End If
+                                Else
                                     ExArrlist.Insert(count, "Column " & FieldArray(i) & "not found in table " & " " & TableName)
                                 End If
 
@@ -461,7 +464,7 @@ Module ExternalDataRefresh
                             Reporting_Year = Now.Year
                             TIME_PERIOD = Reporting_Month & "-" & Reporting_Year
                         ElseIf TIME_PERIOD = "W" Then
-                            TIME_PERIOD = CInt(Now.DayOfWeek) & "-" & Now.Year
+                            TIME_PERIOD = Format(Math.Ceiling(Now.DayOfYear / 7), "00") & "-" & Now.Year
                         End If
 
                         ''    INSERT VALUES IN MM_Data
@@ -566,7 +569,7 @@ Module ExternalDataRefresh
                     StartYear = Now.Year
                     CalStartDate = StartDate & "/" & StartYear
                     SqlStr = SqlStr.Replace("@SYEAR@", CalStartDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -575,7 +578,7 @@ Module ExternalDataRefresh
                     EndYear = Now.Year
                     CalEndDate = EndDate & "/" & EndYear
                     SqlStr = SqlStr.Replace("@EYEAR@", CalEndDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -585,7 +588,7 @@ Module ExternalDataRefresh
                     StartYear = Now.Year
                     CalStartDate = StartMonthStr & "/" & StartMonth & "/" & StartYear
                     SqlStr = SqlStr.Replace("@SMONTH@", CalStartDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -595,7 +598,7 @@ Module ExternalDataRefresh
                     EndDays = isLastDayOfMonth()
                     CalEndDate = EndDays & "/" & EndMonth & "/" & EndYear
                     SqlStr = SqlStr.Replace("@EMONTH@", CalEndDate)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -604,7 +607,7 @@ Module ExternalDataRefresh
                     QuarStartDate = CalQuarStartDate.Split("/")
                     Dim SQSTR As String = QuarStartDate(1) & "/" & QuarStartDate(0) & "/" & QuarStartDate(2)
                     SqlStr = SqlStr.Replace("@SQUARTER@", SQSTR)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -613,7 +616,7 @@ Module ExternalDataRefresh
                     QuarEndDate = CalQuarEndDate.Split("/")
                     Dim EQSTR As String = QuarEndDate(1) & "/" & QuarEndDate(0) & "/" & QuarEndDate(2)
                     SqlStr = SqlStr.Replace("@EQUARTER@", EQSTR)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -622,7 +625,7 @@ Module ExternalDataRefresh
                     StartWeek = CalStartWeek.Split("/")
                     Dim WSTR As String = StartWeek(1) & "/" & StartWeek(0) & "/" & StartWeek(2)
                     SqlStr = SqlStr.Replace("@SWEEK@", WSTR)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -631,7 +634,7 @@ Module ExternalDataRefresh
                     EndWeek = CalEndWeek.Split("/")
                     Dim EWSTR As String = EndWeek(1) & "/" & EndWeek(0) & "/" & EndWeek(2)
                     SqlStr = SqlStr.Replace("@EWEEK@", EWSTR)
-                    ChkSqlStrForMicro(SqlStr)
+                    SqlStr = ReplaceRemainingMacros(SqlStr)
                     Return SqlStr
                 End If
 
@@ -641,6 +644,14 @@ Module ExternalDataRefresh
         End If
         Return SqlStr
 
+    End Function
+
+    Private Function ReplaceRemainingMacros(ByVal SqlStr As String) As String
+        Dim Result As String = ChkSqlStrForMicro(SqlStr)
+        If Result = "FALSE" Then
+            Return SqlStr
+        End If
+        Return Result
     End Function
 
     Friend Function isLastDayOfMonth() As String
@@ -761,10 +772,10 @@ Module ExternalDataRefresh
                     If File.Exists(strFile) = True Then
                         File.Delete(strFile)
                     End If
+                    barray = CType(data.Rows(0)(1), Byte())
                     fs = New FileStream(strFile, FileMode.CreateNew)
                     bw = New BinaryWriter(fs)
 
-                    barray = CType(data.Rows(0)(1), Byte())
                     FSize = barray.Length
                     For i = 0 To FSize - 1
                         bw.Write(barray(i))
