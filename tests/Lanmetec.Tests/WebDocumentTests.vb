@@ -288,6 +288,17 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub DocumentProperties_SavingANewDocument_AuditsItUnderItsOwnNumber()
+        Dim node = NewNode(), ref = "F" & Tag
+        Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
+        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", NewClass(), "drpDocumentType", "10", "txtDocumentReference", ref,
+                   "txtDocumentDescription", "New", "txtDocumentVersion", "0.1", "btnSaveDocumentProperties", "Save"))
+        Dim no = Doc.Select_Document_Created_By_Me(CStr(Author)).Select("DOC_REF = '" & ref & "'")(0)("DOC_NO")
+        Assert.Equal(no & "," & "Document " & no & " (Ref: " & ref & ") created - Description = New, Version = 0.1",
+                     QueryText("SELECT ITEM_REF, DESCRIPTION FROM MMAUDIT WHERE DESCRIPTION LIKE @p0", "%(Ref: " & ref & ")%"))
+    End Sub
+
+    <Fact>
     Public Sub DocumentRules_RefuseAnEmptyDescriptionATakenReferenceAFileOfAnotherTypeAndNoFile()
         Dim node = NewNode(), cls = NewClass(), ref = "E" & Tag
         Dim no = CreateAndCheckIn(node, cls, ref, TextFile("i.txt", "kept"))
