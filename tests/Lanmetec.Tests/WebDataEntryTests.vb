@@ -114,6 +114,13 @@ Public Class WebDataEntryTests
     End Sub
 
     <Fact>
+    Public Sub NewRowDatasheet_GivesATimeBackWithItsMinutesOnThe24HourClock()
+        Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = 'HH:MM' WHERE TABLENO = @p0 AND COLUMN_NAME = 'NAME'", T)
+        Web.Get("Table/TestforDatasheet.aspx?TableNo=" & T)
+        Assert.Contains("""value"":""14:35""", Ajax("Table_TestforDatasheet", "Column_Validation", "tabNo", T, "ColumnName", "NAME", "CtrlText", "14:35"))
+    End Sub
+
+    <Fact>
     Public Sub RowDocument_AddedFromTheDatasheet_IsListedAndOpenedFromTheRow()
         Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@p0, @p1, 'Invoices', 'Y', '10')", T, "I" & Tag)
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "note.txt")
