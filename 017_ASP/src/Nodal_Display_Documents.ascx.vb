@@ -1276,7 +1276,7 @@ Partial Class Nodal_Display_Documents
                         End If
                         If Not Template Is Nothing Then
                             If Template.Length > 0 Then
-                                CheckOutdocUrl = "javascript:checkDownload(" + CType(Template.Length, String) + ");javascript:return confirm('WARNING : Are you sure you want to check out " & e.Item.DataItem(2).ToString & " - " & e.Item.DataItem(3).ToString & "?');"
+                                CheckOutdocUrl = "javascript:checkDownload(" + CType(Template.Length, String) + ");javascript:return confirm('WARNING : Are you sure you want to check out " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(2).ToString) & " - " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(3).ToString) & "?');"
                                 If IsNothing(Request.QueryString("FEV")) Then
                                     DirectCast(e.Item.Controls(7).Controls(8), ImageButton).Attributes.Add("OnClick", CheckOutdocUrl)
                                 Else
@@ -1299,7 +1299,7 @@ Partial Class Nodal_Display_Documents
                         End If
                         If Not Template Is Nothing Then
                             If Template.Length > 0 Then
-                                eRDIURL = "javascript:checkDownload(" + CType(Template.Length, String) + ");javascript:return confirm('WARNING : Are you sure you want to check out " & e.Item.DataItem(2).ToString & " - " & e.Item.DataItem(3).ToString & "?');"
+                                eRDIURL = "javascript:checkDownload(" + CType(Template.Length, String) + ");javascript:return confirm('WARNING : Are you sure you want to check out " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(2).ToString) & " - " & System.Web.HttpUtility.JavaScriptStringEncode(e.Item.DataItem(3).ToString) & "?');"
                                 If IsNothing(Request.QueryString("FEV")) Then
                                     DirectCast(e.Item.Controls(7).Controls(8), ImageButton).Attributes.Add("OnClick", eRDIURL)
                                 Else
