@@ -275,6 +275,15 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub Home_FavouritesTree_ShowsAFavouriteWhoseNameHasASlash()
+        Dim k = NewNode("A/B")
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(Me1, k)
+        Web.Get("home.aspx")
+        Assert.EndsWith("/home.aspx", Web.Url)
+        Assert.Contains("&#39;A/B" & Tag & "&#39;,&#39;~/images/newicon.jpg&#39;,&#39;../NodalDisplay.aspx?Nodal_ID=" & k, Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub NodePropertiesPopUp_SavesTheEditAndTheChildChosen()
         Dim type = NewType(), n = NewNode("N"), k = NewNode("K")
         Web.Get("Nodes/NodePropertiesPopUp.aspx?NodeID=" & n)
