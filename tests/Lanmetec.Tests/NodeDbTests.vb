@@ -205,6 +205,15 @@ Public Class NodeDbTests
     End Sub
 
     <Fact>
+    Public Sub NodeGrid_ListsAnActiveNodeUnderAHiddenParent()
+        Dim owner = NewUser("own"), root = NewNode(owner, "Root"), a = NewNode(owner, "A"), k = NewNode(owner, "K")
+        Link(root, a) : Link(a, k)
+        Nodes.UPDATE_CHILDNODES_STATUS(a, "H")
+        Dim mine = Column(New ZenleVan.ControlsXMLDocument(P, Cn).XMLGridDataString(CStr(owner)), "NODE_NUM")
+        Assert.Equal({CStr(root), CStr(k)}, mine.Where(Function(n) n = CStr(root) Or n = CStr(a) Or n = CStr(k)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub NodeTree_ShowsOthersNodesOnlyOnceGrantedDown()
         Dim owner = NewUser("own"), cat = NewUser("cat"), root = NewNode(owner, "Root"), a = NewNode(owner, "A")
         Link(root, a)
