@@ -103,6 +103,18 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub NodeType_Deactivated_ReopensWithItsOwnClassAndStatus_AndRefusesAnEmptyDescription()
+        Dim code = NewType()
+        Web.Get("Nodes/AddNewNodeType.aspx?TypeCode=" & code)
+        Web.Post(New Dictionary(Of String, String) From {{C & "drpNodeActive", "N"}, {C & "btnSave", "Save"}})
+        Web.Get("Nodes/AddNewNodeType.aspx?TypeCode=" & code)
+        Assert.Contains("<option selected=""selected"" value=""Class" & Tag & """>", Web.Html)
+        Assert.Contains("<option selected=""selected"" value=""N"">", Web.Html)
+        Assert.Contains(">Enter Description<", Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", ""}, {C & "btnSave", "Save"}}))
+        Assert.Equal("Type " & Tag, Nodes.SELECT_ALL_MMNODETYPE().Select("TYPE_CODE='" & code & "'")(0)("TYPE_DESC"))
+    End Sub
+
+    <Fact>
     Public Sub AddNewNode_SavedInTheBrowser_GoesHome()
         Dim type = NewType()
         Using b As New Browser(CStr(Me1))
