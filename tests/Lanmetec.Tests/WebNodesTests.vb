@@ -115,6 +115,19 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub AddNewNode_StoresTheImageUploaded_AndNoImageForTheNextNodeSavedWithout()
+        Dim type = NewType(), pic = Gif(), none = Gif()
+        IO.File.WriteAllBytes(none(C & "FileUpd"), {})
+        For Each f In {pic, none}
+            Web.Get("Nodes/AddNewNode.aspx")
+            Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", If(f Is pic, "Pic", "Bare") & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , f)
+        Next
+        Dim icon = Function(desc As String) Query("SELECT ICON FROM MMNODES WHERE NODE_DESC = @p0", desc & Tag).Rows(0)(0)
+        Assert.Equal(IO.File.ReadAllBytes(pic(C & "FileUpd")), icon("Pic"))
+        Assert.Equal(DBNull.Value, icon("Bare"))
+    End Sub
+
+    <Fact>
     Public Sub AddNewNode_SavedInTheBrowser_GoesHome()
         Dim type = NewType()
         Using b As New Browser(CStr(Me1))
