@@ -86,6 +86,13 @@ Public Class WebDataEntryTests
     End Sub
 
     <Fact>
+    Public Sub Download_OfTheGrid_StartsTheHeaderRowWithTheFirstColumn()
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T)
+        Assert.Contains(ControlChars.Cr & """Name"",""Qty"",""Price"",""Total""" & vbCrLf, Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub Summary_FiltersRows_OpensTheDatasheetOfOne_AndDeletesOne()
         Web.Get("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         Assert.Contains("NAME,VALUE1,VALUE2,VALUE3", Web.Html)
