@@ -247,7 +247,7 @@ Partial Class Nodal_Display_Documents
         ParentString = drpDocumentAccess.SelectedValue.ToString
         DT_ChildNodes = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(drpDocumentAccess.SelectedValue, Nothing, False)
 
-        If Not DT_ChildNodes Is Nothing And DT_ChildNodes.Rows.Count > 0 Then
+        If Not DT_ChildNodes Is Nothing AndAlso DT_ChildNodes.Rows.Count > 0 Then
             If DT_ChildNodes.Rows.Count = 1 Then
                 ParentString = ParentString & "," & DT_ChildNodes.Rows(0).Item("NODE_TO").ToString
                 NodeArrQue.Enqueue(ParentString)
@@ -270,7 +270,7 @@ Partial Class Nodal_Display_Documents
         Dim Rettoken As String
         DT_ChildNodes = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(Node_Num, Nothing, False)
 
-        If Not DT_ChildNodes Is Nothing And DT_ChildNodes.Rows.Count > 0 Then
+        If Not DT_ChildNodes Is Nothing AndAlso DT_ChildNodes.Rows.Count > 0 Then
             If DT_ChildNodes.Rows.Count = 1 Then
                 ParentString = ParentString & "," & DT_ChildNodes.Rows(0).Item("NODE_TO").ToString
                 NodeArrQue.Enqueue(ParentString)
@@ -1019,7 +1019,7 @@ Partial Class Nodal_Display_Documents
 
         DT_ChildNodes = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(IIf(NodeNum = 0, Nodal_ID, NodeNum), Nothing, False)
 
-        If Not DT_ChildNodes Is Nothing And DT_ChildNodes.Rows.Count > 0 Then
+        If Not DT_ChildNodes Is Nothing AndAlso DT_ChildNodes.Rows.Count > 0 Then
             If DT_ChildNodes.Rows.Count = 1 Then
                 ParentString = ParentString & "," & DT_ChildNodes.Rows(0).Item("NODE_TO").ToString
                 NodeArrQue.Enqueue(ParentString)
