@@ -84,6 +84,17 @@ Public Class DocumentDbTests
     End Sub
 
     <Fact>
+    Public Sub DocumentClassReader_ClosedByItsCaller_GivesItsConnectionBack()
+        Dim code = "R" & Node, small As New MM_Document.Document(P, Cn & ";Max Pool Size=2;Connect Timeout=3")
+        Assert.Equal(1, Doc.INSERT_MMDOCUMENTCLASS(code, "Read class", "Y", Now, Author, "2"))
+        For i = 1 To 3
+            Using r = small.GetDocClassDataForClassCode(code)
+                Assert.True(r.Read())
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Review_ReachesTheReviewerAndTheServiceQueueOnce()
         Dim no = NewDoc(), work As New ArrayList
         Doc.INS_MMDOCREVIEW(work, no, Reviewer, "Y", "N", "1", Now, "P", "R", Now, Now.AddDays(3))
