@@ -222,6 +222,19 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub NodeStatusReporting_NumbersANestedOnlyChildAndExportsTheDateReloaded()
+        Dim n = NewNode("N"), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", Me1, Me1, Now), t = Nodes.CREATENODEANDRELATION(s, "T" & Tag, "PRJ", Me1, Me1, Now)
+        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(t, Now.ToString("M/d/yyyy"), Me1, "grandchild is fine", "A")
+        Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
+        Assert.Contains("1.1.1&nbsp;T" & Tag, Web.Html)
+        Assert.Contains("grandchild is fine", Web.Html)
+        Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & Me1 & "}")
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnExportToWord", "Export"}})
+        Assert.Contains("1.1.1 T" & Tag, Web.Html)
+        Assert.DoesNotContain("grandchild is fine", Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub NodeStatusReporting_InABrowser_SavesAStatusAndExportsItToWord()
         Dim n = NewNode("B"), dir = IO.Path.Combine(IO.Path.GetTempPath(), "word" & Tag), doc = IO.Path.Combine(dir, "NodeStatusDetail.doc")
         Using b As New Browser(CStr(Me1))
