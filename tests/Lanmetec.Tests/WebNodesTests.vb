@@ -333,6 +333,17 @@ Public Class WebNodesTests
     End Sub
 
     <Fact>
+    Public Sub NodePropertyPages_StoreTheIconAsUploaded()
+        Dim file = Gif(), n = NewNode("N"), k = NewNode("K"), gifBytes = IO.File.ReadAllBytes(file(C & "FileUpd"))
+        Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnSave", "Save"}}, , file)
+        Assert.Equal(gifBytes, CType(Query("SELECT ICON FROM MMNODES WHERE NODE_NUM = @p0", n).Rows(0)(0), Byte()))
+        Web.Get("Nodes/NodePropertiesPopUp.aspx?NodeID=" & k)
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnSave", "Save"}}, , file)
+        Assert.Equal(gifBytes, CType(Query("SELECT ICON FROM MMNODES WHERE NODE_NUM = @p0", k).Rows(0)(0), Byte()))
+    End Sub
+
+    <Fact>
     Public Sub NodesProperties_ShowsNoSaveToAViewer()
         Dim n = NewNode("N"), viewer = NewUser("view", "C")
         Call New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_INSERT_MMGRANT("U", "view" & Tag, "N", CStr(n), "V", "N", CStr(Me1))
