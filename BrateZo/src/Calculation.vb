@@ -226,7 +226,7 @@ Public NotInheritable Class Calculation
             MMPattern.AddPattern("DAY", "\bDAY\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
             MMPattern.AddPattern("MONTH", "\bMONTH\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
             MMPattern.AddPattern("YEAR", "\bYEAR\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
-            MMPattern.AddPattern("INT", "\bINT\([0-9]*.[0-9]+\)")
+            MMPattern.AddPattern("INT", "\bINT\([0-9]*\.?[0-9]+\)")
             ' HOUR, MINUTE and SECONDS accept TIME1–TIME5, NOW or DATETIME.
             MMPattern.AddPattern("HOUR", "\bHOUR\((?(?=\s*)\s*|^\s)(?(?=TIME([1-5]))TIME([1-5])|(?(?=NOW)NOW|DATETIME))(?(?=\s*)\s*|^\s)\)")
             MMPattern.AddPattern("MINUTE", "\bMINUTE\((?(?=\s*)\s*|^\s)(?(?=TIME([1-5]))TIME([1-5])|(?(?=NOW)NOW|DATETIME))(?(?=\s*)\s*|^\s)\)")
@@ -686,6 +686,7 @@ Public NotInheritable Class Calculation
         Next
         ' Only the last piece's result is returned, so an empty last piece gives False. Example:
         ' "1+" splits into "1" and "" and is rejected.
+        If Regex.IsMatch(Trim(SplittedString), "^(NOW|TODAY|DATETIME)$") Then Return True
         Return ValidateSplitCount
 
     End Function
