@@ -23,10 +23,17 @@ Public Class CalculationTests
         Dim t = New Random().Next(100000, 900000)
         Dim sql = Sub(s As String) db.ExecuteNonQuery(New DataRequest(P) With {.RequestCommand = s, .RequestCommandType = CommandType.Text})
         sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE3','VALUE1 * 2 + VALUE2','')")
-        sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1,VALUE2) VALUES(" & t & ",'032024','A','1','4')")
+        sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE4','VALUE10 + VALUE1','')")
+        sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1,VALUE2,VALUE10) VALUES(" & t & ",'032024','A','1','4','7')")
         Call New BrateZo.RowCalculation(P, Cn).Start_RowCalculation(t, "A", "032024", "VALUE1", "5", "")
-        Dim row = db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT VALUE1, VALUE3 FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)
-        Assert.Equal({5D, 14D}, {row(0), row(1)})
+        Dim row = db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT VALUE1, VALUE3, VALUE4 FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)
+        Assert.Equal({5D, 14D, 12D}, {row(0), row(1), row(2)})
+    End Sub
+
+    <Fact>
+    Public Sub Parse_AcceptsIntOfOneDigitAndDayOfToday()
+        Assert.Equal("True", New BrateZo.Calculation().Parse("INT(5)", New ArrayList))
+        Assert.Equal("True", New BrateZo.Calculation().Parse("DAY(TODAY) + 1", New ArrayList))
     End Sub
 
     <Fact>
