@@ -64,6 +64,17 @@ Public Class NodeDbTests
     End Sub
 
     <Fact>
+    Public Sub NodeCharts_AreDrawnFromTheTablesOfTheNodeAndItsParent()
+        Dim owner = NewUser("own"), root = NewNode(owner, "Root"), n = NewNode(owner)
+        Link(root, n)
+        Sql("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, TABLE_OWNER) VALUES (@p0, @p1, 'I', 'Y', @p2)", "Chart" & Tag, n, owner)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1, VALUE2) SELECT TABLENO, 'I', '1', @p1, 50, 30 FROM MMTABLEDEF WHERE TABLE_NAME = @p0", "Chart" & Tag, n)
+        Dim matrix As New MM_Matrix.Matrix(P, Cn)
+        Assert.True(matrix.GenerateBarGraph(New ArrayList From {n}).Length > 0)
+        Assert.True(matrix.GenerateStackBar(New ArrayList From {n}).Length > 0)
+    End Sub
+
+    <Fact>
     Public Sub NodeType_IsCreatedCheckedUpdatedAndDeleted()
         Dim user = NewUser("own"), code = "T" & Tag
         Assert.False(Nodes.CheckNodeTypeExists(code))
