@@ -1623,7 +1623,7 @@ Public Property NODE_NO() As Integer
                             Case """"   ' Primary Expression as finding normal string in Valid_Format 
                                 fValid = fValid - 1
                                 While fValid > 0
-                                    Ctrltext1 = Format((fValid - 1), "").ToString
+                                    Ctrltext1 = Valid_Format.Chars(fValid - 1).ToString
                                     If Ctrltext1 = """" Then
                                         Exit While
                                     Else
@@ -1705,7 +1705,9 @@ Public Property NODE_NO() As Integer
         Else
 
             ' For masks, the characters inside quotes are read right to left but prepended, so
-            ' they keep their order. All quoted runs are joined into one string.
+            ' they keep their order. Each quoted run is removed from the value on its own: every
+            ' occurrence of it goes. For example, "X123" with mask "X" in quotes followed by NNN
+            ' becomes "123".
             While Cformat > 0
 
                 Dim str As Char = ColFormat.Chars(Cformat - 1)
@@ -1723,16 +1725,15 @@ Public Property NODE_NO() As Integer
                             End If
                             Cformat = Cformat - 1
                         End While
+                        If result <> "" Then
+                            Colvalue = Colvalue.ToString.Replace(result, "")
+                        End If
+                        result = ""
                 End Select
 
                 Cformat = Cformat - 1
 
             End While
-            If result <> "" Then
-                ' Removes every occurrence of that joined literal text from the value. For
-                ' example, "X123" with mask "X" in quotes followed by NNN becomes "123".
-                Colvalue = Colvalue.ToString.Replace(result, "")
-            End If
         End If
 
         Return Colvalue
