@@ -1741,6 +1741,10 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         intCounter = intCounter - 1
                         '''Repeat the Loop
                     Loop
+                    If VarChar <> "" Then
+                        Colvalue = Colvalue.ToString.Replace(VarChar, "")
+                    End If
+                    VarChar = ""
                 End If
             Next
             If VarChar <> "" Then
