@@ -41,6 +41,10 @@ Partial Class Table_TestforDatasheet
                             End If
                             _colStringLength = _colStringLength - 1
                         Loop
+                        If _NewValue <> "" Then
+                            Colvalue = Colvalue.ToString.Replace(_NewValue, "")
+                        End If
+                        _NewValue = ""
                 End Select
                 ' After a quoted run, this also steps past its opening quote.
                 _colStringLength = _colStringLength - 1
