@@ -62,6 +62,24 @@ Public Class WebMiscTests
     End Sub
 
     <Fact>
+    Public Sub AdvanceSearch_CancelBeforeASearch_GoesHome()
+        Web.Get("Searches/AdvanceSearch.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "btnCancel", "Cancel"}})
+        Assert.EndsWith("/home.aspx", Web.Url)
+    End Sub
+
+    <Fact>
+    Public Sub AdvanceSearch_LinksADataDocumentFoundByAPhraseToItsDataPage()
+        Dim n = NewNode("N"), t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Tab", "syn", "Y", "N", n, 3, Nothing, Nothing, Nothing, Nothing,
+            Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        Dim d = New BrateZo.DocumentData(P, Cn).INS_DOCUMENT_FOR_DATA(t, "r1", "I", "C" & Tag, "Note " & Tag, 10, "N1", "n.txt", 1, n, "1", "")
+        Web.Get("Searches/AdvanceSearch.aspx")
+        Web.Post(New Dictionary(Of String, String) From {{C & "txtSearchString", """note " & Tag & """"}, {C & "chkDocuments", "on"},
+                 {C & "chkDocData", "on"}, {C & "btnSearch", "Search"}})
+        Assert.Contains("DefineDataDocument.aspx?RefNo=" & d & "'", Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub Searches_ListsWhatTheHeaderSearchBoxFinds()
         Dim a = NewNode("One " & Tag), b = NewNode("Two " & Tag)
         Web.Get("testpage.aspx")
