@@ -128,6 +128,13 @@ Public Class WebDataEntryTests
     End Sub
 
     <Fact>
+    Public Sub Datasheet_AcceptsAnEntryWithTheDotOfItsFormat()
+        Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = 'NNN.NN' WHERE TABLENO = @p0 AND COLUMN_NAME = 'VALUE2'", T)
+        Web.Get("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        Assert.Contains("""value"":""123.45""", Ajax("Table_Editdatasheet", "Column_Validation", "tabNo", T, "ColumnName", "VALUE2", "CtrlText", "123.45"))
+    End Sub
+
+    <Fact>
     Public Sub RowDocument_AddedFromTheDatasheet_IsListedAndOpenedFromTheRow()
         Sql("INSERT INTO MMTABLEDOCCLASS (TABLENO, DOC_CLASS, CLASS_DESC, CLASS_ACTIVE, DOC_TYPE) VALUES (@p0, @p1, 'Invoices', 'Y', '10')", T, "I" & Tag)
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "note.txt")
