@@ -97,7 +97,7 @@ Partial Public Class MMService
                                     ' the owner is alerted only if CheckUserStatus returns a row.
                                     ' Exit For then stops building the rest of this row.
                                     If col_cnt = 0 Then
-                                        If Not IsDBNull(dtMMData.Columns(arColumn(col_cnt))) Then
+                                        If Not IsNothing(dtMMData.Columns(arColumn(col_cnt))) Then
                                             If (dtMMData.Columns(arColumn(col_cnt)).DataType.ToString = "System.Decimal") Or (dtMMData.Columns(arColumn(col_cnt)).DataType.ToString = "System.Int32") Then
                                                 If IsNumeric(dtExtData.Rows(s).Item(arLinkColumn(col_cnt))) Then
                                                     ' The first numeric value is unquoted, while later
@@ -133,7 +133,7 @@ Partial Public Class MMService
                                         ' For later columns, a non-numeric value in a numeric
                                         ' column becomes NULL and sets DataErr, but no alert is
                                         ' raised and the row is still written.
-                                        If Not IsDBNull(dtMMData.Columns(arColumn(col_cnt))) Then
+                                        If Not IsNothing(dtMMData.Columns(arColumn(col_cnt))) Then
                                             If (dtMMData.Columns(arColumn(col_cnt)).DataType.ToString = "System.Decimal") Or (dtMMData.Columns(arColumn(col_cnt)).DataType.ToString = "System.Int32") Then
                                                 If IsNumeric(dtExtData.Rows(s).Item(arLinkColumn(col_cnt))) Then
                                                     ValueStr = ValueStr & "," & "'" & dtExtData.Rows(s).Item(arLinkColumn(col_cnt)).ToString.Replace("'", "''").Replace(",", " ") & "'"
@@ -182,10 +182,10 @@ Partial Public Class MMService
                                     Dim yer As String = Now.Year
                                     TIME_PERIOD = mon & "-" & yer
                                 ElseIf TIME_PERIOD = "W" Then
-                                    ' DayOfWeek is the day number 0 to 6, with Sunday as 0, not a
-                                    ' week of the year. A Wednesday gives "3-" followed by the
-                                    ' year.
-                                    TIME_PERIOD = Now.DayOfWeek & "-" & Now.Year
+                                    ' The week of the year as the datasheets number it, the day of
+                                    ' the year divided by 7 and rounded up, in two digits: day 8
+                                    ' gives "02-" followed by the year.
+                                    TIME_PERIOD = Format(Math.Ceiling(Now.DayOfYear / 7), "00") & "-" & Now.Year
                                 End If
                                 If DATA_CONNECT_REFRESH_TYPE = 0 Then
                                     ' IsDeleted makes the table's stored rows be deleted only
