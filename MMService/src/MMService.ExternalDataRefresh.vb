@@ -222,7 +222,7 @@ Partial Public Class MMService
                                             cyear = Now.Year
                                             strTPeriod = cmonth & "-" & cyear
                                         ElseIf strTPeriod = "W" Then
-                                            strTPeriod = Now.DayOfWeek & "-" & Now.Year
+                                            strTPeriod = Format(Math.Ceiling(Now.DayOfYear / 7), "00") & "-" & Now.Year
 
                                         End If
                                         If dr("DATA_CONNECT_REFRESH_TYPE") = 0 Then 'AUTOMATICALLY OVER WRITE
