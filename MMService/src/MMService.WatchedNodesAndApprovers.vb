@@ -177,6 +177,9 @@ Partial Public Class MMService
                         If Not IsNothing(drAllReviewer) Then
                             If drAllReviewer.Length > 0 Then
                                 ObjDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForApproveDoc, currentrow("DOC_NO"))
+                                If ObjDocument.SERVICE_WATCH_NODE_EXECUTE_TRANS(TransForApproveDoc) = -1 Then
+                                    EventLog.WriteEntry("Error while performing DB operation in DocumentApprovers in Lanmetec Service")
+                                End If
                             Else
                                 'Document Has Been completed
                                 ALERT_DESC = "Document review has been completed. Document is reference " & DOC_REF & " titled " & DOC_DESC
