@@ -119,6 +119,15 @@ Public Class WebAlertTests
     End Sub
 
     <Fact>
+    Public Sub NodalAlerts_OpenOnTheListTheViewNames()
+        Dim n = NewNode(), other = NewNode()
+        Alert("S", n, "status", 2) : Alert("P", other, "elsewhere", 1)
+        Web.Get("NodalDisplay.aspx?Nodal_ID=" & n & "&ATV=1")
+        Assert.Contains("<option selected=""selected"" value=""1"">", Web.Html)
+        Assert.Contains("elsewhere" & Tag, Shown())
+    End Sub
+
+    <Fact>
     Public Sub NodalAlerts_EyeOpensTheWatchOfTheAlertsOwnItem()
         Dim n = NewNode(), d = NewDoc(n)
         Alert("D", d, "doc", 2) : Alert("P", n, "node", 1)
