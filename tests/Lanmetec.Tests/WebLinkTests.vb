@@ -142,6 +142,16 @@ Public Class WebLinkTests
     End Function
 
     <Fact>
+    Public Sub ExcelLink_AWorkbookWithoutNamedRangesGivesNoRange()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Tag & "plain.xls"), book As New NPOI.HSSF.UserModel.HSSFWorkbook()
+        book.CreateSheet("Sheet1")
+        Using f = IO.File.Create(path)
+            book.Write(f)
+        End Using
+        Assert.Contains("""value"":""""", Ajax("Table_ExcelLinkForm", "GetRangeNamesForExtDoc", "{""filename"":""" & path & """}"))
+    End Sub
+
+    <Fact>
     Public Sub ExcelLink_ReadsTheRangesOfAnExternalAndAStoredWorkbook()
         Dim File = Workbook(), Doc = NewDoc(2, File)
         Web.Get("Table/ExcelLinkForm.aspx?Table=1&Node=x")
