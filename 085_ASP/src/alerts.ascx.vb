@@ -144,6 +144,8 @@ Public Class Controls_Alerts
             Me.ViewState("AlertType") = drpAlertType.SelectedItem.Value
             MaxbtnLink.HRef = "../MyAlert.aspx?FEV=ALE&ATV=" & drpAlertType.SelectedItem.Value
         Catch Ex As Exception
+            lblNoAlert.Text = "Error while performing db operation"
+            lblNoAlert.Visible = True
         End Try
     End Sub
 
