@@ -1747,9 +1747,6 @@ Public Class DataGridDataEntry_DataGridDataEntry
                     VarChar = ""
                 End If
             Next
-            If VarChar <> "" Then
-                Colvalue = Colvalue.ToString.Replace(VarChar, "")
-            End If
         End If
         Return Colvalue
     End Function

@@ -138,9 +138,6 @@ Partial Class Table_Editdatasheet
             End Select
             i -= 1
         Loop
-        If rtnVaule <> "" Then
-            Colvalue = Colvalue.ToString().Replace(rtnVaule, "")
-        End If
         Return Colvalue
     End Function
     Function FormatedColValue(ByVal CtrlText As String, ByVal Valid_Format As String) As String

@@ -49,10 +49,6 @@ Partial Class Table_TestforDatasheet
                 ' After a quoted run, this also steps past its opening quote.
                 _colStringLength = _colStringLength - 1
             Loop
-            If _NewValue <> "" Then
-                Colvalue = Colvalue.ToString.Replace(_NewValue, "")
-
-            End If
         End If
         Dim _newcolvalue As String
         _newcolvalue = Colvalue
