@@ -392,7 +392,6 @@ Public Class Nodes_NodePropertiesPopUp
         drpOwner.SelectedValue = CStr(Dtable.Rows(0).Item("OWNED_BY"))
         PrevOwner = CInt(Dtable.Rows(0).Item("OWNED_BY"))
         CreateDate = CDate(Dtable.Rows(0).Item("CREATE_DATE"))
-        ViewState("CreateDate") = CreateDate
 
         lblCreationDetailValue.Text = "Created By " & (Mid(drpOwner.SelectedItem.Text, (drpOwner.SelectedItem.Text.LastIndexOf(",") + 2), drpOwner.SelectedItem.Text.Length - drpOwner.SelectedItem.Text.LastIndexOf(",") + 1)) & " on " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "dd/MM/yyyy") & " at " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "HH:mm tt")
 
@@ -430,7 +429,6 @@ Public Class Nodes_NodePropertiesPopUp
             imgNode.ImageUrl = "../showimage.aspx"
         End If
         ObjNode.DeleteAddNodeStructure(SharedValues.NodeNum, CInt(User.Identity.Name), Format(Now, CStr(Multilingual.InsertDatePattern)), SharedValues.TempNodesTable, SharedValues.TempParentTable, SharedValues.TempSiblingTable, SharedValues.TempChildTable, SharedValues.TempAvailableParent, SharedValues.TempAvailableChild, SharedValues.TempAvailableSibling, CInt(drpOwner.SelectedValue), txtDescription.Text)
-        CreateDate = CDate(ViewState("CreateDate"))
         ObjNode.UPDATE_MMNODES(SharedValues.NodeNum, txtDescription.Text, drpNodeType.SelectedValue, drpStatus.SelectedValue, txtSynopsis.Text, CreateDate, CInt(drpOwner.SelectedValue), SharedValues.ImageData, SharedValues.Content)
         LoadParentChildSiblingNodes()
     End Sub

@@ -375,7 +375,6 @@ Partial Class Nodes_NodesProperties
         ViewState("NODE_OWNER") = Dtable.Rows(0).Item("OWNED_BY")
         NodeOwnedBy = Dtable.Rows(0).Item("OWNED_BY")
         CreateDate = Dtable.Rows(0).Item("CREATE_DATE")
-        ViewState("CREATE_DATE") = CreateDate
         lblCreationDetailValue.Text = "Created By " & ObjUser.GetUserDetailsUserID(CInt(Dtable.Rows(0).Item("CREATE_BY"))).Rows(0).Item("USER_NAME") & " on " & _
              Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "dd/MM/yyyy") & " at " & Format(CDate(Dtable.Rows(0).Item("CREATE_DATE")), "HH:mm tt")
         If Not IsDBNull(Dtable.Rows(0).Item("ICON")) Then
@@ -430,9 +429,6 @@ Partial Class Nodes_NodesProperties
                 ObjNode.UPDATE_CHILDNODES_STATUS(CInt(dr("node_num")), drpStatus.SelectedValue)
             Next
 
-        End If
-        If Not IsNothing(ViewState("CREATE_DATE")) Then
-            CreateDate = CDate(ViewState("CREATE_DATE"))
         End If
         ObjNode.UPDATE_MMNODES(SharedValues.NodeNum, txtDescription.Text, drpNodeType.SelectedValue, drpStatus.SelectedValue, txtSynopsis.Text, CreateDate, drpOwner.SelectedValue, SharedValues.ImageData, SharedValues.Content)
         LoadParentChildSiblingNodes()
