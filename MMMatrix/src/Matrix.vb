@@ -231,8 +231,9 @@ Public Class Matrix : Implements IDisposable
             Dim Arr_MetaGroup As ArrayList = Arr_TableNo
 
             If Arr_MetaGroup.Count > 0 Then
-                If GetColumnValue(Arr_MetaGroup).Tables.Count > 0 Then
-                    DT_Data = GetColumnValue(Arr_MetaGroup).Tables(0)
+                Dim DS_ColumnValue As DataSet = GetColumnValue(Arr_MetaGroup)
+                If DS_ColumnValue.Tables.Count > 0 Then
+                    DT_Data = DS_ColumnValue.Tables(0)
                     ' A value column with no data averages to NULL; the graphs draw it as 0.
                     For Each DR As DataRow In DT_Data.Rows
                         For i As Integer = 1 To DT_Data.Columns.Count - 1
