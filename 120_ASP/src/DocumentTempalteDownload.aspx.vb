@@ -237,56 +237,6 @@ Partial Class Document_DocumentTempalteDownload
             Throw
         End Try
     End Sub
-    Function getxmlblob(ByVal docno) As String
-        Dim fs As FileStream = Nothing
-        Dim bw As BinaryWriter = Nothing
-        Dim ds As DataSet = Nothing
-        Dim FileContent As String = ""
-        Dim obj As Document
-        Dim Documentdt As DataTable
-        Dim bytBASE64Blob As Byte() = Nothing
-        Dim i As Integer
-        Dim tempfilename As String = ""
-
-
-        Try
-            obj = New Document(Provider, Connection)
-            Documentdt = obj.GET_DOC_BLOB(docno)
-            tempfilename = obj.GetSubmittedFileName(docno)
-            If Not Documentdt Is Nothing Then
-                If tempfilename <> "" Then
-                    tempfilename = Rnd() & Mid(tempfilename, tempfilename.LastIndexOf("\") + 2)
-                    FileContent = AppDomain.CurrentDomain.BaseDirectory + "temp\" & tempfilename
-
-                    If System.IO.File.Exists(FileContent) Then
-                        System.IO.File.Delete(FileContent)
-                    End If
-                    fs = New FileStream(FileContent, FileMode.CreateNew)
-                    bytBASE64Blob = CType(Documentdt.Rows(0).Item(1), Byte())
-                    bw = New BinaryWriter(fs)
-                    For i = 0 To bytBASE64Blob.Length - 1
-                        bw.Write(bytBASE64Blob(i))
-                    Next
-                    bw.Close()
-                    fs.Close()
-                End If
-            End If
-            ds = New DataSet()
-            ds.ReadXml(FileContent)
-            If System.IO.File.Exists(FileContent) Then
-                System.IO.File.Delete(FileContent)
-            End If
-            ds.WriteXml(FileContent)
-        Catch
-            Throw
-        Finally
-            If bw IsNot Nothing Then bw.Close()
-            If fs IsNot Nothing Then fs.Close()
-            bw = Nothing
-            fs = Nothing
-        End Try
-        Return FileContent
-    End Function
     Public Sub GetDocumentFileData(ByVal Doc_No As Integer)
         Dim dt As DataTable
         objDocument = New Document(Provider, Connection)
