@@ -618,18 +618,10 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim str As String = ""
         oDgDe = New BrateZo.Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
 
-        Dim intEdittype As Integer = oDgDe.EDIT_TYPE_MMTABLEDEF(Table_No)
-        Dim intowner As Integer = oDgDe.OWNEDBY_MMNODES(TableNo)
-        If intEdittype = 0 Then
-            hdnCheckEditable.Value = "N"
-        ElseIf intEdittype = 1 Then
-            If intowner <> uid Then
-                hdnCheckEditable.Value = "N"
-            Else
-                hdnCheckEditable.Value = "Y"
-            End If
-        Else
+        If TableEditableBy(Table_No, uid) Then
             hdnCheckEditable.Value = "Y"
+        Else
+            hdnCheckEditable.Value = "N"
         End If
 
         If hdnCheckEditable.Value = "N" Then
@@ -640,6 +632,12 @@ Partial Public Class DataGridDataEntry_DataSummary
             btnNew.Disabled = False
         End If
     End Sub
+
+    ' Edit type 0 is not editable, 1 only by the owner of the table's node, any other by everyone.
+    Function TableEditableBy(ByVal Table_No As Integer, ByVal uid As Integer) As Boolean
+        Dim intEdittype As Integer = oDgDe.EDIT_TYPE_MMTABLEDEF(Table_No)
+        Return intEdittype <> 0 AndAlso Not (intEdittype = 1 AndAlso oDgDe.OWNEDBY_MMNODES(Table_No) <> uid)
+    End Function
 #End Region
 
 #Region "Ajax Function"
@@ -672,8 +670,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim separator As Char() = New [Char](0) {","}
         Dim strChk() As String = strDeleteRow.Split(separator)
         oDgDe = New BrateZo.Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
-        Dim intDelEditType As Integer = oDgDe.EDIT_TYPE_MMTABLEDEF(intTabNo)
-        If oDgDe.ACTIVE_MMTABLEDEF(intTabNo) = 0 Or intDelEditType = 0 Or (intDelEditType = 1 AndAlso oDgDe.OWNEDBY_MMNODES(intTabNo) <> CInt(HttpContext.Current.User.Identity.Name)) Then
+        If CheckTableActive(intTabNo) = 0 OrElse Not TableEditableBy(intTabNo, CInt(HttpContext.Current.User.Identity.Name)) Then
             Throw New UnauthorizedAccessException("This table is not editable by the current user.")
         End If
         Dim InTable As Integer
