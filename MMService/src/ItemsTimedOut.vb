@@ -53,34 +53,35 @@ Public Module ItemsTimedOut
                 intCount += 1
                 ' A null marker becomes "", so only the exact value "Y" counts as done.
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
-                ' If the column is null, the value from an earlier row stays in place; before any
-                ' row sets it, it is Date.MinValue, which Date.Now always passes.
-                If Not IsDBNull(MMDataDR("SCHEDULED_START")) Then SCHEDULED_START = MMDataDR("SCHEDULED_START")
+                ' If the column is null, the start is treated as never reached, so the row raises
+                ' no alert.
+                If Not IsDBNull(MMDataDR("SCHEDULED_START")) Then SCHEDULED_START = MMDataDR("SCHEDULED_START") Else SCHEDULED_START = Date.MaxValue
                 ' Not applies to the comparison, so this reads "not done, and the start time has
                 ' been reached"; And evaluates both sides.
                 If Not DONE_MARKER = "Y" And DateTime.Compare(Date.Now, SCHEDULED_START) >= 0 Then
                     TableDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CType(MMDataDR("TABLENO"), Integer)), DataTable)
                     If Not TableDT Is Nothing Then
                         For Each TableDR As DataRow In TableDT.Rows
+                            RecOWner = False
                             If Not IsDBNull(MMDataDR("ASSIGNED_USER_ID")) AndAlso MMDataDR("ASSIGNED_USER_ID") <> "" Then
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                                 ' Rows(0) assumes the lookup returns at least one row; an empty
                                 ' table throws here.
                                 If UserDT.Rows(0)("USER_ACTIVE") = "Y" Then RecOWner = True
                             End If
-                            ' RecOWner is only ever set to True in this module, so once set, this
-                            ' second lookup is skipped for all later rows and calls.
+                            ' RecOWner is reset for each table row, so this second lookup is
+                            ' skipped only when the lookup above found an active owner.
                             If RecOWner = False Then
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                             End If
                             If Not UserDT Is Nothing Then
+                                ALERT_TYPE = "Q"
                                 ' Execution happens only while handling the last row of MMDataDT;
                                 ' for earlier rows the statement is queued with False.
                                 If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
                                     ' The key is TABLENO^TIMEPERIOD^ID, e.g. TABLENO 3, TIMEPERIOD
-                                    ' W, ID 17 gives "3^W^17". ALERT_TYPE still holds the value
-                                    ' from the last alert raised in this module, not one set for
-                                    ' this row.
+                                    ' W, ID 17 gives "3^W^17". ALERT_TYPE holds this sub's alert
+                                    ' type, set just above for this row.
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, True)
                                     intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                 Else
@@ -136,12 +137,13 @@ Public Module ItemsTimedOut
             For Each MMDataDR As DataRow In MMDataDT.Rows
                 intCount += 1
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
-                ' A null finish date keeps the value from an earlier row, as with the start date.
-                If Not IsDBNull(MMDataDR("SCHEDULED_FINISH")) Then SCHEDULED_FINISH = MMDataDR("SCHEDULED_FINISH")
+                ' A null finish date is treated as never reached, as with the start date.
+                If Not IsDBNull(MMDataDR("SCHEDULED_FINISH")) Then SCHEDULED_FINISH = MMDataDR("SCHEDULED_FINISH") Else SCHEDULED_FINISH = Date.MaxValue
                 If Not DONE_MARKER = "Y" And DateTime.Compare(Date.Now, SCHEDULED_FINISH) >= 0 Then
                     TableDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CType(MMDataDR("TABLENO"), Integer)), DataTable)
                     If Not TableDT Is Nothing Then
                         For Each TableDR As DataRow In TableDT.Rows
+                            RecOWner = False
                             If Not IsDBNull(MMDataDR("ASSIGNED_USER_ID")) AndAlso MMDataDR("ASSIGNED_USER_ID") <> "" Then
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                                 If UserDT.Rows(0)("USER_ACTIVE") = "Y" Then RecOWner = True
@@ -150,6 +152,7 @@ Public Module ItemsTimedOut
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                             End If
                             If Not UserDT Is Nothing Then
+                                ALERT_TYPE = "Q"
                                 If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, True)
                                     intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
@@ -174,7 +177,7 @@ Public Module ItemsTimedOut
                                         MailMessage = ALERT_DESC
                                         Call objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, MailTo, Nothing, MailSubject, MailMessage, MailBCC, 25)
                                         If Not objMail.MailSent Then
-                                            MsgBox("Error while sending mail. Please check the SMTP settings")
+                                            System.Diagnostics.Trace.WriteLine("Error while sending mail. Please check the SMTP settings")
                                         End If
                                     End If
                                 End If
@@ -199,9 +202,9 @@ Public Module ItemsTimedOut
             For Each MMDataDR As DataRow In MMDataDT.Rows
                 intCount += 1
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
-                ' A null NEXT_VISIT_DATE keeps the earlier row's value; at Date.MinValue the "now
-                ' is before" test fails, so no alert is raised.
-                If Not IsDBNull(MMDataDR("NEXT_VISIT_DATE")) Then NEXT_VISIT_DATE = MMDataDR("NEXT_VISIT_DATE")
+                ' A null NEXT_VISIT_DATE becomes Date.MinValue; the "now is before" test then
+                ' fails, so no alert is raised.
+                If Not IsDBNull(MMDataDR("NEXT_VISIT_DATE")) Then NEXT_VISIT_DATE = MMDataDR("NEXT_VISIT_DATE") Else NEXT_VISIT_DATE = Date.MinValue
                 ' A null frequency becomes 0, which the test below treats as "no review schedule".
                 VISIT_FREQ_DAYS = IIf(Not IsDBNull(MMDataDR("VISIT_FREQ_DAYS")), MMDataDR("VISIT_FREQ_DAYS"), 0)
                 ' Unlike the other two subs, this alerts while now is before the date (Compare <
@@ -210,6 +213,7 @@ Public Module ItemsTimedOut
                     TableDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CType(MMDataDR("TABLENO"), Integer)), DataTable)
                     If Not TableDT Is Nothing Then
                         For Each TableDR As DataRow In TableDT.Rows
+                            RecOWner = False
                             If Not IsDBNull(MMDataDR("ASSIGNED_USER_ID")) AndAlso MMDataDR("ASSIGNED_USER_ID") <> "" Then
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                                 If UserDT.Rows(0)("USER_ACTIVE") = "Y" Then RecOWner = True
@@ -218,6 +222,7 @@ Public Module ItemsTimedOut
                                 UserDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMUSER(CType(TableDR("TABLE_OWNER"), Integer)), DataTable)
                             End If
                             If Not UserDT Is Nothing Then
+                                ALERT_TYPE = "O"
                                 If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, True)
                                     intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
@@ -249,7 +254,7 @@ Public Module ItemsTimedOut
                                         MailSubject = ALERT_DESC
                                         MailMessage = ALERT_DESC
                                         Call objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, MailTo, Nothing, MailSubject, MailMessage, MailBCC, 25)
-                                        If Not objMail.MailSent Then MsgBox("Error while sending mail. Please check the SMTP setting")
+                                        If Not objMail.MailSent Then System.Diagnostics.Trace.WriteLine("Error while sending mail. Please check the SMTP setting")
                                     End If
                                 End If
                             End If
