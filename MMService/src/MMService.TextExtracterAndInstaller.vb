@@ -59,11 +59,11 @@ Partial Public Class MMService
                 If Not DB_BLOB Is Nothing Then
 
                     ' Prefixes a timestamp, with "/" removed and ":" turned into "_", to the part
-                    ' of the name after the last backslash. Mid is 1-based and LastIndexOf is
-                    ' 0-based, hence the +2. For example, "C:\docs\a.pdf" gives index 7 and Mid
-                    ' from 9, which is "a.pdf". With no backslash, -1 + 2 = 1 keeps the whole
-                    ' name.
-                    NAME = Replace(Replace(Now.ToString, "/", ""), ":", "_") & Mid(NAME, NAME.LastIndexOf("\") + 2)
+                    ' of the name after the last backslash or slash. Mid is 1-based and
+                    ' LastIndexOfAny is 0-based, hence the +2. For example, "C:\docs\a.pdf" gives
+                    ' index 7 and Mid from 9, which is "a.pdf". With neither, -1 + 2 = 1 keeps the
+                    ' whole name.
+                    NAME = Replace(Replace(Now.ToString, "/", ""), ":", "_") & Mid(NAME, NAME.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
                     ' The Temp folder must already exist, or the FileStream below throws outside
                     ' the inner Try and the run stops.
                     File_temp = System.Environment.SystemDirectory & "\Lanmetec\Temp\" & NAME
@@ -99,6 +99,9 @@ Partial Public Class MMService
                             w.Close()
                             f.Close()
                             f.Dispose()
+                            ' A document with no blob is still marked processed with "0" below; a
+                            ' check-in of a file queues it again.
+                            EventLog.WriteEntry("Exception on reading document blob in TextExtracter procedure :" & ex.Message & " in Lanmetec Service")
                         End Try
 
                         Dim tt As TextExtractor.TextExtractorObj
@@ -156,7 +159,7 @@ Partial Public Class MMService
                             ' When such a run was found, the synopsis starts at that run.
                             ' Otherwise it starts at the first character.
                             If StrWasteCounter = True Then
-                                SynopsisData = Mid(SynopsisData, MarkerStart, SynopsisData.Length - MarkerStart)
+                                SynopsisData = Mid(SynopsisData, MarkerStart, SynopsisData.Length - MarkerStart + 1)
                             End If
                             ' Caps the stored synopsis at 1000 characters before trimming.
                             SynopsisData = Trim(Mid(SynopsisData, 1, 1000))

@@ -298,6 +298,17 @@ Public Class ServiceTests
         Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
     End Sub
+    ' A text longer than 101 characters keeps its last character in the synopsis; a name submitted with '/' is
+    ' extracted in the temp folder.
+    <Fact>
+    Public Sub TextExtracter_StoresTheWholeSynopsisOfALongTextSubmittedWithSlashes()
+        IO.Directory.CreateDirectory(Environment.SystemDirectory & "\Lanmetec\Temp")
+        Dim Content = String.Join(" ", Enumerable.Repeat("Plain text of the spec.", 6))
+        Dim No = NewDoc("I", NewUser(), 0, "docs/spec.txt", Content)
+        Exec("UPDATE MMDOCUMENT SET SYNOPSIS = NULL WHERE DOC_NO = @p0", No)
+        Run(Svc, "TextExtracter")
+        Assert.Equal(Content, Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+    End Sub
     <Fact>
     Public Sub ExternalDataRefresh_CopiesAnOdbcSourceIntoTheTable()
         Dim Owner = NewUser("o"), T = NewTable(Owner, NewNode(Owner))
