@@ -29,11 +29,11 @@ Partial Public Class MMService
                     TableDT = service_obj.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(rw("TABLENO")))
 
                     ' An empty assignee falls back to the user who owns the task's node.
-                    If rw("ASSIGNED_USER_ID") <> "" Then
+                    If rw("ASSIGNED_USER_ID").ToString() <> "" Then
                         assignedto = rw("ASSIGNED_USER_ID")
                     End If
 
-                    If rw("ASSIGNED_USER_ID") = "" Then
+                    If rw("ASSIGNED_USER_ID").ToString() = "" Then
                         assignedto = service_obj.SelectOwnedBy(rw("NODE_NO")).Rows(0)("OWNED_BY")
                     End If
                     UserDT = service_obj.SERVICE_DATA_ITEM_SEL_MMUSER(assignedto)
@@ -75,10 +75,10 @@ Partial Public Class MMService
                 For Each rw As DataRow In MMDataDT.Rows
                     TransForItem = New ArrayList
                     TableDT = service_obj.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(rw("TABLENO")))
-                    If rw("ASSIGNED_USER_ID") <> "" Then
+                    If rw("ASSIGNED_USER_ID").ToString() <> "" Then
                         assignedto1 = rw("ASSIGNED_USER_ID")
                     End If
-                    If rw("ASSIGNED_USER_ID") = "" Then
+                    If rw("ASSIGNED_USER_ID").ToString() = "" Then
                         assignedto1 = service_obj.SelectOwnedBy(rw("NODE_NO")).Rows(0)("OWNED_BY")
                     End If
                     UserDT = service_obj.SERVICE_DATA_ITEM_SEL_MMUSER(assignedto1)
