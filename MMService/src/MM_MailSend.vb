@@ -33,7 +33,7 @@ Module MM_MailSend
         dtTemp = objDocumentList.GET_DOC_BLOB(DocNo)
         fileNameTempath = objDocumentList.GetSubmittedFileName(DocNo)
 
-        If Not dtTemp Is Nothing Then
+        If Not dtTemp Is Nothing AndAlso dtTemp.Rows.Count > 0 Then
 
             ' Same naming as Mail.CreatedFileToBeAttached: time text plus the part after the last
             ' backslash.
@@ -43,12 +43,13 @@ Module MM_MailSend
             ' Keeps CreateNew from failing when a name repeats within one second.
             If System.IO.File.Exists(FileNameTemp) Then System.IO.File.Delete(FileNameTemp)
 
+            byteDta = dtTemp.Rows(0).Item(1)
+
             ' create a write stream
             Dim fs As New System.IO.FileStream(FileNameTemp, System.IO.FileMode.CreateNew)
             Dim br As New System.IO.BinaryWriter(fs)
 
             ' write the data to the file
-            byteDta = dtTemp.Rows(0).Item(1)
 
             Dim bytePosition As Integer
             ' writing into the file
