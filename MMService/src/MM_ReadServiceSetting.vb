@@ -23,6 +23,7 @@ Module MM_ReadServiceSetting
         Dim regKey As Microsoft.Win32.RegistryKey
         Dim regKey2 As Microsoft.Win32.RegistryKey
 
+        Try
         regKey = Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec")
         regKey2 = Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec\SMTP")
 
@@ -46,8 +47,10 @@ Module MM_ReadServiceSetting
         ' "Server=S;UID=U;Password=P;Initial catalog=D;".
         Service_DBConnection = "Server=" & strServer & ";UID=" & struser & ";Password=" & pword & ";" & "Initial catalog=" & strDB & ";"
 
-        regKey.Close()
-        regKey2.Close()
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
+            If regKey2 IsNot Nothing Then regKey2.Close()
+        End Try
     End Sub
 
     ''' <summary>
