@@ -65,6 +65,12 @@ Public Class Mail
             smtpMail.Host = SMTPHost
             ' Only the sender address is trimmed; each recipient is used as given.
             Message = New System.Net.Mail.MailMessage(New System.Net.Mail.MailAddress(MailFrom.Trim()), New System.Net.Mail.MailAddress(strTo))
+            Try
+            If Not CCMailList Is Nothing Then
+               For Each strCC As Object In CCMailList
+                  Message.CC.Add(CStr(strCC))
+               Next
+            End If
             Message.Subject = If(MailSubject Is Nothing, "", MailSubject.Trim())
             ' A Nothing subject or body becomes empty text, and the body always ends with a
             ' line break.
@@ -81,6 +87,10 @@ Public Class Mail
                Next
             End If
             smtpMail.Send(Message)
+            Finally
+               Message.Dispose()
+               smtpMail.Dispose()
+            End Try
          Next
 
          ' Reached only after every recipient was sent.
@@ -103,6 +113,7 @@ Public Class Mail
          Message = New System.Net.Mail.MailMessage(New System.Net.Mail.MailAddress(MailFrom.Trim()), New System.Net.Mail.MailAddress(MailTo))
          smtpMail = New System.Net.Mail.SmtpClient
          smtpMail.Host = SMTPHost
+         Try
          Message.Subject = MailSubject.Trim()
          Message.Body = MailMessage.Trim() & vbNewLine
          Message.Priority = System.Net.Mail.MailPriority.High
@@ -114,6 +125,10 @@ Public Class Mail
          Next
 
          smtpMail.Send(Message)
+         Finally
+            Message.Dispose()
+            smtpMail.Dispose()
+         End Try
 
       Catch ex As Exception
       End Try
@@ -136,14 +151,15 @@ Public Class Mail
       fileNameTempath = Replace(Replace(Now.ToString(), "/", ""), ":", "_") & Mid(fileNameTempath, fileNameTempath.LastIndexOf("\") + 2)
       fileNameTempathDummy = Me._tempfolder & "\" & fileNameTempath
 
-      ' Two calls in the same second build the same name; deleting first keeps CreateNew from
+      ' Two calls in the same second build the same name; a GUID prefix keeps CreateNew from
       ' failing.
-      If System.IO.File.Exists(fileNameTempathDummy) Then System.IO.File.Delete(fileNameTempathDummy)
+      If System.IO.File.Exists(fileNameTempathDummy) Then fileNameTempathDummy = Me._tempfolder & "\" & Guid.NewGuid().ToString("N") & "_" & fileNameTempath
 
       ' create a write stream
       fileStream = New System.IO.FileStream(fileNameTempathDummy, System.IO.FileMode.CreateNew)
 
       Dim binaryWriter As New System.IO.BinaryWriter(fileStream)
+      Try
 
       ' writing into the file
       Dim bytePosition As Integer
@@ -152,10 +168,12 @@ Public Class Mail
          binaryWriter.Write(byteDta(bytePosition))
       Next bytePosition
 
-      'Clean up.
-      binaryWriter.Close()
-      fileStream.Close()
-      fileStream.Dispose()
+      Finally
+         'Clean up.
+         binaryWriter.Close()
+         fileStream.Close()
+         fileStream.Dispose()
+      End Try
 
 
       AttachmentList.Add(fileNameTempathDummy)
