@@ -1,7 +1,7 @@
 Imports MSProject
 
 ''' <summary>
-''' Module-level lists and table keep their contents between calls.
+''' Module-level lists and table are reset at the start of each import.
 ''' </summary>
 Module Mod_ImportMPP
     Private ArrValues As New ArrayList
@@ -20,6 +20,9 @@ Module Mod_ImportMPP
         Dim ArrColObjectList As New ArrayList
         Dim errStr As String = ""
         count = 0
+        ArrValues.Clear()
+        ArrColList.Clear()
+        MyTable = New DataTable
         'Microsoft Project Application Object
         Try
             MSApp = New ApplicationClass
@@ -40,8 +43,8 @@ Module Mod_ImportMPP
                 Else
                     'Iterate all the table column including standard and custom field and add those column name in a variable
                     For index = 1 To count
-                        ' Titled fields are used under their title, so a renamed standard field
-                        ' matches no branch in Task and its column is filled with "". An untitled
+                        ' Fields are matched in Task by their field name, and a titled field's
+                        ' column is then given its title. An untitled
                         ' field keeps its field name with the first six characters dropped by Mid
                         ' from position 7; a name of the form pjTaskText1 becomes Text1 and then
                         ' matches the Text1 branch.
@@ -49,26 +52,32 @@ Module Mod_ImportMPP
                             'Collecting all field(s) title that have been selected in the MSP Table.
                             ArrColList.Add(MSproj.TaskTables.Item(1).TableFields.Item(index).Title)
                             'Collecting all field(s) those reference name are same as title of the MSP Table
-                            ArrColObjectList.Add(MSproj.TaskTables.Item(1).TableFields.Item(index).Field.ToString())
+                            ArrColObjectList.Add(Mid(MSproj.TaskTables.Item(1).TableFields.Item(index).Field.ToString(), 7))
                         Else
                             'When user want to add a custom field and does not select any field name that time default field name is "Text" with a # number so needs to change the # with blank
                             'Collecting all field(s) title that have been selected in the MSP Table.
                             ArrColList.Add(Mid(MSproj.TaskTables.Item(1).TableFields.Item(index).Field.ToString(), 7))
                             'Collecting all field(s) those reference name are same as title of the MSP Table
-                            ArrColObjectList.Add(MSproj.TaskTables.Item(1).TableFields.Item(index).Field.ToString())
+                            ArrColObjectList.Add(Mid(MSproj.TaskTables.Item(1).TableFields.Item(index).Field.ToString(), 7))
                         End If
                     Next
                 End If
                 'Calling the procedure for Creating the DataTable
-                CreateDataTable(ArrColList)
+                CreateDataTable(ArrColObjectList)
                 'Iterate all the projects
                 For Each aProject As MSProject.Project In MSApp.Projects
                     'Iterate all the tasks within the current project
                     For Each aTask As MSProject.Task In aProject.Tasks
                         'Calling the Task procedure for getting value for each column
-                        Task(aTask, ArrColList)
+                        Task(aTask, ArrColObjectList)
                     Next aTask
                 Next aProject
+                'Give each column the title of its field
+                For index = 0 To ArrColList.Count - 1
+                    If MyTable.Columns.Contains(ArrColObjectList(index).ToString) AndAlso Not MyTable.Columns.Contains(ArrColList(index).ToString) Then
+                        MyTable.Columns(ArrColObjectList(index).ToString).ColumnName = ArrColList(index).ToString
+                    End If
+                Next
             End If
             ' If FileOpen returns False, the table comes back without new columns or rows.
             Return (MyTable)
@@ -211,7 +220,7 @@ Module Mod_ImportMPP
                 ElseIf ArrColList(index) = "Marked" Then
                     newDataRow.Item(ArrColList(index)) = objMSTask.Marked.ToString
                 Else
-                    ' Any title not listed above gets an empty string rather than leaving the cell
+                    ' Any field not listed above gets an empty string rather than leaving the cell
                     ' unset.
                     newDataRow.Item(ArrColList(index)) = ""
                 End If
@@ -231,10 +240,12 @@ Module Mod_ImportMPP
                 ' Every column is String, so all values are stored as text produced by ToString
                 ' under the current culture.
                 newColumn.DataType = System.Type.GetType("System.String")
-                ' A duplicate title makes Columns.Add throw. The catch ends this loop, so no later
-                ' column is created, and Task then fails on those missing columns.
+                ' A name that is already a column is not added again, so its values go to the
+                ' existing column.
                 newColumn.ColumnName = ArrColList(index).ToString
-                MyTable.Columns.Add(newColumn)
+                If Not MyTable.Columns.Contains(newColumn.ColumnName) Then
+                    MyTable.Columns.Add(newColumn)
+                End If
             Next
         Catch ex As Exception
         End Try
