@@ -10,8 +10,8 @@ Module Mod_ImportXL
     ''' </summary>
     Public Function Get_XL_Range_Columns(ByVal FileName As String, ByVal RangeName As String) As DataTable
         Dim i As Integer
-        Dim oXL As Excel.Application
-        Dim oWB As Excel.Workbook
+        Dim oXL As Excel.Application = Nothing
+        Dim oWB As Excel.Workbook = Nothing
         Dim oSheet As Excel.Worksheet
         Dim oRng As Excel.Range
         Dim Addr As String
@@ -31,12 +31,20 @@ Module Mod_ImportXL
             ' sheet syntax, e.g. "$A$1:$C$10" becomes "A1:C10".
             Addr = Addr.Replace("$", "")
 
-            If oWB.Names.Count = 0 Then Return Nothing
+            If oWB.Names.Count = 0 Then
+                oWB.Close()
+                oXL.Quit()
+                Return Nothing
+            End If
             For i = 0 To oWB.Names.Count - 1
                 ' Names is 1-based, hence i + 1. The name match is case-sensitive.
                 If String.Compare(oWB.Names.Item(i + 1).Name, RangeName) = 0 Then
                     oRng = oWB.Names.Item(i + 1).RefersToRange
-                    If oRng.Columns.Count = 0 Then Return Nothing
+                    If oRng.Columns.Count = 0 Then
+                        oWB.Close()
+                        oXL.Quit()
+                        Return Nothing
+                    End If
                     icol = oRng.Column - 1
                     For k = 0 To oRng.Columns.Count - 1
                         ' icol + k is a zero-based column index. Past 25 it takes two letters,
@@ -53,6 +61,7 @@ Module Mod_ImportXL
                 End If
             Next
 
+            Ret_Tab = New DataTable
             CreateDataTable(ColumnStr)
 
             If ImportXL(FileName, Addr) Then
@@ -65,6 +74,14 @@ Module Mod_ImportXL
                 Return Nothing
             End If
         Catch ex As Exception
+            Try
+                If oWB IsNot Nothing Then oWB.Close()
+            Catch
+            End Try
+            Try
+                If oXL IsNot Nothing Then oXL.Quit()
+            Catch
+            End Try
             Return Nothing
         Finally
 
@@ -125,13 +142,13 @@ Module Mod_ImportXL
     ''' </summary>
     Private Sub CreateDataTable(ByVal ColStr As String)
         Dim i As Integer
-        Dim ColName As Char
+        Dim ColName As String
         Dim StrtoArr() As String
 
         Dim DcCol As DataColumn
         Try
-            For Each ColName In ColStr
-                If ColName <> "," Then
+            For Each ColName In ColStr.Split(","c)
+                If ColName <> "" Then
                     DcCol = New DataColumn
                     DcCol.DataType = System.Type.GetType("System.String")
                     DcCol.ColumnName = ColName.ToString
