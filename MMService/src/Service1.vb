@@ -36,14 +36,12 @@ Partial Public Class Service1
             ' Time. Every later tick of either timer reuses that hour.
             If intStartTime = 0 Then
                 intStartTime = 1
-                ' This depends on the current culture printing the time as the second
-                ' space-separated part and AM/PM as the third. Without a third part the index
-                ' throws and the Catch below logs it.
-                Time = Date.Now.ToString.Split(" ")(1).Split(":")(0)
-                strPeriod = Date.Now.ToString.Split(" ")(2)
+                ' The hour is taken as 0-11 and AM/PM is read with the invariant culture, so
+                ' the result does not depend on how the current culture prints the time.
+                Time = Date.Now.Hour Mod 12
+                strPeriod = Date.Now.ToString("tt", System.Globalization.CultureInfo.InvariantCulture)
                 strPeriod = strPeriod.ToLower()
-                ' For example, "2:15:07" with "PM" gives 14. "12" with "PM" gives 24, and "12"
-                ' with "AM" stays 12.
+                ' For example, 2 PM gives 14. Noon gives 12, and midnight gives 0.
                 If strPeriod = "pm" Then
                     Time = 12 + Time
                 End If
@@ -100,8 +98,8 @@ Partial Public Class Service1
             dtServiceStatus = Date.Now.ToString("dd/MMM/yyyy HH:mm:ss")
             If intStartTime = 0 Then
                 intStartTime = 1
-                Time = Date.Now.ToString.Split(" ")(1).Split(":")(0)
-                strPeriod = Date.Now.ToString.Split(" ")(2)
+                Time = Date.Now.Hour Mod 12
+                strPeriod = Date.Now.ToString("tt", System.Globalization.CultureInfo.InvariantCulture)
                 strPeriod = strPeriod.ToLower()
                 If strPeriod = "pm" Then
                     Time = 12 + Time
