@@ -193,6 +193,8 @@ Module SetPerms3
         'Check whether acl retrieval was successful
         If lgReturn <> 0 Then
 
+            LocalFree(pOldAcl)
+
             ex = New ComponentModel.Win32Exception(lgReturn)
             Throw New Exception(ex.Message)
 
@@ -205,6 +207,9 @@ Module SetPerms3
 
         'Check whether acl change was successful
         If lgReturn <> 0 Then
+
+            LocalFree(pNewAcl)
+            LocalFree(pOldAcl)
 
             ex = New ComponentModel.Win32Exception(lgReturn)
             Throw New Exception(ex.Message)
