@@ -4,7 +4,7 @@ Imports MM_CommonFunctions
 Imports MM_Mail
 Public Module WatchedDocument
     Private objMail As New Mail
-    Private ObjDocument As Document
+    Private ObjDocument As New Document(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
     Private ObjCommonFunc As CommonFunctions
     Private ObjEventLog As New EventLog
     Private DocumentDT As DataTable
