@@ -35,13 +35,12 @@ Module WatchedNode
         If Not DocumentDT Is Nothing Then
 
             For Each DR0 As DataRow In DocumentDT.Rows
-                ' A new command list is made for each document row and passed to every insert,
-                ' update and execute call for that row's watchers.
-                TransForWatchNode = New ArrayList
                 ' "N" selects the users watching this node.
                 WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(DR0.Item("NODE_NUM"), Integer), "N")
                 If Not WatchDT Is Nothing Then
                     For Each DR1 As DataRow In WatchDT.Rows
+                        ' A new command list for each watcher, so no command is executed twice.
+                        TransForWatchNode = New ArrayList
                         UserDT = objDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CType(DR1.Item("USER_ID"), Integer))
                         ' Any earlier "D" alert for this user and document is deleted before the
                         ' active check. An inactive watcher therefore loses the old alert and gets
@@ -76,6 +75,7 @@ Module WatchedNode
                 WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(DR0.Item("NODE_NO"), Integer), "N")
                 If Not IsNothing(WatchDT) Then
                     For Each DR1 As DataRow In WatchDT.Rows
+                        TransForWatchNode = New ArrayList
                         UserDT = objDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CType(DR1.Item("USER_ID"), Integer))
                         ' Table alerts use type "T" and are keyed by TABLENO, so each watcher
                         ' keeps at most one alert per table.
@@ -87,8 +87,9 @@ Module WatchedNode
                         If Not UserDT Is Nothing AndAlso UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
                             ALERT_TYPE = "T"
                             ALERT_REF = CType(DR0.Item("TABLENO"), Integer)
-                            NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(DR0.Item("NODE_NUM"), Integer))
-                            ALERT_DESC = "New table created in " & NODE_DESC & ". Table is reference " & DR0.Item("NODE_NUM").ToString & " titled " & DR0.Item("TABLE_NAME").ToString & "."
+                            ALERT_VERSION = ""
+                            NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(DR0.Item("NODE_NO"), Integer))
+                            ALERT_DESC = "New table created in " & NODE_DESC & ". Table is reference " & DR0.Item("TABLENO").ToString & " titled " & DR0.Item("TABLE_NAME").ToString & "."
                             objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CType(DR1.Item("USER_ID"), Integer), ALERT_REF, ALERT_DESC, ALERT_VERSION, "T")
                             objDocument.SERVICE_WATCH_NODE_UPD_MMTABDEF(TransForWatchNode, CType(DR0.Item("TABLENO"), Integer))
                             retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
@@ -107,6 +108,8 @@ Module WatchedNode
                 WatchDT = objDocument.SERVICE_WATCH_DOC_SEL_MMWATCH(CType(row1.Item("NODE_NUM"), Integer), "N")
                 If Not WatchDT Is Nothing Then
                     For Each row2 As DataRow In WatchDT.Rows
+                        TransForWatchNode = New ArrayList
+                        UserDT = objDocument.SERVICE_WATCH_DOC_SEL_MMUSER(CType(row2.Item("USER_ID"), Integer))
                         ' Status alerts use type "N" and are keyed by the node number itself.
                         If objCommonFunc.SERVICE_RECORD_EXISTS_IN_MMALERT(CType(row2.Item("USER_ID"), Integer), "N", CType(row1.Item("NODE_NUM"), Integer)) Then
                             objDocument.SERVICE_WATCH_DOC_DEL_MMALERT(CType(row1.Item("NODE_NUM"), Integer), CType(row2.Item("USER_ID"), Integer), "N")
@@ -114,12 +117,12 @@ Module WatchedNode
                         If Not UserDT Is Nothing AndAlso UserDT.Rows(0).Item("USER_ACTIVE") = "Y" Then
                             ALERT_TYPE = "N"
                             ALERT_REF = CType(row1.Item("NODE_NUM"), Integer)
+                            ALERT_VERSION = ""
                             NODE_DESC = objDocument.GetNodeDescriptionForNode(CType(row1.Item("NODE_NUM"), Integer))
                             ALERT_DESC = "New Status has been entered for  " & row1.Item("NODE_NUM").ToString & " - " & NODE_DESC
-                            ' The alert is addressed to the owner returned by
-                            ' SERVICE_GET_PARENT_NODE_OWNER, not to the watcher, and one is
+                            ' The alert is addressed to the watcher, and one is
                             ' inserted for each watcher row.
-                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, objCommonFunc.SERVICE_GET_PARENT_NODE_OWNER(CType(row1.Item("NODE_NUM"), Integer)), ALERT_REF, ALERT_DESC, ALERT_VERSION, "N")
+                            objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CType(row2.Item("USER_ID"), Integer), ALERT_REF, ALERT_DESC, ALERT_VERSION, "N")
                             objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForWatchNode, CType(row1.Item("NODE_NUM"), Integer))
                             retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
                         End If
