@@ -68,8 +68,8 @@ Friend Module MMFile
 
         Dim objFile As New FileInfo((FileSrc))
         If objFile.Exists Then
-            ' Looks for two forward slashes. A match only adds a warning and still returns "True".
-            If FileSrc.IndexOf("//") = -1 Then
+            ' Looks for two backslashes (UNC paths). A match only adds a warning and still returns "True".
+            If FileSrc.IndexOf("\\") = -1 Then
                 Return "True"
             Else
                 MsgBox("WARNING: Lanmetec will not be able to refresh from local Excel sheet!!!", MsgBoxStyle.Information, "Lanmetec")
