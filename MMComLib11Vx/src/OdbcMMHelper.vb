@@ -35,6 +35,10 @@ Friend Module OdbcMMHelper
     Private Function SQLFreeHandle(ByVal inStringLength As Short, ByVal hconn As IntPtr) As Short
     End Function
 
+    <DllImport("odbc32.dll", EntryPoint:="SQLDisconnect")>
+    Private Function SQLDisconnect(ByVal hconn As IntPtr) As Short
+    End Function
+
 
     Private Const SQL_HANDLE_ENV As Short = 1
     Private Const SQL_SUCCESS As Short = 0
@@ -80,6 +84,7 @@ Friend Module OdbcMMHelper
     End Sub
     Private Sub DisposeHandler()
 
+        If HandlerFrm IsNot Nothing Then HandlerFrm.Dispose()
         HandlerFrm = Nothing
 
     End Sub
@@ -94,7 +99,11 @@ Friend Module OdbcMMHelper
 
         CreateHandler()
 
-        Return SQLCreateDataSource(Hwnd, szAttributes)
+        Try
+            Return SQLCreateDataSource(Hwnd, szAttributes)
+        Finally
+            DisposeHandler()
+        End Try
 
     End Function
     ''' <summary>
@@ -203,17 +212,23 @@ Friend Module OdbcMMHelper
 
         Dim window As IntPtr
 
-        ' Get a window handle.
-        window = CType(GetActiveWindow(), IntPtr)
+        Try
+            ' Get a window handle.
+            window = CType(GetActiveWindow(), IntPtr)
 
-        ' Call SQLDriverConnect.
-        SQLDriverConnect(hDbc, window, connstr, _
-            CType(connstr.Length, Int16), _
-            outConnstr, 1024 * 2, length, driverCompletion)
+            ' Call SQLDriverConnect.
+            SQLDriverConnect(hDbc, window, connstr, _
+                CType(connstr.Length, Int16), _
+                outConnstr, 1024 * 2, length, driverCompletion)
 
 
-        ' Return the out connection string.
-        DriverConnect = outConnstr.ToString()
+            ' Return the out connection string.
+            DriverConnect = outConnstr.ToString()
+        Finally
+            SQLDisconnect(hDbc)
+            SQLFreeHandle(SQL_HANDLE_CON, hDbc)
+            SQLFreeHandle(SQL_HANDLE_ENV, hEnv)
+        End Try
     End Function
 
 
@@ -309,9 +324,9 @@ Friend Module OdbcMMHelper
     Private Function CheckQueryForSelect(ByVal QueryString As String) As Boolean
         Dim myStr As String
 
-        ' Only the first six characters are compared, ignoring case: "delete from t" gives
-        ' "DELETE" and is rejected, while anything else, an empty query included, is accepted.
-        myStr = UCase(Mid(QueryString, 1, 6))
+        ' Only the first six characters after leading whitespace are compared, ignoring case:
+        ' only a query starting with "SELECT" is accepted.
+        myStr = UCase(Mid((QueryString & "").TrimStart(), 1, 6))
 
         Select Case myStr
             Case "INSERT"
@@ -322,7 +337,7 @@ Friend Module OdbcMMHelper
                 Return (False)
         End Select
 
-        Return (True)
+        Return (myStr = "SELECT")
     End Function
     Friend Function RetrivesColumnsName(ByVal ConnStr As String, ByVal QueryStr As String) As String
         Dim Cn As New OdbcConnection()
