@@ -44,6 +44,7 @@ Partial Public Class MMService
             ExArrlist = New ArrayList
             If MMTable.Rows.Count > 0 Then
                 For Each dr As DataRow In MMTable.Rows
+                    Try
 
                     count = 0
                     err = 0
@@ -80,6 +81,8 @@ Partial Public Class MMService
 
                     If Not IsDBNull(dr("DEFAULT_REVIEW")) Then
                         OwnerID = dr("DEFAULT_REVIEW")
+                    Else
+                        OwnerID = 0
                     End If
 
                     If Not IsDBNull(dr("TABLE_OWNER")) Then
@@ -251,7 +254,7 @@ Partial Public Class MMService
                                             End If
 
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
-                                            If RecExi <> 1 Then
+                                            If RecExi <> 1 AndAlso err <> 1 Then
                                                 SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             End If
@@ -264,10 +267,10 @@ Partial Public Class MMService
                                                 Iditem = IdValue
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
-                                            If RecExi = 0 Then
+                                            If err <> 1 AndAlso RecExi = 0 Then
                                                 SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
-                                            Else
+                                            ElseIf err <> 1 Then
                                                 SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate)
                                                 err = 0
                                             End If
@@ -280,10 +283,10 @@ Partial Public Class MMService
                                                 Iditem = IdValue
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
-                                            If RecExi = 0 Then
+                                            If err <> 1 AndAlso RecExi = 0 Then
                                                 SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
-                                            Else
+                                            ElseIf err <> 1 Then
                                                 SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate)
                                                 err = 0
                                             End If
@@ -300,6 +303,9 @@ Partial Public Class MMService
                             REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), dr("DEFAULT_REVIEW"), dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "S")
                         End If
                     End If
+                    Catch ex As Exception
+                        EventLog.WriteEntry("Excelption raise for External_Data_Refersh on table " & dr("TABLE_NAME").ToString & " : Exception details " + ex.Message + " in Lanmetec service")
+                    End Try
                 Next
             End If
         Catch ex As Exception
