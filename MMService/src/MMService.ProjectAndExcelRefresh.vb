@@ -201,12 +201,14 @@ Partial Public Class MMService
                                     ' The parts are not zero-padded. Day 5, month 3, 9:07:02.045
                                     ' gives "5-3-<year>-9:7:2:45".
                                     strUpdate = Now.Day & "-" & Now.Month & "-" & Now.Year & "-" & Now.Hour & ":" & Now.Minute & ":" & Now.Second & ":" & Now.Millisecond
-                                    ' Only refresh type 0 checks err. The other types write
-                                    ' ValueStr even after a non-numeric first column.
+                                    ' No refresh type writes ValueStr after a non-numeric first
+                                    ' column.
                                     If err <> 1 Then
                                         SUCC = objCommonFunc.InsertInToMMdata(ColStr, ValueStr, TableNO, NODE_NUM, strUpdate, TIME_PERIOD, DefaultReview, RevID, Today)
                                         err = 0
                                     End If
+                                ElseIf err = 1 Then
+                                    ' A row whose numeric first column was not numeric is skipped.
                                 ElseIf DATA_CONNECT_REFRESH_TYPE = 1 Then
                                     System.Threading.Thread.Sleep(100)
                                     strUpdate = Now.Day & "-" & Now.Month & "-" & Now.Year & "-" & Now.Hour & ":" & Now.Minute & ":" & Now.Second & ":" & Now.Millisecond
