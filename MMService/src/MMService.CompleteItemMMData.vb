@@ -30,10 +30,10 @@ Partial Public Class MMService
                     ' A null DONE_MARKER becomes "", so the row counts as unfinished.
                     DONE_MARKER = IIf(Not IsDBNull(DR.Item("DONE_MARKER")), DR.Item("DONE_MARKER"), "")
                     If Not IsDBNull(DR.Item("SCHEDULED_FINISH")) Then
-                        ' SCHEDULED_FINISH is a class field and is not reset per row, so a
-                        ' null finish date reuses the previous row's value, or
-                        ' DateTime.MinValue on the first row.
                         SCHEDULED_FINISH = DR.Item("SCHEDULED_FINISH")
+                    Else
+                        ' A null finish date is never reached, so the row raises no alert.
+                        SCHEDULED_FINISH = Date.MaxValue
                     End If
                     Scope = 6
                     If DONE_MARKER <> "Y" And DateTime.Now >= SCHEDULED_FINISH Then

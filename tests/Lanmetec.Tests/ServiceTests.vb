@@ -208,6 +208,14 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub CompleteItemMMData_RaisesNoAlertForAnItemWithNoFinishDate()
+        Dim Owner = NewUser("o"), T = NewItem(Owner, DBNull.Value)
+        Exec("UPDATE MMDATA SET SCHEDULED_FINISH = NULL WHERE TABLENO = @p0", T)
+        Run(Svc, "CompleteItemMMData")
+        Assert.Equal(0L, Alerts(Owner, "Q"))
+    End Sub
+
+    <Fact>
     Public Sub RevisitedItemMMData_AlertsTheNodeOwnerOfAnUnassignedItem()
         Dim Owner = NewUser("o")
         NewItem(Owner, DBNull.Value)
