@@ -248,10 +248,10 @@ Partial Public Class MMService
                     If System.IO.File.Exists(TempfileName) = True Then
                         System.IO.File.Delete(TempfileName)
                     End If
-                    Fstream = New FileStream(TempfileName, FileMode.CreateNew, FileAccess.ReadWrite)
-                    bWriter = New BinaryWriter(Fstream)
                     ' The document bytes are read from column 1 of the first row returned.
                     b = retTable.Rows(0)(1)
+                    Fstream = New FileStream(TempfileName, FileMode.CreateNew, FileAccess.ReadWrite)
+                    bWriter = New BinaryWriter(Fstream)
                     For i = 0 To b.Length - 1
                         bWriter.Write(b(i))
                     Next
