@@ -430,6 +430,7 @@ Partial Public Class MMService
 
         ' OpenSubKey returns Nothing for a missing key, and GetValue returns Nothing for a missing
         ' value. Either makes the ToString calls below throw, and nothing here catches it.
+        Try
         oReg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec")
         oReg_Smtp = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec\SMTP")
 
@@ -448,8 +449,10 @@ Partial Public Class MMService
         SQL_PASSWORD = oReg.GetValue("DB_PASSWORD").ToString()
         ' SQL Server login built from the registry values.
         MM_ReadServiceSetting.Service_DBConnection = "Server=" & SQL_SERVER & ";UID=" & SQL_USERNAME & ";Password=" & SQL_PASSWORD & ";Initial catalog=" & SQL_DATABASE & ";"
-        oReg.Close()
-        oReg_Smtp.Close()
+        Finally
+            If oReg IsNot Nothing Then oReg.Close()
+            If oReg_Smtp IsNot Nothing Then oReg_Smtp.Close()
+        End Try
     End Sub
     Private Function Get_Mpp_data(ByVal filePath As String) As DataTable
         Dim objPrjApp As MSProject.ApplicationClass
