@@ -298,9 +298,9 @@ Partial Public Class MMService
                                 ExArrlist.Insert(count, "Connection to Data Source for table  " & dr("TABLE_NAME") & "as detailed below.")
                             End If
                         ElseIf dr("DATA_CONNECT_TYPE") = "P" Then
-                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), dr("DEFAULT_REVIEW"), dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "P")
+                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), OwnerID, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "P")
                         ElseIf dr("DATA_CONNECT_TYPE") = "S" Then
-                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), dr("DEFAULT_REVIEW"), dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "S")
+                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), OwnerID, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "S")
                         End If
                     End If
                     Catch ex As Exception
