@@ -113,6 +113,8 @@ Module ExternalDataRefresh
 
                     If Not IsDBNull(MMRow("DEFAULT_REVIEW")) Then
                         DefaultReview = CInt(MMRow("DEFAULT_REVIEW"))
+                    Else
+                        DefaultReview = 0
                     End If
 
                     TABLE_OWNER = CStr(MMRow("TABLE_OWNER"))
@@ -488,7 +490,7 @@ Module ExternalDataRefresh
                             stID = String.Concat(sti)
                             RecExi = objCommonFunc.CheckRecordIsExist(CInt(TableNO), TIME_PERIOD, stID)
 
-                            If RecExi <> 1 Then
+                            If RecExi <> 1 AndAlso err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                                 err = 0
                             End If
@@ -497,15 +499,15 @@ Module ExternalDataRefresh
                             Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
                             stID = String.Concat(sti)
                             RecExi = objCommonFunc.CheckRecordIsExist(CInt(TableNO), TIME_PERIOD, stID)
-                            If RecExi = 0 Then
+                            If RecExi = 0 AndAlso err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                                 err = 0
-                            Else
+                            ElseIf err <> 1 Then
                                 SUCC = objCommonFunc.UpdateRecordInMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                                 err = 0
                             End If
 
-                        ElseIf DATA_CONNECT_REFRESH_TYPE = 3 Then
+                        ElseIf DATA_CONNECT_REFRESH_TYPE = 3 AndAlso err <> 1 Then
                             SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                             err = 0
                         End If
