@@ -493,10 +493,10 @@ Public Class ServiceTests
     ' A table refreshed from the test database through ODBC, Link mapping its columns to those of Query.
     Private Shared ReadOnly OdbcConnection As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Database=" &
         New SqlConnectionStringBuilder(Cn).InitialCatalog & ";User=lanmetec;Password=lanmetec"
-    Private Function OdbcTable(Owner As Integer, Query As String, Link As String) As Integer
+    Private Function OdbcTable(Owner As Integer, Query As String, Link As String, Optional RefreshType As Integer = 0) As Integer
         Dim T = NewTable(Owner, NewNode(Owner))
         Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'O', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_SELECT = @p2, DATA_CONNECT_REFRESH_TIME = 0, " &
-             "DATA_CONNECT_REFRESH_TYPE = 0, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, OdbcConnection, Query)
+             "DATA_CONNECT_REFRESH_TYPE = @p3, DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T, OdbcConnection, Query, RefreshType)
         Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES " & Link, T)
         Run(Svc, "External_Data_Refersh")
         Return T
@@ -513,6 +513,36 @@ Public Class ServiceTests
         Dim Owner = NewUser("o"), T = OdbcTable(Owner, "SELECT 'n/a' AS QTY", "(@p0, 'VALUE1', 'QTY')")
         Assert.Equal("Value feed into table " & Tag & "on ID " & T & " is not numeric.", Alert(Owner, "E"))
         Assert.True(Mailed(Tag & "o@example.com", "Value feed into table " & Tag))
+    End Sub
+
+    ' Refresh type 1 (add) skips a row whose number column holds text and adds the next.
+    <Fact>
+    Public Sub ExternalDataRefresh_AddsTheRowsAfterOneWithTextForANumberColumn()
+        Dim T = OdbcTable(NewUser("o"), "SELECT 'n/a' AS QTY, 'a' AS N UNION ALL SELECT '5', 'b'", "(@p0, 'VALUE1', 'QTY'), (@p0, 'VERSION1', 'N')", 1)
+        Assert.Equal("b", Exec("SELECT GROUP_CONCAT(VERSION1) FROM MMDATA WHERE TABLENO = @p0", T))
+    End Sub
+
+    ' A table whose query lost a linked column fails alone: the tables after it are refreshed.
+    <Fact>
+    Public Sub ExternalDataRefresh_RefreshesTheTablesAfterOneThatFails()
+        Dim Owner = NewUser("o")
+        OdbcTable(Owner, "SELECT 'x' AS OTHER", "(@p0, 'NAME', 'N')")
+        Dim T = OdbcTable(Owner, "SELECT 'y' AS N", "(@p0, 'NAME', 'N')")
+        Assert.Equal("y", Exec("SELECT NAME FROM MMDATA WHERE TABLENO = @p0", T))
+    End Sub
+
+    ' A plan's tasks, mapped to a number column, added (refresh type 1) to a monthly table, which the table page stores
+    ' without review days: the task whose value is text is skipped.
+    <Fact>
+    Public Sub ExternalDataRefresh_AddsThePlansTasksToAMonthlyTable()
+        Dim Owner = NewUser("o"), T = NewTable(Owner, NewNode(Owner))
+        Dim Plan = NewDoc("I", Owner, 0, "plan.xml", "<Project xmlns=""http://schemas.microsoft.com/project""><Tasks>" &
+                          "<Task><UID>1</UID><ID>1</ID><Name>n/a</Name></Task><Task><UID>2</UID><ID>2</ID><Name>5</Name></Task></Tasks></Project>")
+        Exec("UPDATE MMTABLEDEF SET DATA_CONNECT_TYPE = 'P', DATA_CONNECT_PARAM = @p1, DATA_CONNECT_REFRESH_TIME = 0, " &
+             "DATA_CONNECT_REFRESH_TYPE = 1, TIME_PERIOD = 'M', DEFAULT_REVIEW = NULL WHERE TABLENO = @p0", T, CStr(Plan))
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, LINK_COLUMN) VALUES (@p0, 'VALUE1', 'Name')", T)
+        Run(Svc, "External_Data_Refersh")
+        Assert.Equal("5.00", Exec("SELECT GROUP_CONCAT(IFNULL(VALUE1, 'NULL')) FROM MMDATA WHERE TABLENO = @p0", T))
     End Sub
 
     <Fact>
