@@ -478,19 +478,20 @@ Partial Public Class MMService
                     For j = 1 To RetCol
                         If Len(objProject.TaskTables(1).TableFields(j).Title) <> 0 Then
                             Me.ArrColList.Add(objProject.TaskTables(1).TableFields(j).Title)
-                            ' c_myarcol_Mppcol keeps the PjField name in the same order as
-                            ' ArrColList.
-                            c_myarcol_Mppcol.Add(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString)
+                            ' c_myarcol_Mppcol keeps the field name (the PjField constant minus
+                            ' its first six characters) in the same order as ArrColList.
+                            c_myarcol_Mppcol.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
                         Else
                             ' With no title, the column is named after the PjField constant minus
                             ' its first six characters, so "pjTaskName" becomes "Name".
                             Me.ArrColList.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
-                            c_myarcol_Mppcol.Add(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString)
+                            c_myarcol_Mppcol.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
                         End If
                     Next
                 End If
 
-                CreateDataTable(Me.ArrColList)
+                ' Columns are filled by field name, then given the field's title.
+                CreateDataTable(c_myarcol_Mppcol)
                 'Used to create the DataTable and fill the data
                 Dim p As MSProject.Project
                 Dim t As MSProject.Task
@@ -500,8 +501,13 @@ Partial Public Class MMService
                 ' file just opened.
                 For Each p In objPrjApp.Projects
                     For Each t In p.Tasks
-                        Task(t, Me.ArrColList)
+                        Task(t, c_myarcol_Mppcol)
                     Next
+                Next
+                For j = 0 To Me.ArrColList.Count - 1
+                    If MyTable.Columns.Contains(c_myarcol_Mppcol(j)) AndAlso Not MyTable.Columns.Contains(Me.ArrColList(j)) Then
+                        MyTable.Columns(c_myarcol_Mppcol(j)).ColumnName = Me.ArrColList(j)
+                    End If
                 Next
 
 
