@@ -310,23 +310,22 @@ Partial Public Class MMService
         End Try
     End Function
     ''' <summary>
-    ''' Every character other than a comma becomes its own String column. ",B,C,D" gives columns B,
-    ''' C and D, and a multi-letter entry is split into single characters.
+    ''' Every comma-separated entry becomes its own String column. ",B,C,AA" gives columns B, C
+    ''' and AA.
     ''' </summary>
     Private Sub CreateDataTable(ByVal ColStr As String)
 
         Try
-            Dim ch_char As Char
+            Dim ch_char As String
             Dim i As Integer
             Dim myStr As String = ColStr
             Dim Tab_Col As DataColumn
 
-            For i = 0 To myStr.Length - 1
+            For Each ch_char In myStr.Split(","c)
 
-                ch_char = myStr.Chars(i)
-                ' A repeated character makes Columns.Add throw. The error is logged and the
-                ' remaining characters are not added.
-                If ch_char <> "," Then
+                ' A repeated name makes Columns.Add throw. The error is logged and the
+                ' remaining names are not added.
+                If ch_char <> "" Then
                     Tab_Col = New DataColumn
 
                     Tab_Col.DataType = System.Type.GetType("System.String")
@@ -351,8 +350,8 @@ Partial Public Class MMService
         Dim Rem_value As Integer
         Dim ColOffset As Integer
         Dim cell_ele As String
-        Dim ExlApp As Excel.Application
-        Dim WkBk As Excel.Workbook
+        Dim ExlApp As Excel.Application = Nothing
+        Dim WkBk As Excel.Workbook = Nothing
         Dim Wksht As Excel.Worksheet
         Try
             ExlApp = New Excel.ApplicationClass
@@ -369,6 +368,8 @@ Partial Public Class MMService
 
             If WkBk.Names.Count = 0 Then
                 EventLog.WriteEntry("Error: No name ranges in this excel file = " & FileName & " in Lanmetec service")
+                WkBk.Close()
+                ExlApp.Quit()
                 Return Nothing
             End If
 
@@ -377,6 +378,8 @@ Partial Public Class MMService
                     RangeEle = WkBk.Names.Item(Rowindex + 1).RefersToRange
                     If RangeEle.Columns.Count = 0 Then
                         EventLog.WriteEntry("Error: No Columns has been defined in this range for excel file = " & FileName & " in Lanmetec service")
+                        WkBk.Close()
+                        ExlApp.Quit()
                         Return Nothing
                     End If
 
@@ -397,6 +400,7 @@ Partial Public Class MMService
                 End If
             Next
 
+            Ret_Tab = New DataTable
             CreateDataTable(stmp)
             ' Excel is closed before ImportXL, which reads the same file separately through the
             ' Jet provider.
@@ -412,6 +416,14 @@ Partial Public Class MMService
 
         Catch ex As Exception
             EventLog.WriteEntry("Exception raised in the GET_XL_RANGE_COLUMNS ...." & ex.Message & " in Lanmetec Service")
+            Try
+                If WkBk IsNot Nothing Then WkBk.Close()
+            Catch
+            End Try
+            Try
+                If ExlApp IsNot Nothing Then ExlApp.Quit()
+            Catch
+            End Try
             Return Nothing
         Finally
             Wksht = Nothing
