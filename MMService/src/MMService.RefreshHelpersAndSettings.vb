@@ -240,9 +240,9 @@ Partial Public Class MMService
             If ServerFileName <> "" Then
                 If retTable IsNot Nothing Then
                     ' Mid is 1-based and LastIndexOf is 0-based, so the +2 starts just after the
-                    ' last "\". With no "\" the whole name is kept. The Rnd() prefix keeps names
+                    ' last "\" or "/". With neither the whole name is kept. The Rnd() prefix keeps names
                     ' from different documents apart.
-                    TempfileName = MM_ReadServiceSetting.Service_TempFolder & "\" & Rnd() & Mid(ServerFileName, ServerFileName.LastIndexOf("\") + 2)
+                    TempfileName = MM_ReadServiceSetting.Service_TempFolder & "\" & Rnd() & Mid(ServerFileName, ServerFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
                     ' FileMode.CreateNew throws if the file already exists, so any leftover file
                     ' with that name is removed first.
                     If System.IO.File.Exists(TempfileName) = True Then
