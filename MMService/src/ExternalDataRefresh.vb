@@ -766,7 +766,7 @@ Module ExternalDataRefresh
 
                 If Not data Is Nothing Then
 
-                    strPath = Rnd() & Mid(strPath, strPath.LastIndexOf("\") + 2)
+                    strPath = Rnd() & Mid(strPath, strPath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
 
 
                     strFile = System.AppDomain.CurrentDomain.BaseDirectory & "\temp\" & strPath
