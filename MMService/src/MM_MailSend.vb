@@ -35,9 +35,8 @@ Module MM_MailSend
 
         If Not dtTemp Is Nothing AndAlso dtTemp.Rows.Count > 0 Then
 
-            ' Same naming as Mail.CreatedFileToBeAttached: time text plus the part after the last
-            ' backslash.
-            fileNameTempath = Replace(Replace(Now.ToString, "/", ""), ":", "_") & Mid(fileNameTempath, fileNameTempath.LastIndexOf("\") + 2)
+            ' Time text plus the part after the last backslash or slash.
+            fileNameTempath = Replace(Replace(Now.ToString, "/", ""), ":", "_") & Mid(fileNameTempath, fileNameTempath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
             FileNameTemp = Service_TempFolder & "\" & fileNameTempath
 
             ' Keeps CreateNew from failing when a name repeats within one second.
