@@ -288,13 +288,13 @@ FAIL_SEND:
 
                     'recreate file name
 
-                    newFilePath = Mid(fullFilePath, fullFilePath.LastIndexOf("\") + 2)
+                    newFilePath = Mid(fullFilePath, fullFilePath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
 
                     'create file name
 
                     Filename = tempFolder + "\" + newFilePath
 
-                    ' Only the name after the last backslash of the submitted path is kept, so
+                    ' Only the name after the last backslash or slash of the submitted path is kept, so
                     ' documents with the same name reuse one temp file.
                     If System.IO.File.Exists(Filename) Then
                         System.IO.File.Delete(Filename)
