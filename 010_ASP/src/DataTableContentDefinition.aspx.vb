@@ -890,7 +890,7 @@ Partial Class Table_DataTableContentDefinition
             FileName = objDoc.GetSubmittedFileName(CInt(DocNo))
             If Not DtBlob Is Nothing Then
 
-                FileName = Rnd() & Mid(FileName, FileName.LastIndexOf("\") + 2)
+                FileName = Rnd() & Mid(FileName, FileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
                 FileName = AppDomain.CurrentDomain.BaseDirectory & "temp\" & FileName
                 Dim fs As System.IO.FileStream = New System.IO.FileStream(FileName, IO.FileMode.CreateNew)
                 Dim bw As System.IO.BinaryWriter = New System.IO.BinaryWriter(fs)
@@ -934,7 +934,7 @@ Partial Class Table_DataTableContentDefinition
             Dim DtBlob As DataTable = objDoc.GET_DOC_BLOB(CInt(DocNo))
             FileName = objDoc.GetSubmittedFileName(CInt(DocNo))
             If Not DtBlob Is Nothing Then
-                FileName = Rnd() & Mid(FileName, FileName.LastIndexOf("\") + 2)
+                FileName = Rnd() & Mid(FileName, FileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
                 FilePath = AppDomain.CurrentDomain.BaseDirectory & "temp\" & FileName
                 If IO.File.Exists(FilePath) Then
                     IO.File.Delete(FilePath)
