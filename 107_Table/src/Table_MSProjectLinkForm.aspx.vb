@@ -170,10 +170,10 @@ Partial Public Class Table_MSProjectLinkForm
 
             If (Not (ds) Is Nothing) Then
 
-                ' A random prefix is added to the bare file name. LastIndexOf is 0-based and Mid
+                ' A random prefix is added to the bare file name. LastIndexOfAny is 0-based and Mid
                 ' is 1-based, hence +2. For example, "C:\a\plan.mpp" gives 4, so Mid starts at 6,
                 ' which is "plan.mpp".
-                strFileName = Rnd() & Mid(strFileName, strFileName.LastIndexOf("\") + 2)
+                strFileName = Rnd() & Mid(strFileName, strFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
 
                 PathofFile = AppDomain.CurrentDomain.BaseDirectory & "temp\" & strFileName
                 ' FileMode.CreateNew throws if the file already exists.
