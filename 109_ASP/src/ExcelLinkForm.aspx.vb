@@ -291,7 +291,7 @@ Partial Public Class Table_ExcelLinkForm
         If Not (FileData Is Nothing) Then
             UserCode = User.Identity.Name
 
-            SubmittedFileName = UserCode & Rnd() & Mid(SubmittedFileName, SubmittedFileName.LastIndexOf("\") + 2)
+            SubmittedFileName = UserCode & Rnd() & Mid(SubmittedFileName, SubmittedFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 2)
             filename = AppDomain.CurrentDomain.BaseDirectory & "temp\" & SubmittedFileName
             If System.IO.File.Exists(filename) Then
                 System.IO.File.Delete(filename)
