@@ -475,6 +475,7 @@ Partial Public Class MMService
 
                                 ALERT_TYPE = "T"
                                 ALERT_REF = CInt(TableDefDR("TABLENO"))
+                                ALERT_VERSION = ""
                                 NODE_DESC = ObjDocument.GetNodeDescriptionForNode(CInt(TableDefDR("NODE_NO")))
                                 ALERT_DESC = "New table created in " & NODE_DESC & ". Table is reference " & TableDefDR("TABLENO").ToString & " titled " & TableDefDR("TABLE_NAME").ToString & "."
                                 ObjDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CInt(WatchDR("USER_ID")), CInt(ALERT_REF), ALERT_DESC, ALERT_VERSION, "T")
