@@ -41,6 +41,7 @@ Partial Public Class MMService
                                         If UserDT.Rows(0)("USER_ACTIVE") = "Y" Then
                                             ALERT_TYPE = "N"
                                             ALERT_REF = CInt(CurrentNodeStatus("NODE_NUM"))
+                                            ALERT_VERSION = ""
 
                                             NODE_DESC = ObjDocument.GetNodeDescriptionForNode(CurrentNodeStatus("NODE_NUM"))
 
