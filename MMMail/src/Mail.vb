@@ -66,6 +66,11 @@ Public Class Mail
 
                 Dim i As Integer
                 Try
+                    If Not CCMailList Is Nothing Then
+                        For Each strCC As Object In CCMailList
+                            mlMessageEmail.CC.Add(CStr(strCC))
+                        Next
+                    End If
                     If Not AttachmentList Is Nothing Then
                         For i = 0 To AttachmentList.Count - 1
                             mlAttachment = New System.Net.Mail.Attachment(AttachmentList(i))
@@ -77,6 +82,7 @@ Public Class Mail
                     mlClientEMail.Send(mlMessageEmail)
                 Finally
                     mlMessageEmail.Dispose()
+                    mlClientEMail.Dispose()
                 End Try
                 Thread.Sleep(100)
             Next
@@ -162,6 +168,7 @@ FAIL_SEND:
                 mlClientEMail.Send(mlMessageEmail)
             Finally
                 mlMessageEmail.Dispose()
+                mlClientEMail.Dispose()
             End Try
 
 NEXT_SEND:
@@ -230,22 +237,25 @@ FAIL_SEND:
         Filename = _tempfolder + "\" + newFilePath
 
 
+        ' CreateNew throws if the file exists, so a name already taken (an earlier attachment
+        ' of the same second) gets a GUID prefix.
         If System.IO.File.Exists(Filename) Then
-            System.IO.File.Delete(Filename)
+            Filename = _tempfolder + "\" + Guid.NewGuid().ToString("N") + "_" + newFilePath
         End If
 
-        ' CreateNew throws if the file exists, which is why any existing file is deleted first.
         fs = New System.IO.FileStream(Filename, IO.FileMode.CreateNew)
         br = New System.IO.BinaryWriter(fs)
 
-        Dim ctr As Integer
-        For ctr = 0 To data.Length - 1
-            br.Write(data(ctr))
-        Next
-
-        br.Close()
-        fs.Close()
-        fs.Dispose()
+        Try
+            Dim ctr As Integer
+            For ctr = 0 To data.Length - 1
+                br.Write(data(ctr))
+            Next
+        Finally
+            br.Close()
+            fs.Close()
+            fs.Dispose()
+        End Try
         'get attachment path
         attachmentList.Add(Filename)
 
