@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Lays out the precompiled web site in .run/site from the build output, site/ and the parts'
+# Lays out the precompiled web site in .run/site from the build output, site/ and the pages'
 # markup, then starts it: fastcgi-mono-server4 on 127.0.0.1:9000 behind nginx on http://127.0.0.1:8080/Lanmetec/.
 #   site.sh layout | start | stop        (SITE_TEST=1: the test site, with the test-only sign-in module)
 set -u
@@ -11,16 +11,16 @@ export MONO_IOMAP=all MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$run/registry}
 layout() {
   rm -rf "$site"; mkdir -p "$site/bin"
   cp -r site/. "$site/"
-  cp 001_ASP/src/bin/Debug/*.dll 001_ASP/src/bin/Debug/App.dll.config 055_ASP/src/bin/Debug/AppCs.dll "$site/bin/"
+  cp App/src/bin/Debug/*.dll App/src/bin/Debug/App.dll.config AppCs/src/bin/Debug/AppCs.dll "$site/bin/"
   # Mono's CreateObject finds a ProgId's class beside its caller or in the web root, not in bin/ (shadow-copied one
   # assembly per folder): the classes it makes (Excel/MS Project, script control, mail) go in the web root too.
-  cp 001_ASP/src/bin/Debug/{Office,MSScriptControl,MMMail}.dll "$site/"
+  cp App/src/bin/Debug/{Office,MSScriptControl,MMMail}.dll "$site/"
   if [ "${SITE_TEST:-}" = 1 ]; then   # the test site: the test-only sign-in module
     cp tests/SignInModule/bin/Debug/SignInModule.dll "$site/bin/"
     sed -i 's#<system.web>#<system.web><httpModules><add name="TestSignIn" type="Lanmetec.Tests.SignInModule, SignInModule"/></httpModules>#' "$site/web.config"
   fi
   # One NAME.compiled per generated class, and a marker file at its page's path.
-  grep -rl --include=*.vb --include=*.cs -E 'AppRelativeVirtualPath = "~/' [0-9]*_*/src | grep -v '^063_' | while read -r f; do
+  grep -rl --include=*.vb --include=*.cs -E 'AppRelativeVirtualPath = "~/' App/src AppCs/src | grep -v '/PageTest\.' | while read -r f; do
     asm=App; case "$f" in *.cs) asm=AppCs ;; esac
     # each generated class: the last class declared before its AppRelativeVirtualPath line
     awk '/[Cc]lass +[A-Za-z0-9_]+/ && !/End Class/ { for (i = 1; i < NF; i++) if (tolower($i) == "class") c = $(i+1) }
@@ -45,17 +45,17 @@ layout() {
     [ -f "$site/$vpath" ] && continue
     mkdir -p "$site/$(dirname "$vpath")"; cp "$src" "$site/$vpath"
   done <<'LIST'
-013_part/src/DocumentCheckIn.aspx Document/DocumentCheckIn.aspx
-021_part/src/ListDataTableDocClass.aspx Table/ListDataTableDocClass.aspx
-024_part/src/lookup.aspx DataGridDataEntry/lookup.aspx
-075_part/src/DataTableDefinition.aspx Table/DataTableDefinition.aspx
-079_part/src/SqlQueryBuilder.aspx Table/SqlQueryBuilder.aspx
-107_Table/src/Table/MSProjectLinkForm.aspx Table/MSProjectLinkForm.aspx
-080_part/src/OutofOffice.aspx User/OutofOffice.aspx
-086_part/src/AddNewNode.aspx Nodes/AddNewNode.aspx
-122_part/src/NewNodeDetails.aspx Nodes/NewNodeDetails.aspx
-020_part/src/generalreply.aspx Forum/generalreply.aspx
-008_DataGridDataEntry/src/DataGridDataEntry/DataGridDataEntry.aspx DataGridDataEntry/DataGridDataEntry.aspx
+App/src/DocumentCheckIn.aspx Document/DocumentCheckIn.aspx
+App/src/ListDataTableDocClass.aspx Table/ListDataTableDocClass.aspx
+App/src/lookup.aspx DataGridDataEntry/lookup.aspx
+App/src/DataTableDefinition.aspx Table/DataTableDefinition.aspx
+App/src/SqlQueryBuilder.aspx Table/SqlQueryBuilder.aspx
+App/src/Table/MSProjectLinkForm.aspx Table/MSProjectLinkForm.aspx
+App/src/OutofOffice.aspx User/OutofOffice.aspx
+App/src/AddNewNode.aspx Nodes/AddNewNode.aspx
+App/src/NewNodeDetails.aspx Nodes/NewNodeDetails.aspx
+AppCs/src/generalreply.aspx Forum/generalreply.aspx
+App/src/DataGridDataEntry/DataGridDataEntry.aspx DataGridDataEntry/DataGridDataEntry.aspx
 LIST
 }
 
