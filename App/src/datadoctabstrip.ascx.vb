@@ -163,7 +163,7 @@ Public Class Controls_DataDocTabStrip
     End Sub
     Protected Sub GridTab_ItemCommand(ByVal source As System.Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles GridTab.ItemCommand
         Dim bytImage() As Byte = Nothing
-        Dim IdrImgae As IDataReader
+        Dim IdrImage As IDataReader
         Dim imagetype As String = Nothing
         Me.PnlImage.Visible = False
         Dim image As System.Drawing.Image
@@ -175,17 +175,17 @@ Public Class Controls_DataDocTabStrip
 
                 Me.DOcNO = CInt(e.Item.Cells(0).Text)
 
-                IdrImgae = Me._ObjDatadoc.GetImageFromDB(Me.DOcNO)
-                If Not IsNothing(IdrImgae) Then
+                IdrImage = Me._ObjDatadoc.GetImageFromDB(Me.DOcNO)
+                If Not IsNothing(IdrImage) Then
                     Try
 
-                    While IdrImgae.Read()
+                    While IdrImage.Read()
 
-                        If Not IsDBNull(IdrImgae("DOC_BLOB")) Then
-                            bytImage = DirectCast(IdrImgae("DOC_BLOB"), Byte())
+                        If Not IsDBNull(IdrImage("DOC_BLOB")) Then
+                            bytImage = DirectCast(IdrImage("DOC_BLOB"), Byte())
                         End If
-                        If Not IsDBNull(IdrImgae("SUBMISSION_URL")) Then
-                            imagetype = IdrImgae("SUBMISSION_URL").ToString
+                        If Not IsDBNull(IdrImage("SUBMISSION_URL")) Then
+                            imagetype = IdrImage("SUBMISSION_URL").ToString
                             If imagetype.LastIndexOf(".") >= 0 Then
                                 imagetype = imagetype.Substring(imagetype.LastIndexOf("."), imagetype.Length - imagetype.LastIndexOf("."))
                             Else
@@ -195,7 +195,7 @@ Public Class Controls_DataDocTabStrip
 
                     End While
                     Finally
-                        IdrImgae.Close()
+                        IdrImage.Close()
                     End Try
                 End If
                 If Not IsNothing(bytImage) Then
