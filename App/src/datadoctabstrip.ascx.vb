@@ -32,7 +32,7 @@ Public Class Controls_DataDocTabStrip
     Private _oSelectedItem As MenuItem = Nothing
     Private _oSelectedValue As String = Nothing
     Private _oDataTable As DataTable = Nothing
-    Private DOcNO As Integer
+    Private DocNo As Integer
     Private TabNo As Integer
     Private TabID As String
     Private TimePeriod As String
@@ -173,9 +173,9 @@ Public Class Controls_DataDocTabStrip
             If e.Item.ItemType = ListItemType.SelectedItem Or e.Item.ItemType = ListItemType.AlternatingItem Or e.Item.ItemType = ListItemType.Item Then
                 Me._ObjDatadoc = New BrateZo.DocumentData(Me.Provider, Me.Connection)
 
-                Me.DOcNO = CInt(e.Item.Cells(0).Text)
+                Me.DocNo = CInt(e.Item.Cells(0).Text)
 
-                IdrImage = Me._ObjDatadoc.GetImageFromDB(Me.DOcNO)
+                IdrImage = Me._ObjDatadoc.GetImageFromDB(Me.DocNo)
                 If Not IsNothing(IdrImage) Then
                     Try
 
@@ -204,7 +204,7 @@ Public Class Controls_DataDocTabStrip
                     If Not IsNothing(imagetype) Then
 
                         If String.Compare(imagetype, ".jpg", True) <> 0 And String.Compare(imagetype, ".jpeg", True) <> 0 And String.Compare(imagetype, ".bmp", True) <> 0 And String.Compare(imagetype, ".gif", True) <> 0 And String.Compare(imagetype, ".tif", True) <> 0 And String.Compare(imagetype, ".tiff", True) <> 0 Then
-                            Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DOcNO))
+                            Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DocNo))
                         ElseIf (String.Compare(imagetype, ".tif", True) = 0 Or String.Compare(imagetype, ".tiff", True) = 0) Then
 
                             imagetype = ".bmp"
@@ -212,7 +212,7 @@ Public Class Controls_DataDocTabStrip
                             TiffImage = New Bitmap(TiffStream)
                             Using TiffImage
                             image = TiffImage
-                            desttiff = Me.Page.User.Identity.Name & "_" & TabID & TimePeriod & DOcNO
+                            desttiff = Me.Page.User.Identity.Name & "_" & TabID & TimePeriod & DocNo
                             desttiff = desttiff.Replace(":", "").Replace(" ", "").Replace("-", "").Replace("/", "").Replace("\", "")
                             If Me._ObjDatadoc.RemoveExistingImage(desttiff, imagetype) Then
                                 image.Save(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & desttiff & ".bmp", ImageFormat.Bmp)
@@ -243,7 +243,7 @@ Public Class Controls_DataDocTabStrip
         End Try
     End Sub
     Protected Sub GridTab_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridTab.SelectedIndexChanged
-        Me.DOcNO = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
+        Me.DocNo = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
         Me.GridTab.SelectedItemStyle.BackColor = System.Drawing.Color.LightGray
 
     End Sub
@@ -284,12 +284,12 @@ Public Class Controls_DataDocTabStrip
     End Sub
 
     Protected Sub ImageFromDB_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgDownload.Click
-        Me.DOcNO = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
-        Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DOcNO))
+        Me.DocNo = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
+        Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DocNo))
     End Sub
 
     Protected Sub lblMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMsg.Click
-        Me.DOcNO = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
-        Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DOcNO))
+        Me.DocNo = CInt(Me.GridTab.SelectedItem.Cells(0).Text)
+        Response.Redirect("../document/DocumentTempalteDownload.aspx?DOCDATA=Y&DOC_NO=" + CStr(Me.DocNo))
     End Sub
 End Class
