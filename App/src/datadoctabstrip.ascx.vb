@@ -39,8 +39,8 @@ Public Class Controls_DataDocTabStrip
     Private Rowid As Integer
     Protected Overrides Sub OnInit(ByVal e As System.EventArgs)
         Me.TabNo = CInt(Request.QueryString("TableNo"))
-        Me.TabID = CStr(Request.QueryString("ID"))
-        Me.TimePeriod = CStr(Request.QueryString("TimePeriod"))
+        Me.TabID = Request.QueryString("ID")
+        Me.TimePeriod = Request.QueryString("TimePeriod")
         Try
 
             MyBase.OnInit(e)
@@ -128,8 +128,8 @@ Public Class Controls_DataDocTabStrip
 
     Private Sub _oMenu_MenuItemClick(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.MenuEventArgs)
         TabNo = CInt(Request.QueryString("TableNo"))
-        TabID = CStr(Request.QueryString("ID"))
-        TimePeriod = CStr(Request.QueryString("TimePeriod"))
+        TabID = Request.QueryString("ID")
+        TimePeriod = Request.QueryString("TimePeriod")
 
 
         Try
