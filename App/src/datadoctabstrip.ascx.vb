@@ -166,7 +166,6 @@ Public Class Controls_DataDocTabStrip
         Dim IdrImage As IDataReader
         Dim imagetype As String = Nothing
         Me.PnlImage.Visible = False
-        Dim image As System.Drawing.Image
         Dim desttiff As String
         Dim TiffImage As Bitmap
         Try
@@ -211,11 +210,10 @@ Public Class Controls_DataDocTabStrip
                             Using TiffStream As New MemoryStream(bytImage, 0, bytImage.Length)
                             TiffImage = New Bitmap(TiffStream)
                             Using TiffImage
-                            image = TiffImage
                             desttiff = Me.Page.User.Identity.Name & "_" & TabID & TimePeriod & DocNo
                             desttiff = desttiff.Replace(":", "").Replace(" ", "").Replace("-", "").Replace("/", "").Replace("\", "")
                             If Me._ObjDatadoc.RemoveExistingImage(desttiff, imagetype) Then
-                                image.Save(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & desttiff & ".bmp", ImageFormat.Bmp)
+                                TiffImage.Save(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & desttiff & ".bmp", ImageFormat.Bmp)
                                 IO.File.SetAttributes(AppDomain.CurrentDomain.BaseDirectory & "ajaxpro\temp\" & desttiff & ".bmp", FileAttributes.Temporary)
                             End If
                             SharedValues.Content = imagetype
@@ -250,8 +248,7 @@ Public Class Controls_DataDocTabStrip
     Protected Sub GridTab_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles GridTab.ItemDataBound
         If e.Item.ItemType = ListItemType.SelectedItem Or e.Item.ItemType = ListItemType.AlternatingItem Or e.Item.ItemType = ListItemType.Item Then
             Dim linkgrid As DataGridItem = e.Item
-            Dim strDocsynopsis As String = _ObjDatadoc.GET_DOC_SYNOPSIS_TAB(CInt(e.Item.Cells(0).Text))
-            e.Item.ToolTip = strDocsynopsis
+            e.Item.ToolTip = _ObjDatadoc.GET_DOC_SYNOPSIS_TAB(CInt(e.Item.Cells(0).Text))
             If Session("rowcnt") Is Nothing Then
                 Session.Add("rowcnt", 1)
             Else
@@ -273,9 +270,7 @@ Public Class Controls_DataDocTabStrip
 
         fs.Read(fileData, 0, fileData.Length)
 
-        Dim vbMemStream As MemoryStream = New MemoryStream(fileData)
-
-        Return vbMemStream.ToArray()
+        Return New MemoryStream(fileData).ToArray()
         End Using
 
     End Function
