@@ -42,7 +42,7 @@ Partial Class AddNewUser
             Response.Redirect("../home.aspx", True)
         End If
         If Not (IsNothing(Request.QueryString("Mode"))) Then
-            If Not (Request.QueryString("Mode").ToString() = "") Then
+            If Not (Request.QueryString("Mode") = "") Then
                 Me.RowOldPasswd.Visible = True
                 Me.RowDeptt.Visible = False
                 Me.RowStatus.Visible = False
@@ -85,7 +85,7 @@ Partial Class AddNewUser
             UserID = Request.QueryString("uid")
             lblTitle.Text = "User maintenance."
             Try
-                If (Integer.Parse(UserID) <> 0) Then
+                If (UserID <> 0) Then
                     lblCreationDetails.Text = oUser.GetCreationDetailsForUser(UserID.ToString)
                     Dim rs As String = oUser.GetLastLoginTimeOfUser(UserID.ToString)
                     If Not (rs = "") Then
