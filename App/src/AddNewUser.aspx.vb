@@ -87,10 +87,10 @@ Partial Class AddNewUser
             Try
                 If (UserID <> 0) Then
                     lblCreationDetails.Text = oUser.GetCreationDetailsForUser(UserID.ToString)
-                    Dim rs As String = oUser.GetLastLoginTimeOfUser(UserID.ToString)
-                    If Not (rs = "") Then
-                        lblLogonDetails.Text = Format(CDate(rs), "dd/MM/yyyy") & " at " & _
-                        Format(CDate(rs), "HH:mm tt")
+                    Dim LastLoginTime As String = oUser.GetLastLoginTimeOfUser(UserID.ToString)
+                    If Not (LastLoginTime = "") Then
+                        lblLogonDetails.Text = Format(CDate(LastLoginTime), "dd/MM/yyyy") & " at " & _
+                        Format(CDate(LastLoginTime), "HH:mm tt")
                     Else
                         LogonDetails.Visible = False
                     End If
