@@ -46,7 +46,7 @@ Partial Public Class Table_AddDataTableDocClass
             LoadDataDocClassCreationDetail()
             If Not IsNothing(Request.QueryString("DOCCLASS")) Then
                 'Document class is passed from querystring
-                DocClass = Request.QueryString("DOCCLASS").ToString
+                DocClass = Request.QueryString("DOCCLASS")
                 LoadDataDocCLass()
             End If
             ListDocumentType()
@@ -57,7 +57,7 @@ Partial Public Class Table_AddDataTableDocClass
         lblCreationDetails.Visible = True
         If Not IsNothing(Request.QueryString("DOCCLASS")) Then
             'Update Data DocClass
-            DataDocClassDT = ObjPseudoTable.SEL_MMTABLEDOCCLASS_FOR_TABDOCLASS(TableNo, Request.QueryString("DOCCLASS").ToString)
+            DataDocClassDT = ObjPseudoTable.SEL_MMTABLEDOCCLASS_FOR_TABDOCLASS(TableNo, Request.QueryString("DOCCLASS"))
             ' Rows(0) assumes the class exists for this table; an empty result throws, and
             ' Page_Error turns that into a redirect.
             lblCreationDetails.Text = "Created by " & ObjUser.GetUserNameForUserID(CInt(DataDocClassDT.Rows(0)("CREATED_BY"))) & " on " & Format(CDate(DataDocClassDT.Rows(0)("CREATE_DATE")), "dd/MM/yyyy") & " at " & Format(CDate(DataDocClassDT.Rows(0)("CREATE_DATE")), "HH:mm tt")
