@@ -41,13 +41,13 @@ Partial Public Class Table_AddDataTableDocClass
         lblTitle.Text = "Data Table Document Class Maintenance :  " & TableNo & " - " & ObjPseudoTable.GetTableDescription(CInt(TableNo))
 
         If Not IsPostBack Then
-            ' Must run before LoadDataDocCLass, which reads the row this call loads into
+            ' Must run before LoadDataDocClass, which reads the row this call loads into
             ' DataDocClassDT.
             LoadDataDocClassCreationDetail()
             If Not IsNothing(Request.QueryString("DOCCLASS")) Then
                 'Document class is passed from querystring
                 DocClass = Request.QueryString("DOCCLASS")
-                LoadDataDocCLass()
+                LoadDataDocClass()
             End If
             ListDocumentType()
         End If
@@ -68,7 +68,7 @@ Partial Public Class Table_AddDataTableDocClass
     End Sub
 
 
-    Private Sub LoadDataDocCLass()
+    Private Sub LoadDataDocClass()
         If Not IsNothing(Request.QueryString("DOCCLASS")) Then
             'Load data for update mode
             ClassActive = DataDocClassDT.Rows(0).Item("CLASS_ACTIVE").ToString
@@ -86,7 +86,7 @@ Partial Public Class Table_AddDataTableDocClass
         End If
     End Sub
 
-    Private Sub InsertUpdateDataDocCLass()
+    Private Sub InsertUpdateDataDocClass()
         'Update or save the Data DocClass
         DocClass = txtClassCode.Text
         ClassDesc = txtDescription.Text
@@ -148,7 +148,7 @@ Partial Public Class Table_AddDataTableDocClass
     End Function
 
     Protected Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        InsertUpdateDataDocCLass()
+        InsertUpdateDataDocClass()
     End Sub
 
     Protected Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
