@@ -26,7 +26,7 @@ Public Class DataGridDataEntry_DownLoadData
         ' With no parameters nothing is exported and the empty page is returned.
         If Request.QueryString.Count > 0 Or Request.Form.Count > 0 Then
             If Request.Params("TabNo") IsNot Nothing Then
-                TableNo = Request.Params("TabNo").ToString
+                TableNo = Request.Params("TabNo")
             End If
             If Request.Params("PageIndex") IsNot Nothing Then
                 ' SharedDataSummary must be set whenever PageIndex is passed, or reading its row
@@ -70,7 +70,7 @@ Public Class DataGridDataEntry_DownLoadData
 
         ' Slashes are removed because they cannot appear in a file name; the rest follows the
         ' server's short date format.
-        FileName = TableDescription & " - " & Now.ToShortDateString.ToString.Replace("/", "") & ".csv"
+        FileName = TableDescription & " - " & Now.ToShortDateString.Replace("/", "") & ".csv"
 
 
         File = ""
@@ -140,7 +140,7 @@ Public Class DataGridDataEntry_DownLoadData
         TableDescription = ObjPseudoTable.GetTableDescription(CInt(TableNo))
         RecordDescription = ""
 
-        FileName = TableDescription & " - " & Now.ToShortDateString.ToString.Replace("/", "") & ".csv"
+        FileName = TableDescription & " - " & Now.ToShortDateString.Replace("/", "") & ".csv"
         File = ""
         Headers = ""
         RecordDescription = TableDescription & " As " & Format(Now, "dd/MM/yyyy")
