@@ -29,10 +29,6 @@ Partial Public Class Table_ExcelLinkForm
     Dim arr As String
     Dim path As String
     Dim filepath As String
-    '' <summary>
-    '' TRACKER ITEM:        ITM-137
-    '' CHANGE DESCRIPTION:  To display column details on load of the page
-    '' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim flag As Boolean = True
         Dim Conn As String = Request.QueryString("Connection")
@@ -129,8 +125,6 @@ Partial Public Class Table_ExcelLinkForm
         End If
 
     End Function
-
-    ' REF. N0. C-353 AJAX CHANGES START
 
     '' <summary>
     '' METHOD NAME        : CreateExcelDoc
