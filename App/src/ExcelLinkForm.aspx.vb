@@ -176,11 +176,7 @@ Partial Public Class Table_ExcelLinkForm
         _Excel.ConnectionStr = Connection.Strings
         _Excel.Provider = Connection.Provider
         _Excel.UserIdentity = User.Identity.Name
-        Dim msg As String
-
-        msg = CommanClass_MMData.GetExcelRangeForInternalData(filename)
-
-        Return msg
+        Return CommanClass_MMData.GetExcelRangeForInternalData(filename)
     End Function
 
     '' <summary>
@@ -189,9 +185,7 @@ Partial Public Class Table_ExcelLinkForm
     '' </summary>
     <AjaxPro.AjaxMethod()> _
     Public Function GetRangeNamesForExtDoc(ByVal filename As String) As String
-        Dim msg As String
-        msg = GetExcelRange(filename)
-        Return msg
+        Return GetExcelRange(filename)
     End Function
     '' <summary>
     '' METHOD NAME        : TestExcelConnection
@@ -202,9 +196,7 @@ Partial Public Class Table_ExcelLinkForm
         _Excel.ConnectionStr = Connection.Strings
         _Excel.Provider = Connection.Provider
         _Excel.UserIdentity = User.Identity.Name
-        Dim msg As String
-        msg = CommanClass_MMData.TestExcelConnection(filename, range)
-        Return msg
+        Return CommanClass_MMData.TestExcelConnection(filename, range)
     End Function
     '' <summary>
     '' METHOD NAME        : MM_GetFileName
@@ -212,9 +204,7 @@ Partial Public Class Table_ExcelLinkForm
     '' </summary>
     <AjaxPro.AjaxMethod()> _
     Public Function MM_GetFileName(ByVal filename As String) As String
-        Dim arr As String
-        arr = filename.Substring(filename.LastIndexOf("\") + 1)
-        Return arr
+        Return filename.Substring(filename.LastIndexOf("\") + 1)
     End Function
 
     '' <summary>
