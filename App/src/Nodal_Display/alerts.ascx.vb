@@ -50,12 +50,12 @@ Public Class Nodal_Display_Alerts
         ' AM=MIN or AM=MAX registers the matching startup script once per key. Any other value
         ' adds no script.
         If Not (IsNothing(Request.QueryString("AM"))) Then
-            If Request.QueryString("AM").ToString() = "MIN" Then
+            If Request.QueryString("AM") = "MIN" Then
                 If Not client.IsStartupScriptRegistered(Me.GetType(), "MinimizeWindowNodal") Then
                     lcstrStartupScript = "javascript:MinimizeWindowNodal('TDAlerts0','TDAlerts','TDAlerts2');"
                     client.RegisterStartupScript(Me.GetType(), "MinimizeWindowNodal", lcstrStartupScript, True)
                 End If
-            ElseIf Request.QueryString("AM").ToString() = "MAX" Then
+            ElseIf Request.QueryString("AM") = "MAX" Then
                 If Not client.IsStartupScriptRegistered(Me.GetType(), "FullWindowNodal") Then
                     lcstrStartupScript = " javascript:FullWindowNodal('Nodes','Data','Metrics','Table','Alerts');"
                     client.RegisterStartupScript(Me.GetType(), "FullWindowNodal", lcstrStartupScript, True)
@@ -131,7 +131,7 @@ Public Class Nodal_Display_Alerts
         DataBind()
         ' ATV preselects a type. Setting SelectedValue to a value not in the list throws.
         If Not IsNothing(Request.QueryString("ATV")) Then
-            drpAlertType.SelectedValue = Request.QueryString("ATV").ToString
+            drpAlertType.SelectedValue = Request.QueryString("ATV")
             If drpAlertType.SelectedItem.Value = "0" Then
                 ListAlertForNode()
             End If
@@ -428,12 +428,12 @@ Public Class Nodal_Display_Alerts
             ' gives Table_ID 12, Field_ID 5 and TimePeriod 3. Fewer than three parts throws
             ' IndexOutOfRangeException.
             Ar = AlertRefNo.Split("^"c)
-            Table_ID = Ar(0).ToString
-            Field_ID = Ar(1).ToString
-            TimePeriod = Ar(2).ToString
-            NodeNum = oCommon.GET_NODE_FOR_NODE_TP_ID(Ar(0).ToString, Ar(1).ToString, Ar(2).ToString)
+            Table_ID = Ar(0)
+            Field_ID = Ar(1)
+            TimePeriod = Ar(2)
+            NodeNum = oCommon.GET_NODE_FOR_NODE_TP_ID(Ar(0), Ar(1), Ar(2))
             If oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType) = 1 Then
-                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & Ar(0).ToString() & "&NodeNo=" & NodeNum & "&TimePeriod=" & Ar(1).ToString() & "&ID=" & Ar(2).ToString)
+                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & Ar(0) & "&NodeNo=" & NodeNum & "&TimePeriod=" & Ar(1) & "&ID=" & Ar(2))
             Else
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
