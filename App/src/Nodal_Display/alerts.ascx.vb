@@ -258,18 +258,14 @@ Public Class Nodal_Display_Alerts
         Next
     End Sub
     Private Function ListAlertDetailTypeWise(ByVal USER_ID As Integer, ByVal ALERT_TYPE As String) As DataSet
-        Dim ds As New DataSet
         ' Each call makes a new Alert with the same provider and connection, replacing the one in
         ' oAlert.
         oAlert = New MM_Alert.Alert(Provider, connection)
-        ds = oAlert.GetAlterTypeDetail_TypeWise(USER_ID, ALERT_TYPE, "")
-        Return ds
+        Return oAlert.GetAlterTypeDetail_TypeWise(USER_ID, ALERT_TYPE, "")
     End Function
     Private Function ListAlertForTheNode(ByVal USER_ID As Integer, ByVal NODE_NUM As Integer, ByVal ALERT_TYPE As String) As DataSet
-        Dim ds As New DataSet
         oAlert = New MM_Alert.Alert(Provider, connection)
-        ds = oAlert.GetAlterTypeDetail_ForNode(USER_ID, NODE_NUM, ALERT_TYPE)
-        Return ds
+        Return oAlert.GetAlterTypeDetail_ForNode(USER_ID, NODE_NUM, ALERT_TYPE)
     End Function
     Private Sub ListAllAlertTypeDetails()
         Dim ds As DataSet
@@ -450,10 +446,9 @@ Public Class Nodal_Display_Alerts
         End If
     End Sub
     Private Function CreateScript(ByVal URL As String, ByVal Height As Integer, ByVal Width As Integer, ByVal GridItemID As String, ByVal Type As String, ByVal RefNo As Integer) As String
-        Dim Win, NewWin As String
+        Dim Win As String
         Win = "var Win = window.open('" & URL & "?id=" & GridItemID & "&Type=" & Type & "&RefNo=" & RefNo & "','','width=" & Width & ",height=" & Height & ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0');"
-        NewWin = Win & "Win.moveTo(screen.availWidth/2-(" & Width & "/2),screen.availHeight/2-(" & Height & "/2));"
-        Return NewWin
+        Return Win & "Win.moveTo(screen.availWidth/2-(" & Width & "/2),screen.availHeight/2-(" & Height & "/2));"
     End Function
     Private Sub DELETE_ALERT(ByVal REFNUMBER As Integer)
         Dim RESULT As Integer
