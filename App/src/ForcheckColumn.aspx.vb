@@ -8,7 +8,7 @@ Partial Class Table_ForcheckColumn
     Dim UserID As Integer
     Dim Provider As String
     Dim connection As String
-    Private oPseduoTable As PseudoTables
+    Private oPseudoTable As PseudoTables
 
     Protected Sub form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles form1.Load
         ' The signed-in name must convert to an integer; otherwise loading fails and Page_Error
@@ -16,9 +16,9 @@ Partial Class Table_ForcheckColumn
         UserID = Me.Page.User.Identity.Name
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         connection = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
-        oPseduoTable = New PseudoTables(Provider, connection)
+        oPseudoTable = New PseudoTables(Provider, connection)
         Dim oDataTable As New DataTable
-        oDataTable = oPseduoTable.GetAllColumnsDefinitionForTable(2)
+        oDataTable = oPseudoTable.GetAllColumnsDefinitionForTable(2)
         MMDataTable1.DataSource = oDataTable
         MMDataTable1.DataBind()
 
