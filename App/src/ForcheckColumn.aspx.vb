@@ -17,9 +17,7 @@ Partial Class Table_ForcheckColumn
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         connection = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
         oPseudoTable = New PseudoTables(Provider, connection)
-        Dim oDataTable As New DataTable
-        oDataTable = oPseudoTable.GetAllColumnsDefinitionForTable(2)
-        MMDataTable1.DataSource = oDataTable
+        MMDataTable1.DataSource = oPseudoTable.GetAllColumnsDefinitionForTable(2)
         MMDataTable1.DataBind()
 
     End Sub
