@@ -54,7 +54,7 @@ Partial Class login
                     lblMsg.Text = "The number of concurrent users for Lanmetec application exceeds the license limit. Please try later.  PLUS, An error occured while processing audit information."
                 End If
                 If Request.RawUrl <> Nothing Then
-                    If Request.RawUrl.ToString.Contains("ReturnUrl") Then
+                    If Request.RawUrl.Contains("ReturnUrl") Then
                         If Not Request.QueryString("ReturnUrl").ToString.Contains("login.aspx") Then
                             Dim Pos As Integer = Request.RawUrl.IndexOf("=")
                             Dim shortcutURL As String = Request.RawUrl.Substring(Pos + 1, Request.RawUrl.Length - (Pos + 1))
