@@ -43,7 +43,7 @@ Partial Class Document_DocumentTempalteDownload
         oAudit = New Audit(Provider, Connection)
 
 
-        If Request.QueryString("DOCPROPDOCHIST") IsNot Nothing AndAlso Request.QueryString("DOCPROPDOCHIST").ToString = "Y" Then
+        If Request.QueryString("DOCPROPDOCHIST") IsNot Nothing AndAlso Request.QueryString("DOCPROPDOCHIST") = "Y" Then
 
             GetDocumentBlobForDocHistory(CInt(Request.QueryString("DOC_NO")), Request.QueryString("VERSION"))
 
@@ -60,7 +60,7 @@ Partial Class Document_DocumentTempalteDownload
         End If
 
 
-        If Request.QueryString("TemplateDownload") IsNot Nothing AndAlso Request.QueryString("TemplateDownload").ToString = "Y" Then
+        If Request.QueryString("TemplateDownload") IsNot Nothing AndAlso Request.QueryString("TemplateDownload") = "Y" Then
 
             If Not Request.QueryString("NodeNum") Is Nothing And Not Request.QueryString("DocClass") Is Nothing And Not Request.QueryString("TemplateDownload") Is Nothing Then
                 GetDocumentTemplate(CInt(Request.QueryString("NodeNum")), Request.QueryString("DocClass"))
@@ -96,7 +96,7 @@ Partial Class Document_DocumentTempalteDownload
         If Not Request.QueryString("DOC_NO") And Not Request.QueryString("DOC_CHECK_OUT") Is Nothing Then
             CallerPage = ""
             If Not IsNothing(Request.QueryString("CallerPage")) Then
-                CallerPage = Request.QueryString("CallerPage").ToString()
+                CallerPage = Request.QueryString("CallerPage")
             End If
             GetDocumentFileData(CInt(Request.QueryString("DOC_NO")))
             If TemplateName.Length > 0 Then
@@ -180,7 +180,7 @@ Partial Class Document_DocumentTempalteDownload
             If pos >= 0 Then
                 ext = Mid(FileName, pos + 1)
                 strname = Mid(FileName, 1, pos)
-                strname = strname.ToString.Replace(".", "-")
+                strname = strname.Replace(".", "-")
                 FileName = strname & ext
             End If
 
