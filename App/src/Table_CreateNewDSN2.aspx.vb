@@ -61,14 +61,14 @@ Public Class Table_CreateNewDSN2
             Driver_Path = CStr(Driver_Key.GetValue("Driver", Driver_Path))
             Driver_Key.Close()
         End If
-        Dim DESN As String
+        Dim DSN_Name As String
         Dim Database_Name As String = ""
         Description = txtDSNDesc.Text
         SERVER_NAME = txtserver.Text.Trim()
 
         Last_User = "DSN Description"
-        DESN = txtDSNname.Text.Trim()
-        succ = SetDSN(Description, DESN, Last_User, Driver_Name, Driver_Path, Database_Name, SERVER_NAME)
+        DSN_Name = txtDSNname.Text.Trim()
+        succ = SetDSN(Description, DSN_Name, Last_User, Driver_Name, Driver_Path, Database_Name, SERVER_NAME)
         If succ = True Then
 
             lblmsg.Visible = True
