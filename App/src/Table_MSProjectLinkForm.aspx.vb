@@ -19,7 +19,6 @@ Partial Public Class Table_MSProjectLinkForm
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        Dim HasError As Boolean = True
         AjaxPro.Utility.RegisterTypeForAjax(GetType(Table_MSProjectLinkForm))
 
         ' Both Table and Node must be numeric. Otherwise the exception is passed to Page_Error,
@@ -29,7 +28,7 @@ Partial Public Class Table_MSProjectLinkForm
 
             Throw New Exception("Some exceptions arise due to errorious query string behaviour")
 
-        ElseIf IsParametersValid = HasError Then
+        ElseIf IsParametersValid Then
             ObjCommon = New MM_CommonFunctions.CommonFunctions(Connection.Provider, Connection.Strings)
             CreateNodeArray(Request.QueryString.Get("Node"))
 
