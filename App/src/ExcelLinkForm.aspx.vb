@@ -30,13 +30,12 @@ Partial Public Class Table_ExcelLinkForm
     Dim path As String
     Dim filepath As String
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim flag As Boolean = True
         Dim Conn As String = Request.QueryString("Connection")
         AjaxPro.Utility.RegisterTypeForAjax(GetType(Table_ExcelLinkForm))
         Dim ValidQuery As Boolean = IsNumeric(Request.QueryString.Get("Table")) And IsNumeric(Request.QueryString.Get("Node"))
         If Not ValidQuery Then
             Throw New Exception("Some exceptions arise due to errorious query string behaviour")
-        ElseIf ValidQuery = flag Then
+        ElseIf ValidQuery Then
             ObjCommon = New CommonFunctions(Connection.Provider, Connection.Strings)
             CreateNodeArray(Request.QueryString.Get("Node"))
             Dim Dtb As DataTable = ExtractDocumentOnNode()
