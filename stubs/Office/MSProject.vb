@@ -38,10 +38,10 @@ Namespace MSProject
             End Get
         End Property
         ' Opens the plan (the other arguments change nothing for a plan read from a file).
-        Public Function FileOpen(ByVal Name As String, Optional ByVal [ReadOnly] As Object = Nothing, Optional ByVal A3 As Object = Nothing,
-                Optional ByVal A4 As Object = Nothing, Optional ByVal A5 As Object = Nothing, Optional ByVal A6 As Object = Nothing,
-                Optional ByVal A7 As Object = Nothing, Optional ByVal A8 As Object = Nothing, Optional ByVal A9 As Object = Nothing,
-                Optional ByVal A10 As Object = Nothing, Optional ByVal A11 As Object = Nothing,
+        Public Function FileOpen(ByVal Name As String, Optional ByVal [ReadOnly] As Object = Nothing, Optional ByVal Merge As Object = Nothing,
+                Optional ByVal TaskInformation As Object = Nothing, Optional ByVal Table As Object = Nothing, Optional ByVal Sheet As Object = Nothing,
+                Optional ByVal NoAuto As Object = Nothing, Optional ByVal UserID As Object = Nothing, Optional ByVal DatabasePassWord As Object = Nothing,
+                Optional ByVal FormatID As Object = Nothing, Optional ByVal Map As Object = Nothing,
                 Optional ByVal openPool As PjPoolOpen = PjPoolOpen.pjPoolReadOnly) As Boolean
             Projects.Add(New Project(XDocument.Load(Name).Root))
             Return True
