@@ -37,7 +37,7 @@ Public Class WebAlertTests
         Return If(dt.Rows.Count = 0, "", dt.Rows(0)(0).ToString())
     End Function
 
-    Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
+    Private Shared Function Form(ParamArray kv As String()) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To kv.Length - 1 Step 2
             d(C & kv(i)) = kv(i + 1)
@@ -145,7 +145,7 @@ Public Class WebAlertTests
     ''' <summary>Sets a watch through the page as its user does: the status to watch for, notified by message.</summary>
     Private Sub SetWatch(type As String, item As Integer, status As String)
         Web.Get("Alert/WatchDocument.aspx?Type=" & type & "&RefNo=" & item)
-        Web.Post(F("drpStatusToWatchFor", status, "btnSaveAndWatch", "Save and Watch"))
+        Web.Post(Form("drpStatusToWatchFor", status, "btnSaveAndWatch", "Save and Watch"))
     End Sub
 
     <Fact>
@@ -191,16 +191,16 @@ Public Class WebAlertTests
         Assert.Contains(">Doc " & Tag & "<", Web.Html)
         Assert.Equal({"A", "V"}, Options("drpStatusToWatchFor"))
         Assert.Equal({"E", "M"}, Options("drpNotificationType"))
-        Web.Post(F("drpNotificationType", "E"), C & "drpNotificationType")
-        Web.Post(F("drpStatusToWatchFor", "V", "txtExternalAddress", "x@example.com", "btnSaveAndWatch", "Save and Watch"))
+        Web.Post(Form("drpNotificationType", "E"), C & "drpNotificationType")
+        Web.Post(Form("drpStatusToWatchFor", "V", "txtExternalAddress", "x@example.com", "btnSaveAndWatch", "Save and Watch"))
         Assert.EndsWith("/home.aspx", Web.Url)
         Assert.Equal("V|E|x@example.com", Watch("D", d))
         Web.Get(page)
         Assert.Contains("value=""x@example.com""", Web.Html)
-        Web.Post(F("drpStatusToWatchFor", "A", "drpNotificationType", "M", "btnSaveAndWatch", "Save and Watch"))
+        Web.Post(Form("drpStatusToWatchFor", "A", "drpNotificationType", "M", "btnSaveAndWatch", "Save and Watch"))
         Assert.Equal("A|M|x@example.com", Watch("D", d))
         Web.Get(page)
-        Web.Post(F("btnRemoveWatch", "Remove Watch"))
+        Web.Post(Form("btnRemoveWatch", "Remove Watch"))
         Assert.Equal("", Watch("D", d))
     End Sub
 
@@ -212,7 +212,7 @@ Public Class WebAlertTests
         Web.Get("Alert/WatchDocument.aspx?Type=N&RefNo=" & n)
         Assert.Contains(">Node Watch<", Web.Html) : Assert.Contains(">Node" & Tag & "<", Web.Html)
         Assert.Equal({"V"}, Options("drpStatusToWatchFor"))
-        Web.Post(F("btnSaveAndWatch", "Save and Watch"))
+        Web.Post(Form("btnSaveAndWatch", "Save and Watch"))
         Assert.EndsWith("/NodalDisplay.aspx?Nodal_ID=" & n, Web.Url)
         Assert.Equal("V|M|", Watch("N", n))
         Web.Get("Alert/WatchDocument.aspx?Type=T&RefNo=" & t)
