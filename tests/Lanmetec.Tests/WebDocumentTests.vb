@@ -65,7 +65,7 @@ Public Class WebDocumentTests
         Return Web.Post(New Dictionary(Of String, String) From {{name & ".x", "1"}, {name & ".y", "1"}})
     End Function
 
-    Private Shared Function F(ParamArray kv As String()) As Dictionary(Of String, String)
+    Private Shared Function Form(ParamArray kv As String()) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To kv.Length - 1 Step 2
             d(C & kv(i)) = kv(i + 1)
@@ -76,10 +76,10 @@ Public Class WebDocumentTests
     ''' <summary>Creates a document on DocumentProperties and checks it in with its first file; gives its number.</summary>
     Private Function CreateAndCheckIn(node As Integer, cls As String, ref As String, file As String, Optional action As String = "1") As Integer
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
-        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
+        Web.Post(Form("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
                    "txtDocumentDescription", "Desc " & ref, "txtDocumentVersion", "1.0", "btnCheckIn", "Check In"))
         Dim no = CInt(Text.RegularExpressions.Regex.Match(Web.Url, "DOC_NO=(\d+)").Groups(1).Value)
-        Web.Post(F("txtDocumentVersion", "1.1", "drpNextAction", action, "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", file}})
+        Web.Post(Form("txtDocumentVersion", "1.1", "drpNextAction", action, "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", file}})
         Return no
     End Function
 
@@ -99,9 +99,9 @@ Public Class WebDocumentTests
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
         Assert.Equal("O", Doc.Select_Document_Status(no))
         Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
-        Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Web.Post(Form("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
         Assert.Equal("I", Doc.Select_Document_Status(no))
-        Web.Post(F("btnSeePreviousVersions", "See Previous Versions"))
+        Web.Post(Form("btnSeePreviousVersions", "See Previous Versions"))
         Assert.Contains("Document/DocumentHistory.aspx?DOCNO=" & no, Web.Url)
         Dim link = Text.RegularExpressions.Regex.Match(Web.Html, "href=""(\./DocumentTempalteDownload[^""]*)""").Groups(1).Value
         Assert.Contains("VERSION=1.1&amp;DOCPROPDOCHIST=Y", link)
@@ -118,7 +118,7 @@ Public Class WebDocumentTests
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
         Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
-        Web.Post(F("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Web.Post(Form("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&VERSION=1.1&DOCPROPDOCHIST=Y")
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
     End Sub
@@ -130,7 +130,7 @@ Public Class WebDocumentTests
         Assert.Contains("DocumentReviewApproval.aspx?DOC_No=" & no & "&Action=A", Web.Url)
         Assert.Contains(">A" & Tag & "<", Web.Html)
         Assert.Contains(code, AssignReviewer(no, code, "A"))
-        Web.Post(F("drpAction", "A", "txtDaysForAction", "3", "btnSave", "Save"))
+        Web.Post(Form("drpAction", "A", "txtDaysForAction", "3", "btnSave", "Save"))
         Assert.Equal("A", Doc.Select_Document_Status(no))
         Dim row = Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)
         Assert.Equal({code, "True", "Pending"}, {row("USER_CODE").ToString(), row("APPROVE").ToString(), row("STATUS").ToString()})
@@ -141,7 +141,7 @@ Public Class WebDocumentTests
         Assert.Contains(">A" & Tag & "<", reviewer.Html)
         reviewer.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
         Assert.Contains(">A" & Tag & "<", reviewer.Html)
-        reviewer.Post(F("drpAction", "A", "btnSave", "Save"))
+        reviewer.Post(Form("drpAction", "A", "btnSave", "Save"))
         Assert.Equal("Approved", Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)("STATUS"))
         Assert.False(Doc.ALERT_EXISTS_FOR_DOC_REVIEW(approver, no, "A"))
     End Sub
@@ -151,14 +151,14 @@ Public Class WebDocumentTests
         Dim reviewerId = NewUser("RV"), image = ImageFile()
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "J" & Tag, TextFile("d.txt", "to review"), "4")
         Assert.Contains("RV" & Tag, AssignReviewer(no, "RV" & Tag, "R"))
-        Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
+        Web.Post(Form("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
         Assert.Equal("R", Doc.Select_Document_Status(no))
         Dim rv As New Site(CStr(reviewerId))
         rv.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
         Assert.Contains("typo " & Tag, Ajax(rv, "Document_DocumentRejectionApproval", "DrawAjaxGrid", "{""DocNo"":""" & no & """,""UserId"":""" & reviewerId &
             """,""Version"":""1.1"",""NewRowCommentNo"":"""",""NewRowPageTaskSection"":""p2"",""NewRowType"":""T"",""NewRowReviewComment"":""typo " & Tag &
             """,""NewRowStatus"":""P"",""NewRowResponseBy"":"""",""NewRowAcceptRejectChange"":"""",""GridModeType"":""A""}"))
-        rv.Post(F("drpAction", "R", "btnSave", "Save"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", image}})
+        rv.Post(Form("drpAction", "R", "btnSave", "Save"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", image}})
         Assert.Equal("Comments Returned", Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows(0)("STATUS"))
         Assert.Equal(IO.File.ReadAllBytes(image), CType(Doc.SELECT_DOC_REVIEW_BLOB(no, "1.1", CStr(reviewerId)).Rows(0)("DOC_BLOB"), Byte()))
         Web.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=C")
@@ -174,7 +174,7 @@ Public Class WebDocumentTests
         Dim ids = {NewUser("RA"), NewUser("RD")}
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "W" & Tag, TextFile("w.txt", "to review"), "4")
         AssignReviewer(no, "RA" & Tag, "R") : AssignReviewer(no, "RD" & Tag, "R")
-        Web.Post(F("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
+        Web.Post(Form("drpAction", "R", "txtDaysForAction", "2", "btnSave", "Save"))
         For i = 0 To 1
             Doc.SERVICE_WATCH_DOC_INS_MMALERT(ids(i), no, "Document needs your REVIEW", "1.1", "R")   ' the service's alert
         Next
@@ -186,7 +186,7 @@ Public Class WebDocumentTests
         End Using
         Dim rd As New Site(CStr(ids(1)))
         rd.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=A")
-        rd.Post(F("drpAction", "D", "btnSave", "Save"))
+        rd.Post(Form("drpAction", "D", "btnSave", "Save"))
         Assert.Equal({"Approved", "Deferred"}, Doc.SEL_DOCREVIEW_FOR_DOC(no).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("STATUS").ToString()))
         Dim common As New MM_CommonFunctions.CommonFunctions(P, Cn)
         Assert.Equal({False, False}, ids.Select(Function(i) common.SERVICE_RECORD_EXISTS_IN_MMALERT(i, "R", no)))
@@ -197,7 +197,7 @@ Public Class WebDocumentTests
         Dim no = CreateAndCheckIn(NewNode(), NewClass(), "V" & Tag, TextFile("v.txt", "commented"))
         Doc.SERVICE_WATCH_DOC_INS_MMALERT(Author, no, "Comments returned on latest version of document", "1.1", "C")   ' the service's alert
         Web.Get("Document/DocumentRejectionApproval.aspx?DOC_NO=" & no & "&MODE_TYPE=C")
-        Web.Post(F("btnSave", "Save"))
+        Web.Post(Form("btnSave", "Save"))
         Assert.False(New MM_CommonFunctions.CommonFunctions(P, Cn).SERVICE_RECORD_EXISTS_IN_MMALERT(Author, "C", no))
     End Sub
 
@@ -214,15 +214,15 @@ Public Class WebDocumentTests
     Public Sub ClassTemplate_IsUploadedListedAndGivesNewReferencesAndTheTemplateFile()
         Dim node = NewNode(), cls = NewClass(), template = TextFile("tpl.txt", "template " & Tag)
         Web.Get("Document/AddNewDocumentClassTemplate.aspx")
-        Web.Post(F("drpNode", CStr(node), "drpDocClass", cls, "txtDocumentRef", "T" & Tag & "-???", "btnSave", "Save"),
+        Web.Post(Form("drpNode", CStr(node), "drpDocClass", cls, "txtDocumentRef", "T" & Tag & "-???", "btnSave", "Save"),
                  files:=New Dictionary(Of String, String) From {{C & "FileUpd", template}})
         Assert.EndsWith("Document/ListDocumentClassTemplate.aspx", Web.Url)
-        Web.Post(F("drpForNode", CStr(node)), C & "drpForNode")
+        Web.Post(Form("drpForNode", CStr(node)), C & "drpForNode")
         Assert.Contains("T" & Tag & "-???", Web.Html)
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
-        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "btnNewDocumentReference", "New"))
+        Web.Post(Form("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "btnNewDocumentReference", "New"))
         Assert.Contains("value=""T" & Tag & "-001""", Web.Html)
-        Web.Post(F("btnDownLoadTemplate", "Download Template"))
+        Web.Post(Form("btnDownLoadTemplate", "Download Template"))
         Assert.Equal(IO.File.ReadAllBytes(template), Web.Bytes)
     End Sub
 
@@ -234,7 +234,7 @@ Public Class WebDocumentTests
         Assert.Contains(">" & ref & "<", Web.Html)
         ClickInRow(ref, "MMCheckInImg")
         Assert.Contains("Document/DocumentCheckIn.aspx?FEV=MyDoc&DOC_NO=" & no & "&CallerPage=MyDoc", Web.Url)
-        Web.Post(F("txtDocumentVersion", "2.0", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", TextFile("f.txt", "mine 2")}})
+        Web.Post(Form("txtDocumentVersion", "2.0", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", TextFile("f.txt", "mine 2")}})
         Assert.Contains("MyDoc.aspx?FEV=ACT", Web.Url)
         Assert.Equal("I", Doc.Select_Document_Status(no))
         Assert.DoesNotContain(">" & ref & "<", Web.Html)
@@ -274,16 +274,16 @@ Public Class WebDocumentTests
     Public Sub DocumentProperties_SavesANewDocumentEditsItAndDeletesIt()
         Dim node = NewNode(), cls = NewClass(), ref = "S" & Tag
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
-        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
+        Web.Post(Form("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "drpDocumentType", "10", "txtDocumentReference", ref,
                    "txtDocumentDescription", "First", "txtDocumentVersion", "0.1", "btnSaveDocumentProperties", "Save"))
         Dim no = CInt(Doc.Select_Document_Created_By_Me(CStr(Author)).Select("DOC_REF = '" & ref & "'")(0)("DOC_NO"))
         Assert.Equal("N", Doc.Select_Document_Status(no))
         Web.Get("Document/DocumentProperties.aspx?RefNo=" & no)
         Assert.Contains("value=""First""", Web.Html)
-        Web.Post(F("txtDocumentDescription", "Second", "btnSaveDocumentProperties", "Save"))
+        Web.Post(Form("txtDocumentDescription", "Second", "btnSaveDocumentProperties", "Save"))
         Assert.Equal("Second", Doc.GetDocumentDetailForDoc(no).Rows(0)("DOC_DESC"))
         Web.Get("Document/DocumentProperties.aspx?RefNo=" & no)
-        Web.Post(F("BtnDelete", "Delete"))
+        Web.Post(Form("BtnDelete", "Delete"))
         Assert.Equal(0, Doc.GetDocumentDetailForDoc(no).Rows.Count)
     End Sub
 
@@ -291,7 +291,7 @@ Public Class WebDocumentTests
     Public Sub DocumentProperties_SavingANewDocument_AuditsItUnderItsOwnNumber()
         Dim node = NewNode(), ref = "F" & Tag
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
-        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", NewClass(), "drpDocumentType", "10", "txtDocumentReference", ref,
+        Web.Post(Form("drpDocumentNode", CStr(node), "drpDocumentClass", NewClass(), "drpDocumentType", "10", "txtDocumentReference", ref,
                    "txtDocumentDescription", "New", "txtDocumentVersion", "0.1", "btnSaveDocumentProperties", "Save"))
         Dim no = Doc.Select_Document_Created_By_Me(CStr(Author)).Select("DOC_REF = '" & ref & "'")(0)("DOC_NO")
         Assert.Equal(no & "," & "Document " & no & " (Ref: " & ref & ") created - Description = New, Version = 0.1",
@@ -303,14 +303,14 @@ Public Class WebDocumentTests
         Dim node = NewNode(), cls = NewClass(), ref = "E" & Tag
         Dim no = CreateAndCheckIn(node, cls, ref, TextFile("i.txt", "kept"))
         Web.Get("Document/DocumentProperties.aspx?Nval=" & node)
-        Web.Post(F("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "txtDocumentReference", "E2" & Tag, "txtDocumentDescription", "", "btnSaveDocumentProperties", "Save"))
+        Web.Post(Form("drpDocumentNode", CStr(node), "drpDocumentClass", cls, "txtDocumentReference", "E2" & Tag, "txtDocumentDescription", "", "btnSaveDocumentProperties", "Save"))
         Assert.Contains("Enter document description", Web.Html)
-        Web.Post(F("txtDocumentReference", ref, "txtDocumentDescription", "Again", "btnSaveDocumentProperties", "Save"))
+        Web.Post(Form("txtDocumentReference", ref, "txtDocumentDescription", "Again", "btnSaveDocumentProperties", "Save"))
         Assert.Contains("ERROR: Document " & ref & " already exists", Web.Html)
         Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
-        Web.Post(F("txtDocumentVersion", "1.5", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", ImageFile()}})
+        Web.Post(Form("txtDocumentVersion", "1.5", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", ImageFile()}})
         Assert.Contains("WARNING: File selected is a different type than the catalogue assumes.", Web.Html)
-        Web.Post(F("txtDocumentVersion", "1.5", "btnSubmit", "Submit"))
+        Web.Post(Form("txtDocumentVersion", "1.5", "btnSubmit", "Submit"))
         Assert.Contains("Please select the document to be checked in", Web.Html)
         Assert.Equal("1.1", Doc.GetDocumentDetailForDoc(no).Rows(0)("VERSION"))
         Assert.Equal(1, Doc.Select_Document_Created_By_Me(CStr(Author)).Rows.Count)
@@ -347,13 +347,13 @@ Public Class WebDocumentTests
             Assert.Empty(b.Errors)
         End Using
         Web.Get("Document/AddNewDocumentClass.aspx")
-        Web.Post(F("txtClassCode", code, "txtDescription", "Again", "btnSave", "Save"))
+        Web.Post(Form("txtClassCode", code, "txtDescription", "Again", "btnSave", "Save"))
         Assert.Contains("Duplicate Class Code.", Web.Html)
-        Web.Post(F("txtClassCode", "Z" & Tag, "txtDescription", " ", "btnSave", "Save"))
+        Web.Post(Form("txtClassCode", "Z" & Tag, "txtDescription", " ", "btnSave", "Save"))
         Assert.Contains("Enter Description", Web.Html)
         Web.Get("Document/AddNewDocumentClass.aspx?DOC_CLASS=" & code)
         Assert.Contains("value=""Specs " & Tag & """", Web.Html)
-        Web.Post(F("txtDescription", "Plans " & Tag, "drpStatus", "N", "btnSave", "Save"))
+        Web.Post(Form("txtDescription", "Plans " & Tag, "drpStatus", "N", "btnSave", "Save"))
         Assert.Contains(">Plans " & Tag & "<", Web.Html)
         Assert.DoesNotContain(code, Doc.DCT_GetAllActiveDocClass().Rows.Cast(Of DataRow)().Select(Function(r) r("DOC_CLASS").ToString()))
     End Sub
