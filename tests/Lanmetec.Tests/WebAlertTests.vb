@@ -10,8 +10,8 @@ Public Class WebAlertTests
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
     Private ReadOnly Common As New MM_CommonFunctions.CommonFunctions(P, Cn)
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
-    Private ReadOnly Me1 As Integer = NewUser("W", "w" & Tag & "@example.com")
-    Private Web As New Site(CStr(Me1))
+    Private ReadOnly User As Integer = NewUser("W", "w" & Tag & "@example.com")
+    Private Web As New Site(CStr(User))
     Private Const C As String = "ctl00$ContentPlaceHolder1$", A As String = C & "NodalDisplayArea1$Alerts1$"
 
     Private Function NewUser(name As String, mail As String) As Integer
@@ -20,20 +20,20 @@ Public Class WebAlertTests
     End Function
 
     Private Function NewNode() As Integer
-        Return New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, Me1, Me1, Nothing, Nothing)
+        Return New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
     End Function
 
     Private Function NewDoc(node As Integer) As Integer
-        Return New MM_Document.Document(P, Cn).INSERT_MMDOCUMENT("R" & Tag, "Doc " & Tag, 2, "SPEC", "1", "syn", Now, CStr(Me1), Nothing, Nothing, Nothing, "I", Now, CStr(Me1), node, Nothing, True)
+        Return New MM_Document.Document(P, Cn).INSERT_MMDOCUMENT("R" & Tag, "Doc " & Tag, 2, "SPEC", "1", "syn", Now, CStr(User), Nothing, Nothing, Nothing, "I", Now, CStr(User), node, Nothing, True)
     End Function
 
     Private Function NewTable(node As Integer) As Integer
-        Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", node, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(Me1), Me1, Nothing, Nothing, Nothing)
+        Return New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("T" & Tag, Nothing, "S", "N", node, 1, "M", Nothing, Nothing, Nothing, Now, Nothing, "I", Nothing, "Y", Now, CStr(User), User, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>The user's watch on the item as STATUS|SEND_TYPE|EXTERNAL_EMAIL, or "" if none.</summary>
     Private Function Watch(type As String, item As Integer) As String
-        Dim dt = Query("SELECT CONCAT(STATUS_TO_SEND, '|', SEND_TYPE, '|', COALESCE(EXTERNAL_EMAIL, '')) AS W FROM MMWATCHES WHERE USER_ID = @p0 AND WATCH_TYPE = @p1 AND ITEM_NO = @p2", Me1, type, item)
+        Dim dt = Query("SELECT CONCAT(STATUS_TO_SEND, '|', SEND_TYPE, '|', COALESCE(EXTERNAL_EMAIL, '')) AS W FROM MMWATCHES WHERE USER_ID = @p0 AND WATCH_TYPE = @p1 AND ITEM_NO = @p2", User, type, item)
         Return If(dt.Rows.Count = 0, "", dt.Rows(0)(0).ToString())
     End Function
 
@@ -51,11 +51,11 @@ Public Class WebAlertTests
     End Function
 
     Private Sub Alert(type As String, ref As Object, desc As String, hoursAgo As Integer)
-        Common.SMTP_INSERT_MMALERT_FOR_USER(Me1, type, CStr(ref), desc & Tag, Now.AddHours(-hoursAgo), "")
+        Common.SMTP_INSERT_MMALERT_FOR_USER(User, type, CStr(ref), desc & Tag, Now.AddHours(-hoursAgo), "")
     End Sub
 
     Private Function Alerts() As String()
-        Return Query("SELECT ALERT_DESC FROM MMALERTS WHERE USER_ID = @p0 ORDER BY REFNUMBER", Me1).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()
+        Return Query("SELECT ALERT_DESC FROM MMALERTS WHERE USER_ID = @p0 ORDER BY REFNUMBER", User).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()
     End Function
 
     ''' <summary>The alert descriptions the page shows, in order.</summary>
@@ -131,7 +131,7 @@ Public Class WebAlertTests
     Public Sub NodalAlerts_EyeOpensTheWatchOfTheAlertsOwnItem()
         Dim n = NewNode(), d = NewDoc(n)
         Alert("D", d, "doc", 2) : Alert("P", n, "node", 1)
-        Using b As New Browser(CStr(Me1))
+        Using b As New Browser(CStr(User))
             For Each item In {("doc", "Type=D&RefNo=" & d, "Doc " & Tag), ("node", "Type=P&RefNo=" & n, "Node" & Tag)}
                 b.Open("NodalDisplay.aspx?Nodal_ID=" & n)
                 b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.XPath("//td[normalize-space()='" & item.Item1 & Tag & "']/..//input[contains(@id,'MMBlueEyeImg')]")))
@@ -157,7 +157,7 @@ Public Class WebAlertTests
         For Each job In {"SetServiceProperties", "WatchedDocuments"}
             GetType(MM_Service.MMService).GetMethod(job, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(svc, Nothing)
         Next
-        Assert.Equal({CStr(amended)}, Query("SELECT ALERT_REF FROM MMALERTS WHERE USER_ID = @p0", Me1).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
+        Assert.Equal({CStr(amended)}, Query("SELECT ALERT_REF FROM MMALERTS WHERE USER_ID = @p0", User).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
         Web.Get("MyAlert.aspx")
         Assert.Contains(">New Version 1 of document submitted. Document is reference R" & Tag & " titled Doc " & Tag & ". (version 1)<", Web.Html)
         Assert.Contains("eye_Icon_green.gif", Web.Html)
@@ -218,7 +218,7 @@ Public Class WebAlertTests
         Web.Get("Alert/WatchDocument.aspx?Type=T&RefNo=" & t)
         Assert.Contains(">Table Watch<", Web.Html) : Assert.Contains(">T" & Tag & "<", Web.Html)
         Dim viewer = NewUser("V", Nothing)
-        Common.GRANT_INSERT_MMGRANT("U", "V" & Tag, "D", CStr(d), "V", "N", CStr(Me1))
+        Common.GRANT_INSERT_MMGRANT("U", "V" & Tag, "D", CStr(d), "V", "N", CStr(User))
         Web = New Site(CStr(viewer))
         Web.Get("Alert/WatchDocument.aspx?Type=D&RefNo=" & d)
         Assert.Equal({"M"}, Options("drpNotificationType"))

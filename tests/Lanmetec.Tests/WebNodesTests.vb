@@ -9,12 +9,12 @@ Public Class WebNodesTests
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
     Private ReadOnly Nodes As New MM_Nodes.Nodes(P, Cn)
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
-    Private ReadOnly Web As Site, Me1 As Integer
+    Private ReadOnly Web As Site, User As Integer
     Private Const C As String = "ctl00$ContentPlaceHolder1$"
 
     Public Sub New()
-        Me1 = NewUser("me", "C")
-        Web = New Site(CStr(Me1))
+        User = NewUser("me", "C")
+        Web = New Site(CStr(User))
     End Sub
 
     Private Function NewUser(name As String, type As String) As Integer
@@ -40,7 +40,7 @@ Public Class WebNodesTests
     End Function
 
     Private Function NewNode(desc As String) As Integer
-        Return Nodes.INSERT_MMNODES_GET_IDENTITY(desc & Tag, "PRJ", "syn", "A", Now, Me1, Me1, Nothing, Nothing)
+        Return Nodes.INSERT_MMNODES_GET_IDENTITY(desc & Tag, "PRJ", "syn", "A", Now, User, User, Nothing, Nothing)
     End Function
 
     ''' <summary>A small GIF in a temporary file, for the image a node page uploads.</summary>
@@ -66,7 +66,7 @@ Public Class WebNodesTests
     <Fact>
     Public Sub NodeType_IsCreatedListedEditedAndRefusedTwice()
         Dim code = "T" & Tag
-        Using b As New Browser(CStr(Me1))
+        Using b As New Browser(CStr(User))
             b.Open("Nodes/ListNodeType.aspx")
             b.ClickAndWait(b.Driver.FindElement(OpenQA.Selenium.By.LinkText("Add New Node Type")))
             b.Type("txtNodeTypeCode", code)
@@ -130,7 +130,7 @@ Public Class WebNodesTests
     <Fact>
     Public Sub AddNewNode_SavedInTheBrowser_GoesHome()
         Dim type = NewType()
-        Using b As New Browser(CStr(Me1))
+        Using b As New Browser(CStr(User))
             b.Open("Nodes/AddNewNode.aspx")
             b.Type("txtDescription", "Home" & Tag)
             b.Script("arguments[0].value = arguments[1]", b.Find("drpNodeType"), type)
@@ -149,7 +149,7 @@ Public Class WebNodesTests
         Ajax("Nodes_AddNewNode", "ParentControlChange", "{""Value"":""" & p & """}")
         Dim popup As New Site(Web.User)
         Assert.Contains(">Type " & Tag & "<", popup.Get("Nodes/NewChildNode.aspx"))
-        Dim html = Ajax("Nodes_NewChildNode", "AddNewChild", "{""Description"":""Kid" & Tag & """,""NodeType"":""" & type & """,""Owner"":""" & Me1 & """,""Parent"":""w""}")
+        Dim html = Ajax("Nodes_NewChildNode", "AddNewChild", "{""Description"":""Kid" & Tag & """,""NodeType"":""" & type & """,""Owner"":""" & User & """,""Parent"":""w""}")
         Assert.Contains("Kid" & Tag, html)
         Assert.Contains("""error"":{", Ajax("Nodes_NewChildNode", "AddNewChild", "{""Description"":""Bad" & Tag & """,""NodeType"":""" & type & """,""Owner"":"""",""Parent"":""w""}"))
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Mom" & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , Gif())
@@ -160,7 +160,7 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub NodesProperties_SavesTheEditAlertsTheNewOwnerAndDeletes()
-        Dim type = NewType(), p = NewNode("P"), n = Nodes.CREATENODEANDRELATION(p, "N" & Tag, type, Me1, Me1, Now), owner = NewUser("owner", "C")
+        Dim type = NewType(), p = NewNode("P"), n = Nodes.CREATENODEANDRELATION(p, "N" & Tag, type, User, User, Now), owner = NewUser("owner", "C")
         Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
         Assert.Contains("value=""N" & Tag & """", Web.Html)
         Assert.Contains("value=""P" & Tag & """", Web.Html)
@@ -180,7 +180,7 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub DDNode_DrawsTheStructureAndMovesJoinsAndSiblingsNodes()
-        Dim a = NewNode("A"), b = NewNode("B"), k = Nodes.CREATENODEANDRELATION(a, "K" & Tag, "PRJ", Me1, Me1, Now)
+        Dim a = NewNode("A"), b = NewNode("B"), k = Nodes.CREATENODEANDRELATION(a, "K" & Tag, "PRJ", User, User, Now)
         Dim dd = Function(m As String, x As Integer, y As Integer) Ajax("Nodes_DDNode", m, "{""NodeFrom"":""Node" & x & """,""NodeTo"":""Node" & y & """}")
         Web.Get("Nodes/DDNode.aspx?nodeid=" & a)
         Assert.Contains("id=""Node" & k & """", Web.Html)
@@ -200,12 +200,12 @@ Public Class WebNodesTests
     <Fact>
     Public Sub NodeStatusReporting_ShowsSubNodesSavesAlertsTheParentOwnerAndExports()
         Dim boss = NewUser("boss", "C"), top = Nodes.INSERT_MMNODES_GET_IDENTITY("Top" & Tag, "PRJ", "", "A", Now, boss, boss, Nothing, Nothing)
-        Dim n = Nodes.CREATENODEANDRELATION(top, "N" & Tag, "PRJ", Me1, Me1, Now), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", Me1, Me1, Now)
-        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(s, Now.ToString("M/d/yyyy"), Me1, "sub is fine", "A")
+        Dim n = Nodes.CREATENODEANDRELATION(top, "N" & Tag, "PRJ", User, User, Now), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", User, User, Now)
+        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(s, Now.ToString("M/d/yyyy"), User, "sub is fine", "A")
         Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
         Assert.Contains(n & " - N" & Tag, Web.Html)
         Assert.Contains("sub is fine", Web.Html)
-        Assert.Contains("[No status for selected date]", Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & Me1 & "}"))
+        Assert.Contains("[No status for selected date]", Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & User & "}"))
         Web.Post(New Dictionary(Of String, String) From {{C & "txtNodeStatus", "all on time"}, {C & "btnSave", "Save"}})
         Assert.EndsWith("/home.aspx", Web.Url)
         Assert.Equal("all on time", Nodes.GET_NODE_STATUS_FOR_NODE(n).Rows(0)("STATUS"))
@@ -223,12 +223,12 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub NodeStatusReporting_NumbersANestedOnlyChildAndExportsTheDateReloaded()
-        Dim n = NewNode("N"), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", Me1, Me1, Now), t = Nodes.CREATENODEANDRELATION(s, "T" & Tag, "PRJ", Me1, Me1, Now)
-        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(t, Now.ToString("M/d/yyyy"), Me1, "grandchild is fine", "A")
+        Dim n = NewNode("N"), s = Nodes.CREATENODEANDRELATION(n, "S" & Tag, "PRJ", User, User, Now), t = Nodes.CREATENODEANDRELATION(s, "T" & Tag, "PRJ", User, User, Now)
+        Nodes.INS_UPD_NODE_STATUS_FOR_NODE(t, Now.ToString("M/d/yyyy"), User, "grandchild is fine", "A")
         Web.Get("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
         Assert.Contains("1.1.1&nbsp;T" & Tag, Web.Html)
         Assert.Contains("grandchild is fine", Web.Html)
-        Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & Me1 & "}")
+        Ajax("Nodes_NodeStatusReporting", "Ajax_ReloadGrid", "{""ParamNodeNum"":" & n & ",""StatusDate"":""01/01/2000"",""UserId"":" & User & "}")
         Web.Post(New Dictionary(Of String, String) From {{C & "btnExportToWord", "Export"}})
         Assert.Contains("1.1.1 T" & Tag, Web.Html)
         Assert.DoesNotContain("grandchild is fine", Web.Html)
@@ -237,7 +237,7 @@ Public Class WebNodesTests
     <Fact>
     Public Sub NodeStatusReporting_InABrowser_SavesAStatusAndExportsItToWord()
         Dim n = NewNode("B"), dir = IO.Path.Combine(IO.Path.GetTempPath(), "word" & Tag), doc = IO.Path.Combine(dir, "NodeStatusDetail.doc")
-        Using b As New Browser(CStr(Me1))
+        Using b As New Browser(CStr(User))
             b.Open("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & n)
             b.Type("txtNodeStatus", "saved " & Tag)
             b.ClickAndWait(b.Find("btnSave"))
@@ -257,7 +257,7 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub MyAction_ShowsTheNodeAndItsChildrenAndKeepsItForTheNextPage()
-        Dim n = NewNode("N"), k = Nodes.CREATENODEANDRELATION(n, "K" & Tag, "PRJ", Me1, Me1, Now)
+        Dim n = NewNode("N"), k = Nodes.CREATENODEANDRELATION(n, "K" & Tag, "PRJ", User, User, Now)
         Assert.Contains(">General<", Web.Get("FavouritesNodes/MyAction.aspx"))
         Assert.Contains(">General<", Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=0"))
         Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
@@ -270,9 +270,9 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub NodalDisplay_ShowsTheNodeAndActsOnItsChildNodes()
-        Dim other = NewUser("kid", "C"), n = Nodes.INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "about " & Tag, "A", Now, Me1, Me1, New Byte() {71, 73, 70}, "image/gif")
-        Dim k1 = Nodes.CREATENODEANDRELATION(n, "K1" & Tag, "PRJ", Me1, Me1, Now), k2 = Nodes.CREATENODEANDRELATION(n, "K2" & Tag, "PRJ", Me1, Me1, Now)
-        Dim g = Nodes.CREATENODEANDRELATION(k1, "G" & Tag, "PRJ", Me1, Me1, Now)
+        Dim other = NewUser("kid", "C"), n = Nodes.INSERT_MMNODES_GET_IDENTITY("N" & Tag, "PRJ", "about " & Tag, "A", Now, User, User, New Byte() {71, 73, 70}, "image/gif")
+        Dim k1 = Nodes.CREATENODEANDRELATION(n, "K1" & Tag, "PRJ", User, User, Now), k2 = Nodes.CREATENODEANDRELATION(n, "K2" & Tag, "PRJ", User, User, Now)
+        Dim g = Nodes.CREATENODEANDRELATION(k1, "G" & Tag, "PRJ", User, User, Now)
         Query("UPDATE MMNODES SET OWNED_BY = @p0 WHERE NODE_NUM = @p1", other, g)
         Web.Get("NodalDisplay.aspx?Nodal_ID=" & n)
         Assert.Contains("sSynopsis"" class=""gText"">about " & Tag & "<", Web.Html)
@@ -282,7 +282,7 @@ Public Class WebNodesTests
         Assert.Contains(">K2" & Tag & "</a>", Web.Html)
         Web.Get("FavouritesNodes/MyAction.aspx?Nodal_ID=" & n)
         ClickRow(k1, "ImgNodeFavourite")
-        Assert.Equal(1, Query("SELECT * FROM MMFAVORITES WHERE USER_ID = @p0 AND NODE_NUM = @p1", Me1, k1).Rows.Count)
+        Assert.Equal(1, Query("SELECT * FROM MMFAVORITES WHERE USER_ID = @p0 AND NODE_NUM = @p1", User, k1).Rows.Count)
         Assert.Contains("&#39;K1" & Tag & "&#39;", Web.Html)
         ClickRow(k1, "ImgNodeStatusUpdateSubNodes")
         Assert.Contains("pop=1", Web.Url)
@@ -297,8 +297,8 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub Home_ListsTheNodesIControlByLevelAndTypeAndTheFavouritesTree()
-        Dim type = NewType(), r = NewNode("R"), k = Nodes.CREATENODEANDRELATION(r, "K" & Tag, type, Me1, Me1, Now), N = C & "DocumentArea1$Nodes1$"
-        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(Me1, k)
+        Dim type = NewType(), r = NewNode("R"), k = Nodes.CREATENODEANDRELATION(r, "K" & Tag, type, User, User, Now), N = C & "DocumentArea1$Nodes1$"
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(User, k)
         Web.Get("home.aspx")
         Assert.Contains("=" & r & """>R" & Tag & "<", Web.Html)
         Assert.DoesNotContain("=" & k & """>K" & Tag & "<", Web.Html)
@@ -315,7 +315,7 @@ Public Class WebNodesTests
     <Fact>
     Public Sub Home_FavouritesTree_ShowsAFavouriteWhoseNameHasASlash()
         Dim k = NewNode("A/B")
-        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(Me1, k)
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).INSERT_DELETE_MMFAVORITES(User, k)
         Web.Get("home.aspx")
         Assert.EndsWith("/home.aspx", Web.Url)
         Assert.Contains("&#39;A/B" & Tag & "&#39;,&#39;~/images/newicon.jpg&#39;,&#39;../NodalDisplay.aspx?Nodal_ID=" & k, Web.Html)
@@ -346,7 +346,7 @@ Public Class WebNodesTests
     <Fact>
     Public Sub NodesProperties_ShowsNoSaveToAViewer()
         Dim n = NewNode("N"), viewer = NewUser("view", "C")
-        Call New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_INSERT_MMGRANT("U", "view" & Tag, "N", CStr(n), "V", "N", CStr(Me1))
+        Call New MM_CommonFunctions.CommonFunctions(P, Cn).GRANT_INSERT_MMGRANT("U", "view" & Tag, "N", CStr(n), "V", "N", CStr(User))
         Assert.Contains("btnSave", Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n))
         Dim html = New Site(CStr(viewer)).Get("Nodes/NodesProperties.aspx?nodeid=" & n)
         Assert.Contains("value=""N" & Tag & """", html)
