@@ -17,7 +17,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
         Public Sub Quit()
-            Workbooks.Open_.Clear()
+            Workbooks.Opened.Clear()
         End Sub
     End Class
 
@@ -26,12 +26,12 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbooks
-        Friend ReadOnly Open_ As New List(Of Workbook)
+        Friend ReadOnly Opened As New List(Of Workbook)
         Friend Sub New(ByVal App As Application)
         End Sub
         Friend ReadOnly Property Active As Workbook
             Get
-                Return If(Open_.Count = 0, Nothing, Open_(Open_.Count - 1))
+                Return If(Opened.Count = 0, Nothing, Opened(Opened.Count - 1))
             End Get
         End Property
         Public Function Open(ByVal FileName As String) As Workbook
@@ -40,7 +40,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Book = WorkbookFactory.Create(Stream)
             End Using
             Dim Result As New Workbook(Me, Book)
-            Open_.Add(Result)
+            Opened.Add(Result)
             Return Result
         End Function
     End Class
@@ -62,7 +62,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
         Public Sub Close()
-            _Owner.Open_.Remove(Me)
+            _Owner.Opened.Remove(Me)
             Book.Close()
         End Sub
         ' The range that a formula like Sheet1!$A$1:$C$4 refers to.
