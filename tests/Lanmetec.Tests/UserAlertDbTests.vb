@@ -1,7 +1,7 @@
 Imports System.Data
 Imports Xunit
 
-' Area E1 (users, sign-in, audit, forum, alerts, watches, favourites, out-of-office) against the real database
+' Users, sign-in, audit, forum, alerts, watches, favourites and out-of-office against the real database
 ' through the SQL Server stand-in, called as the pages and the service call the libraries.
 Public Class UserAlertDbTests
     Private Const P As String = "SqlServer"
