@@ -1,7 +1,7 @@
 Imports System.Data
 Imports Xunit
 
-' Area E2 (nodes, node types, structure, status, node classes, grants) against the real database through the
+' Nodes, node types, structure, status, node classes and grants against the real database through the
 ' SQL Server stand-in, called as the pages call the libraries. Each test makes its own users and nodes.
 Public Class NodeDbTests
     Private Const P As String = "SqlServer"
