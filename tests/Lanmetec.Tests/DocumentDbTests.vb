@@ -1,7 +1,7 @@
 Imports System.Data
 Imports Xunit
 
-' Area E3 (documents) against the real database through the SQL Server stand-in, called as the pages and the
+' Documents against the real database through the SQL Server stand-in, called as the pages and the
 ' service call the libraries. Each test works on its own node and users, so it doesn't see other tests' rows.
 Public Class DocumentDbTests
     Private Const P As String = "SqlServer"
