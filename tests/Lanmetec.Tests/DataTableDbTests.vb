@@ -2,8 +2,8 @@ Imports System.Data
 Imports PrivaNor
 Imports Xunit
 
-' Area E4 (data tables, columns, table data, the service's meta totals) against the real database through the
-' SQL Server stand-in. 092 BrateZo (PseudoTables) isn't in the build yet, so its procedure calls are made here
+' Data tables, columns, table data and the service's meta totals against the real database through the
+' SQL Server stand-in. The procedure calls of 092 BrateZo (PseudoTables) are made here
 ' the way it makes them: a DataRequest run by ValtaNix.SQLDataHelper. Each test works on its own new table.
 Public Class DataTableDbTests
     Private Const P As String = "SqlServer"
