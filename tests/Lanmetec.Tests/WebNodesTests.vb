@@ -50,7 +50,6 @@ Public Class WebNodesTests
         Return New Dictionary(Of String, String) From {{C & "FileUpd", path}}
     End Function
 
-    ''' <summary>Runs SQL with parameters @p0, @p1, ... through the program's data helper; gives back the rows.</summary>
     ''' <summary>Clicks an image button of a node's row in the nodes grid of the current page.</summary>
     Private Sub ClickRow(node As Integer, button As String, Optional fields As Dictionary(Of String, String) = Nothing)
         Dim name = Text.RegularExpressions.Regex.Match(Web.Html, ">" & node & "</td>.*?name=""([^""]*\$" & button & ")""", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
