@@ -193,10 +193,10 @@ Public Class TdsSession
     Private Function Login(msg As Byte()) As Boolean
         PacketSize = Math.Max(512, Math.Min(32767, BitConverter.ToInt32(msg, 8)))
         Dim user = LoginString(msg, 40)
-        Dim pwd = BitConverter.ToUInt16(msg, 44), pwdLen = BitConverter.ToUInt16(msg, 46) * 2
+        Dim pwdAt = BitConverter.ToUInt16(msg, 44), pwdLen = BitConverter.ToUInt16(msg, 46) * 2
         Dim pb(pwdLen - 1) As Byte
         For i = 0 To pwdLen - 1
-            Dim b = msg(pwd + i) Xor &HA5
+            Dim b = msg(pwdAt + i) Xor &HA5
             pb(i) = CByte(((b >> 4) Or (b << 4)) And 255)
         Next
         LoginDb = LoginString(msg, 68)
