@@ -441,7 +441,6 @@ Public Class MMDocumentReviewApprovalGrid
             ViewState("NavigateURLForStatus") = Value
         End Set
     End Property
-    'Begin Change Tracker Number(CTN) - 1001
     <Bindable(True), _
     Category("Behavior"), _
     Description("DataSource To Bound"), _
@@ -458,7 +457,6 @@ Public Class MMDocumentReviewApprovalGrid
             End If
         End Get
     End Property
-    'End Change Tracker Number(CTN) - 1001 
     Public Overrides Sub DataBind()
         ' Building the children here makes the grid rebuild from the current DataSource on every
         ' explicit DataBind, not only when ASP.NET first asks for child controls.
