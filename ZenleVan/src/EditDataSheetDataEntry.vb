@@ -60,8 +60,7 @@ Public Class EditDataSheetDataEntry
 Public Property TableNo() As Integer
         Get
             ' When unset, ViewState returns Nothing, which converts to 0.
-            Dim x As Integer = ViewState("tblno")
-            Return x
+            Return ViewState("tblno")
         End Get
         Set(ByVal Value As Integer)
             ViewState("tblno") = Value
@@ -71,8 +70,7 @@ Public Property TableNo() As Integer
     <System.ComponentModel.Browsable(True), System.ComponentModel.DefaultValue(""), System.ComponentModel.Description("This gives TIMEPERIOD for we making whole control")> _
     Public Property TIMEPERIOD() As String
         Get
-            Dim x As String = ViewState("tperiod")
-            Return x
+            Return ViewState("tperiod")
         End Get
         Set(ByVal Value As String)
             ViewState("tperiod") = Value
@@ -82,8 +80,7 @@ Public Property TableNo() As Integer
     <System.ComponentModel.Browsable(True), System.ComponentModel.DefaultValue(""), System.ComponentModel.Description("This gives ID for we making whole control")> _
  Public Property MMDATA_ID() As String
         Get
-            Dim x As String = ViewState("id1")
-            Return x
+            Return ViewState("id1")
         End Get
         Set(ByVal Value As String)
             ViewState("id1") = Value
@@ -95,8 +92,7 @@ Public Property NODE_NO() As Integer
         Get
             ' The stored Integer is read through a String; when unset, it converts to 0.
             Dim s As String = ViewState("N_NO")
-            Dim x As Integer = s
-            Return x
+            Return s
         End Get
         Set(ByVal Value As Integer)
             ViewState("N_NO") = Value
@@ -108,8 +104,7 @@ Public Property NODE_NO() As Integer
    Public Property Provider() As String
         Get
             ' Kept in ViewState, so the value persists across postbacks along with the control.
-            Dim x As String = ViewState("Provider")
-            Return x
+            Return ViewState("Provider")
         End Get
         Set(ByVal Value As String)
             ViewState("Provider") = Value
@@ -119,8 +114,7 @@ Public Property NODE_NO() As Integer
     <System.ComponentModel.Browsable(True), System.ComponentModel.DefaultValue(""), System.ComponentModel.Description("Provide here connection string to connect from database"), System.ComponentModel.Category("Behaviour")> _
   Public Property ConnectionString() As String
         Get
-            Dim x As String = ViewState("ConnectionString")
-            Return x
+            Return ViewState("ConnectionString")
         End Get
         Set(ByVal Value As String)
             ViewState("ConnectionString") = Value
@@ -132,8 +126,7 @@ Public Property NODE_NO() As Integer
     <System.ComponentModel.Browsable(True), System.ComponentModel.DefaultValue(""), System.ComponentModel.Description("This is javascript function that is called in textbox"), System.ComponentModel.Category("Behaviour")> _
   Public Property txtValid() As String
         Get
-            Dim x As String = ViewState("txtValid")
-            Return x
+            Return ViewState("txtValid")
         End Get
         Set(ByVal Value As String)
             ViewState("txtValid") = Value
