@@ -65,8 +65,7 @@ Public Class DisplayLayoutsheet : Inherits CompositeControl
 Public Property TableNo() As Integer
         Get
             ' An unset value comes back as 0.
-            Dim b As Integer = CType(ViewState("tblno"), Integer)
-            Return b
+            Return CType(ViewState("tblno"), Integer)
         End Get
         Set(ByVal Value As Integer)
             ViewState("tblno") = Value
@@ -76,8 +75,7 @@ Public Property TableNo() As Integer
     <Category("Behaviour"), DefaultValue(""), Description("Provide here the Provider Name (Oracle OR Sql Server)"), Browsable(True)> _
     Public Property Provider() As String
         Get
-            Dim b As String = CType(ViewState("Provider"), String)
-            Return b
+            Return CType(ViewState("Provider"), String)
         End Get
         Set(ByVal Value As String)
 
@@ -88,8 +86,7 @@ Public Property TableNo() As Integer
     <Category("Behaviour"), DefaultValue(""), Description("Provide here connection string to connect from database"), Browsable(True)> _
     Public Property ConnectionString() As String
         Get
-            Dim b As String = CType(ViewState("ConnectionString"), String)
-            Return b
+            Return CType(ViewState("ConnectionString"), String)
         End Get
         Set(ByVal Value As String)
 
@@ -100,8 +97,7 @@ Public Property TableNo() As Integer
     <Category("Behaviour"), DefaultValue(""), Description("This is javascript function that is called in textbox"), Bindable(True)> _
     Public Property txtValid() As String
         Get
-            Dim b As String = CType(ViewState("txtValid"), String)
-            Return b
+            Return CType(ViewState("txtValid"), String)
         End Get
         Set(ByVal Value As String)
 
