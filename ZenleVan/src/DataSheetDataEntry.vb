@@ -53,8 +53,7 @@ Public Class DataSheetDataEntry
     Public Property TableNo() As Integer
         Get
             ' An unset view state entry converts to 0.
-            Dim ColId As Integer = ViewState("tblno")
-            Return ColId
+            Return ViewState("tblno")
         End Get
         Set(ByVal Value As Integer)
             ViewState("tblno") = Value
@@ -63,8 +62,7 @@ Public Class DataSheetDataEntry
     <Browsable(True), DefaultValue(""), Category("Behaviour"), Description("Provide here the Provider Name (Oracle OR Sql Server)")> _
     Public Property Provider As String
         Get
-            Dim providerName As String = ViewState("Provider")
-            Return providerName
+            Return ViewState("Provider")
         End Get
         Set(value As String)
             ViewState("Provider") = value
@@ -73,8 +71,7 @@ Public Class DataSheetDataEntry
     <Browsable(True), DefaultValue(""), Category("Behaviour"), Description("Provide here connection string to connect from database")> _
     Public Property ConnectionString As String
         Get
-            Dim sqlConnString As String = ViewState("ConnectionString")
-            Return sqlConnString
+            Return ViewState("ConnectionString")
         End Get
         Set(value As String)
             ViewState("ConnectionString") = value
@@ -83,8 +80,7 @@ Public Class DataSheetDataEntry
     <Browsable(True), DefaultValue(""), Category("Behaviour"), Description("This is javascript function that is called in textbox")> _
     Public Property txtValid As String
         Get
-            Dim txtValidation As String = ViewState("txtValid")
-            Return txtValidation
+            Return ViewState("txtValid")
         End Get
         Set(value As String)
             ViewState("txtValid") = value
