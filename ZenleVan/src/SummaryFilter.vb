@@ -40,9 +40,7 @@ Public Class SummaryFilter
      System.ComponentModel.Browsable(True)> _
     Public Property TableNo() As Integer
         Get
-            Dim filtertableno As Integer
-            filtertableno = ViewState("tblno")
-            Return filtertableno
+            Return ViewState("tblno")
         End Get
 
         Set(ByVal Value As Integer)
@@ -56,9 +54,7 @@ Public Class SummaryFilter
     Public Property Provider() As String
 
         Get
-            Dim sqlProvider As String
-            sqlProvider = ViewState("Provider")
-            Return sqlProvider
+            Return ViewState("Provider")
         End Get
         Set(ByVal Value As String)
             ViewState("Provider") = Value
@@ -70,9 +66,7 @@ Public Class SummaryFilter
     System.ComponentModel.Description("Provide here connection string to connect from database")> _
      Public Property ConnectionString() As String
         Get
-            Dim cnstring As String
-            cnstring = ViewState("ConnectionString")
-            Return cnstring
+            Return ViewState("ConnectionString")
         End Get
 
         Set(ByVal Value As String)
@@ -85,9 +79,7 @@ Public Class SummaryFilter
     System.ComponentModel.DefaultValue(""), _
      System.ComponentModel.Description("For Making data persist after filter")> Public Property SummaryFilter() As System.Collections.Hashtable
         Get
-            Dim ht As Hashtable
-            ht = ViewState("SummaryFilter")
-            Return ht
+            Return ViewState("SummaryFilter")
         End Get
         Set(ByVal Value As Hashtable)
             ViewState("SummaryFilter") = Value
