@@ -125,8 +125,7 @@ Public Class MMGrid
         Get
             ' An unset value reads False. DefaultValue(True) affects only the designer, so the
             ' header table is built only when this is set to True.
-            Dim s As Boolean = CType(ViewState("VisibleHeader"), Boolean)
-            Return s
+            Return CType(ViewState("VisibleHeader"), Boolean)
         End Get
         Set(ByVal Value As Boolean)
             ViewState("VisibleHeader") = Value
@@ -139,8 +138,7 @@ Public Class MMGrid
         Get
             ' An unset value reads False. The DataGrid header row shows only when this is set to
             ' True.
-            Dim s As Boolean = CType(ViewState("VisibleGridHeader"), Boolean)
-            Return s
+            Return CType(ViewState("VisibleGridHeader"), Boolean)
         End Get
         Set(ByVal Value As Boolean)
             ViewState("VisibleGridHeader") = Value
@@ -198,8 +196,7 @@ Public Class MMGrid
     <Bindable(True), Category("Behavior"), DefaultValue(True), Description("Grid Column Visible")> _
     Public Property VisisbleGridColumn() As Boolean
         Get
-            Dim s As Boolean = CType(ViewState("VisisbleGridColumn"), Boolean)
-            Return s
+            Return CType(ViewState("VisisbleGridColumn"), Boolean)
         End Get
         Set(ByVal Value As Boolean)
             ViewState("VisisbleGridColumn") = Value
@@ -433,8 +430,7 @@ Public Class MMGrid
     <Bindable(True), Category("Behavior"), DefaultValue(False), Description("Hides all the data section")> _
     Public Property HideAllOnMinimize() As Boolean
         Get
-            Dim s As Boolean = CType(ViewState("HideAllOnMinimize"), Boolean)
-            Return s
+            Return CType(ViewState("HideAllOnMinimize"), Boolean)
         End Get
         Set(ByVal Value As Boolean)
             ViewState("HideAllOnMinimize") = Value
