@@ -179,8 +179,7 @@ Public Class NodeControls
     Public Property DropDownWidth() As Integer
         Get
             ' Returns 0 until a value is set.
-            Dim s As Integer = CInt(ViewState("DropDownWidth"))
-            Return s
+            Return CInt(ViewState("DropDownWidth"))
         End Get
         Set(ByVal Value As Integer)
             ViewState("DropDownWidth") = Value
@@ -198,8 +197,7 @@ Public Class NodeControls
             If (o Is Nothing) Then
                 Return True
             End If
-            Dim s As Boolean = CBool(o)
-            Return s
+            Return CBool(o)
         End Get
         Set(ByVal Value As Boolean)
             ViewState("DropDownAutoPostBack") = Value
