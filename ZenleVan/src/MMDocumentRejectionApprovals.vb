@@ -95,8 +95,7 @@ Public Class MMDocumentRejectionApprovalGrid : Inherits CompositeControl
         Get
             ' An unset entry reads as False. The DefaultValue(True) attribute only informs the
             ' designer and does not seed ViewState.
-            Dim blnValue As Boolean = CBool(ViewState("GridReadOnly"))
-            Return blnValue
+            Return CBool(ViewState("GridReadOnly"))
         End Get
         Set(ByVal Value As Boolean)
             ViewState("GridReadOnly") = Value
