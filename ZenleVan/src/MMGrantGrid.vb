@@ -139,8 +139,7 @@ Public Class MMGrantGrid
     Public Property DrpUserWidth() As Integer
         Get
             ' An unset value converts to 0, not 100; DefaultValue only informs the designer.
-            Dim I As Integer = CType(ViewState("DrpUserWidth"), Integer)
-            Return I
+            Return CType(ViewState("DrpUserWidth"), Integer)
         End Get
 
         Set(ByVal Value As Integer)
