@@ -159,7 +159,7 @@ Public Class SummaryFilter
                             vTimePeriod = TblTpriod.Rows(0).Item("TIME_PERIOD").ToString
                             ColString = Valid_Column
                             If Not Valid_Display = "" Then
-                                Dim vValidatn As Array = Valid_Display.ToString.Split(",")
+                                Dim vValidatn As Array = Valid_Display.Split(",")
                                 orderby = vValidatn(0)
                                 ColString &= "," & Valid_Display
 
@@ -225,7 +225,7 @@ Public Class SummaryFilter
                                     CtrlType.RenderEndTag()
                                 End If
                             Next
-                            If Col_Name.ToString = "VISIT_FREQ_DAYS" Then
+                            If Col_Name = "VISIT_FREQ_DAYS" Then
 
                                 CtrlType = CtrlVisitDays(writer, Col_Name, Col_Num, TPeriod, DEF_REVIEW)
                                 CtrlType.AddAttribute("style", "display:none;position:absolute;float:right;vertical-align:middle;")
@@ -296,26 +296,26 @@ Public Class SummaryFilter
         writer.AddAttribute("style", "height:25px;")
         writer.AddAttribute("Class", "gDropDownList")
         writer.AddAttribute("TABINDEX", "" & Tabindex & "")
-        validationlist = ("-Select-;" & (validationlist).ToString)
+        validationlist = ("-Select-;" & validationlist)
         writer.RenderBeginTag(HtmlTextWriterTag.Select)
-        Dim list() As String = validationlist.ToString.Split(";")
+        Dim list() As String = validationlist.Split(";")
         Dim i As Integer
         For i = 0 To list.Length - 1
             If i = 0 Then
                 writer.AddAttribute("value", "")
 
             Else
-                writer.AddAttribute("value", "" & list(i).ToString & "")
+                writer.AddAttribute("value", "" & list(i) & "")
             End If
             If SummaryFilter.Contains(ColName) Then
-                If list(i).ToString.Trim = SummaryFilter(ColName) Then
+                If list(i).Trim = SummaryFilter(ColName) Then
                     writer.AddAttribute("selected", "true")
                 End If
             End If
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
 
-            writer.Write("" & list(i).ToString & "")
+            writer.Write("" & list(i) & "")
 
             writer.RenderEndTag()
         Next
@@ -534,7 +534,7 @@ Public Class SummaryFilter
         writer.AddAttribute("onmouseover", "javascript:Closeit();")
         writer.AddAttribute("maxlength", "3")
 
-        If timeperiod.ToString.Trim <> "I" Then
+        If timeperiod.Trim <> "I" Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:15px;")
@@ -548,7 +548,7 @@ Public Class SummaryFilter
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
-        If timeperiod.ToString.Trim <> "I" Then
+        If timeperiod.Trim <> "I" Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align :top;")
