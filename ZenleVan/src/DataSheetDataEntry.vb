@@ -338,7 +338,7 @@ Public Class DataSheetDataEntry
                                             CtrlType.RenderEndTag()
                                         End If
                                     Next
-                                    If Col_Name.ToString() = "VISIT_FREQ_DAYS" Then
+                                    If Col_Name = "VISIT_FREQ_DAYS" Then
                                         CtrlType = CtrlVisitDays(writer, ProtectedPrompts, Col_Name, row, TPeriod, DEF_REVIEW)
                                         CtrlType.AddAttribute("style", "display:none;position:absolute;float:right;vertical-align:middle;")
                                         CtrlType.AddAttribute("Id", "ErrImgDiv" & Col_Name & "")
@@ -543,7 +543,7 @@ Public Class DataSheetDataEntry
                                     CtrlType.RenderEndTag()
                                 End If
                             Next
-                            If Col_Name1.ToString() = "VISIT_FREQ_DAYS" Then
+                            If Col_Name1 = "VISIT_FREQ_DAYS" Then
                                 CtrlType = CtrlVisitDays(writer, ProtectedPrompts1, Col_Name1, col, TPeriod, DEF_REVIEW)
                                 CtrlType.AddAttribute("style", "display:none;position:absolute;float:right;vertical-align:middle;")
                                 CtrlType.AddAttribute("Id", "ErrImgDiv" & Col_Name1 & "")
@@ -640,11 +640,11 @@ Public Class DataSheetDataEntry
             If y = 0 Then
                 writer.AddAttribute("value", "")
             Else
-                writer.AddAttribute("value", "" & items(y).ToString() & "")
+                writer.AddAttribute("value", "" & items(y) & "")
             End If
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
-            writer.Write("" & HttpUtility.HtmlEncode(items(y).ToString()) & "")
+            writer.Write("" & HttpUtility.HtmlEncode(items(y)) & "")
             writer.RenderEndTag()
         Next
         writer.RenderEndTag()
@@ -801,7 +801,7 @@ Public Class DataSheetDataEntry
                 str = Col_Calculation.Rows(y)("COLUMN_CALC").ToString()
                 ' IndexOf is a plain substring search, so a formula naming DATE10 also matches
                 ' DATE1. Every matching row adds another onChange attribute.
-                index = str.ToString().IndexOf(Col_Name)
+                index = str.IndexOf(Col_Name)
                 If index <> -1 Then
                     writer.AddAttribute("onChange", "javascript:RowCalculation('" & Col_Name & "',this.value);")
                 End If
@@ -873,7 +873,7 @@ Public Class DataSheetDataEntry
                 If Not Col_Calculation.Rows(y)("COLUMN_CALC").ToString() = "" Then
                     str = Col_Calculation.Rows(y)("COLUMN_CALC").ToString()
                     ' Same substring search: a formula naming VALUE10 also matches VALUE1.
-                    index = str.ToString().IndexOf(ColName)
+                    index = str.IndexOf(ColName)
                     If index <> -1 Then
                         writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
                     End If
@@ -911,7 +911,7 @@ Public Class DataSheetDataEntry
         ' The stepper and its input are enabled only when the table's time period is "I" and
         ' the column is not protected. The same test is repeated for each of the three
         ' elements.
-        If timeperiod.ToString().Trim() <> "I" Or PPrompts = "True" Then
+        If timeperiod.Trim() <> "I" Or PPrompts = "True" Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align:top;")
@@ -929,7 +929,7 @@ Public Class DataSheetDataEntry
         writer.AddAttribute("TABINDEX", "" & Tabindex & "")
         ' Limits the entry to three characters.
         writer.AddAttribute("maxlength", "3")
-        If timeperiod.ToString().Trim() <> "I" Or PPrompts = "True" Then
+        If timeperiod.Trim() <> "I" Or PPrompts = "True" Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:15px;")
@@ -942,7 +942,7 @@ Public Class DataSheetDataEntry
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
-        If timeperiod.ToString().Trim() <> "I" Or PPrompts = "True" Then
+        If timeperiod.Trim() <> "I" Or PPrompts = "True" Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align :top;")
