@@ -256,8 +256,7 @@ Public Class DataSheetDataEntry
                                     ' Valid_Display is empty, orderby is not reset and keeps
                                     ' the value from an earlier lookup field.
                                     If (Valid_Display <> "") Then
-                                        Dim sortBy As String = Valid_Display.ToString()
-                                        Dim cols() As String = sortBy.Split(",")
+                                        Dim cols() As String = Valid_Display.Split(",")
                                         orderby = cols(0)
                                         ColString = ColString & "," & Valid_Display
                                     End If
@@ -476,8 +475,7 @@ Public Class DataSheetDataEntry
                             ' As in the grouped section: orderby1 keeps an earlier field's
                             ' value when Valid_Display1 is empty.
                             If (Valid_Display1 <> "") Then
-                                Dim sortBy1 As String = Valid_Display1.ToString()
-                                Dim cols1() As String = sortBy1.Split(",")
+                                Dim cols1() As String = Valid_Display1.Split(",")
                                 orderby1 = cols1(0)
                                 ColString1 = ColString1 & "," & Valid_Display1
                             End If
@@ -628,14 +626,12 @@ Public Class DataSheetDataEntry
         writer.AddAttribute("onmouseover", "javascript:Closeit();")
         writer.RenderBeginTag(HtmlTextWriterTag.Select)
 
-        Dim str As String
         ' The prepended "-Select-" entry becomes option 0 with an empty value, so a form
         ' posted without a choice sends an empty string. Example: "Open;Closed" gives options
         ' "", "Open" and "Closed". Empty pieces from ";;" or a trailing ";" become empty
         ' options.
         validationlist = "-Select-;" & validationlist
-        str = validationlist.ToString()
-        Dim items() As String = str.Split(";")
+        Dim items() As String = validationlist.Split(";")
         For y As Integer = 0 To items.Length - 1
             If y = 0 Then
                 writer.AddAttribute("value", "")
