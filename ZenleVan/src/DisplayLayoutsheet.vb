@@ -244,7 +244,7 @@ Public Property TableNo() As Integer
                                         ' The lookup selects Valid_Column first and the display
                                         ' columns after it, and CtrlDropDownLookUp relies on that
                                         ' order, taking column 0 as the option value.
-                                        Dim MyArray() As String = Valid_Display.ToString.Split(",")
+                                        Dim MyArray() As String = Valid_Display.Split(",")
                                         orderby = MyArray(0)
 
                                         ColString = ColString & "," & Valid_Display
@@ -340,7 +340,7 @@ Public Property TableNo() As Integer
                                         End If
                                     Next
 
-                                    If Col_Name.ToString() = "VISIT_FREQ_DAYS" Then
+                                    If Col_Name = "VISIT_FREQ_DAYS" Then
 
                                         CtrlType = CtrlVisitDays(writer, ProtectedPrompts, Col_Name, j, TPeriod, DEF_REVIEW)
                                         CtrlType.AddAttribute("style", "display:none;position:absolute;float:right;vertical-align:middle;")
@@ -494,7 +494,7 @@ Public Property TableNo() As Integer
                             ColString1 = Valid_Column1
 
                             If Not Valid_Display1 = "" Then
-                                Dim MyArray() As String = Valid_Display1.ToString.Split(",")
+                                Dim MyArray() As String = Valid_Display1.Split(",")
                                 orderby1 = MyArray(0)
                                 ColString1 = ColString1 & "," & Valid_Display1
 
@@ -578,7 +578,7 @@ Public Property TableNo() As Integer
                                 End If
                             Next
 
-                            If Col_Name1.ToString() = "VISIT_FREQ_DAYS" Then
+                            If Col_Name1 = "VISIT_FREQ_DAYS" Then
 
                                 CtrlType = CtrlVisitDays(writer, ProtectedPrompts1, Col_Name1, k, TPeriod, DEF_REVIEW)
                                 CtrlType.AddAttribute("style", "display:none;position:absolute;float:right;vertical-align:middle;")
@@ -690,7 +690,7 @@ Public Property TableNo() As Integer
         validationlist = "-Select-" & ";" & validationlist
 
 
-        Dim arrTokens() As String = validationlist.ToString.Split(";")
+        Dim arrTokens() As String = validationlist.Split(";")
         For objlistitem = 0 To arrTokens.Length - 1
 
             If objlistitem = 0 Then
@@ -699,13 +699,13 @@ Public Property TableNo() As Integer
             Else
 
 
-                writer.AddAttribute("value", "" & arrTokens(objlistitem).ToString() + "")
+                writer.AddAttribute("value", "" & arrTokens(objlistitem) + "")
             End If
 
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
 
-            writer.Write("" & arrTokens(objlistitem).ToString() + "")
+            writer.Write("" & arrTokens(objlistitem) + "")
 
             writer.RenderEndTag()
 
@@ -958,7 +958,7 @@ Public Property TableNo() As Integer
 
         ' All three parts are disabled unless the trimmed time period is "I" and the column is not
         ' protected.
-        If Not timeperiod.ToString().Trim() = "I" Or PPrompts = True Then
+        If Not timeperiod.Trim() = "I" Or PPrompts = True Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align:top;")
@@ -976,7 +976,7 @@ Public Property TableNo() As Integer
         writer.AddAttribute("onmouseout", "OnMouseOutStyle(this);")
         writer.AddAttribute("TABINDEX", "" & Tabindex & "")
         writer.AddAttribute("maxlength", "3")
-        If Not timeperiod.ToString().Trim() = "I" Or PPrompts = True Then
+        If Not timeperiod.Trim() = "I" Or PPrompts = True Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:15px;")
@@ -990,7 +990,7 @@ Public Property TableNo() As Integer
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
-        If Not timeperiod.ToString().Trim() = "I" Or PPrompts = True Then
+        If Not timeperiod.Trim() = "I" Or PPrompts = True Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align :top;")
