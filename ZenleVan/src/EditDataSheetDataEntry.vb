@@ -338,7 +338,7 @@ Public Property NODE_NO() As Integer
                                     vTimePeriod = TblTpriod.Rows(0)("TIME_PERIOD").ToString
                                     ColString = Valid_Column
                                     If Valid_Display <> "" Then
-                                        Dim spChar As Array = Valid_Display.ToString.Split(",")
+                                        Dim spChar As Array = Valid_Display.Split(",")
                                         ' The first display column orders the lookup. If
                                         ' Valid_Display is empty, orderby keeps the value set by
                                         ' an earlier lookup field in this instance.
@@ -663,7 +663,7 @@ Public Property NODE_NO() As Integer
                             vTimePeriod1 = TblTpriod1.Rows(0)("TIME_PERIOD").ToString
                             ColString1 = Valid_Column1
                             If Valid_Display1 <> "" Then
-                                Dim spChar As Array = Valid_Display1.ToString.Split(",")
+                                Dim spChar As Array = Valid_Display1.Split(",")
                                 Me.orderby1 = spChar(0)
                                 ColString1 = ColString1 & "," & Valid_Display1
                             End If
@@ -881,18 +881,18 @@ Public Property NODE_NO() As Integer
         ' on ";". For example, "A;B" gives three options. An item is selected when it equals the
         ' stored value after trimming.
         validationlist = "-Select-;" & validationlist
-        Dim spChar() As String = validationlist.ToString.Split(";")
+        Dim spChar() As String = validationlist.Split(";")
         For j As Integer = 0 To spChar.Length - 1
             If j = 0 Then
                 writer.AddAttribute("value", "")
             Else
-                writer.AddAttribute("value", "" & spChar(j).ToString & "")
+                writer.AddAttribute("value", "" & spChar(j) & "")
             End If
-            If spChar(j).ToString.Trim = ColValue.ToString.Trim Then
+            If spChar(j).Trim = ColValue.ToString.Trim Then
                 writer.AddAttribute("selected", "true")
             End If
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
-            writer.WriteEncodedText("" & spChar(j).ToString & "")
+            writer.WriteEncodedText("" & spChar(j) & "")
             writer.RenderEndTag()
         Next
 
@@ -1043,10 +1043,10 @@ Public Property NODE_NO() As Integer
         ' as-is. For example, "14:05:09" with HH:MM shows "14:05". CDate uses the server's
         ' culture.
         If ColValue <> "" Then
-            If valid_format.ToString.ToUpper = "HH:MM:SS" Then
+            If valid_format.ToUpper = "HH:MM:SS" Then
                 ColValue = Format(CDate(ColValue), "HH:mm:ss")
 
-            ElseIf valid_format.ToString.ToUpper = "HH:MM" Then
+            ElseIf valid_format.ToUpper = "HH:MM" Then
                 ColValue = Format(CDate(ColValue), "HH:mm")
 
             End If
@@ -1078,7 +1078,7 @@ Public Property NODE_NO() As Integer
 
                 ' The column is found in each formula by substring, so VALUE1 also matches a
                 ' formula that names only VALUE12.
-                Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
+                Dim leftcalcindex As Integer = Left_calc.IndexOf(ColName)
                 If leftcalcindex <> -1 Then
                     writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
                 End If
@@ -1116,7 +1116,7 @@ Public Property NODE_NO() As Integer
             For Col As Integer = 0 To Col_Calculation.Rows.Count - 1
                 If Col_Calculation.Rows(Col)("COLUMN_CALC").ToString <> "" Then
                     Dim Left_calc As String = Col_Calculation.Rows(Col)("COLUMN_CALC").ToString
-                    Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
+                    Dim leftcalcindex As Integer = Left_calc.IndexOf(ColName)
                     If leftcalcindex <> -1 Then
                         writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
                     End If
@@ -1172,7 +1172,7 @@ Public Property NODE_NO() As Integer
             If Col_Calculation.Rows(Col)("COLUMN_CALC").ToString <> "" Then
 
                 Dim Left_calc As String = Col_Calculation.Rows(Col)("COLUMN_CALC").ToString
-                Dim leftcalcindex As Integer = Left_calc.ToString.IndexOf(ColName)
+                Dim leftcalcindex As Integer = Left_calc.IndexOf(ColName)
                 If leftcalcindex <> -1 Then
                     writer.AddAttribute("onChange", "javascript:RowCalculation('" & ColName & "',this.value);")
 
@@ -1245,7 +1245,7 @@ Public Property NODE_NO() As Integer
 
         ' The arrow buttons and the box are enabled only when the table's period type is "I" and
         ' the field is not protected.
-        If timeperiod.ToString.Trim <> "I" Or True = PPrompts Then
+        If timeperiod.Trim <> "I" Or True = PPrompts Then
             writer.AddAttribute("disabled", "true")
         End If
 
@@ -1265,7 +1265,7 @@ Public Property NODE_NO() As Integer
         ' The box accepts at most three digits.
         writer.AddAttribute("maxlength", "3")
 
-        If timeperiod.ToString.Trim <> "I" Or True = PPrompts Then
+        If timeperiod.Trim <> "I" Or True = PPrompts Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:15px;")
@@ -1277,7 +1277,7 @@ Public Property NODE_NO() As Integer
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
-        If timeperiod.ToString.Trim <> "I" Or True = PPrompts Then
+        If timeperiod.Trim <> "I" Or True = PPrompts Then
             writer.AddAttribute("disabled", "true")
         End If
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align :top;")
@@ -1687,7 +1687,7 @@ Public Property NODE_NO() As Integer
             ' while "12.50" is kept.
             If Colvalue.Contains(".") Then
 
-                Dim st1 As Array = Colvalue.ToString.Split(".")
+                Dim st1 As Array = Colvalue.Split(".")
 
                 If st1(1).ToString = "00" Then
                     Colvalue = st1(0).ToString
@@ -1719,7 +1719,7 @@ Public Property NODE_NO() As Integer
                             Cformat = Cformat - 1
                         End While
                         If result <> "" Then
-                            Colvalue = Colvalue.ToString.Replace(result, "")
+                            Colvalue = Colvalue.Replace(result, "")
                         End If
                         result = ""
                 End Select
