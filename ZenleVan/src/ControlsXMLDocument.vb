@@ -466,7 +466,7 @@ Public NotInheritable Class ControlsXMLDocument
         End If
         RecursiveCombo(-1)
         XMLDoc.AppendChild(root)
-        Return XMLDoc.InnerXml.ToString()
+        Return XMLDoc.InnerXml
     End Function
     ''' <summary>
     ''' Empties NodeTable first, so the list holds only the nodes from this call. Document
@@ -486,7 +486,7 @@ Public NotInheritable Class ControlsXMLDocument
         End If
         RecursiveCombo(-1)
         XMLDoc.AppendChild(root)
-        Return XMLDoc.InnerXml.ToString()
+        Return XMLDoc.InnerXml
     End Function
     ''' <summary>
     ''' Unlike CreateXmlNodes, nests each child inside its parent's element for a tree view.
@@ -553,7 +553,7 @@ Public NotInheritable Class ControlsXMLDocument
         root = XMLDoc.CreateNode(XmlNodeType.Element, "Head", "")
         RecursiveTree(-1)
         XMLDoc.AppendChild(root)
-        Return XMLDoc.OuterXml.ToString()
+        Return XMLDoc.OuterXml
     End Function
     Private Sub CreateGrdTableStructure()
         GrdTable = New DataTable
@@ -680,7 +680,7 @@ Public NotInheritable Class ControlsXMLDocument
         root = XMLDoc.CreateNode(XmlNodeType.Element, "Head", "")
         RecursiveGrd(-1)
         XMLDoc.AppendChild(root)
-        dataSource.Data = XMLDoc.InnerXml.ToString()
+        dataSource.Data = XMLDoc.InnerXml
         Return GrdTable
     End Function
 
