@@ -480,7 +480,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			' root is attached to the document only after it has been filled, so a failure above
 			' leaves no partial output.
 			XMLDoc.AppendChild(root)
-			XMLString = XMLDoc.InnerXml.ToString
+			XMLString = XMLDoc.InnerXml
 		Catch ex As Exception
 			Throw
 		End Try
@@ -619,7 +619,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 		' The grid starts from the top-level nodes.
 		RecursiveGrd(-1)
 		XMLDoc.AppendChild(root)
-		Src.Data = XMLDoc.InnerXml.ToString
+		Src.Data = XMLDoc.InnerXml
 		Return GrdTable
 	End Function
 
