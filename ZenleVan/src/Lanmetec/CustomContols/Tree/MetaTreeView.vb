@@ -206,7 +206,7 @@ Public Class MetaTreeView
             RecursiveMyTree(-1)
             ' The root element becomes the single top node of the bound tree.
             myxmldoc.AppendChild(root)
-            Return myxmldoc.OuterXml.ToString()
+            Return myxmldoc.OuterXml
         End Function
 
         ' Overriding the default Method for Child Control Creation Process.
