@@ -217,7 +217,7 @@ Public Property StyleClassForRows() As String
         writer.AddAttribute("ID", "MainTable")
         ' For example, TableHeight 200, TableWidth 400 and TableBorder 1 give "Height: 200px;
         ' Width:400px;border:1px solid #000000;".
-        writer.AddAttribute("style", "Height: " & CStr(TableHeight.ToString()) & "px; Width:" & CStr(TableWidth.ToString()) & "px;border:" & CStr(TableBorder) & "px solid " & If(String.IsNullOrEmpty(TableBorderColor), "#000000", TableBorderColor) & ";")
+        writer.AddAttribute("style", "Height: " & TableHeight.ToString() & "px; Width:" & TableWidth.ToString() & "px;border:" & CStr(TableBorder) & "px solid " & If(String.IsNullOrEmpty(TableBorderColor), "#000000", TableBorderColor) & ";")
         writer.AddAttribute("cellpadding", "0")
         writer.AddAttribute("cellspacing", "0")
         ' The same TableBorder value drives both the CSS border above and the HTML Border
@@ -228,37 +228,37 @@ Public Property StyleClassForRows() As String
         writer.RenderBeginTag(HtmlTextWriterTag.Table)
 
         'Render Table With Header
-        writer.AddAttribute("style", "Height: " & CStr(TRHeight.ToString()) & "px; Width:" & CStr(TRWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TRHeight.ToString() & "px; Width:" & TRWidth.ToString() & "px;")
         writer.AddAttribute("Class", "" & StyleClassForHeader & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Tr)
 
         ' Header cells use the same TDHeight and TDWidth as item cells, which keeps the header and
         ' item columns the same size.
-        writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Column Name")
         writer.RenderEndTag()
 
-        writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Data Field")
         writer.RenderEndTag()
 
-        writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Data Label")
         writer.RenderEndTag()
 
-        writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Len")
         writer.RenderEndTag()
 
-        writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+        writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
         writer.AddAttribute("Align", "" & HeaderAlign & "")
         writer.RenderBeginTag(HtmlTextWriterTag.Td)
         writer.Write("Format")
@@ -285,7 +285,7 @@ Public Property StyleClassForRows() As String
 
                 ' The first cell shows COLUMN_DESC under the "Column Name" heading, and the second
                 ' shows COLUMN_NAME under "Data Field".
-                writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+                writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
                 writer.AddAttribute("Align", "" & ItemAlign & "")
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 ' Text under 15 characters is shown whole. At 15 or more it is cut to 15
@@ -301,13 +301,13 @@ Public Property StyleClassForRows() As String
                 writer.Write(HttpUtility.HtmlEncode(Col_desc) & "&nbsp;")
                 writer.RenderEndTag()
 
-                writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+                writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
                 writer.AddAttribute("Align", "" & ItemAlign & "")
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 writer.Write(HttpUtility.HtmlEncode(DataSource.Rows(intCounter)("COLUMN_NAME").ToString()) & "&nbsp;")
                 writer.RenderEndTag()
 
-                writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+                writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
                 writer.AddAttribute("Align", "" & ItemAlign & "")
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 ' This uses the same 15-character rule as the description.
@@ -319,14 +319,14 @@ Public Property StyleClassForRows() As String
                 writer.Write(HttpUtility.HtmlEncode(Col_Lebel) & "&nbsp;")
                 writer.RenderEndTag()
 
-                writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+                writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
                 writer.AddAttribute("Align", "" & ItemAlign & "")
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 ' COLUMN_MAXLEN fills the "Len" column.
                 writer.Write(HttpUtility.HtmlEncode(DataSource.Rows(intCounter)("COLUMN_MAXLEN").ToString()) & "&nbsp;")
                 writer.RenderEndTag()
 
-                writer.AddAttribute("style", "Height: " & CStr(TDHeight.ToString()) & "px; Width:" & CStr(TDWidth.ToString()) & "px;")
+                writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
                 writer.AddAttribute("Align", "" & ItemAlign & "")
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 ' VALID_FORMAT fills the "Format" column.
