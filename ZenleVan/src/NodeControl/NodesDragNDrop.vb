@@ -305,7 +305,7 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
             ScriptString += " var Len;"
             ScriptString += "} </Script>"
             ' With no links, only the base node is drawn.
-            NodeIDArray.Insert(NodeIDArray.Count, CStr(BaseNode))
+            NodeIDArray.Insert(NodeIDArray.Count, BaseNode)
         End If
 
         'Creating Draggable Nodes.
@@ -973,12 +973,12 @@ Start:
         ' comparison with -1 converts the string to a number.
         If NodeFrom <> -1 Then
             If NodeIDArray.IndexOf(NodeFrom) = -1 Then
-                NodeIDArray.Insert(NodeIDArray.Count, CType(NodeFrom, String))
+                NodeIDArray.Insert(NodeIDArray.Count, NodeFrom)
             End If
         End If
         If NodeTo <> -1 Then
             If NodeIDArray.IndexOf(NodeTo) = -1 Then
-                NodeIDArray.Insert(NodeIDArray.Count, CType(NodeTo, String))
+                NodeIDArray.Insert(NodeIDArray.Count, NodeTo)
             End If
         End If
 
@@ -990,7 +990,7 @@ Start:
     Private Function GetNodeDetail(ByVal NodeId As Integer) As DataRow
         Dim NodeTable As DataTable
         ObjNodesFunction = New CommonFunctions(Provider, ConnectionString)
-        NodeTable = ObjNodesFunction.SELECT_NODES_INFO(CType(NodeId, Integer))
+        NodeTable = ObjNodesFunction.SELECT_NODES_INFO(NodeId)
         Return NodeTable.Rows(0)
 
     End Function
@@ -1009,7 +1009,7 @@ Start:
     ''' </summary>
     Private Function GetUserDetails(ByVal UserID As Integer) As DataRow
         ObjUserFunction = New MM_User.User(Provider, ConnectionString)
-        Return ObjUserFunction.GetUserDetailsUserID(CType(UserID, Integer)).Rows(0)
+        Return ObjUserFunction.GetUserDetailsUserID(UserID).Rows(0)
     End Function
 
 #End Region
