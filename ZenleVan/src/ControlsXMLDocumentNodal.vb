@@ -227,7 +227,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 			' Each child is added under Parent, and its own children are loaded only when the
 			' type-coded child query returns rows.
 			odrNodesData = oCommonFuntion.SELECT_MMNODES_INFO_FOR_NODE(CInt(odrNodes.Item("NODE_TO"))).Rows(0)
-			AddNodes(odrNodesData.Item("Node_Num"), odrNodesData.Item("Node_Desc"), odrNodesData.Item("Type_Desc"), odrNodesData.Item("Node_Status"), CStr(Parent))
+			AddNodes(odrNodesData.Item("Node_Num"), odrNodesData.Item("Node_Desc"), odrNodesData.Item("Type_Desc"), odrNodesData.Item("Node_Status"), Parent)
 			odsTable = oCommonFuntion.SELECT_MMNODESTRUCTURE_TYPE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), TypeCode)
 			If odsTable.Rows.Count > 0 Then
 				NodeTableRecursion(oCommonFuntion.SELECT_MMNODESTRUCTURE_TYPE_CHILDNODES(CInt(odrNodes.Item("Node_To")), TypeCode), CStr(odrNodes.Item("Node_To")), TypeCode)
@@ -244,7 +244,7 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 		Dim odrNodes As DataRow
 		For Each odrNodes In Nodes.Rows
 			odrNodesData = oCommonFuntion.SELECT_MMNODES_INFO_WITH_GRANTS(CInt(odrNodes.Item("NODE_TO")), UserID).Rows(0)
-			AddNodes(odrNodesData.Item("Node_Num"), odrNodesData.Item("Node_Desc"), odrNodesData.Item("Type_Desc"), odrNodesData.Item("Node_Status"), CStr(Parent))
+			AddNodes(odrNodesData.Item("Node_Num"), odrNodesData.Item("Node_Desc"), odrNodesData.Item("Type_Desc"), odrNodesData.Item("Node_Status"), Parent)
 			If IsDBNull(odrNodesData.Item("GRANT_DOWN")) Then
 				odsTable = oCommonFuntion.SELECT_MMNODESTRUCTURE_CHILDNODES(CInt(odrNodes.Item("NODE_TO")), UserID, False)
 				If odsTable.Rows.Count > 0 Then
