@@ -260,12 +260,10 @@ Public Class MMDocRejectionApprovalGridTemplate_For_Status
         Dim container As DataGridItem
         ctrl = CType(sender, DropDownList)
         container = CType(ctrl.NamingContainer, DataGridItem)
-        Dim stat As String
-        stat = CStr(DataBinder.Eval(container.DataItem, "STATUS"))
 
         ' STATUS must be "-1", P, A or R, the only values loaded into this list. Any other value
         ' makes the assignment fail.
-        ctrl.SelectedValue = stat
+        ctrl.SelectedValue = CStr(DataBinder.Eval(container.DataItem, "STATUS"))
     End Sub
 End Class
 Public Class MMDocRejectionApprovalGridTemplate_For_ResponseBy
@@ -293,14 +291,12 @@ Public Class MMDocRejectionApprovalGridTemplate_For_ResponseBy
         Dim container As DataGridItem
         ctrl = CType(sender, TextBox)
         container = CType(ctrl.NamingContainer, DataGridItem)
-        Dim chk As Boolean
         'checking whether the responseby column is empty or not if empty then giving the empty string other wise the userCode
         Dim test As Object = container.DataItem.Row()
         ' The null test reads the sixth field of the row by position rather than by name, so the
         ' bound table must keep RESPONSE_BY at index 5. The test is needed because CStr throws on
         ' DBNull. DataItem must be a DataRowView, since Row is reached by late binding.
-        chk = IsDBNull(test.ItemArray(5))
-        If chk = True Then
+        If IsDBNull(test.ItemArray(5)) = True Then
             ctrl.Text = ""
         Else
             ctrl.Text = CStr(DataBinder.Eval(container.DataItem, "RESPONSE_BY"))
@@ -351,9 +347,7 @@ Public Class MMDocRejectionApprovalGridTemplate_For_AcceptRejectNotes
         If IsDBNull(test.ItemArray(6)) = True Then
             ctl.Text = ""
         Else
-            Dim notes As String
-            notes = CStr(DataBinder.Eval(Container.DataItem, "STATUS_RESPONSE"))
-            ctl.Text = notes
+            ctl.Text = CStr(DataBinder.Eval(Container.DataItem, "STATUS_RESPONSE"))
         End If
     End Sub
 End Class
