@@ -292,11 +292,11 @@ Public Class MMDocRejectionApprovalGridTemplate_For_ResponseBy
         ctrl = CType(sender, TextBox)
         container = CType(ctrl.NamingContainer, DataGridItem)
         'checking whether the responseby column is empty or not if empty then giving the empty string other wise the userCode
-        Dim test As Object = container.DataItem.Row()
+        Dim ItemRow As Object = container.DataItem.Row()
         ' The null test reads the sixth field of the row by position rather than by name, so the
         ' bound table must keep RESPONSE_BY at index 5. The test is needed because CStr throws on
         ' DBNull. DataItem must be a DataRowView, since Row is reached by late binding.
-        If IsDBNull(test.ItemArray(5)) = True Then
+        If IsDBNull(ItemRow.ItemArray(5)) = True Then
             ctrl.Text = ""
         Else
             ctrl.Text = CStr(DataBinder.Eval(container.DataItem, "RESPONSE_BY"))
@@ -341,10 +341,10 @@ Public Class MMDocRejectionApprovalGridTemplate_For_AcceptRejectNotes
         ctl = CType(Sender, TextBox)
         Container = CType(ctl.NamingContainer, DataGridItem)
         'checking whether the status_response column is empty or not if empty then giving the empty string other wise the StatusResponse
-        Dim test As Object = Container.DataItem.Row()
+        Dim ItemRow As Object = Container.DataItem.Row()
         ' Index 6 must be the STATUS_RESPONSE field for this test to guard the right column. A
         ' DBNull there gives an empty box, because CStr would throw on DBNull.
-        If IsDBNull(test.ItemArray(6)) = True Then
+        If IsDBNull(ItemRow.ItemArray(6)) = True Then
             ctl.Text = ""
         Else
             ctl.Text = CStr(DataBinder.Eval(Container.DataItem, "STATUS_RESPONSE"))
