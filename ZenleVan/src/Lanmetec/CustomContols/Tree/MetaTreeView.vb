@@ -167,10 +167,7 @@ Public Class MetaTreeView
         ''' CreateNode throws.
         ''' </summary>
         Public Sub CreateXmlNodes(ByVal MainNodeName As String, Optional ByVal ChildNodeName As String = Nothing)
-            Dim potyp As String
-            potyp = ChildNodeName
-
-            Select Case potyp
+            Select Case ChildNodeName
                 ' An empty ChildNodeName also lands here, since "" equals Nothing for strings.
                 Case Nothing
                     ' GetElementsByTagName searches every descendant of root, so a name that
