@@ -139,24 +139,24 @@ Public Class MetaTreeView
         End Sub
 
         Public Sub RecursiveMyTree(ByVal PointTo As Object)
-            Dim index As DataRow()
+            Dim ChildRows As DataRow()
             ' Selects every row whose parent is PointTo. The string literal is converted to the
             ' column's Int32 type for the comparison.
-            index = NodeTable.Select("PointTo='" & PointTo & "'")
+            ChildRows = NodeTable.Select("PointTo='" & PointTo & "'")
             Dim i As Integer
-            For i = 0 To index.Length - 1 Step 1
-                MainNodeName = index(i)("NodeName")
-                If index(i)("PointTo") = -1 Then
+            For i = 0 To ChildRows.Length - 1 Step 1
+                MainNodeName = ChildRows(i)("NodeName")
+                If ChildRows(i)("PointTo") = -1 Then
                     CreateXmlNodes(MainNodeName)
                 Else
                     ' The row is nested under its parent, which is created before its children
                     ' are visited.
-                    CreateXmlNodes(NodeTable.Select("ID=" & index(i)("PointTo"))(0)("NodeName"), MainNodeName)
+                    CreateXmlNodes(NodeTable.Select("ID=" & ChildRows(i)("PointTo"))(0)("NodeName"), MainNodeName)
                 End If
-                If NodeTable.Select("PointTo='" & index(i)("ID") & "'").Length <> 0 Then
+                If NodeTable.Select("PointTo='" & ChildRows(i)("ID") & "'").Length <> 0 Then
                     ' The recursive call passes this row's ID, so all children of the row are
                     ' visited next.
-                    RecursiveMyTree(index(i)("ID"))
+                    RecursiveMyTree(ChildRows(i)("ID"))
                 End If
                 MainNodeName = Nothing
             Next
