@@ -209,15 +209,15 @@ Public Class MetaTreeView
         ' Overriding the default Method for Child Control Creation Process.
 
         Protected Overrides Sub CreateChildControls() ' This method is a standard Method we need to overid this method to custamize Our control
-            Dim MyContorl As New TreeView
+            Dim MyControl As New TreeView
             ' The XML is rebuilt from the node table each time child controls are created, then
             ' bound.
             XMLDataSource.Data = XMLDataString()
-            MyContorl.DataSource = XMLDataSource
-            MyContorl.CssClass = TreeCssClass
-            MyContorl.DataBind()
+            MyControl.DataSource = XMLDataSource
+            MyControl.CssClass = TreeCssClass
+            MyControl.DataBind()
 
-            Controls.Add(MyContorl)
+            Controls.Add(MyControl)
             MyBase.CreateChildControls()
         End Sub
     End Class
