@@ -131,10 +131,9 @@ Public Class MMFavouriteTree
             Child.Text = ChildNodeName.ToString()
             Child.ImageUrl = ImgPath
             Dim a As String()
-            Dim ar = ChildNodeName.ToString
             ' Example: "Documents(3)" splits to "Documents", which picks the URL; a label with
             ' any other prefix leaves the child without a link.
-            a = (ar).Split("(")
+            a = ChildNodeName.Split("(")
             If a(0) = "Documents" Then
 
                 Child.NavigateUrl = "../MyDoc.aspx?FEV=ACT&DAV=" & Nodalid
