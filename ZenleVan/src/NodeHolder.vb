@@ -258,7 +258,6 @@ Public Class NodeHolderItems
     Protected Friend Function GetMaxYPosOnBase(ByVal Base As Integer) As Integer
         Dim JCount As Integer
         Dim arrArray As New ArrayList
-        Dim LastPosition As Integer
 
         For JCount = 0 To m_ListNode.Count - 1
             If m_ListNode.Item(JCount).PBase = Base Then
@@ -271,9 +270,7 @@ Public Class NodeHolderItems
 
         arrArray.Sort()
 
-        LastPosition = arrArray.Item(arrArray.Count - 1)
-
-        Return LastPosition
+        Return arrArray.Item(arrArray.Count - 1)
     End Function
 
     ''' <summary>
@@ -302,7 +299,6 @@ Public Class NodeHolderItems
     Protected Friend Function GetMaxXPosOnBase(ByVal Base As Integer) As Integer
         Dim JCount As Integer
         Dim arrArray As New ArrayList
-        Dim LastPosition As Integer
 
         For JCount = 0 To m_ListNode.Count - 1
             If m_ListNode.Item(JCount).PBase = Base Then
@@ -315,9 +311,7 @@ Public Class NodeHolderItems
 
         arrArray.Sort()
 
-        LastPosition = arrArray.Item(arrArray.Count - 1)
-
-        Return LastPosition
+        Return arrArray.Item(arrArray.Count - 1)
     End Function
 
 End Class
