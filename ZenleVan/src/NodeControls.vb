@@ -223,24 +223,24 @@ Public Class NodeControls
                         ' One suffix is shared by the text box, hidden field and button of a
                         ' row so the three can be matched as a set. It is the row index, so
                         ' the IDs stay the same between requests.
-                        Dim RandNumber As String = intCounter.ToString()
+                        Dim RowSuffix As String = intCounter.ToString()
 
                         NodeText = New TextBox
-                        NodeText.ID = "NodeText" & RandNumber
+                        NodeText.ID = "NodeText" & RowSuffix
                         NodeText.Text = ChildDataSource.Rows(intCounter).Item("Node_Desc")
                         NodeText.CssClass = TextboxCSS
                         NodeText.DataBind()
                         NodePanel.Controls.Add(NodeText)
 
                         NodeHidden = New HiddenField
-                        NodeHidden.ID = "NodeHidden" & RandNumber
+                        NodeHidden.ID = "NodeHidden" & RowSuffix
                         ' The hidden field carries the node number beside the editable
                         ' description, so the row can be tied back to its node.
                         NodeHidden.Value = ChildDataSource.Rows(intCounter).Item("Node_Num")
                         NodePanel.Controls.Add(NodeHidden)
 
                         NodeButton = New HtmlInputButton
-                        NodeButton.ID = "NodeButton" & RandNumber
+                        NodeButton.ID = "NodeButton" & RowSuffix
                         NodeButton.Value = "Del"
                         NodeButton.Attributes.Add("class", ButtonCSS)
                         ' The delete button is a plain HTML input, so its click only runs the
