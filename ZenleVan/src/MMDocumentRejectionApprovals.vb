@@ -327,10 +327,10 @@ Public Class MMDocRejectionApprovalGridTemplate_For_CommentNo
     End Sub
 
     Public Sub BindCommentNoColumnData(ByVal Sender As Object, ByVal e As System.EventArgs)
-        Dim lblVal As TextBox = CType(Sender, TextBox)
+        Dim txtVal As TextBox = CType(Sender, TextBox)
         ' The NamingContainer is the DataGridItem because the textbox is placed in a cell of that
         ' item.
-        Dim DataContainer As DataGridItem = CType(lblVal.NamingContainer, DataGridItem)
-        lblVal.Text = CStr(DataBinder.Eval(DataContainer.DataItem, "NUMBER"))
+        Dim DataContainer As DataGridItem = CType(txtVal.NamingContainer, DataGridItem)
+        txtVal.Text = CStr(DataBinder.Eval(DataContainer.DataItem, "NUMBER"))
     End Sub
 End Class
