@@ -785,12 +785,12 @@ Public Class MMGrid
         ''' </summary>
         Public Sub New(ByVal sender)
             Me.dataGridItem = sender.NamingContainer
-            Dim clientID As String = sender.UniqueID
+            Dim senderUniqueID As String = sender.UniqueID
             Dim i, j As Integer
             For i = 0 To dataGridItem.Cells.Count - 1
                 If dataGridItem.Cells(i).Controls.Count > 0 Then
                     For j = 0 To dataGridItem.Cells(i).Controls.Count - 1
-                        If dataGridItem.Cells(i).Controls(j).UniqueID = clientID Then
+                        If dataGridItem.Cells(i).Controls(j).UniqueID = senderUniqueID Then
                             Me.selected_Cell = i
                         End If
                     Next j
