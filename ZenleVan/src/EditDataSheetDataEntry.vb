@@ -1470,8 +1470,7 @@ Public Property NODE_NO() As Integer
         End If
         ' When SubGridColumn returns no rows, the body field is empty and CtrlSubGrid renders
         ' nothing for this column.
-        Dim SqlPara As String = strCheckDisplay & ";" & strNamePara & ";" & SpDataTable1 & ";" & Me.strnodeno & ";" & Me.strid & ";" & Me.strTperiod
-        Return SqlPara
+        Return strCheckDisplay & ";" & strNamePara & ";" & SpDataTable1 & ";" & Me.strnodeno & ";" & Me.strid & ";" & Me.strTperiod
     End Function
 
     ''' <summary>
