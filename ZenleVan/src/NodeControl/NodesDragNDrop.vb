@@ -988,10 +988,8 @@ Start:
     ''' The node must exist; with no row, Rows(0) throws.
     ''' </summary>
     Private Function GetNodeDetail(ByVal NodeId As Integer) As DataRow
-        Dim NodeTable As DataTable
         ObjNodesFunction = New CommonFunctions(Provider, ConnectionString)
-        NodeTable = ObjNodesFunction.SELECT_NODES_INFO(NodeId)
-        Return NodeTable.Rows(0)
+        Return ObjNodesFunction.SELECT_NODES_INFO(NodeId).Rows(0)
 
     End Function
 
