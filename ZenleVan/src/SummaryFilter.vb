@@ -323,7 +323,6 @@ Public Class SummaryFilter
         Return writer
     End Function
     Function CtrlDropDownLookUp(ByVal writer As HtmlTextWriter, ByVal Col_Calc As String, ByVal LookUpDT As DataTable, ByVal Num As Integer, ByVal ColName As String) As HtmlTextWriter
-        Dim lenth As Integer
         Dim str As String = ""
         Tabindex = Tabindex + 1
         If Num Mod 2 = 0 Then
@@ -334,9 +333,8 @@ Public Class SummaryFilter
         writer.AddAttribute("id", "" & ColName & "")
         writer.AddAttribute("name", "" & ColName & "")
         writer.AddAttribute("onmouseover", "javascript:Closeit();")
-        lenth = LookUpDT.Columns.Count
         Dim size As Integer
-        Select Case (lenth)
+        Select Case (LookUpDT.Columns.Count)
             Case 1
                 size = 100
             Case 2
