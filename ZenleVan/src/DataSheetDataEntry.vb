@@ -647,7 +647,6 @@ Public Class DataSheetDataEntry
         Return writer
     End Function
     Public Function CtrlDropDownLookUp(ByVal writer As HtmlTextWriter, ByVal PPrompts As Boolean, ByVal LookUpDT As DataTable, ByVal Num As Integer, ByVal ColName As String) As HtmlTextWriter
-        Dim i As Integer
         Dim str As String = ""
         Tabindex += 1
         If PPrompts = "True" Then
@@ -661,10 +660,9 @@ Public Class DataSheetDataEntry
         writer.AddAttribute("id", "" & ColName & "")
         writer.AddAttribute("name", "" & ColName & "")
         Dim width As Integer
-        i = LookUpDT.Columns.Count
         ' Width follows the number of returned columns: 1 gives 100px, 2 gives 200px, 3 gives
         ' 270px, and 4 or more give 300px.
-        Select Case (i)
+        Select Case (LookUpDT.Columns.Count)
             Case 1
                 width = 100
             Case 2
