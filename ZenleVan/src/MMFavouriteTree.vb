@@ -157,9 +157,7 @@ Public Class MMFavouriteTree
     ' Purpose: find the specified node recursively in the treeview node collection
     '*****************************************************************************************************
     Private Function TNode(ByVal T As TreeNodeCollection, ByVal S As String) As TreeNode
-        Dim Num2 As Integer = 0
-        Dim NumB As Integer = T.Count - 1
-        For Num1 As Integer = Num2 To NumB
+        For Num1 As Integer = 0 To T.Count - 1
             If T(Num1).Text = S Then
                 TN_ = T(Num1)
             Else
