@@ -37,7 +37,7 @@ Public Class MMGrantGridTemplate_For_Col6
         TxtUserName = New TextBox
         TxtUserName.ID = "txtusername"
         ' The text is set at data binding, when the row's data is available.
-        AddHandler TxtUserName.DataBinding, AddressOf BindIntegerColumn
+        AddHandler TxtUserName.DataBinding, AddressOf BindUserNameColumn
         ' Browsers do not submit disabled inputs, so this box only displays the name and its
         ' value never comes back through the form.
         TxtUserName.Enabled = False
@@ -49,13 +49,13 @@ Public Class MMGrantGridTemplate_For_Col6
     End Sub
     ''' -----------------------------------------------------------------------------
     ''' <summary>
-    ''' Method Name:	Public Sub BindIntegerColumn(ByVal Sender As Object, ByVal e As EventArgs)
+    ''' Method Name:	Public Sub BindUserNameColumn(ByVal Sender As Object, ByVal e As EventArgs)
     ''' </summary>
     ''' <param name="Sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     ''' -----------------------------------------------------------------------------
-    Public Sub BindIntegerColumn(ByVal Sender As Object, ByVal e As EventArgs)
+    Public Sub BindUserNameColumn(ByVal Sender As Object, ByVal e As EventArgs)
         Dim TxtUserName As TextBox
         Dim DG As DataGridItem
         TxtUserName = CType(Sender, TextBox)
