@@ -27,7 +27,7 @@ Public Class MMGrantGridTemplate_For_Col7
         TxtGrantSet.ID = "txtGrant_Set"
 
         ' Text is filled at DataBind, when each row's DataItem exists.
-        AddHandler TxtGrantSet.DataBinding, AddressOf BindIntegerColumn
+        AddHandler TxtGrantSet.DataBinding, AddressOf BindGrantSetColumn
 
         TxtGrantSet.Enabled = False
         TxtGrantSet.Width = Unit.Pixel(50)
@@ -39,7 +39,7 @@ Public Class MMGrantGridTemplate_For_Col7
 
 
     'This is called on dataBind.
-    Public Sub BindIntegerColumn(ByVal Sender As Object, ByVal e As EventArgs)
+    Public Sub BindGrantSetColumn(ByVal Sender As Object, ByVal e As EventArgs)
         Dim txt As TextBox = CType(Sender, TextBox)
         ' The cast assumes the text box's naming container is a DataGridItem, so this template
         ' only works inside a DataGrid.
