@@ -192,7 +192,7 @@ Public Class SummaryFilter
                                 If Col_Name = DateBox_ColArr(k) Then
 
                                     If Valid_Format = "" Then
-                                        Valid_Format = "DD/ELLEDEX/YYYY"
+                                        Valid_Format = "DD/MM/YYYY"
                                     End If
                                     RandNo = n.Next
                                     CtrlType = CtrlDateTextBox(writer, Col_Calc, 30, Col_Num, Col_Name)
