@@ -155,7 +155,7 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
         End Set
     End Property
 
-    <Browsable(True), DefaultValue("ELLEDEX/dd/YYYY"), Category("Behaviour"), Description("Specify the format in which you want to show date. ")> Public Property DateTimeFormat() As String
+    <Browsable(True), DefaultValue("MM/dd/YYYY"), Category("Behaviour"), Description("Specify the format in which you want to show date. ")> Public Property DateTimeFormat() As String
         Get
             Return CType(ViewState("DateTimeFormat"), String)
         End Get
