@@ -445,13 +445,13 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
         ' Each column is a third of ContainerWidth. CType rounds, so a width of 1000 gives 333.
         Dim DivQTR As Integer = CType(DivWidth / 3, Integer)
         Dim DivHQTR As Integer = 70
-        Dim StartY As Integer = 0
-        Dim StartX As Integer = 0
+        Dim NodeColumn As Integer = 0
+        Dim NodeRow As Integer = 0
         Dim BaseMAX As Integer = 0
         Dim ICount As Integer = 0
         Dim PrevPosY As Integer = 0
-        Dim yval As Integer = 0
-        Dim xval As Integer = 0
+        Dim MaxColumnOnBase As Integer = 0
+        Dim MaxRowOnBase As Integer = 0
 
         'Setting the Previous Position of the nodes.
         If PositionList.Count = 1 Then
@@ -461,14 +461,14 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
 
         Else
             For BaseY = 0 To PositionList.Count - 1
-                ' StartY takes element 1 (the column) and StartX takes element 2 (the row). The
-                ' left offset below comes from the column and the top offset from the row.
-                StartY = PositionList(BaseY)(1)
-                StartX = PositionList(BaseY)(2)
+                ' NodeColumn takes element 1 and NodeRow takes element 2. The left offset below comes
+                ' from the column and the top offset from the row.
+                NodeColumn = PositionList(BaseY)(1)
+                NodeRow = PositionList(BaseY)(2)
                 BaseMAX = PositionList(BaseY)(3)
 
-                xval = GetMaxYPosOnBase(BaseMAX)
-                yval = GetMaxXPosOnBase(BaseMAX)
+                MaxRowOnBase = GetMaxYPosOnBase(BaseMAX)
+                MaxColumnOnBase = GetMaxXPosOnBase(BaseMAX)
                 PrevPosY = 0
                 For Ipos = 0 To BaseMAX - 1
                     If GetMaxYPosOnBase(Ipos) > 1 Then
@@ -485,7 +485,7 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
                 Next
                 ' GetMaxYonX returns at least 1, so the divisions by ICount below never divide by
                 ' zero.
-                ICount = GetMaxYonX(StartY, BaseMAX)
+                ICount = GetMaxYonX(NodeColumn, BaseMAX)
 
                 If GetMaxYPosOnBase(BaseMAX) > 1 Then
                     DivHQTR = 120
@@ -493,20 +493,20 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
                     DivHQTR = 70
                 End If
 
-                If ICount = 1 And yval > 1 Then
+                If ICount = 1 And MaxColumnOnBase > 1 Then
                     ' The row offset is the base's highest row times DivHQTR times this row,
                     ' divided by the highest row in this column. Example: highest row 2, DivHQTR
                     ' 120, and row 1 in a column holding 2 rows gives 2 * 120 * 1 / 2 = 120. When
                     ' the column holds one row but the base spans more than one column, half of
                     ' DivHQTR is subtracted. The result is rounded to Integer on assignment.
-                    PrevPosY = PrevPosY + (xval * DivHQTR * StartX) / ICount - (DivHQTR) / 2
+                    PrevPosY = PrevPosY + (MaxRowOnBase * DivHQTR * NodeRow) / ICount - (DivHQTR) / 2
                 Else
-                    PrevPosY = PrevPosY + (xval * DivHQTR * StartX) / ICount
+                    PrevPosY = PrevPosY + (MaxRowOnBase * DivHQTR * NodeRow) / ICount
                 End If
 
                 ' Left is column * DivQTR + DivQTR / 2 - 350 and top is PrevPosY - 32. Example:
                 ' column 2 with DivQTR 300 gives 600 + 150 - 350 = 400.
-                writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".moveTo(" & Math.Round(StartY * DivQTR + DivQTR / 2 - 350, 0) & "," & (Math.Round(PrevPosY - 32, 0)) & ");")
+                writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".moveTo(" & Math.Round(NodeColumn * DivQTR + DivQTR / 2 - 350, 0) & "," & (Math.Round(PrevPosY - 32, 0)) & ");")
                 writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".setZ(1);")
                 writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".show();")
             Next
