@@ -189,7 +189,7 @@ Public Property NODE_NO() As Integer
             ' only its label and adds no height.
             Dim TextArray() As String = {"NAME", "ADDRESS1", "ADDRESS2", "ADDRESS3", "ADDRESS4", "ADDRESS5", "COUNTRY1", "COUNTRY2", "COUNTRY3", "URL1", "URL2", "URL3", "URL4", "EMAIL1", "EMAIL2", "EMAIL3", "EMAIL4", "FAX1", "FAX2", "PHONE1", "PHONE2", "PHONE3", "PHONE4", "MOBILE1", "MOBILE2", "VERSION1", "VERSION2", "VERSION3", "VERSION4", "VERSION5", "STATUS1", "STATUS2", "STATUS3", "STATUS4", "STATUS5", "NOTES1", "NOTES2", "NOTES3", "NOTES4", "NOTES5", "USER_ID1", "USER_ID2", "USER_ID3", "USER_ID4", "USER_ID5", "USER_ID6", "USER_ID7", "USER_ID8", "USER_ID9", "USER_ID10", "REF1", "REF2", "REF3", "REF4", "REF5", "TIMEPERIOD", "ID"}
 
-            Dim formaarray1() As String = {"VALUE1", "VALUE2", "VALUE3", "VALUE4", "VALUE5", "VALUE6", "VALUE7", "VALUE8", "VALUE9", "VALUE10", "VALUE11", "VALUE12", "VALUE13", "VALUE14", "VALUE15", "VALUE16", "VALUE17", "VALUE18", "VALUE19", "VALUE20", "LINE_NO"}
+            Dim ValueArray() As String = {"VALUE1", "VALUE2", "VALUE3", "VALUE4", "VALUE5", "VALUE6", "VALUE7", "VALUE8", "VALUE9", "VALUE10", "VALUE11", "VALUE12", "VALUE13", "VALUE14", "VALUE15", "VALUE16", "VALUE17", "VALUE18", "VALUE19", "VALUE20", "LINE_NO"}
 
             Dim dateArray() As String = {"DATE1", "DATE2", "DATE3", "DATE4", "DATE5", "DATE6", "DATE7", "DATE8", "DATE9", "DATE10", "SCHEDULED_START", "SCHEDULED_FINISH", "NEXT_VISIT_DATE"}
 
@@ -453,8 +453,8 @@ Public Property NODE_NO() As Integer
                                     Next
 
                                     '**** TextBox for FormatValue and CurrencyFormat And Without Validation
-                                    For k As Integer = 0 To formaarray1.Length - 1
-                                        If Col_Name = formaarray1(k) Then
+                                    For k As Integer = 0 To ValueArray.Length - 1
+                                        If Col_Name = ValueArray(k) Then
                                             If storeVals.Contains("" & "" & Col_Name & "") Then
                                                 Col_Name_Value = storeVals("" & "" & Col_Name & "")
                                             Else
@@ -775,8 +775,8 @@ Public Property NODE_NO() As Integer
                             End If
 
                             ' **** TextBox For FormatValue and CurrencyFormat And Without Validation
-                            For k As Integer = 0 To formaarray1.Length - 1
-                                If Col_Name1 = formaarray1(k) Then
+                            For k As Integer = 0 To ValueArray.Length - 1
+                                If Col_Name1 = ValueArray(k) Then
 
 
                                     If storeVals.Contains("" & "" & Col_Name1 & "") Then
