@@ -663,7 +663,7 @@ Public Property TableNo() As Integer
     ''' </summary>
     Function CtrlDropDown(ByVal writer As System.Web.UI.HtmlTextWriter, ByVal PPrompts As Boolean, ByVal validationlist As String, ByVal Num As Integer, ByVal ColName As String) As HtmlTextWriter
 
-        Dim objlistitem As Integer
+        Dim TokenIndex As Integer
 
         ' Tabindex starts at 1 and every helper increments it before use, so the first field gets
         ' 2. Tab order follows render order: group by group, alternating left and right.
@@ -691,21 +691,21 @@ Public Property TableNo() As Integer
 
 
         Dim arrTokens() As String = validationlist.Split(";")
-        For objlistitem = 0 To arrTokens.Length - 1
+        For TokenIndex = 0 To arrTokens.Length - 1
 
-            If objlistitem = 0 Then
+            If TokenIndex = 0 Then
 
                 writer.AddAttribute("value", "")
             Else
 
 
-                writer.AddAttribute("value", "" & arrTokens(objlistitem) + "")
+                writer.AddAttribute("value", "" & arrTokens(TokenIndex) + "")
             End If
 
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
 
-            writer.Write("" & arrTokens(objlistitem) + "")
+            writer.Write("" & arrTokens(TokenIndex) + "")
 
             writer.RenderEndTag()
 
