@@ -15,7 +15,7 @@ Public Class MMDataTable : Inherits CompositeControl
     ''' Hold the shortened description and label for the row being written; both are overwritten on
     ''' every loop pass.
     ''' </summary>
-    Private Col_desc, Col_Lebel As String
+    Private Col_desc, Col_Label As String
 #End Region
 
 #Region "Properties"
@@ -312,11 +312,11 @@ Public Property StyleClassForRows() As String
                 writer.RenderBeginTag(HtmlTextWriterTag.Td)
                 ' This uses the same 15-character rule as the description.
                 If DataSource.Rows(intCounter)("COLUMN_LABEL").ToString().Length < 15 Then
-                    Col_Lebel = DataSource.Rows(intCounter)("COLUMN_LABEL").ToString()
+                    Col_Label = DataSource.Rows(intCounter)("COLUMN_LABEL").ToString()
                 Else
-                    Col_Lebel = DataSource.Rows(intCounter)("COLUMN_LABEL").ToString().Substring(0, 15) & "..."
+                    Col_Label = DataSource.Rows(intCounter)("COLUMN_LABEL").ToString().Substring(0, 15) & "..."
                 End If
-                writer.Write(HttpUtility.HtmlEncode(Col_Lebel) & "&nbsp;")
+                writer.Write(HttpUtility.HtmlEncode(Col_Label) & "&nbsp;")
                 writer.RenderEndTag()
 
                 writer.AddAttribute("style", "Height: " & TDHeight.ToString() & "px; Width:" & TDWidth.ToString() & "px;")
