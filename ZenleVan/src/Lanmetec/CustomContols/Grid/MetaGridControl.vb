@@ -28,7 +28,7 @@ Public Class MetaGridControl
         Private MainNodeName As String
         Private Bound_Column As BoundColumn
         Private Template_Column As TemplateColumn
-        Private Hyperlink_Cloumn As HyperLinkColumn
+        Private Hyperlink_Column As HyperLinkColumn
 
         ''' <summary>
         ''' The grid is created once per instance. Every Add...Column call appends to its Columns
