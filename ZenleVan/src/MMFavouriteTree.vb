@@ -97,11 +97,11 @@ Public Class MMFavouriteTree
             parent_.Target = "_parent"
             FavouriteTree.Nodes.Add(parent_)
         ElseIf FavouriteTree.Nodes.Count <> 0 Then
-            ' TNode reports its result through this field, so it must be cleared here or an
+            ' FindNode reports its result through this field, so it must be cleared here or an
             ' earlier match would come back when nothing matches.
             TN_ = Nothing
             Nparent_ = New TreeNode()
-            Nparent_ = TNode(FavouriteTree.Nodes, MainNodeName)
+            Nparent_ = FindNode(FavouriteTree.Nodes, MainNodeName)
             If (Nparent_ Is Nothing And MainNodeName IsNot Nothing And ChildNodeName IsNot Nothing) Then
                 Nparent_ = New TreeNode()
                 Nparent_.Text = MainNodeName
@@ -156,12 +156,12 @@ Public Class MMFavouriteTree
     ' Returns: Tree Node found
     ' Purpose: find the specified node recursively in the treeview node collection
     '*****************************************************************************************************
-    Private Function TNode(ByVal T As TreeNodeCollection, ByVal S As String) As TreeNode
+    Private Function FindNode(ByVal T As TreeNodeCollection, ByVal S As String) As TreeNode
         For Num1 As Integer = 0 To T.Count - 1
             If T(Num1).Text = S Then
                 TN_ = T(Num1)
             Else
-                TNode(T(Num1).ChildNodes, S)
+                FindNode(T(Num1).ChildNodes, S)
             End If
         Next Num1
         Return TN_
