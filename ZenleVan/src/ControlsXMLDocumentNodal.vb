@@ -60,9 +60,9 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 	Private Sub CreateTableStructure()
 		Dim dc As DataColumn
 		Dim dcNum As New DataColumn("ID")
-		Dim dcNum1 As DataColumn
-		Dim dcNum2 As DataColumn
-		Dim dcNum3 As DataColumn
+		Dim dcNodeID As DataColumn
+		Dim dcNodeName As DataColumn
+		Dim dcPointTo As DataColumn
 		Dim dcType As DataColumn
 		Dim dcStatus As DataColumn
 		Dim dcImg As DataColumn
@@ -75,20 +75,20 @@ Public NotInheritable Class ControlsXMLDocumentNodal
 		dcNum.AutoIncrementStep = 1
 		Me.NodeTable.Columns.Add(dcNum)
 		'Node ID - Used to Identify Nodes
-		dcNum1 = New DataColumn("NodeID")
-		dcNum1.DataType = Type.GetType("System.String")
-		dcNum1.AllowDBNull = False
-		Me.NodeTable.Columns.Add(dcNum1)
+		dcNodeID = New DataColumn("NodeID")
+		dcNodeID.DataType = Type.GetType("System.String")
+		dcNodeID.AllowDBNull = False
+		Me.NodeTable.Columns.Add(dcNodeID)
 		'Node Name - Name of the Node -- Displayed on Web Pages / Grid
-		dcNum2 = New DataColumn("NodeName")
-		dcNum2.DataType = Type.GetType("System.String")
-		dcNum2.AllowDBNull = False
-		Me.NodeTable.Columns.Add(dcNum2)
+		dcNodeName = New DataColumn("NodeName")
+		dcNodeName.DataType = Type.GetType("System.String")
+		dcNodeName.AllowDBNull = False
+		Me.NodeTable.Columns.Add(dcNodeName)
 		'Pointed to Node ID -- Used to trace the appropriate Parent - Child
-		dcNum3 = New DataColumn("PointTo")
-		dcNum3.DataType = Type.GetType("System.String")
-		dcNum3.AllowDBNull = False
-		Me.NodeTable.Columns.Add(dcNum3)
+		dcPointTo = New DataColumn("PointTo")
+		dcPointTo.DataType = Type.GetType("System.String")
+		dcPointTo.AllowDBNull = False
+		Me.NodeTable.Columns.Add(dcPointTo)
 		'Node Type Description -- Used to Display Type Description
 		dcType = New DataColumn("Type")
 		dcType.DataType = Type.GetType("System.String")
