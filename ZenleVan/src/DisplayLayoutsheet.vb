@@ -244,8 +244,8 @@ Public Property TableNo() As Integer
                                         ' The lookup selects Valid_Column first and the display
                                         ' columns after it, and CtrlDropDownLookUp relies on that
                                         ' order, taking column 0 as the option value.
-                                        Dim MyArray() As String = Valid_Display.Split(",")
-                                        orderby = MyArray(0)
+                                        Dim DisplayColumns() As String = Valid_Display.Split(",")
+                                        orderby = DisplayColumns(0)
 
                                         ColString = ColString & "," & Valid_Display
 
@@ -494,8 +494,8 @@ Public Property TableNo() As Integer
                             ColString1 = Valid_Column1
 
                             If Not Valid_Display1 = "" Then
-                                Dim MyArray() As String = Valid_Display1.Split(",")
-                                orderby1 = MyArray(0)
+                                Dim DisplayColumns() As String = Valid_Display1.Split(",")
+                                orderby1 = DisplayColumns(0)
                                 ColString1 = ColString1 & "," & Valid_Display1
 
                              
