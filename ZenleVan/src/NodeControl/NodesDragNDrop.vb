@@ -857,10 +857,10 @@ Start:
     ''' <summary>
     ''' Returns {column, row} for a new node. That is one row below the lowest positioned child, in
     ''' the column of the last positioned child, or column PosX + 1, row 1 when no child is
-    ''' positioned. PosX_t is not reset per row, so an unpositioned child reuses the previous value.
+    ''' positioned. PosY_t is not reset per row, so an unpositioned child reuses the previous value.
     ''' </summary>
     Private Function GetPosOnChilds(ByVal Dt As DataTable, ByVal PosX As Integer) As Integer()
-        Dim PosX_t As Integer = -1
+        Dim PosY_t As Integer = -1
         Dim IMaxYVal As Integer = -1
         Dim iCount As Integer
         Dim IAvaIndex As Integer = -1
@@ -869,11 +869,11 @@ Start:
         For iCount = 0 To Dt.Rows.Count - 1
             IAvaIndex = CheckExistanceInArray(Dt.Rows(iCount)(0))
             If IAvaIndex <> -1 Then
-                PosX_t = PositionList(IAvaIndex)(2)
+                PosY_t = PositionList(IAvaIndex)(2)
                 NodePos = PositionList(IAvaIndex)(1)
             End If
-            If PosX_t > IMaxYVal Then
-                IMaxYVal = PosX_t
+            If PosY_t > IMaxYVal Then
+                IMaxYVal = PosY_t
             End If
         Next
         If IMaxYVal = -1 Then
