@@ -259,9 +259,9 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
         ' NodeContainerStyle is joined straight to "Height:", so it needs to end with a semicolon.
         writer.AddAttribute("style", NodeContainerStyle & "Height: " & ContainerHeight.ToString & "px; Width:" & ContainerWidth.ToString & "px")
         writer.RenderBeginTag(HtmlTextWriterTag.Div)
-        Dim BaseX As Integer
+        Dim NodeIndex As Integer
         Dim Ipos As Integer
-        Dim BaseY As Integer
+        Dim PositionIndex As Integer
         Dim ObjRow As DataRow
         Dim DivWidth As Integer
         Dim DivHeight As Integer
@@ -313,16 +313,16 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
         Dim DtRow As DataRow
         Dim ShortHeader As String
         Dim ShortSynopsis As String
-        For BaseX = 0 To NodeIDArray.Count - 1
-            DefaultString += ",""Node" & NodeIDArray(BaseX) & """"
-            DtRow = GetNodeDetail(NodeIDArray(BaseX))
+        For NodeIndex = 0 To NodeIDArray.Count - 1
+            DefaultString += ",""Node" & NodeIDArray(NodeIndex) & """"
+            DtRow = GetNodeDetail(NodeIDArray(NodeIndex))
             ' Status "D" uses the delete style, "H" the hidden style, and anything else the normal
             ' style.
             writer.AddAttribute("style", IIf(DtRow("Node_Status") = "D", NodeDeleteStyle, IIf(DtRow("Node_Status") = "H", NodeHiddenStyle, NodeNormalStyle)))
-            writer.AddAttribute("id", ("Node" & CStr(NodeIDArray(BaseX))))
+            writer.AddAttribute("id", ("Node" & CStr(NodeIDArray(NodeIndex))))
             writer.AddAttribute("onmousemove", "this.style.borderColor='Red';")
             writer.AddAttribute("onmouseout", "this.style.borderColor='darkgray';")
-            writer.AddAttribute("onkeypress", "hotKeys(" & NodeIDArray(BaseX) & ");")
+            writer.AddAttribute("onkeypress", "hotKeys(" & NodeIDArray(NodeIndex) & ");")
             writer.RenderBeginTag(HtmlTextWriterTag.Div)
             writer.AddAttribute("style", "width:100%;border:1px solid darkgray;")
             writer.AddAttribute("cellpadding", "0")
@@ -336,7 +336,7 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
             writer.AddAttribute("style", "vertical-align:top;height:5%;")
             writer.RenderBeginTag(HtmlTextWriterTag.Td)
 
-            ShortHeader = NodeIDArray(BaseX) & " - " & DtRow("Node_Desc")
+            ShortHeader = NodeIDArray(NodeIndex) & " - " & DtRow("Node_Desc")
 
             ' Example with HeaderLength 15: "12 - Quarterly report" becomes "12 - Quarterly ...".
             If ShortHeader.Length > HeaderLength Then
@@ -356,17 +356,17 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
             writer.RenderEndTag()
             writer.AddAttribute("style", "width:5%;")
             writer.RenderBeginTag(HtmlTextWriterTag.Td)
-            writer.Write("<a href=""#""><img src=""../images/Minimise_Icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to minimize."" onmousedown=""Minimize('Body" & NodeIDArray(BaseX) & "','" & "Node" & NodeIDArray(BaseX) & "')"" /></a>")
+            writer.Write("<a href=""#""><img src=""../images/Minimise_Icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to minimize."" onmousedown=""Minimize('Body" & NodeIDArray(NodeIndex) & "','" & "Node" & NodeIDArray(NodeIndex) & "')"" /></a>")
             writer.RenderEndTag()
             writer.AddAttribute("style", "width:5%;")
             writer.RenderBeginTag(HtmlTextWriterTag.Td)
 
-            writer.Write("<a href=""#""><img src=""../images/Close_Icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to maximize.""  onmousedown=""Maximize('Body" & NodeIDArray(BaseX) & "','" & "Node" & NodeIDArray(BaseX) & "')"" /></a>")
+            writer.Write("<a href=""#""><img src=""../images/Close_Icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to maximize.""  onmousedown=""Maximize('Body" & NodeIDArray(NodeIndex) & "','" & "Node" & NodeIDArray(NodeIndex) & "')"" /></a>")
 
             writer.RenderEndTag()
             writer.AddAttribute("style", "width:5%;")
             writer.RenderBeginTag(HtmlTextWriterTag.Td)
-            writer.Write("<a href=""#""><img src=""../images/folder_icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to view node properties."" onmousedown=""ShowProperties('" & NodeIDArray(BaseX) & "')"" /></a>")
+            writer.Write("<a href=""#""><img src=""../images/folder_icon.gif"" width=""16"" height=""13"" style=""border:0;"" alt=""Click to view node properties."" onmousedown=""ShowProperties('" & NodeIDArray(NodeIndex) & "')"" /></a>")
             writer.RenderEndTag()
             writer.RenderEndTag()
             writer.RenderEndTag()
@@ -375,7 +375,7 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
 
             writer.AddAttribute("class", "gNodeText")
             writer.RenderBeginTag(HtmlTextWriterTag.Tr)
-            writer.AddAttribute("id", "Body" & NodeIDArray(BaseX))
+            writer.AddAttribute("id", "Body" & NodeIDArray(NodeIndex))
             writer.AddAttribute("style", "vertical-align:top;height:95%")
             writer.RenderBeginTag(HtmlTextWriterTag.Td)
 
@@ -460,12 +460,12 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
             writer.Write("dd.elements.Node" & PositionList(0)(0) & ".show();")
 
         Else
-            For BaseY = 0 To PositionList.Count - 1
+            For PositionIndex = 0 To PositionList.Count - 1
                 ' NodeColumn takes element 1 and NodeRow takes element 2. The left offset below comes
                 ' from the column and the top offset from the row.
-                NodeColumn = PositionList(BaseY)(1)
-                NodeRow = PositionList(BaseY)(2)
-                BaseMAX = PositionList(BaseY)(3)
+                NodeColumn = PositionList(PositionIndex)(1)
+                NodeRow = PositionList(PositionIndex)(2)
+                BaseMAX = PositionList(PositionIndex)(3)
 
                 MaxRowOnBase = GetMaxYPosOnBase(BaseMAX)
                 MaxColumnOnBase = GetMaxXPosOnBase(BaseMAX)
@@ -506,9 +506,9 @@ Public Class NodesDragNDrop : Inherits WebControls.CompositeControl
 
                 ' Left is column * DivQTR + DivQTR / 2 - 350 and top is PrevPosY - 32. Example:
                 ' column 2 with DivQTR 300 gives 600 + 150 - 350 = 400.
-                writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".moveTo(" & Math.Round(NodeColumn * DivQTR + DivQTR / 2 - 350, 0) & "," & (Math.Round(PrevPosY - 32, 0)) & ");")
-                writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".setZ(1);")
-                writer.Write("dd.elements.Node" & PositionList(BaseY)(0) & ".show();")
+                writer.Write("dd.elements.Node" & PositionList(PositionIndex)(0) & ".moveTo(" & Math.Round(NodeColumn * DivQTR + DivQTR / 2 - 350, 0) & "," & (Math.Round(PrevPosY - 32, 0)) & ");")
+                writer.Write("dd.elements.Node" & PositionList(PositionIndex)(0) & ".setZ(1);")
+                writer.Write("dd.elements.Node" & PositionList(PositionIndex)(0) & ".show();")
             Next
         End If
         writer.Write("</script>")
