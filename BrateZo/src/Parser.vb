@@ -125,22 +125,22 @@ Public Class Parser : Implements IDisposable
 		Return Microsoft.VisualBasic.DateDiff(CType(Interval, DateInterval), Obj1, Obj2)
 	End Function
 	Public Shared Function Day(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Day)
+		Return Obj.Day
 	End Function
 	Public Shared Function Month(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Month)
+		Return Obj.Month
 	End Function
 	Public Shared Function Year(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Year)
+		Return Obj.Year
 	End Function
 	Public Shared Function Hour(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Hour)
+		Return Obj.Hour
 	End Function
 	Public Shared Function Minute(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Minute)
+		Return Obj.Minute
 	End Function
 	Public Shared Function Second(ByVal Obj As DateTime) As Integer
-		Return CInt(Obj.Second)
+		Return Obj.Second
 	End Function
 
 	'Data Types
@@ -164,7 +164,7 @@ Public Class Parser : Implements IDisposable
 	'String Functions
 	Public Shared Function Length(ByVal Obj As Parser) As Integer
 		' Counts the characters of the formatted value, so 1234 gives 4.
-		Return CInt(Obj.ToString.Length)
+		Return Obj.ToString.Length
 	End Function
 	Public Shared Function Mid(ByVal Obj As Parser, ByVal Start As Parser, ByVal Length As Parser) As Object
 		If Length.objParser = -1 Then
