@@ -80,17 +80,17 @@ Public Class ReRowCalculationUpTree
                         If TableNoRef <> TableNo Then
 
                             'Now check whether Instance of TableNoRef, Id(record with id) and Time Period AL READY EXISTS
-                            Dim ColumnValueRef As String = CType(GetOperandValue(TableNo, ID, ColumnName), String)
+                            Dim ColumnValueRef As String = GetOperandValue(TableNo, ID, ColumnName)
                             'Check whether value is to be updated is numeric or not
                             If Not IsNumeric(ColumnValueRef) Then
                                 MiscellaneousEntries(TableNo, ID, TimePeriodRef, Meta_Link_up_ID, "NotNumeric")
                             End If
 
                             If IFEntryExists(TableNoRef, IdRef, ColumnNameRef, TimePeriodRef) = True Then
-                                Update_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
+                                Update_MetaINFO(TableNoRef, IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
                             Else
-                                Insert_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
-                                Update_TableINFO_DiffTbl(CInt(TableNoRef), IdRef, TimePeriodRef, NodeNos)
+                                Insert_MetaINFO(TableNoRef, IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
+                                Update_TableINFO_DiffTbl(TableNoRef, IdRef, TimePeriodRef, NodeNos)
                             End If
 
 
@@ -110,11 +110,11 @@ Public Class ReRowCalculationUpTree
                             End If
 
                             If IFEntryExists(TableNoRef, IdRef, ColumnNameRef, TimePeriodRef, NodeNos) = True Then
-                                Update_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
+                                Update_MetaINFO(TableNoRef, IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
 
                             Else
-                                Insert_MetaINFO(CInt(TableNoRef), IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
-                                Update_TableINFO_DiffTbl(CInt(TableNoRef), IdRef, TimePeriodRef, NodeNos)
+                                Insert_MetaINFO(TableNoRef, IdRef, TimePeriodRef, ColumnNameRef, ColumnValueRef)
+                                Update_TableINFO_DiffTbl(TableNoRef, IdRef, TimePeriodRef, NodeNos)
 
                             End If
 
@@ -386,7 +386,7 @@ Public Class ReRowCalculationUpTree
                 Request.RequestCommand = "Select * from MMData where  TableNo = " & (Table_No) & " And ID = '" + (ID) + "' And NODE_NO = " & (NodeNO) & ""
             End If
 
-            Request.RequestCommandType = CType(CommandType.Text, CommandType)
+            Request.RequestCommandType = CommandType.Text
             Dt = CType(_Helper.ExecuteDataTable(Request), DataTable)
             If Dt.Rows.Count > 0 Then
                 Return True
@@ -620,12 +620,12 @@ Last:
                 SMTP_INSERT_MMALERT_FOR_USER(CInt(ASSIGNED_USER_ID), AlertType, AlertRef, VARIANCEKEY, VARIANCEDATE, BatchName)
 
                 If GetEmail(CInt(ASSIGNED_USER_ID)) <> "" Then
-                    Emails = GetEmail(CInt(ASSIGNED_USER_ID)).ToString.Split(";"c)
+                    Emails = GetEmail(CInt(ASSIGNED_USER_ID)).Split(";"c)
                     ErrorSubject = VARIANCEKEY
                     ErrorBody = VARIANCEKEY
 
                     ObjMail = New MM_Mail.Mail
-                    ObjMail.SendMailToMultipleReceipent(SMTPHost, AdminMailID, Emails, Nothing, ErrorSubject, ErrorBody, Nothing, CInt(25))
+                    ObjMail.SendMailToMultipleReceipent(SMTPHost, AdminMailID, Emails, Nothing, ErrorSubject, ErrorBody, Nothing, 25)
                 End If
 
         Catch ex As Exception
