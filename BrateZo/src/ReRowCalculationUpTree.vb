@@ -355,14 +355,12 @@ Public Class ReRowCalculationUpTree
 
     Private Function Ref_MMColumnCalc(ByVal MetaLinkUpEntry As String) As DataTable
 
-        Dim Dt As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Try
             Request.RequestCommand = "Select TableNo,Column_Name from MMColumndef where  Meta_Name = '" + (MetaLinkUpEntry) + "'"
             Request.RequestCommandType = CommandType.Text
-            Dt = CType(_Helper.ExecuteDataTable(Request), DataTable)
-            Return Dt
+            Return CType(_Helper.ExecuteDataTable(Request), DataTable)
 
         Catch ex As Exception
 
@@ -559,7 +557,6 @@ Last:
 
         'Returns Id in particular TableNo and all
         Dim Request As New DataRequest(_Provider)
-        Dim ReturnValue As String
 
         Try
 
@@ -570,8 +567,7 @@ Last:
                 Request.RequestCommand = "Select " & operand & " from MMData where TableNo = " & TableNo & "  And ID ='" & ID & "'  And TIMEPERIOD = '" & TimePeriod & "'"
             End If
             Request.RequestCommandType = CommandType.Text
-            ReturnValue = CType(_Helper.ExecuteAndReadString(Request, operand), String)
-            Return ReturnValue
+            Return CType(_Helper.ExecuteAndReadString(Request, operand), String)
         Catch ex As Exception
             Return ""
         End Try
@@ -638,20 +634,16 @@ Last:
     Function GetTableName(ByVal TableNO As Integer) As String
 
         Dim Request As New DataRequest(_Provider)
-        Dim ReturnValue As String
 
         Request.RequestCommand = "select " & " TABLE_NAME" & " from MMTABLEDEF where TABLENO = " & TableNO
         Request.RequestCommandType = CommandType.Text
-        ReturnValue = CType(_Helper.ExecuteAndReadString(Request, "TABLE_NAME"), String)
-
-        Return ReturnValue
+        Return CType(_Helper.ExecuteAndReadString(Request, "TABLE_NAME"), String)
 
     End Function
 
     Public Function SMTP_INSERT_MMALERT_FOR_USER(ByVal USER_ID As Integer, ByVal ALERT_TYPE As String, ByVal ALERT_REF As String, ByVal ALERT_DESC As String, ByVal CREATE_DATE As DateTime, ByVal VERSION As String) As Integer
 
         Dim Request As DataRequest
-        Dim ReturnValue As Integer = 0
 
         Request = New DataRequest(_Provider)
         Request.RequestCommand = "SMTP_INS_MMALERT_FOR_USER"
@@ -662,24 +654,19 @@ Last:
         Request.AddParameter("ALERT_DESC", ALERT_DESC, DataRequest.datatype.VarChar)
         Request.AddParameter("CREATE_DATE", CREATE_DATE, DataRequest.datatype.DateTime)
         Request.AddParameter("VERSION", VERSION, DataRequest.datatype.VarChar)
-        ReturnValue = CInt(_Helper.ExecuteNonQuery(Request))
-
-        Return ReturnValue
+        Return CInt(_Helper.ExecuteNonQuery(Request))
 
     End Function
 
     Public Function SMTP_DELETE_MMALERT_FOR_USER(ByVal USER_ID As Integer, ByVal ALERT_REF As String) As Integer
 
         Dim Request As DataRequest
-        Dim ReturnValue As Integer = 0
 
         Request = New DataRequest(_Provider)
         Request.RequestCommand = "SMTP_DEL_MMALERT_FOR_USER"
         Request.AddParameter("USER_ID", USER_ID, DataRequest.datatype.Int)
         Request.AddParameter("ALERT_REF", ALERT_REF, DataRequest.datatype.VarChar)
-        ReturnValue = CInt(_Helper.ExecuteNonQuery(Request))
-
-        Return ReturnValue
+        Return CInt(_Helper.ExecuteNonQuery(Request))
 
     End Function
 
@@ -709,26 +696,20 @@ Last:
     Function GetUser_Active(ByVal User_ID As Integer) As String
 
         Dim Request As New DataRequest(_Provider)
-        Dim ReturnValue As String
 
         Request.RequestCommand = "select " & " USER_ACTIVE" & " from MMUSER where USER_ID = " & User_ID
         Request.RequestCommandType = CommandType.Text
-        ReturnValue = CType(_Helper.ExecuteAndReadString(Request, "USER_ACTIVE"), String)
-
-        Return ReturnValue
+        Return CType(_Helper.ExecuteAndReadString(Request, "USER_ACTIVE"), String)
 
     End Function
 
     Function GetEmail(ByVal User_ID As Integer) As String
 
         Dim Request As New DataRequest(_Provider)
-        Dim ReturnValue As String
 
         Request.RequestCommand = "select " & " email" & " from MMUSER where USER_ID = " & User_ID
         Request.RequestCommandType = CommandType.Text
-        ReturnValue = CType(_Helper.ExecuteAndReadString(Request, "email"), String)
-
-        Return ReturnValue
+        Return CType(_Helper.ExecuteAndReadString(Request, "email"), String)
 
     End Function
 End Class
