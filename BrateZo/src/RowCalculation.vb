@@ -52,7 +52,7 @@ Public Class RowCalculation
         If ColFormat.IndexOf("#") = 0 Then
             If Colvalue.Contains(".") Then
                 Dim strArray As System.Array
-                strArray = Colvalue.ToString.Split(".")
+                strArray = Colvalue.Split(".")
                 If strArray(1).ToString = "00" Then Colvalue = strArray(0).ToString
             End If
         Else
@@ -65,10 +65,10 @@ Public Class RowCalculation
                         FormChar = ColFormat.Chars(intFormLength - 1)
                         If FormChar.ToString = """" Then Exit Do
                         FormChar = ColFormat.Chars(intFormLength - 1)
-                        strDelimiters = FormChar.ToString() + strDelimiters.ToString()
+                        strDelimiters = FormChar.ToString() + strDelimiters
                         intFormLength = intFormLength - 1
                     Loop
-                    If strDelimiters <> "" Then Colvalue = Colvalue.ToString.Replace(strDelimiters, "")
+                    If strDelimiters <> "" Then Colvalue = Colvalue.Replace(strDelimiters, "")
                     strDelimiters = ""
                 End If
                 intFormLength = intFormLength - 1
@@ -141,7 +141,7 @@ Public Class RowCalculation
                                     End If
                                 End If
                             Catch ex As Exception
-                                ArError.Add("Error:" + ex.Message.ToString + " on Calculation " + strColumnCalc + " for column" + strColumnName)
+                                ArError.Add("Error:" + ex.Message + " on Calculation " + strColumnCalc + " for column" + strColumnName)
                             End Try
 
 
@@ -168,7 +168,7 @@ Public Class RowCalculation
             Exit Function
 
         Catch ex As Exception
-            ArError.Add("Error:" + ex.Message.ToString + " on Calculation " + strColumnCalc + " for column" + strColumnName)
+            ArError.Add("Error:" + ex.Message + " on Calculation " + strColumnCalc + " for column" + strColumnName)
             Exit Function
         Finally
             If Not (IsNothing(ArrChangedColumns) = True) Or ArrChangedColumns.Count > 0 Then
