@@ -391,13 +391,11 @@ Public Class RowCalculation
 
     Private Function GetOperandValue(ByVal TableNo As Integer, ByVal ID As String, ByVal TimePeriod As String, ByVal operand As String) As String
         Dim _DataRequest As New PrivaNor.DataRequest(_Provider)
-        Dim strvalue As String
 
         Try
             _DataRequest.RequestCommand = "Select " + operand + " from MMData where TableNo = " & TableNo & "  And ID ='" & SqlText(ID) & "'  And TIMEPERIOD = '" & SqlText(TimePeriod) + "'"
             _DataRequest.RequestCommandType = CommandType.Text
-            strvalue = _Helper.ExecuteAndReadString(_DataRequest, operand)
-            Return strvalue
+            Return _Helper.ExecuteAndReadString(_DataRequest, operand)
         Catch ex As Exception
             Throw
         End Try
@@ -410,8 +408,7 @@ Public Class RowCalculation
         Try
             _DataRequest.RequestCommand = "Select TIME_PERIOD from MMTableDef where TableNo = " + CStr(TableNO)
             _DataRequest.RequestCommandType = CommandType.Text
-            Dim strvalue = _Helper.ExecuteAndReadString(_DataRequest, "TIME_PERIOD")
-            Return strvalue
+            Return _Helper.ExecuteAndReadString(_DataRequest, "TIME_PERIOD")
         Catch ex As Exception
             Exit Function
         End Try
@@ -422,8 +419,7 @@ Public Class RowCalculation
         '_____________Function to evaluate Column Calculation
 
         _ScriptControl.Language = "VBScript"
-        Dim str As String = CStr(_ScriptControl.Eval(strToEval))
-        Return str
+        Return CStr(_ScriptControl.Eval(strToEval))
     End Function
 
     Private Function CalcTimePeriod(ByVal Date_TP As DateTime, ByVal TableNO As Integer) As String
@@ -493,8 +489,7 @@ Public Class RowCalculation
         Try
             _DataRequest.RequestCommand = "Select TIME_PERIOD_YEAR_START from MMTableDef where TableNo = " + CStr(TableNo)
             _DataRequest.RequestCommandType = CommandType.Text
-            Dim intTimePrdYrStart As Integer = _Helper.ExecuteAndReadInteger(_DataRequest, "TIME_PERIOD_YEAR_START")
-            Return intTimePrdYrStart
+            Return _Helper.ExecuteAndReadInteger(_DataRequest, "TIME_PERIOD_YEAR_START")
         Catch ex As Exception
             Exit Function
         End Try
