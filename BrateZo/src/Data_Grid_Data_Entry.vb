@@ -35,27 +35,22 @@ Public Class Data_Grid_Data_Entry
 #End Region
 
     Public Function SelectChildNode(ByVal Table_No As Integer) As System.Data.DataTable
-        Dim dtchildnodes As DataTable
         Dim req As New PrivaNor.DataRequest(_Provider)
         req.RequestCommand = "SEL_CHILDNODES"
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
-        dtchildnodes = _Helper.ExecuteDataTable(req)
-        Return dtchildnodes
+        Return _Helper.ExecuteDataTable(req)
     End Function
     Public Function SubGridColumn(ByVal Table_No As Integer, ByVal Col_Name As String) As System.Data.DataTable
-        Dim dtSubGridColumn As DataTable
         Dim req2 As New PrivaNor.DataRequest(_Provider)
         req2.RequestCommand = "SEL_DOWNLINK_COLUMN"
         req2.RequestCommandType = CommandType.StoredProcedure
         req2.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
         req2.AddParameter("COLUMN_NAME", Col_Name, DataRequest.datatype.VarChar)
-        dtSubGridColumn = _Helper.ExecuteDataTable(req2)
-        Return dtSubGridColumn
+        Return _Helper.ExecuteDataTable(req2)
     End Function
     Public Function MMDATASUBGRID(ByVal Table_No As Integer, ByVal strChildNode As String, ByVal strColumnList As String, ByVal TimePeriod As String) As System.Data.DataTable
         Dim req3 As New PrivaNor.DataRequest(_Provider)
-        Dim dtSelMMData As DataTable
         Dim strSelMMData As String = "SELECT " & strColumnList & ",ID AS 'TAB_ID',TIMEPERIOD AS 'TAB_TPERIOD',NODE_NO FROM MMDATA WHERE TABLENO=" & Table_No & _
                 "  AND NODE_NO in(" & strChildNode & ")"
         If TimePeriod <> "" Then
@@ -65,8 +60,7 @@ Public Class Data_Grid_Data_Entry
         strSelMMData += " ORDER BY NODE_NO"
         req3.RequestCommand = strSelMMData
         req3.RequestCommandType = CommandType.Text
-        dtSelMMData = _Helper.ExecuteDataTable(req3)
-        Return dtSelMMData
+        Return _Helper.ExecuteDataTable(req3)
     End Function
 
     Public Function TIMEPERIOD_MMTABLEDEF(ByVal Table_No As Integer) As String
@@ -75,8 +69,7 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
         Dim dttimeperiod As DataTable = _Helper.ExecuteDataTable(req)
-        Dim strVal As String = dttimeperiod.Rows(0).Item(0).ToString()
-        Return strVal
+        Return dttimeperiod.Rows(0).Item(0).ToString()
     End Function
 
     Public Sub UPDATE_RECALC(ByVal Table_No As Integer)
@@ -106,8 +99,7 @@ Public Class Data_Grid_Data_Entry
         Dim req As New DataRequest(_Provider)
         req.RequestCommand = strQry
         req.RequestCommandType = CommandType.Text
-        Dim dt As DataTable = _Helper.ExecuteDataTable(req)
-        Return dt
+        Return _Helper.ExecuteDataTable(req)
     End Function
     Public Function SelMMData(ByVal Table_No As Integer, ByVal ColumnList As String, ByVal TimePeriod As String, ByVal NodeNo As Integer, _
                              ByVal IncludeComplete As Integer, ByVal FilterList As String, ByVal strNodeNoList As String) As DataTable
@@ -139,8 +131,7 @@ Public Class Data_Grid_Data_Entry
         Dim req As New DataRequest(_Provider)
         req.RequestCommand = strQry
         req.RequestCommandType = CommandType.Text
-        Dim dt As DataTable = _Helper.ExecuteDataTable(req)
-        Return dt
+        Return _Helper.ExecuteDataTable(req)
     End Function
     Public Sub UPDATE_MMDATA(ByVal strQry As String)
         Dim req As New DataRequest(_Provider)
@@ -393,7 +384,6 @@ Public Class Data_Grid_Data_Entry
         Return ReturnVal
     End Function
     Public Function OWNEDBY_MMNODES(ByVal Table_No As Integer) As Integer
-        Dim ReturnVal As Integer
         Dim Result As DataTable = Nothing
         Dim req As PrivaNor.DataRequest
         req = New PrivaNor.DataRequest(_Provider)
@@ -401,11 +391,9 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
         Result = _Helper.ExecuteDataTable(req)
-        ReturnVal = Result.Rows(0).Item("OWNED_BY")
-        Return ReturnVal
+        Return Result.Rows(0).Item("OWNED_BY")
     End Function
     Public Function NODENO_MMTABLEDEF(ByVal Table_No As Integer) As Integer
-        Dim ReturnVal As Integer
         Dim Result As DataTable = Nothing
         Dim req As PrivaNor.DataRequest
         req = New PrivaNor.DataRequest(_Provider)
@@ -413,8 +401,7 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
         Result = _Helper.ExecuteDataTable(req)
-        ReturnVal = Result.Rows(0).Item("NODE_NO")
-        Return ReturnVal
+        Return Result.Rows(0).Item("NODE_NO")
     End Function
     Public Function COL_MMDATA(ByVal Table_No As Integer, ByVal colName As String) As String
         Dim req As New DataRequest(_Provider)
@@ -422,8 +409,7 @@ Public Class Data_Grid_Data_Entry
                                          Table_No & " AND COLUMN_DESC='" & Replace(colName, "'", "''") & "'"
         req.RequestCommand = strGetColNameQry
         req.RequestCommandType = CommandType.Text
-        COL_MMDATA = _Helper.ExecuteAndReadString(req, "COLUMN_NAME")
-        Return COL_MMDATA
+        Return _Helper.ExecuteAndReadString(req, "COLUMN_NAME")
     End Function
 
 
@@ -433,7 +419,6 @@ Public Class Data_Grid_Data_Entry
     Public Function LOOKUP_LIST(ByVal Row_TP As String, ByVal TimePeriod As String, ByVal VTPeriod As String, ByVal VTable_No As Integer, ByVal ColList As String) As DataTable
         Dim strDataQry As String = "SELECT " & ColList & " FROM MMDATA WHERE TABLENO=" & VTable_No
         Dim req As New DataRequest(_Provider)
-        Dim DT_Mmdata As DataTable
         Dim ArrTP As Array
 
         If Row_TP IsNot Nothing Then
@@ -548,9 +533,7 @@ Public Class Data_Grid_Data_Entry
         End If
         req.RequestCommand = strDataQry
         req.RequestCommandType = CommandType.Text
-        DT_Mmdata = _Helper.ExecuteDataTable(req)
-
-        Return DT_Mmdata
+        Return _Helper.ExecuteDataTable(req)
     End Function
 #End Region
 
@@ -559,8 +542,7 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommand = "SEL_COLUMNS_MMCOLUMNDEF"
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
-        SelColumnsMMColumndef = _Helper.ExecuteDataTable(req)
-        Return SelColumnsMMColumndef
+        Return _Helper.ExecuteDataTable(req)
     End Function
 
     Public Function TIMEPERIOD_MMCOLUMNDEF(ByVal Table_No As Integer) As Integer
@@ -568,8 +550,7 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommand = "SEL_TIMEPERIOD_MMCOLUMNDEF"
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
-        TIMEPERIOD_MMCOLUMNDEF = _Helper.ExecuteAndReadInteger(req, "COUNT")
-        Return TIMEPERIOD_MMCOLUMNDEF
+        Return _Helper.ExecuteAndReadInteger(req, "COUNT")
     End Function
 
     Public Function TP_MMTABLEDEF(ByVal Table_No As Integer) As String
@@ -577,19 +558,16 @@ Public Class Data_Grid_Data_Entry
         req.RequestCommand = "SEL_TPERIOD_MMTABLEDEF"
         req.RequestCommandType = CommandType.StoredProcedure
         req.AddParameter("TABLENO", Table_No, DataRequest.datatype.Number)
-        TP_MMTABLEDEF = _Helper.ExecuteAndReadString(req, "TIME_PERIOD")
-        Return TP_MMTABLEDEF
+        Return _Helper.ExecuteAndReadString(req, "TIME_PERIOD")
     End Function
 
     Public Function GetTblNAme(ByVal TABLE_OWNER As String) As System.Data.DataTable
-        Dim result As New DataTable()
         Dim req As New PrivaNor.DataRequest(_Provider)
         Dim ownerValue As Decimal = Decimal.Parse(TABLE_OWNER, NumberStyles.Float, CultureInfo.InvariantCulture)
         req.RequestCommand = "Select TABLENO,TABLE_NAME from MMTABLEDEF WHERE TABLE_OWNER=" & ownerValue.ToString(CultureInfo.InvariantCulture) & " AND ACTIVE='Y'"
         req.RequestCommandType = CommandType.Text
         req.RequestTransactional = False
-        result = _Helper.ExecuteDataTable(req)
-        Return result
+        Return _Helper.ExecuteDataTable(req)
     End Function
 
 End Class 'END class definition
