@@ -174,24 +174,21 @@ Partial Public Class PseudoTables
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SVR_SEL_TABLE_MMTABLEDEF"
         objRequest.RequestCommandType = CommandType.StoredProcedure
-        Dim dt As DataTable = _Helper.ExecuteDataTable(objRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     Public Function SERVICE_COLUMN_MMCOLUMNDEF(ByVal Table_No As Integer) As DataTable
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SVR_SEL_COLUMN_MMCOLUMNDEF"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("TABLENO", Table_No, PrivaNor.DataRequest.datatype.datatypeNumeric)
-        Dim dt As DataTable = _Helper.ExecuteDataTable(objRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function SERVICE_DATA_MMDATA(ByVal StrQry As String) As DataTable
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = StrQry
         objRequest.RequestCommandType = CommandType.Text
-        Dim dt As DataTable = _Helper.ExecuteDataTable(objRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     Public Function SERVICE_INS_MMDATA_RECAL_META(ByRef TransactionList As ArrayList, ByVal Table_No As Integer, ByVal ID As String, ByVal TimePeriod As String, ByVal Node_No As Integer, ByVal ColList As String, ByVal ValList As String)
         Dim objRequest As New DataRequest(_Provider)
@@ -282,31 +279,25 @@ Partial Public Class PseudoTables
         End If
     End Function
     Public Function GetTableDescription(ByVal TABLE_NO As Integer) As String
-        Dim tblDesc As String = ""
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         objRequest.RequestCommand = "Select TABLE_NAME from MMTABLEDEF Where TABLENO = " & TABLE_NO
         objRequest.RequestCommandType = CommandType.Text
         objRequest.RequestTransactional = False
-        tblDesc = _Helper.ExecuteAndReadString(objRequest, "TABLE_NAME")
-        Return tblDesc
+        Return _Helper.ExecuteAndReadString(objRequest, "TABLE_NAME")
     End Function
     Public Function GetTimePeriod(ByVal TABLE_NO As Integer) As String
-        Dim tblper As String = ""
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         objRequest.RequestCommand = "Select TIME_PERIOD from MMTABLEDEF Where TABLENO = " & TABLE_NO
         objRequest.RequestCommandType = CommandType.Text
         objRequest.RequestTransactional = False
-        tblper = _Helper.ExecuteAndReadString(objRequest, "TIME_PERIOD")
-        Return tblper
+        Return _Helper.ExecuteAndReadString(objRequest, "TIME_PERIOD")
     End Function
     Public Function GetTblNAme(ByVal TABLE_OWNER As String, ByVal TABLENO As Integer) As DataTable
-        Dim dttbl As New DataTable
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         objRequest.RequestCommand = "Select TABLENO,TABLE_NAME from MMTABLEDEF WHERE TABLE_OWNER='" & Replace(TABLE_OWNER, "'", "''") & "' AND ACTIVE='Y' AND TABLENO NOT IN(" & TABLENO & ")"
         objRequest.RequestCommandType = CommandType.Text
         objRequest.RequestTransactional = False
-        dttbl = _Helper.ExecuteDataTable(objRequest)
-        Return dttbl
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 #End Region
 
