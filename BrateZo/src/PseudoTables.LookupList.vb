@@ -15,7 +15,6 @@ Partial Public Class PseudoTables
     Public Function LOOKUP_LIST(ByVal Row_TP As String, ByVal TimePeriod As String, ByVal VTPeriod As String, ByVal VTable_No As Integer, ByVal ColList As String, ByVal orderby As String) As DataTable
 
         Dim request As DataRequest = New DataRequest(_Provider)
-        Dim dt As DataTable
 
         Dim sqlselect As String = "SELECT " & ColList & " FROM MMDATA WHERE TABLENO=" & VTable_No
         If TimePeriod = "Y" Then
@@ -122,10 +121,7 @@ Partial Public Class PseudoTables
         request.RequestCommand = sqlselect
         request.RequestCommandType = CommandType.Text
 
-        dt = _Helper.ExecuteDataTable(request)
-
-
-        Return dt
+        Return _Helper.ExecuteDataTable(request)
     End Function
 #End Region
 
