@@ -157,7 +157,6 @@ Partial Public Class PseudoTables : Implements IDisposable
 
     Public Function GetAllFromColumns(ByVal TABLE_NO) As DataTable
         ' Construct the DataRequest object
-        Dim datTable As New DataTable
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
         With objRequest
 
@@ -169,13 +168,10 @@ Partial Public Class PseudoTables : Implements IDisposable
             .AddParameter("TABLENO", TABLE_NO, datatype.Number)
         End With
 
-        datTable = _Helper.ExecuteDataTable(objRequest)
-
-        Return datTable
+        Return _Helper.ExecuteDataTable(objRequest)
 
     End Function
     Public Function FillDDMetaUpLink(ByVal TABLE_NO, ByVal TABLE_OWNER) As DataTable
-        Dim dt As New DataTable
 
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
 
@@ -191,13 +187,10 @@ Partial Public Class PseudoTables : Implements IDisposable
 
 
         End With
-        dt = _Helper.ExecuteDataTable(objRequest)
-
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function FillDDMetaUpLinkID(ByVal TABLE_NO) As DataTable
-        Dim dt As New DataTable
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
 
         With objRequest
@@ -208,13 +201,11 @@ Partial Public Class PseudoTables : Implements IDisposable
             .AddParameter("TABLENO", TABLE_NO, datatype.Number)
 
         End With
-        dt = _Helper.ExecuteDataTable(objRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function GetExternalConType(ByVal Table_No As Integer) As System.Data.DataTable
 
-        Dim ddt As System.Data.DataTable
 
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
 
@@ -224,9 +215,7 @@ Partial Public Class PseudoTables : Implements IDisposable
 
             .AddParameter("TABLENO", Table_No, datatype.Number)
         End With
-        ddt = _Helper.ExecuteDataTable(objRequest)
-
-        Return ddt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function ExecuteTransactionsForDocApproveReview(ByRef TransactionList As ArrayList) As Integer
@@ -299,7 +288,6 @@ Partial Public Class PseudoTables : Implements IDisposable
         TimePeriodOfTable = _Helper.ExecuteAndReadString(objRequest, "TIME_PERIOD")
     End Function
     Public Function MetaNameExist(ByVal META_NAME) As DataTable
-        Dim dt As DataTable
 
         Dim objRequest As New PrivaNor.DataRequest(_Provider)
 
@@ -311,9 +299,7 @@ Partial Public Class PseudoTables : Implements IDisposable
         End With
         ' The result can hold several rows when more than one column in any table has this
         ' meta name.
-        dt = _Helper.ExecuteDataTable(objRequest)
-
-        Return dt
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function GET_TABLE_SYNOPSIS_TAB(ByVal TABLENO As Integer) As String
