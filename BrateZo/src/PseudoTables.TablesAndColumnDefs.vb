@@ -22,21 +22,17 @@ Partial Public Class PseudoTables : Implements IDisposable
     ''' returns only the COLUMN_NAME column of MMCOLUMNDEF for the given table number.
     ''' </summary>
     Public Function GetColNAme(ByVal TABLENO As Integer) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
         DataRequest.RequestCommand = "Select COLUMN_NAME from MMCOLUMNDEF WHERE TABLENO=" & TABLENO & ""
         DataRequest.RequestCommandType = CommandType.Text
         DataRequest.RequestTransactional = False
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
 
     End Function
 
 #Region "Defination"
 
     Public Function GetLoadTableLayout(ByVal TABLENO As Integer) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
 
         DataRequest.RequestCommand = "SEL_COLUMNS_TABLELAYOUT"
@@ -46,8 +42,7 @@ Partial Public Class PseudoTables : Implements IDisposable
         ' This request only reads, so it asks for no transaction.
         DataRequest.RequestTransactional = False
 
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
 
     End Function
 
@@ -58,7 +53,6 @@ Partial Public Class PseudoTables : Implements IDisposable
     ''' <param name="TABLENO">TABLENO</param>
     ''' <returns>DataTable</returns>
     Public Function GetAllColumnsDefinitionForTable(ByVal TABLENO As Integer) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
 
         DataRequest.RequestCommand = "SEL_COLUMNS_FOR_TABLE"
@@ -67,23 +61,20 @@ Partial Public Class PseudoTables : Implements IDisposable
 
         DataRequest.RequestTransactional = False
 
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
     End Function
 
     ''' <summary>
     ''' NODE_STATUS is a single character and is sent as schar, alongside the numeric OWNED_BY.
     ''' </summary>
     Public Function GetNodeFromMMTableDef(ByVal OWNED_BY As Integer, ByVal NODE_STATUS As Char) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
         DataRequest.RequestCommand = "SEL_NODE_CONTROL_BY_USER"
         DataRequest.RequestCommandType = CommandType.StoredProcedure
         DataRequest.AddParameter("OWNED_BY", OWNED_BY, PrivaNor.DataRequest.datatype.snumber)
         DataRequest.AddParameter("NODE_STATUS", NODE_STATUS, PrivaNor.DataRequest.datatype.schar)
         DataRequest.RequestTransactional = False
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
     End Function
 
     ''' <summary>
@@ -92,7 +83,6 @@ Partial Public Class PseudoTables : Implements IDisposable
     ''' <param name="TABLENO">TABLENO</param>
     ''' <returns>DataTable</returns>
     Public Function SelGroupNameTableLayout(ByVal TABLENO As Integer) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
 
         DataRequest.RequestCommand = "SEL_GROUPNAME_TABLELAYOUT"
@@ -101,8 +91,7 @@ Partial Public Class PseudoTables : Implements IDisposable
 
         DataRequest.RequestTransactional = False
 
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
     End Function
 
     ''' <summary>
@@ -186,7 +175,6 @@ Partial Public Class PseudoTables : Implements IDisposable
     End Function
 
     Public Function Select_Column_MMTableDef(ByVal TABLENO As Integer) As DataTable
-        Dim DBTable As New DataTable
         Dim DataRequest As New PrivaNor.DataRequest(_Provider)
 
         DataRequest.RequestCommand = "SEL_DATA_FROM_TABLE"
@@ -195,9 +183,7 @@ Partial Public Class PseudoTables : Implements IDisposable
 
         DataRequest.RequestTransactional = False
 
-        DBTable = _Helper.ExecuteDataTable(DataRequest)
-
-        Return DBTable
+        Return _Helper.ExecuteDataTable(DataRequest)
     End Function
 
     ''' <summary>
