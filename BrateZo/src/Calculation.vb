@@ -749,21 +749,21 @@ Public NotInheritable Class Calculation
         ' opening token at the deepest level. Array.Sort is not stable. When several groups share
         ' that depth, any of them may come last, and each one is still innermost.
         Array.Sort(Value, Position)
-        Dim EndPos As Integer = Position.GetValue(Value.Length - 1)
-        Dim StartPos As Integer = -1
+        Dim OpenPos As Integer = Position.GetValue(Value.Length - 1)
+        Dim ClosePos As Integer = -1
         Dim Count As Integer = 0
         For i As Integer = 0 To Value.Length - 1
             ' An opening token at depth d is stored as d, and its closing bracket as d - 1. An
-            ' innermost group holds no other token, so the first entry after EndPos with depth max
-            ' - 1 is the bracket that closes the group at EndPos.
-            If ((Position.GetValue(i) > EndPos) And (Value.GetValue(i) = Value.GetValue(Value.Length - 1) - 1)) Then
+            ' innermost group holds no other token, so the first entry after OpenPos with depth max
+            ' - 1 is the bracket that closes the group at OpenPos.
+            If ((Position.GetValue(i) > OpenPos) And (Value.GetValue(i) = Value.GetValue(Value.Length - 1) - 1)) Then
                 If Count = 0 Then
-                    StartPos = Position.GetValue(i)
+                    ClosePos = Position.GetValue(i)
                     Count = Count + 1
                 End If
 
-                If StartPos > Position.GetValue(i) Then
-                    StartPos = Position.GetValue(i)
+                If ClosePos > Position.GetValue(i) Then
+                    ClosePos = Position.GetValue(i)
                 End If
             End If
         Next
@@ -771,11 +771,11 @@ Public NotInheritable Class Calculation
         Position = Nothing
         Value = Nothing
         ReDim SplitCollectionBraces(1)
-        ' Mid is 1-based while EndPos is 0-based. Example: "(2+ABS(3))" has "(" at 0 with depth 1,
-        ' "ABS(" at 3 with depth 2, ")" at 8 with depth 1 and ")" at 9 with depth 0. EndPos is 3,
-        ' StartPos is 8, and Mid(Item, 4, 6) gives "ABS(3)". The position goes back as text in
+        ' Mid is 1-based while OpenPos is 0-based. Example: "(2+ABS(3))" has "(" at 0 with depth 1,
+        ' "ABS(" at 3 with depth 2, ")" at 8 with depth 1 and ")" at 9 with depth 0. OpenPos is 3,
+        ' ClosePos is 8, and Mid(Item, 4, 6) gives "ABS(3)". The position goes back as text in
         ' element 1.
-        SplitCollectionBraces = New String() {Mid(Item, EndPos + 1, StartPos - EndPos + 1), EndPos}
+        SplitCollectionBraces = New String() {Mid(Item, OpenPos + 1, ClosePos - OpenPos + 1), OpenPos}
 
     End Function
 
