@@ -828,7 +828,7 @@ Public NotInheritable Class Calculation
 
             For c = 0 To SplittedByPatterns.Length - 1 Step 1
 
-                If Not SplittedByPatterns(c).ToString.Trim = "MMMatchedExp" And Not SplittedByPatterns(c).ToString.Trim = "OpCode" Then
+                If Not SplittedByPatterns(c).Trim = "MMMatchedExp" And Not SplittedByPatterns(c).Trim = "OpCode" Then
 
                     ' Numbers and dates skip the field lookup.
                     If Not IsNumeric(SplittedByPatterns(c)) And Not IsDate(SplittedByPatterns(c)) Then
