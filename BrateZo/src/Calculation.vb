@@ -45,9 +45,7 @@ Public NotInheritable Class Calculation
 
     Private Function RemoveMeticulousChars(ByVal Expression As String) As String
 
-        Expression = Expression.ToUpper
-
-        Return Expression
+        Return Expression.ToUpper
 
     End Function
 
