@@ -44,8 +44,7 @@ Public Class Parser_SyntaxCheck
     ''' lower-case names would not match them.
     ''' </summary>
     Public Function RemoveMeticulousChars(ByVal Expression As String) As String
-        Expression = Expression.ToUpper()
-        Return Expression
+        Return Expression.ToUpper()
     End Function
 
     Public Function Match(ByVal Expression As String) As Boolean
@@ -564,8 +563,7 @@ Public Class Parser_SyntaxCheck
 
         ' Mid is 1-based, and the length includes both parentheses. For "(A+(B))", ValueToFind 3
         ' and index2 5 give Mid(Item, 4, 3) = "(B)".
-        Dim myArray() As String = New String() {Mid(Item, ValueToFind + 1, index2 - ValueToFind + 1), ValueToFind}
-        Return myArray
+        Return New String() {Mid(Item, ValueToFind + 1, index2 - ValueToFind + 1), ValueToFind}
 
     End Function
 
