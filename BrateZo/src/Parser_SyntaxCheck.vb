@@ -502,57 +502,57 @@ Public Class Parser_SyntaxCheck
         Dim myMatches As MatchCollection
         Dim [Match] As System.Text.RegularExpressions.Match = Nothing
         Dim Index As Integer
-        Dim index1 As Integer
+        Dim Depth As Integer
 
         Index = -1
 
         ' Function names are matched together with their "(", so the recorded offset is the start
         ' of the name. The extracted group then begins with the name, as in "ABS(-1)".
         myMatches = Regex.Matches(Item, "(IF\()|(\()|(\))|(ABS\()|(DATEDIFF\()|(DAY\()|(MONTH\()|(YEAR\()|(INT\()|(HOUR\()|(MINUTE\()|(SECONDS\()|(ISBLANK\()|(NOT\()|(TRIM\(|(ISNUMBER\())|(ISTEXT\()|(ISTEXT\()|(MID\()|(LEN\()")
-        index1 = 0
+        Depth = 0
         Dim myEnum As IEnumerator = myMatches.GetEnumerator()
         While myEnum.MoveNext() <> False
             [Match] = CType(myEnum.Current, System.Text.RegularExpressions.Match)
             Index = Index + 1
             ' Position holds each token's offset in Item and Value holds its depth. For "(A+(B))"
             ' the pairs are 0/1, 3/2, 5/1 and 6/0.
-            If [Match].Value = "(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = ")" Then ItemsToArrayDelPos(Index, index1, [Match].Index)
-            If [Match].Value = "IF(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "ABS(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "DATEDIFF(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "DAY(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "MONTH(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "YEAR(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "INT(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "HOUR(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "MINUTE(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "SECONDS(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "ISBLANK(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "NOT(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "TRIM(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "ISNUMBER(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "ISTEXT(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "MID(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
-            If [Match].Value = "LEN(" Then ItemsToArrayAddPos(Index, index1, [Match].Index)
+            If [Match].Value = "(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = ")" Then ItemsToArrayDelPos(Index, Depth, [Match].Index)
+            If [Match].Value = "IF(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "ABS(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "DATEDIFF(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "DAY(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "MONTH(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "YEAR(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "INT(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "HOUR(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "MINUTE(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "SECONDS(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "ISBLANK(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "NOT(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "TRIM(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "ISNUMBER(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "ISTEXT(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "MID(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
+            If [Match].Value = "LEN(" Then ItemsToArrayAddPos(Index, Depth, [Match].Index)
         End While
         ' This sorts by depth and carries the offsets along, so the last entry is an opener at the
         ' greatest depth. Array.Sort is unstable, so with ties any deepest opener may come last.
         Array.Sort(Value, Position)
 
-        Dim ValueToFind As Integer = Position.GetValue(Value.Length - 1)
-        Dim index2 As Integer = -1
+        Dim OpenPos As Integer = Position.GetValue(Value.Length - 1)
+        Dim ClosePos As Integer = -1
         Dim Count As Integer = 0
         For K As Integer = 0 To Value.Length - 1
             ' The nearest ')' after the opener that stores depth one lower is its own closing
             ' parenthesis.
-            If Position.GetValue(K) > ValueToFind And Value.GetValue(K) = Value.GetValue(Value.Length - 1) - 1 Then
+            If Position.GetValue(K) > OpenPos And Value.GetValue(K) = Value.GetValue(Value.Length - 1) - 1 Then
                 If Count = 0 Then
-                    index2 = Position.GetValue(K)
+                    ClosePos = Position.GetValue(K)
                     Count = Count + 1
                 End If
-                If index2 > Position.GetValue(K) Then
-                    index2 = Position.GetValue(K)
+                If ClosePos > Position.GetValue(K) Then
+                    ClosePos = Position.GetValue(K)
                 End If
             End If
         Next
@@ -561,9 +561,9 @@ Public Class Parser_SyntaxCheck
         Position = Nothing
         Value = Nothing
 
-        ' Mid is 1-based, and the length includes both parentheses. For "(A+(B))", ValueToFind 3
-        ' and index2 5 give Mid(Item, 4, 3) = "(B)".
-        Return New String() {Mid(Item, ValueToFind + 1, index2 - ValueToFind + 1), ValueToFind}
+        ' Mid is 1-based, and the length includes both parentheses. For "(A+(B))", OpenPos 3
+        ' and ClosePos 5 give Mid(Item, 4, 3) = "(B)".
+        Return New String() {Mid(Item, OpenPos + 1, ClosePos - OpenPos + 1), OpenPos}
 
     End Function
 
