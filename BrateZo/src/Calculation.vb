@@ -691,7 +691,7 @@ Public NotInheritable Class Calculation
 
     Private Function SplitCollectionBraces(ByRef Item As String) As String()
         Dim PopIndex As Integer
-        Dim TPopIndex As Integer
+        Dim Depth As Integer
         Dim MColl As MatchCollection
         Dim M As Match = Nothing
         PopIndex = -1
@@ -703,43 +703,43 @@ Public NotInheritable Class Calculation
             PopIndex += 1
             Select Case M.Value
                 Case "("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case ")"
-                    Me.ItemsToArrayDelPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayDelPos(PopIndex, Depth, M.Index)
                 Case "IF("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "ABS("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "DATEDIFF("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "DAY("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "MONTH("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "YEAR("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "INT("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "HOUR("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "MINUTE("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "SECONDS("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "ISBLANK("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "NOT("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "TRIM("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "ISNUMBER("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "ISTEXT("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "MID("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
                 Case "LEN("
-                    Me.ItemsToArrayAddPos(PopIndex, TPopIndex, M.Index)
+                    Me.ItemsToArrayAddPos(PopIndex, Depth, M.Index)
             End Select
         Next
 
