@@ -125,12 +125,12 @@ Public Class Parser_SyntaxCheck
     ''' False.
     ''' </summary>
     Private Function ValidatePattern(ByVal SplittedStr As String, ByVal Pos As Integer) As Boolean
-        Dim myPatternsDictionary As PCollection.PatternsParam
+        Dim myPattern As PCollection.PatternsParam
 
 
-        For Each myPatternsDictionary In MMPattern.Patterns
-            If Regex.Matches(SplittedStr, myPatternsDictionary.Pattern.ToString()).Count > 0 Then
-                Select Case myPatternsDictionary.PName
+        For Each myPattern In MMPattern.Patterns
+            If Regex.Matches(SplittedStr, myPattern.Pattern.ToString()).Count > 0 Then
+                Select Case myPattern.PName
                     Case "IF"
                         Return Validate_IF_Pattern(SplittedStr)
                     Case "ABS"
@@ -477,16 +477,16 @@ Public Class Parser_SyntaxCheck
         ' not checked as operands.
         Dim SplitPattern As String = "\+|\-|\*|\/|\&|\,|NOW|TODAY|DATETIME|<=|=>|>|<|<>|>=|=<|="
         Dim myMatched As Boolean = False
-        Dim MyOperatorsArray() As String = Regex.Split(SplittedString, SplitPattern)
-        For I As Integer = 0 To MyOperatorsArray.Length - 1
+        Dim MyOperandsArray() As String = Regex.Split(SplittedString, SplitPattern)
+        For I As Integer = 0 To MyOperandsArray.Length - 1
             myMatched = False
             For Each myOption In MMPattern.Patterns
                 ' A piece passes if any pattern occurs anywhere in its trimmed text.
-                If MyOperatorsArray(I).Length > 0 AndAlso Regex.Matches(Trim(MyOperatorsArray(I)), myOption.Pattern.ToString()).Count > 0 Then
+                If MyOperandsArray(I).Length > 0 AndAlso Regex.Matches(Trim(MyOperandsArray(I)), myOption.Pattern.ToString()).Count > 0 Then
                     myMatched = True
                 End If
             Next
-            If MyOperatorsArray(I).Length > 0 AndAlso myMatched = False Then
+            If MyOperandsArray(I).Length > 0 AndAlso myMatched = False Then
                 Return False
             End If
         Next
