@@ -214,7 +214,7 @@ Friend Module OdbcMMHelper
 
         Try
             ' Get a window handle.
-            window = CType(GetActiveWindow(), IntPtr)
+            window = GetActiveWindow()
 
             ' Call SQLDriverConnect.
             SQLDriverConnect(hDbc, window, connstr, _
