@@ -124,7 +124,7 @@ Public Class CommanClass_MMData
     End Function
 
     Public Function MM_GetSheetName(ByVal FileName As String) As String
-        Return MMExcel.Return_All_ExcelSheetName(FileName).ToString
+        Return MMExcel.Return_All_ExcelSheetName(FileName)
     End Function
 
     Public Function MM_DeleteFile(ByVal FileName As String) As String
