@@ -134,7 +134,7 @@ Public Class MMOdbc
 
     Public Function MM_GetSheetName(ByVal FileName As String) As String
 
-        Return MMExcel.Return_All_ExcelSheetName(FileName).ToString
+        Return MMExcel.Return_All_ExcelSheetName(FileName)
 
     End Function
 
