@@ -45,7 +45,7 @@ Friend Module OdbcMMHelper
     Private Const DEFAULT_RESULT_SIZE As Short = 1024
     Private Const SQL_FETCH_NEXT As UShort = 1
     ''' <summary>
-    ''' Used as the buffer length for str1 and str2, which were sized with DEFAULT_RESULT_SIZE;
+    ''' Used as the buffer length for dsnName and dsnDescription, which were sized with DEFAULT_RESULT_SIZE;
     ''' it must not exceed that capacity.
     ''' </summary>
     Private Const SQL_MAX_DSN_LENGTH As Short = 1024
@@ -115,10 +115,10 @@ Friend Module OdbcMMHelper
 
         Dim hdlConn As IntPtr
         Dim intP As IntPtr
-        Dim str1 As New StringBuilder(DEFAULT_RESULT_SIZE)
-        Dim str2 As New StringBuilder(DEFAULT_RESULT_SIZE)
-        Dim res1, res2 As Short
-        Dim res3 As Object = SQL_SUCCESS
+        Dim dsnName As New StringBuilder(DEFAULT_RESULT_SIZE)
+        Dim dsnDescription As New StringBuilder(DEFAULT_RESULT_SIZE)
+        Dim dsnNameLength, descriptionLength As Short
+        Dim fetchResult As Object = SQL_SUCCESS
         Dim count As Integer = 0
         GetDSNLists = String.Empty
 
@@ -146,23 +146,23 @@ Friend Module OdbcMMHelper
                     ' Enumerate the data sources and add their names
                     ' to the list. Loop until SQLDataSources
                     ' returns a error.
-                    While res3 = SQL_SUCCESS
-                        res3 = SQLDataSources(hdlConn, _
+                    While fetchResult = SQL_SUCCESS
+                        fetchResult = SQLDataSources(hdlConn, _
                             SQL_FETCH_NEXT, _
-                            str1, SQL_MAX_DSN_LENGTH, _
-                            res1, str2, _
-                            SQL_MAX_DSN_LENGTH, res2)
+                            dsnName, SQL_MAX_DSN_LENGTH, _
+                            dsnNameLength, dsnDescription, _
+                            SQL_MAX_DSN_LENGTH, descriptionLength)
 
                         ' If the error is that there are no more, break.
-                        If (res3 <> SQL_SUCCESS) Then
+                        If (fetchResult <> SQL_SUCCESS) Then
                             ' Only SQL_SUCCESS keeps the loop going; SQL_NO_DATA at the end of
                             ' the list, or any other return code, stops it.
                             Exit While
                         End If
                         If count = 0 Then
-                            GetDSNLists = str1.ToString
+                            GetDSNLists = dsnName.ToString
                         Else
-                            GetDSNLists = GetDSNLists + "," + str1.ToString
+                            GetDSNLists = GetDSNLists + "," + dsnName.ToString
                         End If
                         count = count + 1
 
