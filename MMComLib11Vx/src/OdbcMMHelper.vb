@@ -65,7 +65,7 @@ Friend Module OdbcMMHelper
     Private Function GetActiveWindow() As IntPtr
     End Function
 
-    Private Declare Function SQLConfigDataSource Lib "ODBCCP32.DLL" (ByVal hwndParent As IntPtr, ByVal ByValfRequest As Short, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Integer
+    Private Declare Function SQLConfigDataSource Lib "ODBCCP32.DLL" (ByVal hwndParent As IntPtr, ByVal fRequest As Short, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Integer
 
 
     Private HandlerFrm As System.Windows.Forms.Form
