@@ -496,9 +496,9 @@ Public NotInheritable Class SQLDataHelper
     Public Function ExecuteNonQuery(ByVal request As DataRequest) As Integer Implements ISQLDataHelper.ExecuteNonQuery
         'create a new instance of a integer with a value
         Dim RequestTransaction As SqlTransaction
-        ' Holds the rows affected, not an identity value. SqlCommand.ExecuteNonQuery also returns
-        ' -1 for statements that report no row count, so -1 here does not by itself mean failure.
-        Dim intIdentityValue As Integer
+        ' SqlCommand.ExecuteNonQuery also returns -1 for statements that report no row count, so
+        ' -1 here does not by itself mean failure.
+        Dim rowsAffected As Integer
         Try
             'set up the new connection
             Connection = New SqlConnection
@@ -538,7 +538,7 @@ Public NotInheritable Class SQLDataHelper
             End If
 
             'execute the command
-            intIdentityValue = Command.ExecuteNonQuery()
+            rowsAffected = Command.ExecuteNonQuery()
 
             If request.RequestTransactional Then
                 'commit the trans
@@ -553,14 +553,14 @@ Public NotInheritable Class SQLDataHelper
             If request.RequestTransactional AndAlso RequestTransaction IsNot Nothing Then
                 RequestTransaction.Rollback()
             End If
-            intIdentityValue = -1
+            rowsAffected = -1
         Catch ex As Exception
             request.RequestException = ex
 
             If request.RequestTransactional AndAlso RequestTransaction IsNot Nothing Then
                 RequestTransaction.Rollback()
             End If
-            intIdentityValue = -1
+            rowsAffected = -1
 
             Error_.WriteErrorLog(ex, request)
         Finally
@@ -572,7 +572,7 @@ Public NotInheritable Class SQLDataHelper
             Connection.Dispose()
         End Try
 
-        Return intIdentityValue
+        Return rowsAffected
     End Function
 
     Public Function ExecuteScalar(ByVal request As DataRequest) As Integer Implements ISQLDataHelper.ExecuteScalar
@@ -755,7 +755,7 @@ Public NotInheritable Class SQLDataHelper
     ''' </summary>
     Public Function ExecuteNonQueryTransactional(ByVal TransactionItems As ArrayList) As Integer Implements ISQLDataHelper.ExecuteNonQueryTransactional
         'create a new instance of a integer with a value
-        Dim intIdentityValue As Integer
+        Dim rowsAffected As Integer
         Dim Request As DataRequest = Nothing
         'set up the new connection
         Connection = New SqlConnection
@@ -796,7 +796,7 @@ Public NotInheritable Class SQLDataHelper
                 Command.CommandTimeout = 850 'prevents timeout on query request
 
                 'execute the command
-                intIdentityValue = Command.ExecuteNonQuery()
+                rowsAffected = Command.ExecuteNonQuery()
 
                 ' The commit happens at the item carrying both RequestTransactional and
                 ' RequestCommit. If no item carries both, nothing is committed, because closing
@@ -811,19 +811,19 @@ Public NotInheritable Class SQLDataHelper
             If Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
                 Transaction.Rollback()
             End If
-            intIdentityValue = -1
+            rowsAffected = -1
             ' Request still holds the item that was running when the failure occurred, so the log
             ' names that item. RequestException is not set on any item in this method.
             Error_.WriteErrorLog(ex, Request)
             ' The Finally block still runs before this Return leaves the method.
-            Return intIdentityValue
+            Return rowsAffected
         Catch ex As Exception
             Error_.WriteErrorLog(ex, Request)
             If Transaction IsNot Nothing AndAlso Transaction.Connection IsNot Nothing Then
                 Transaction.Rollback()      'Rollback
             End If
-            intIdentityValue = -1
-            Return intIdentityValue
+            rowsAffected = -1
+            Return rowsAffected
         Finally
 
             If Not (Connection.State = ConnectionState.Closed) Then
@@ -841,7 +841,7 @@ Public NotInheritable Class SQLDataHelper
         End Try
         ' Returns the row count of the last command only, not a total: items affecting 3, 5 and 2
         ' rows return 2.
-        Return intIdentityValue
+        Return rowsAffected
     End Function
 
 #End Region
