@@ -187,7 +187,7 @@ Public Class Parser_SyntaxCheck
         ' (?(?=\s*)\s*|^\s) always takes its first branch, because \s* can match nothing; it
         ' therefore acts as optional whitespace. Both dates must be DATE1 to DATE10 or TODAY,
         ' followed by one of the quoted unit codes.
-        MMPattern.AddPattern("DATEDIFF", "\bDATEDIFF\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|TODAY)(?(?=\s*)\s*|^\s),(?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|TODAY)(?(?=\s*)\s*|^\s),(?(?=\s*)\s*|^\s)(""HH""|""ELLEDEX""|""SS""|""D""|""M"")(?(?=\s*)\s*|^\s)\)")
+        MMPattern.AddPattern("DATEDIFF", "\bDATEDIFF\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|TODAY)(?(?=\s*)\s*|^\s),(?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|TODAY)(?(?=\s*)\s*|^\s),(?(?=\s*)\s*|^\s)(""HH""|""MM""|""SS""|""D""|""M"")(?(?=\s*)\s*|^\s)\)")
         ' For DATE10, the [1-9] branch first takes DATE1, fails at "0", and then backtracks to
         ' 1[0].
         MMPattern.AddPattern("DAY", "\bDAY\((?(?=\s*)\s*|^\s)(?(?=DATE([1-9]|1[0]))DATE([1-9]|1[0])|(?(?=TODAY)TODAY|DATETIME))(?(?=\s*)\s*|^\s)\)")
