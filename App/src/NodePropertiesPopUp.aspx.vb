@@ -93,43 +93,37 @@ Public Class Nodes_NodePropertiesPopUp
     Public Function ParentControlChange(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempAvailableParent, SharedValues.TempParentTable)
         GetAddSiblingsOnPS(CInt(Value))
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
 
     <AjaxPro.AjaxMethod()> _
     Public Function ChildControlChange(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempAvailableChild, SharedValues.TempChildTable)
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
 
     <AjaxPro.AjaxMethod()> _
     Public Function SiblingControlChange(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempAvailableSibling, SharedValues.TempSiblingTable)
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
 
     <AjaxPro.AjaxMethod()> _
     Public Function ParentControlDelete(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempParentTable, SharedValues.TempAvailableParent)
         GetDeleteSiblingsOnPS(CInt(Value))
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
 
     <AjaxPro.AjaxMethod()> _
     Public Function ChildControlDelete(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempChildTable, SharedValues.TempAvailableChild)
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
     <AjaxPro.AjaxMethod()> _
     Public Function SiblingControlDelete(ByVal Value As String) As String
         AddDeleteRows(CInt(Value), SharedValues.TempSiblingTable, SharedValues.TempAvailableSibling)
-        Dim RenderedString As String = DrawAjaxItemsInPanel()
-        Return RenderedString
+        Return DrawAjaxItemsInPanel()
     End Function
 
     <AjaxPro.AjaxMethod()> _
