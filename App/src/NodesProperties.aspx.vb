@@ -199,8 +199,7 @@ Partial Class Nodes_NodesProperties
 
     Private Function SiblingOnChild(ByVal NodeNum As Integer) As DataTable
         CommonNodes = New CommonFunctions(Connection.Provider, Connection.Strings)
-        Dim tblNode As DataTable = CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
-        Return tblNode
+        Return CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
     End Function
 
     Private Sub GetAddSiblingsOnPS(ByVal NodeNum As Integer)
@@ -614,8 +613,7 @@ Partial Class Nodes_NodesProperties
 
         StringTableForChild = "</td></tr></table></td><td style=""vertical-align:top; height:100%; text-align:center; width:34% ""><table border=""0"" style=""text-align:left; width:100%; height:100%;border:1px;border-color:Gray; border-style:solid;""><tr><td style=""vertical-align:top; height:100%;""><span  class=""gNormalText"" style=""position:absolute; margin-top:-10px;background-color:#FFFFFF""> " & ChrW(160) & " Child: " & ChrW(160) & " </span><table  style=""text-align:left;width:100%;""><tr><td></td></tr></table> <div id=""ctl00_ContentPlaceHolder1_PanelChild"" style=""height:100%;width:100%;overflow:auto;text-align:center;""><span id=""ctl00_ContentPlaceHolder1_ChildControl"">" & StringTableForChild
         StringTableForChild &= "</td></tr>" & vbTab & "</table></td></tr></table>"
-        Dim FinalString As String = StringTableForParent & StringTableForSibling & StringTableForChild
-        Return FinalString
+        Return StringTableForParent & StringTableForSibling & StringTableForChild
     End Function
 
     Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
