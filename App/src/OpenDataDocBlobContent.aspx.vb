@@ -135,8 +135,7 @@ Public Class Document_OpenDataDocBlobContent
         oStream.Close()
 
         Dim oMemoey As New MemoryStream(oByte)
-        Dim oByte2 As Byte() = oMemoey.ToArray
-        Return oByte2
+        Return oMemoey.ToArray
     End Function
 
 End Class
