@@ -371,8 +371,7 @@ Partial Public Class Common_Grant
         Dim sw As New StringWriter()
         Dim hw As New HtmlTextWriter(sw)
         MMGrantGrid1.RenderControl(hw)
-        Dim gset As String = GetParsedString(sw.ToString())
-        Return gset
+        Return GetParsedString(sw.ToString())
 
     End Function
     <AjaxPro.AjaxMethod()> _
@@ -431,8 +430,7 @@ Partial Public Class Common_Grant
         Dim hw As New HtmlTextWriter(sw)
         MMGrantGrid1.RenderControl(hw)
         Dim test As String = sw.ToString()
-        Dim gset As String = GetParsedString(sw.ToString())
-        Return gset
+        Return GetParsedString(sw.ToString())
 
     End Function
     <AjaxPro.AjaxMethod()> _
