@@ -174,8 +174,7 @@ Public Class Nodes_NewChildNode
         StreamStringChildControl = StreamStringChildControl + "</td></tr>" & vbTab & "</table></td></tr></table>"
         '''''<!------------------------->
 
-        Dim ResponseString = StreamStringParentControl & StreamStringSiblingControl & StreamStringChildControl
-        Return ResponseString
+        Return StreamStringParentControl & StreamStringSiblingControl & StreamStringChildControl
     End Function
 
     Private Shared Function JsStringEncode(ByVal value As String) As String
