@@ -158,8 +158,7 @@ Public Class Nodes_AddNewNode
     ''' </summary>
     Private Function SiblingOnChild(ByVal NodeNum As Integer) As DataTable
         CommonNodes = New MM_CommonFunctions.CommonFunctions(Connection.Provider, Connection.Strings)
-        Dim Dtable As DataTable = CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
-        Return Dtable
+        Return CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
     End Function
 
     ''' <summary>
