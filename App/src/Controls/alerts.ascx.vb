@@ -62,9 +62,9 @@ Public Class Controls_Alerts
             ' image clicks never reach grd_ImageClick. ViewState holds the type shown last time;
             ' if the dropdown still matches it, the same view is rebuilt here. If it changed,
             ' LoadAlertTypeSection rebuilds instead.
-            If Me.ViewState("AlertType").ToString = CType("0", String) And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
+            If Me.ViewState("AlertType").ToString = "0" And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
                 ListAllAlertDateWise()
-            ElseIf Me.ViewState("AlertType").ToString = CType("1", String) And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
+            ElseIf Me.ViewState("AlertType").ToString = "1" And drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
                 ListAllAlertTypeDetails()
             ElseIf drpAlertType.SelectedValue = Me.ViewState("AlertType").ToString Then
                 ListSelectedAlertType(UserID, Me.ViewState("AlertType").ToString)
@@ -180,7 +180,7 @@ Public Class Controls_Alerts
             alertType = row.Item("ALERT_TYPE").ToString
             ' "0" and "1" are view modes rather than alert types, so they get no grid. ALERT_REF
             ' limits each grid to that one alert.
-            If alertType <> CType("0", String) And alertType <> CType("1", String) Then
+            If alertType <> "0" And alertType <> "1" Then
                 dsAlertDetail = ListAlertDetailTypeWise(UserID, alertType, CType(row("ALERT_REF"), String))
                 grd = New AlertGrid
                 AddHandler grd.ImageClick, AddressOf Me.grd_ImageClick
@@ -225,7 +225,7 @@ Public Class Controls_Alerts
 
             ' Column 0 is the type code and column 1 its description, which becomes the grid
             ' header.
-            If rows(j)(0).ToString <> CType("0", String) And rows(j)(0).ToString <> CType("1", String) Then
+            If rows(j)(0).ToString <> "0" And rows(j)(0).ToString <> "1" Then
 
                 'GETS THE ROW DETAIL OF AN ALERTTYPE WISE
                 ds = ListAlertDetailTypeWise(UserID, rows(j)(0).ToString)
@@ -326,24 +326,24 @@ Public Class Controls_Alerts
         Dim ControlID As String = sender.ID.ToString
         Dim RecordsAffected As Integer
 
-        If ControlID = CType("MMDeleteImg", String) Then ' DELETING THE ALERT
+        If ControlID = "MMDeleteImg" Then ' DELETING THE ALERT
 
             DELETE_ALERT(Integer.Parse(toDelete))
             ' Redirecting after the delete makes a fresh request rebuild the list without the
             ' removed alert.
             Response.Redirect("home.aspx")
 
-        ElseIf ControlID = CType("MMBlueEyeImg", String) Or ControlID = CType("MMGreenEyeImg", String) Then 'CREATING A WATCH ON A DOCUMENT
+        ElseIf ControlID = "MMBlueEyeImg" Or ControlID = "MMGreenEyeImg" Then 'CREATING A WATCH ON A DOCUMENT
 
             ' For eye clicks the reference must be numeric, or CInt throws before the redirect.
             Dim RefNumber As Integer = CInt(refNo)
             Response.Redirect("Alert/WatchDocument.aspx?Type=" & alertType & "&RefNo=" & RefNumber)
 
-        ElseIf ControlID = CType("MMViewImg", String) Then 'VIEWING A PROPERTY OF AN ALERTE
+        ElseIf ControlID = "MMViewImg" Then 'VIEWING A PROPERTY OF AN ALERTE
 
             DisplayPropertiesWindow(toDelete, alertType, refNo)
 
-        ElseIf ControlID = CType("MMStatusImg", String) Then 'UPDATE THE STATUS OF THE SUB NODE ON A PENDING NODE
+        ElseIf ControlID = "MMStatusImg" Then 'UPDATE THE STATUS OF THE SUB NODE ON A PENDING NODE
 
             RecordsAffected = ObjNode.ProcessNodeStatusRequest(CInt(refNo))
 
@@ -356,7 +356,7 @@ Public Class Controls_Alerts
     '-- ELSE GIVES A MESSAGE THAT DATA DOES NOT EXIST OR DELETED
     Private Sub DisplayPropertiesWindow(ByVal GrdItem As String, ByVal AlertType As String, ByVal AlertRefNo As String)
         Dim AlertCount As Integer
-        If AlertType = CType("D", String) Then
+        If AlertType = "D" Then
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             ' The item opens only when exactly one matching alert exists. Zero or several show the
             ' error label instead.
@@ -366,7 +366,7 @@ Public Class Controls_Alerts
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
             End If
-        ElseIf AlertType = CType("T", String) Or AlertType = CType("I", String) Then
+        ElseIf AlertType = "T" Or AlertType = "I" Then
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             If AlertCount = CType(1, Integer) Then
                 Response.Redirect("Table/DataTableContentDefinition.aspx?RefNo=" & AlertRefNo)
@@ -374,7 +374,7 @@ Public Class Controls_Alerts
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
             End If
-        ElseIf AlertType = CType("N", String) Or AlertType = CType("P", String) Then
+        ElseIf AlertType = "N" Or AlertType = "P" Then
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             If AlertCount = CType(1, Integer) Then
                 Response.Redirect("Nodes/NodesProperties.aspx?NodeID=" & AlertRefNo)
@@ -382,13 +382,13 @@ Public Class Controls_Alerts
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
             End If
-        ElseIf AlertType = CType("S", String) Then
+        ElseIf AlertType = "S" Then
             ' S, R, A and C redirect without the existence check used for the other types.
             Response.Redirect("Nodes/NodeStatusReporting.aspx?NODE_NUM=" & AlertRefNo)
 
-        ElseIf AlertType = CType("R", String) Or AlertType = CType("A", String) Or AlertType = CType("C", String) Then
+        ElseIf AlertType = "R" Or AlertType = "A" Or AlertType = "C" Then
             Response.Redirect("Document/DocumentRejectionApproval.aspx?DOC_NO=" & AlertRefNo & "&MODE_TYPE=" & AlertType)
-        ElseIf AlertType = CType("O", String) Or AlertType = CType("Q", String) Or AlertType = CType("E", String) Then
+        ElseIf AlertType = "O" Or AlertType = "Q" Or AlertType = "E" Then
             Dim seperator() As String = Nothing
             Dim recordID As String
             Dim NodeID As String = ""
@@ -443,13 +443,13 @@ Public Class Controls_Alerts
             ' lists in step, or the cast below finds a different image. Here the data row is read
             ' by position: index 2 as the type and index 1 as the reference number, whatever order
             ' the grid columns have.
-            If e.Item.DataItem(2).ToString.ToUpper = CType("D", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("N", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("T", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("R", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("A", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("P", String) _
-                  Or e.Item.DataItem(2).ToString.ToUpper = CType("I", String) Then
+            If e.Item.DataItem(2).ToString.ToUpper = "D" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "N" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "T" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "R" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "A" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "P" _
+                  Or e.Item.DataItem(2).ToString.ToUpper = "I" Then
 
                 If oCommon.CheckDocHasWatch(UserID, e.Item.DataItem(2).ToString, CInt(e.Item.DataItem(1).ToString)) Then
                     ' Controls(5) is the template cell only when the date column is bound:
