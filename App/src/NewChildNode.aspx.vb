@@ -78,7 +78,7 @@ Public Class Nodes_NewChildNode
         ParentControl.ID = "ParentControl"
         ParentControl.ButtonCSS = "gButton"
         ParentControl.TextboxCSS = "gTextField"
-        ParentControl.DropDownAutoPostBack = CBool("False")
+        ParentControl.DropDownAutoPostBack = False
         ParentControl.DropDownScriptAttributes = "JavaScript:AjaxParentControlChange(this.value);"
         ParentControl.ButtonScriptAttributes = "JavaScript:AjaxParentControlDelete(this.name);return false;"
         ParentControl.ChildDataSource = SharedValues.TempParentTable
@@ -98,7 +98,7 @@ Public Class Nodes_NewChildNode
         ChildControl.ID = "ChildControl"
         ChildControl.ButtonCSS = "gButton"
         ChildControl.TextboxCSS = "gTextField"
-        ChildControl.DropDownAutoPostBack = CBool("False")
+        ChildControl.DropDownAutoPostBack = False
         ChildControl.DropDownScriptAttributes = "JavaScript:AjaxChildControlChange(this.value);"
         ChildControl.ButtonScriptAttributes = "JavaScript:AjaxChildControlDelete(this.name);return false;"
         ChildControl.ChildDataSource = SharedValues.TempChildTable
@@ -118,7 +118,7 @@ Public Class Nodes_NewChildNode
         SiblingControl.ID = "SiblingControl"
         SiblingControl.ButtonCSS = "gButton"
         SiblingControl.TextboxCSS = "gTextField"
-        SiblingControl.DropDownAutoPostBack = CBool("False")
+        SiblingControl.DropDownAutoPostBack = False
         SiblingControl.DropDownScriptAttributes = "JavaScript:AjaxSiblingControlChange(this.value);"
         SiblingControl.ButtonScriptAttributes = "JavaScript:AjaxSiblingControlDelete(this.name);return false;"
         SiblingControl.ChildDataSource = SharedValues.TempSiblingTable
