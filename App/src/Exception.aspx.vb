@@ -7,16 +7,16 @@ Partial Public Class External_Exception
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        Dim strErr As System.Exception
+        Dim lastError As System.Exception
         ErrorDets.Text = ""
         Try
 
-            strErr = Server.GetLastError
+            lastError = Server.GetLastError
 
-            ErrorDets.Text = ErrorDets.Text & "Error Details : " & strErr.Message.ToString
+            ErrorDets.Text = ErrorDets.Text & "Error Details : " & lastError.Message.ToString
             ' Without an inner exception this line throws; the empty Catch keeps the text added so
             ' far and still reaches Session.Abandon.
-            ErrorDets.Text = ErrorDets.Text & " - " & strErr.InnerException.Message.ToString & " - " & strErr.Source.ToString()
+            ErrorDets.Text = ErrorDets.Text & " - " & lastError.InnerException.Message.ToString & " - " & lastError.Source.ToString()
 
         Catch ex As Exception
 
