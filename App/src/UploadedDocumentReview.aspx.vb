@@ -21,7 +21,7 @@ Public Class Document_UploadedDocumentReview
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim intDocNo As Integer
         Dim strUserID As String = ""
-        Dim strVERISON As String = ""
+        Dim strVersion As String = ""
         Dim DtReviewdata As DataTable
 
         Provider = ConfigurationManager.AppSettings("Provider")
@@ -32,10 +32,10 @@ Public Class Document_UploadedDocumentReview
         If Request.Params.Count > 0 Then
             intDocNo = Request.Params("DOC_NO")
             strUserID = Request.Params("USER_ID")
-            strVERISON = Request.Params("VERSION")
+            strVersion = Request.Params("VERSION")
         End If
         If IsPostBack = False Then
-            DtReviewdata = objDocument.SELECT_DOC_REVIEW_BLOB(intDocNo, strVERISON, strUserID)
+            DtReviewdata = objDocument.SELECT_DOC_REVIEW_BLOB(intDocNo, strVersion, strUserID)
             If DtReviewdata IsNot Nothing AndAlso DtReviewdata.Rows.Count > 0 Then
                 GrdDocReviewBlob.DataSource = DtReviewdata
                 GrdDocReviewBlob.DataBind()
