@@ -33,7 +33,6 @@ Public Class OOFS_POPUP
     <AjaxPro.AjaxMethod(AjaxPro.HttpSessionStateRequirement.ReadWrite)> _
     Public Function UPDATE_OOFS(ByVal x As String) As String
 
-        Dim strMsg As String
         Dim Result As Integer
 
         Dim provider As String
@@ -47,9 +46,8 @@ Public Class OOFS_POPUP
         ' The cleared user always comes from the session's UserID, never from the argument.
         Result = Obj_User.CLEAR_OOF_DETAILS(CInt(Session.Item("UserID")))
 
-        strMsg = ""
         ' Always empty, whatever CLEAR_OOF_DETAILS returned.
-        Return strMsg
+        Return ""
 
     End Function
 End Class
