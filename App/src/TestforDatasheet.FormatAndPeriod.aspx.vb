@@ -2,9 +2,7 @@ Partial Class Table_TestforDatasheet
     Inherits System.Web.UI.Page
 
     Public Function RequiredFormat(ByVal DateFormat As String, ByVal DateValue As Object) As Object
-        Dim _FinalDate As Object
-        _FinalDate = DateValue
-        Return _FinalDate
+        Return DateValue
     End Function
     Public Function NewColValue(ByVal Colvalue As String, ByVal ColFormat As String) As String
         Dim _NewValue As String = ""
@@ -50,9 +48,7 @@ Partial Class Table_TestforDatasheet
                 _colStringLength = _colStringLength - 1
             Loop
         End If
-        Dim _newcolvalue As String
-        _newcolvalue = Colvalue
-        Return _newcolvalue
+        Return Colvalue
     End Function
     ''' <summary>
     ''' A code other than I, M, W, Q or Y returns an empty string.
@@ -103,10 +99,7 @@ Partial Class Table_TestforDatasheet
             Case Is = "Y"
                 _getTp = Now.Year
         End Select
-        Dim _returnTperiod As String
-
-        _returnTperiod = _getTp
-        Return _returnTperiod
+        Return _getTp
     End Function
     Protected Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         ' Returns to the summary page, passing tableno as TabNo.
