@@ -13,7 +13,7 @@ Partial Class Table_TestforDatasheet
         ' "12.50" and "12.0" stay as they are.
         If ColFormat.IndexOf("#") = 0 Then
             If Colvalue.Contains(".") Then
-                Dim _values As String = Colvalue.ToString
+                Dim _values As String = Colvalue
                 Dim _parts As Array
                 _parts = _values.Split(".")
                 If _parts(1).ToString = "00" Then
@@ -40,7 +40,7 @@ Partial Class Table_TestforDatasheet
                             _colStringLength = _colStringLength - 1
                         Loop
                         If _NewValue <> "" Then
-                            Colvalue = Colvalue.ToString.Replace(_NewValue, "")
+                            Colvalue = Colvalue.Replace(_NewValue, "")
                         End If
                         _NewValue = ""
                 End Select
