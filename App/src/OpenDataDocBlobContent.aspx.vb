@@ -60,11 +60,11 @@ Public Class Document_OpenDataDocBlobContent
                 If Not IsNothing(_dr) Then
                     While _dr.Read()
 
-                        If Not IsDBNull(CType(_dr, IDataRecord)("DOC_BLOB")) Then
-                            _Img = CType(CType(_dr, IDataRecord)("DOC_BLOB"), Byte())
+                        If Not IsDBNull(_dr("DOC_BLOB")) Then
+                            _Img = CType(_dr("DOC_BLOB"), Byte())
                         End If
-                        If Not IsDBNull(CType(_dr, IDataRecord)("SUBMISSION_URL")) Then
-                            Ext = CType(_dr, IDataRecord)("SUBMISSION_URL").ToString
+                        If Not IsDBNull(_dr("SUBMISSION_URL")) Then
+                            Ext = _dr("SUBMISSION_URL").ToString
                             If Ext.LastIndexOf(".") >= 0 Then Ext = Ext.Substring(Ext.LastIndexOf("."), Ext.Length - Ext.LastIndexOf("."))
                         End If
 
