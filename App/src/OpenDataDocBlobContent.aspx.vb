@@ -134,8 +134,8 @@ Public Class Document_OpenDataDocBlobContent
         oStream.Read(oByte, 0, oByte.Length)
         oStream.Close()
 
-        Dim oMemoey As New MemoryStream(oByte)
-        Return oMemoey.ToArray
+        Dim oMemory As New MemoryStream(oByte)
+        Return oMemory.ToArray
     End Function
 
 End Class
