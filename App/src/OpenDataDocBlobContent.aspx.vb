@@ -128,9 +128,9 @@ Public Class Document_OpenDataDocBlobContent
 
     Public Function ReadFileToByteArray(ByVal fileName As String) As Byte()
         Dim oStream As New System.IO.FileStream(fileName, FileMode.OpenOrCreate, FileAccess.Read)
-        Dim X As Long
-        X = oStream.Length
-        Dim oByte(CInt(X) - 1) As Byte
+        Dim fileLength As Long
+        fileLength = oStream.Length
+        Dim oByte(CInt(fileLength) - 1) As Byte
         oStream.Read(oByte, 0, oByte.Length)
         oStream.Close()
 
