@@ -69,22 +69,22 @@ Public Class Nodes_DDNode
         Dim Result As String
         ' A positive count from the existence check skips the move, and the caller gets
         ' "NoChange".
-        If ONodes.DD_GetNodeExistanceInStructure(TruncateString(NodeFrom), TruncateString(NodeTo)) > 0 Then
+        If ONodes.DD_GetNodeExistanceInStructure(NodeNumberFromId(NodeFrom), NodeNumberFromId(NodeTo)) > 0 Then
             Result = "NoChange"
         Else
-            Result = ONodes.DD_CHANGEPARENTS(TruncateString(NodeFrom), TruncateString(NodeTo), User.Identity.Name).ToString()
+            Result = ONodes.DD_CHANGEPARENTS(NodeNumberFromId(NodeFrom), NodeNumberFromId(NodeTo), User.Identity.Name).ToString()
         End If
         Return (Result)
     End Function
 
     <AjaxPro.AjaxMethod()> Public Sub AjaxAddSibling(ByVal NodeFrom As String, ByVal NodeTo As String)
         ONodes = New Nodes(Connection.Provider, Connection.Strings)
-        ONodes.DD_ADDSIBLING(TruncateString(NodeFrom), TruncateString(NodeTo), User.Identity.Name)
+        ONodes.DD_ADDSIBLING(NodeNumberFromId(NodeFrom), NodeNumberFromId(NodeTo), User.Identity.Name)
     End Sub
 
     <AjaxPro.AjaxMethod()> Public Sub AjaxJoinParents(ByVal NodeFrom As String, ByVal NodeTo As String)
         ONodes = New Nodes(Connection.Provider, Connection.Strings)
-        ONodes.DD_JOINPARENTS(TruncateString(NodeFrom), TruncateString(NodeTo), User.Identity.Name)
+        ONodes.DD_JOINPARENTS(NodeNumberFromId(NodeFrom), NodeNumberFromId(NodeTo), User.Identity.Name)
     End Sub
 
 #End Region
@@ -130,7 +130,7 @@ Public Class Nodes_DDNode
     ''' Client element ids arrive as "Node" plus the number, so "Node42" becomes 42. Any other text
     ''' makes Convert.ToInt32 throw.
     ''' </summary>
-    Private Function TruncateString(ByVal NodeString) As Integer
+    Private Function NodeNumberFromId(ByVal NodeString) As Integer
         Return Convert.ToInt32(Replace(NodeString, "Node", ""))
     End Function
     Protected Sub Page_Error(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Me.Error
