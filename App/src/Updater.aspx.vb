@@ -106,7 +106,7 @@ Public Class Updater
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         AjaxPro.Utility.RegisterTypeForAjax(GetType(Updater))
-        Dim theLastLine As String
+        Dim notesText As String
         Dim infoReader As StreamReader
         Dim File As String
         Dim releasenotes As String = ""
@@ -115,10 +115,10 @@ Public Class Updater
         For Each File In System.IO.Directory.GetFiles(sPath & "MMupdater", "*.txt")
             Try
                 infoReader = New StreamReader(sPath & "MMupdater\" & Path.GetFileName(File))
-                theLastLine = infoReader.ReadToEnd()
+                notesText = infoReader.ReadToEnd()
                 infoReader.Close()
                 TextBox1.Text = sPath & "MMupdater\" & Path.GetFileName(File)
-                txtReleaseNotes.Text = theLastLine
+                txtReleaseNotes.Text = notesText
             Catch ex As Exception
                 Exit Try
             End Try
