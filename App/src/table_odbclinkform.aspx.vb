@@ -127,28 +127,20 @@ Public Class Table_ODBCLinkForm
 
     <AjaxPro.AjaxMethod()> _
     Public Function ODBCTestConnection(ByVal conn As String, ByVal sql As String) As String
-        Dim msg As String
-        msg = CommanClass_MMData.TestOdbcConnection(conn, sql)
-        Return msg
+        Return CommanClass_MMData.TestOdbcConnection(conn, sql)
     End Function
     <AjaxPro.AjaxMethod()> _
     Public Function ODBCTestConnectionOK(ByVal conn As String, ByVal sql As String) As String
-        Dim msg As String
-        msg = CommanClass_MMData.TestOdbcConnection(conn, sql)
-        Return msg
+        Return CommanClass_MMData.TestOdbcConnection(conn, sql)
     End Function
     <AjaxPro.AjaxMethod()> _
     Public Function ODBCGetConnString() As String
-        Dim [cstr] As String
-        [cstr] = CommanClass_MMData.ShowBuildGetConn()
-        Return [cstr]
+        Return CommanClass_MMData.ShowBuildGetConn()
     End Function
 
     <AjaxPro.AjaxMethod()> _
     Public Function ODBCCatalogConnection(ByVal conn As String) As String
-        Dim msg As String
-        msg = CommanClass_MMData.MM_GetSQlCatalogs(conn)
-        Return msg
+        Return CommanClass_MMData.MM_GetSQlCatalogs(conn)
     End Function
 
 
