@@ -192,9 +192,7 @@ Public Class Nodes_NodePropertiesPopUp
 
     Private Function SiblingOnChild(ByVal NodeNum As Int32) As DataTable
         CommonNodes = New CommonFunctions(Connection.Provider, Connection.Strings)
-        Dim SiblingDT As DataTable
-        SiblingDT = CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
-        Return SiblingDT
+        Return CommonNodes.SEL_SIBLING_ON_BASE_NP(NodeNum)
     End Function
 
     Private Sub GetAddSiblingsOnPS(ByVal NodeNum As Int32)
