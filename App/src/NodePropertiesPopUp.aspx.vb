@@ -565,8 +565,6 @@ Public Class Nodes_NodePropertiesPopUp
 #Region "Draw Control on Ajax Call"
 
     Private Function DrawAjaxItemsInPanel() As String
-        Dim RenderedString As String
-
         Dim RenderedParent As String
         Dim RenderedChild As String
         Dim RenderedSibling As String
@@ -667,8 +665,7 @@ Public Class Nodes_NodePropertiesPopUp
                           "</table></td></tr></table>"
         'End of Adding Child Data
 
-        RenderedString = RenderedParent & RenderedSibling & RenderedChild
-        Return RenderedString
+        Return RenderedParent & RenderedSibling & RenderedChild
     End Function
 
 #End Region
