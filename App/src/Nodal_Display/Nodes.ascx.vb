@@ -326,8 +326,8 @@ Public Class Nodal_Display_Nodes
         If OCommon.Delete_DISPLAY_CONDITION(NodeRef, "N", UserID) <> True OrElse OCommon.Check_Node_For_Data(NodeRef) Then
             Exit Sub
         End If
-        Dim str As Integer = oNodes.SELECT_PARENT_NODE(sender.NamingContainer.Controls(0).Text.ToString)
-        DELETE_NODES(CInt(sender.NamingContainer.Controls(0).Text), sender.NamingContainer.Controls(0).Text.ToString, IIf(IsNothing(Request.QueryString("nodal_id")), str, CInt(Request.QueryString("nodal_id"))))
+        Dim parentNodeNum As Integer = oNodes.SELECT_PARENT_NODE(sender.NamingContainer.Controls(0).Text.ToString)
+        DELETE_NODES(CInt(sender.NamingContainer.Controls(0).Text), sender.NamingContainer.Controls(0).Text.ToString, IIf(IsNothing(Request.QueryString("nodal_id")), parentNodeNum, CInt(Request.QueryString("nodal_id"))))
         If IsNothing(Request.QueryString("FEV")) Then
             Response.Redirect("home.aspx")
         Else
