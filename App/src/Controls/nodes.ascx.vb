@@ -189,7 +189,7 @@ Partial Class Controls_Nodes
         Dim sToolTip As String
 
         If e.Item.ItemType = ListItemType.Item Or e.Item.ItemType = ListItemType.AlternatingItem Then
-            Dim CustomerRow As DataGridItem = e.Item
+            Dim NodeRow As DataGridItem = e.Item
             If (Not (e.Item.DataItem) Is Nothing) Then
                 If Favouritetable.Select("Node_Num=" & CStr(e.Item.DataItem(0))).Length > 0 Then
                     CType(e.Item.Controls(4).Controls(9), System.Web.UI.WebControls.ImageButton).ImageUrl = "~/images/DeleteNote.gif"
