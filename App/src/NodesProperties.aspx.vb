@@ -52,9 +52,9 @@ Partial Class Nodes_NodesProperties
             oNodes = New Nodes(Connection.Provider, Connection.Strings)
 
             Dim EXIST_FLAG As Boolean = OCommon.Check_Node_For_Data(CInt(Request.QueryString("nodeid").ToString))
-            Dim SESSION_DATA As Boolean = OCommon.Delete_DISPLAY_CONDITION(Request.QueryString("nodeid").ToString, "N", UserID)
+            Dim DELETE_ALLOWED As Boolean = OCommon.Delete_DISPLAY_CONDITION(Request.QueryString("nodeid").ToString, "N", UserID)
 
-            If SESSION_DATA = True Then
+            If DELETE_ALLOWED = True Then
                 If EXIST_FLAG = True Then
                     BtnDelete.Attributes.Add("onMouseOver", "javascript:this.style.cursor='default';")
                     BtnDelete.Attributes.Add("onMousedown", "javascript:this.disabled='true';")
