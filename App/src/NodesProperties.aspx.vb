@@ -153,12 +153,12 @@ Partial Class Nodes_NodesProperties
     End Function
 
     Private Sub AlertToNodeOwner()
-        Dim UsertTable As New DataTable
+        Dim UserTable As New DataTable
         If Not IsNothing(ViewState("NODE_OWNER")) Then
             If CInt(ViewState("NODE_OWNER")) <> drpOwner.SelectedValue Then
                 'Set Alert for new assigned Node Owner
-                UsertTable = ObjUser.GetUserDetailsUserID(drpOwner.SelectedValue)
-                If UsertTable.Rows(0)("USER_ACTIVE").ToString.ToUpper = "Y" Then
+                UserTable = ObjUser.GetUserDetailsUserID(drpOwner.SelectedValue)
+                If UserTable.Rows(0)("USER_ACTIVE").ToString.ToUpper = "Y" Then
                     Dim AlertFlag As Boolean = CommonNodes.SMTP_ALERT_EXISTS_FOR_USER(ViewState("NODE_OWNER"), ParamNodeString)
                     If AlertFlag Then
                         If CommonNodes.SMTP_DELETE_MMALERT_FOR_USER(ViewState("NODE_OWNER"), ParamNodeString) = -1 Then
