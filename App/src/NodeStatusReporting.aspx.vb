@@ -107,8 +107,7 @@ Partial Public Class Nodes_NodeStatusReporting
     Private Sub Load_SubNodeStatus()
         TraverseNodeTreeForNode(ParamNodeNum, UserID)
         CreateHeader(ParamNodeNum, UserID)
-        Dim SubNodeStatusBuffer As String = Show_SubNodeStatus(ParamNodeNum)
-        MasterDiv.InnerHtml = SubNodeStatusBuffer
+        MasterDiv.InnerHtml = Show_SubNodeStatus(ParamNodeNum)
     End Sub
 
 
