@@ -223,7 +223,7 @@ Partial Public Class Nodes_NodeStatusReporting
 
 
     Private Sub CreateHeader(ByVal NODE_NUM As Integer, ByVal UserId As Integer)
-        Dim sParemNode As String = NODE_NUM
+        Dim sParamNode As String = NODE_NUM
         NodesIAccess(UserId)
         NodeHeaderDtlList.Add(ParamNodeNum & "-->" & 1)
         Dim ChildNodeXMLDT As DataTable = objCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(NODE_NUM, Nothing, False)
@@ -236,7 +236,7 @@ Partial Public Class Nodes_NodeStatusReporting
                     CreateHeaderRecursion(ChildNodeXMLDT.Rows(0)("NODE_TO"), ParentHeader)
                 End If
             Else
-                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & sParemNode & "'")
+                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & sParamNode & "'")
                 If NodeAccessDR.Length > 0 Then
                     IsFirstChild = True
                     For Each dr As DataRow In ChildNodeXMLDT.Rows
@@ -335,29 +335,29 @@ Partial Public Class Nodes_NodeStatusReporting
     End Sub
 
     Private Sub TraverseNodeTreeForNode(ByVal NODE_NUM As Integer, ByVal UserId As Integer)
-        Dim sParemNode As String = ""
+        Dim sParamNode As String = ""
         NodeArrQue = New System.Collections.Queue
         NodesIAccess(UserId)
 
-        sParemNode = NODE_NUM
+        sParamNode = NODE_NUM
 
         Dim ChildNodeXMLDT As DataTable = objCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(NODE_NUM, Nothing, False)
         If ChildNodeXMLDT IsNot Nothing And ChildNodeXMLDT.Rows.Count > 0 Then
             If ChildNodeXMLDT.Rows.Count = 1 Then
                 NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & ChildNodeXMLDT.Rows(0)("NODE_TO") & "'")
                 If NodeAccessDR.Length > 0 Then
-                    sParemNode = sParemNode & "," & ChildNodeXMLDT.Rows(0)("NODE_TO").ToString
-                    NodeArrQue.Enqueue(sParemNode)
-                    NodeRecursionForNodalTree(ChildNodeXMLDT.Rows(0)("Node_To"), sParemNode)
+                    sParamNode = sParamNode & "," & ChildNodeXMLDT.Rows(0)("NODE_TO").ToString
+                    NodeArrQue.Enqueue(sParamNode)
+                    NodeRecursionForNodalTree(ChildNodeXMLDT.Rows(0)("Node_To"), sParamNode)
                 End If
             Else
-                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & sParemNode & "'")
+                NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & sParamNode & "'")
                 If NodeAccessDR.Length > 0 Then
                     Dim TempParent As String
                     For Each dr As DataRow In ChildNodeXMLDT.Rows
                         NodeAccessDR = NodeAccessDT.Select("NODE_NUM = '" & dr("NODE_TO") & "'")
                         If NodeAccessDR.Length > 0 Then
-                            TempParent = sParemNode
+                            TempParent = sParamNode
                             TempParent = TempParent & "," & dr("NODE_TO")
                             NodeArrQue.Enqueue(TempParent)
                             NodeRecursionForNodalTree(dr("NODE_TO"), TempParent)
