@@ -142,18 +142,18 @@ Partial Public Class Nodes_NodeStatusReporting
         NodeArr = Array.CreateInstance(GetType(String), NodeArrQue.Count)
         NodeArrQue.CopyTo(NodeArr, 0)
         Dim NodeArrLastIndex As Integer = NodeArr.Length - 1
-        Dim StrSpace As Integer
+        Dim SpaceCount As Integer
         For NodeIDIndex = 0 To NodeArrLastIndex
             If Not NodeArr(NodeIDIndex) Is Nothing Then
                 sublist = NodeArr(NodeIDIndex)
                 TempNodeid = sublist.Split(",")
                 SpaceStr = "&nbsp;"
-                StrSpace = 1
+                SpaceCount = 1
                 For IndexI = 1 To TempNodeid.Length - 1
                     If NodeRecursionStack.IndexOf(TempNodeid(IndexI)) = -1 Then
                         For ParPos = 1 To TempNodeid.Length - 1
                             SpaceStr += "&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;"
-                            StrSpace += 1
+                            SpaceCount += 1
                         Next
                         For MainIndex As Integer = 0 To NodeHeaderDtlList.Count - 1
                             StrTemp = NodeHeaderDtlList(MainIndex)
@@ -168,7 +168,7 @@ Partial Public Class Nodes_NodeStatusReporting
                         NodeDesc = GetNodeDescriptionForNode(TempNodeid(IndexI))
                         Buffer += "<TR><TD class='gBoldText' >" & SpaceStr & HttpUtility.HtmlEncode(NodeHeader.Replace(">", "")) & "&nbsp;" & HttpUtility.HtmlEncode(NodeDesc) & "</TD></TR>"
                         NodeRecursionStack.Add(TempNodeid(IndexI))
-                        ExportToWord += Space(StrSpace) & NodeHeader.Replace(">", "") & Space(1) & NodeDesc & vbCrLf
+                        ExportToWord += Space(SpaceCount) & NodeHeader.Replace(">", "") & Space(1) & NodeDesc & vbCrLf
                         NodeStatDt = ObjNode.SEL_SUB_NODE_STATUS_FOR_NODE(TempNodeid(IndexI), StatusFirstDate)
                         If Not NodeStatDt Is Nothing Then
                             If NodeStatDt.Rows.Count > 0 Then
@@ -177,13 +177,13 @@ Partial Public Class Nodes_NodeStatusReporting
                                     If Not IsDBNull(dr("STATUS")) Then
                                         sTempStatus = dr("STATUS").ToString
                                         Buffer += "<TR><TD class='gText' >" & SpaceStr & "&nbsp;&nbsp;" & HttpUtility.HtmlEncode(sTempStatus) & "</TD></TR>"
-                                        ExportToWord += Space(StrSpace) & Space(2) & sTempStatus & vbCrLf
+                                        ExportToWord += Space(SpaceCount) & Space(2) & sTempStatus & vbCrLf
                                         Exit For
                                     End If
                                 Next
                             Else
                                 Buffer += "<TR><TD class='gText' >" & SpaceStr & "&nbsp;&nbsp;[No status for selected date]</TD></TR>"
-                                ExportToWord += Space(StrSpace) & Space(2) & "[No status for selected date]" & vbCrLf
+                                ExportToWord += Space(SpaceCount) & Space(2) & "[No status for selected date]" & vbCrLf
                             End If
                         End If
                     End If
