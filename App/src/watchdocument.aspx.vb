@@ -136,10 +136,7 @@ Public Class WatchDocument
     End Sub
 
     Private Function GetWatchForDesc(ByVal REF_NO As Integer, ByVal Type As String) As String
-        Dim Result As String
-        Dim STR1 As String = CStr(oCommon.SELECT_WATCH_DESCRIPTION(REF_NO, Type)) & ""
-        Result = STR1
-        Return Result
+        Return CStr(oCommon.SELECT_WATCH_DESCRIPTION(REF_NO, Type)) & ""
     End Function
 
     Protected Sub btnSaveAndWatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveAndWatch.Click
