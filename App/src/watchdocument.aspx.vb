@@ -136,7 +136,7 @@ Public Class WatchDocument
     End Sub
 
     Private Function GetWatchForDesc(ByVal REF_NO As Integer, ByVal Type As String) As String
-        Return CStr(oCommon.SELECT_WATCH_DESCRIPTION(REF_NO, Type)) & ""
+        Return oCommon.SELECT_WATCH_DESCRIPTION(REF_NO, Type) & ""
     End Function
 
     Protected Sub btnSaveAndWatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveAndWatch.Click
