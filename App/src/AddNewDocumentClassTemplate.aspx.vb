@@ -223,7 +223,7 @@ Partial Class Document_AddNewDocumentClassTemplate
     ''' <summary>
     ''' Returns True when no listed character is found. Callers negate it to detect a bad reference.
     ''' </summary>
-    Private Function IsDocRefHasInvalidCharacters() As Boolean
+    Private Function DocRefHasOnlyValidCharacters() As Boolean
         Dim statusOK As Boolean
         Dim ch As String
         Dim acc As String
@@ -248,7 +248,7 @@ Partial Class Document_AddNewDocumentClassTemplate
                 Exit For
             End If
         Next
-        IsDocRefHasInvalidCharacters = statusOK
+        DocRefHasOnlyValidCharacters = statusOK
     End Function
     Protected Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim iRet As Integer
@@ -277,7 +277,7 @@ Partial Class Document_AddNewDocumentClassTemplate
             lblError.Text = "Document Reference can not be blank"
             lblError.Visible = True
             IsValidInput = False
-        ElseIf Not IsDocRefHasInvalidCharacters() Then
+        ElseIf Not DocRefHasOnlyValidCharacters() Then
             lblError.Text = "Document Reference contains invalid characters"
             lblError.Visible = True
             IsValidInput = False
