@@ -231,7 +231,7 @@ Partial Public Class Common_Grant
         DeptTable.Rows.Add(drowall1)
         MMGrantGrid1.DepttDataSource = DeptTable
 
-        Dim Ddlflowhtml, Ddlgrantset As String
+        Dim Ddlflowhtml As String
         ds = ocomfunction.GRANT_GetAllGrants(GrantRef, GrantType, UserId)
         TempTable = ds.Tables(0).Copy
         TempTable.Columns.Add("Status", GetType(System.String))
@@ -281,8 +281,7 @@ Partial Public Class Common_Grant
         Dim hw As New HtmlTextWriter(sw)
         MMGrantGrid1.RenderControl(hw)
         Dim test As String = sw.ToString()
-        Ddlgrantset = GetParsedString(sw.ToString())
-        Return Ddlgrantset
+        Return GetParsedString(sw.ToString())
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -436,7 +435,6 @@ Partial Public Class Common_Grant
     <AjaxPro.AjaxMethod()> _
     Public Function DrawAjaxGrid(ByVal id As String, ByVal uname As String, ByVal Level As String, ByVal flow As String, ByVal uid As String, ByVal gref As String, ByVal gtype As String, ByVal gset As String) As String
         Dim rowadd As DataRow
-        Dim ddlflowhtml As String
         Dim DdlGrantSelect As New DropDownList
 
         connection = ConfigurationManager.AppSettings("ConnectionString")
@@ -493,8 +491,7 @@ Partial Public Class Common_Grant
         Dim sw As New StringWriter()
         Dim hw As New HtmlTextWriter(sw)
         MMGrantGrid1.RenderControl(hw)
-        ddlflowhtml = GetParsedString(sw.ToString())
-        Return ddlflowhtml
+        Return GetParsedString(sw.ToString())
     End Function
 
     Private Function GetParsedString(ByVal Ddlflowhtml As String) As String
