@@ -96,8 +96,8 @@ Public Class includes_header
             End If
         End If
         If CheckForReleaseNotes() = True Then
-            Dim Catching As Integer = oUser.SEL_RELEASE_NOTE_USER(hdnVer.Value, UserID)
-            If Catching = 0 Then
+            Dim ReleaseNoteCount As Integer = oUser.SEL_RELEASE_NOTE_USER(hdnVer.Value, UserID)
+            If ReleaseNoteCount = 0 Then
                 Dim cs As ClientScriptManager = Page.ClientScript
                 cs.RegisterStartupScript(Me.GetType(), "Release Note", "MMRELNOTES();", True)
             End If
@@ -144,7 +144,7 @@ Public Class includes_header
         Provider = ConfigurationManager.AppSettings("Provider")
         Cxnstring = ConfigurationManager.AppSettings("ConnectionString")
         oUser = New MM_User.User(Provider, Cxnstring)
-        Dim Catching As Integer = oUser.INSERT_MMRELEASE(Version, System.Web.HttpContext.Current.User.Identity.Name)
+        Dim RowsInserted As Integer = oUser.INSERT_MMRELEASE(Version, System.Web.HttpContext.Current.User.Identity.Name)
     End Sub
 
     Protected Sub ImgStoreMyView_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgStoreMyView.Click
