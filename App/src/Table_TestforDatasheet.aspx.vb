@@ -225,10 +225,10 @@ Partial Public Class Table_TestforDatasheet
             requiredFormat = requiredFormat & "$"
         End If
         ' IgnoreCase lets "A" accept lower-case letters as well.
-        Dim IsMatch As Regex = New Regex(requiredFormat, RegexOptions.IgnoreCase)
+        Dim FormatRegex As Regex = New Regex(requiredFormat, RegexOptions.IgnoreCase)
 
         ' Commas are removed first, so "1,234" is checked as "1234".
-        IsValueSatisfied = IsMatch.IsMatch(txt.Replace(",", "").ToString)
+        IsValueSatisfied = FormatRegex.IsMatch(txt.Replace(",", "").ToString)
         Return IsValueSatisfied
     End Function
     Public Function CheckDateAndTime(ByVal txt As String, ByVal format As String) As Boolean
