@@ -228,7 +228,7 @@ Partial Public Class Table_TestforDatasheet
         Dim FormatRegex As Regex = New Regex(requiredFormat, RegexOptions.IgnoreCase)
 
         ' Commas are removed first, so "1,234" is checked as "1234".
-        IsValueSatisfied = FormatRegex.IsMatch(txt.Replace(",", "").ToString)
+        IsValueSatisfied = FormatRegex.IsMatch(txt.Replace(",", ""))
         Return IsValueSatisfied
     End Function
     Public Function CheckDateAndTime(ByVal txt As String, ByVal format As String) As Boolean
