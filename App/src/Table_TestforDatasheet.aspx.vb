@@ -174,7 +174,6 @@ Partial Public Class Table_TestforDatasheet
         GetOperands = Operands
     End Function
     Public Function CheckTextFreeEntry(ByVal txt As String, ByVal format As String) As Boolean
-        Dim IsValueSatisfied As Boolean = False
         Dim decimalStart As Integer = format.IndexOf("#")
         Dim decimalEnd As Integer = format.LastIndexOf("#")
         Dim requiredFormat As String = "^"
@@ -228,8 +227,7 @@ Partial Public Class Table_TestforDatasheet
         Dim FormatRegex As Regex = New Regex(requiredFormat, RegexOptions.IgnoreCase)
 
         ' Commas are removed first, so "1,234" is checked as "1234".
-        IsValueSatisfied = FormatRegex.IsMatch(txt.Replace(",", ""))
-        Return IsValueSatisfied
+        Return FormatRegex.IsMatch(txt.Replace(",", ""))
     End Function
     Public Function CheckDateAndTime(ByVal txt As String, ByVal format As String) As Boolean
         Dim blnValid As Boolean = False
