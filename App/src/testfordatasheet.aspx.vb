@@ -414,8 +414,6 @@ Partial Public Class Table_TestforDatasheet
     Private Function EvaluateColCalc(ByVal strToEval As String) As String
         _ScriptControl.Language = "VBScript"
         _ScriptControl.UseSafeSubset = True
-        Dim strTmp As String = _ScriptControl.Eval(strToEval)
-        EvaluateColCalc = strTmp
-        Return EvaluateColCalc
+        Return _ScriptControl.Eval(strToEval)
     End Function
 End Class
