@@ -121,10 +121,10 @@ Partial Public Class Table_TestforDatasheet
 
         If vValid_Format = "" Or CtrlText = "" Then Exit Function
         If vValid_Format Is DBNull.Value Then Exit Function
-        If Trim(vValid_Format.ToString()) = "DD/MM/YY" Or Trim(vValid_Format) = "DD/MM/YYYY" Or
+        If Trim(vValid_Format) = "DD/MM/YY" Or Trim(vValid_Format) = "DD/MM/YYYY" Or
            Trim(vValid_Format) = "HH:MM" Or Trim(vValid_Format) = "HH:MM:SS" Or
            Trim(vValid_Format) = "DD MMM YY" Or Trim(vValid_Format) = "DD MMM YYYY" Or
-           Trim(vValid_Format.ToString()) = "MM/DD/YY" Or Trim(vValid_Format) = "MM/DD/YYYY" Or
+           Trim(vValid_Format) = "MM/DD/YY" Or Trim(vValid_Format) = "MM/DD/YYYY" Or
            Trim(vValid_Format) = "MMM DD YY" Or Trim(vValid_Format) = "MMM DD YYYY" Then
             If CheckDateAndTime(CtrlText, vValid_Format) = False Then
                 Column_Validation = "Error: Entry does not match format (" & CtrlText & "), Where  " & vValid_Format & "  is the format recorded in VALID_FORMAT "
@@ -132,48 +132,48 @@ Partial Public Class Table_TestforDatasheet
             End If
             Dim MyFormat As String = ""
             Dim olddatachar As String = ""
-            For i As Int16 = 1 To Len(vValid_Format.ToString())
-                olddatachar = Mid(vValid_Format.ToString(), i, 99)
-                If Mid(vValid_Format.ToString(), i, 4) = "YYYY" Then
+            For i As Int16 = 1 To Len(vValid_Format)
+                olddatachar = Mid(vValid_Format, i, 99)
+                If Mid(vValid_Format, i, 4) = "YYYY" Then
                     MyFormat = MyFormat & "yyyy"
                     i = i + 3
-                ElseIf Mid(vValid_Format.ToString(), i, 4) = "MMM " Then
+                ElseIf Mid(vValid_Format, i, 4) = "MMM " Then
                     MyFormat = MyFormat & "MMM "
                     i = i + 3
-                ElseIf Mid(vValid_Format.ToString(), i, 4) = "MMM/" Then
+                ElseIf Mid(vValid_Format, i, 4) = "MMM/" Then
                     MyFormat = MyFormat & "MMM/"
                     i = i + 3
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "DD " Then
+                ElseIf Mid(vValid_Format, i, 3) = "DD " Then
                     MyFormat = MyFormat & "dd "
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "DD/" Then
+                ElseIf Mid(vValid_Format, i, 3) = "DD/" Then
                     MyFormat = MyFormat & "dd/"
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 2) = "YY" Then
+                ElseIf Mid(vValid_Format, i, 2) = "YY" Then
                     MyFormat = MyFormat & "yy"
                     i = i + 1
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "HH " Then
+                ElseIf Mid(vValid_Format, i, 3) = "HH " Then
                     MyFormat = MyFormat & "HH "
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "HH:" Then
+                ElseIf Mid(vValid_Format, i, 3) = "HH:" Then
                     MyFormat = MyFormat & "HH"
                     i = i + 1
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = ":SS" Then
+                ElseIf Mid(vValid_Format, i, 3) = ":SS" Then
                     MyFormat = MyFormat & ":ss"
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = " MM" Then
+                ElseIf Mid(vValid_Format, i, 3) = " MM" Then
                     MyFormat = MyFormat & " MM"
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "MM/" Then
+                ElseIf Mid(vValid_Format, i, 3) = "MM/" Then
                     MyFormat = MyFormat & "MM/"
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "DD " Then
+                ElseIf Mid(vValid_Format, i, 3) = "DD " Then
                     MyFormat = MyFormat & "dd "
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = "DD/" Then
+                ElseIf Mid(vValid_Format, i, 3) = "DD/" Then
                     MyFormat = MyFormat & "dd/"
                     i = i + 2
-                ElseIf Mid(vValid_Format.ToString(), i, 3) = ":MM" Then
+                ElseIf Mid(vValid_Format, i, 3) = ":MM" Then
                     MyFormat = MyFormat & ":mm"
                     i = i + 2
                 End If
