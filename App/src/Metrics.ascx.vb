@@ -321,8 +321,8 @@ Public Class Controls_Metrics
                         ' The name joins TimePeriod_No, which is always 0 here, then the user id
                         ' and the table number, e.g. user 12 and table 3 give StaChart0123.xml.
                         ' AppPath must build the same name as a relative URL.
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
+                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
                         DivId = "Sta_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
                         ' When the file already exists, a failed delete or write is ignored and
                         ' the div below is still emitted. When the file is new, a failed write
@@ -406,8 +406,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</graph>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & j.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & j.ToString & UserID & NoOfNodeNo & ".xml"
+                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & NoOfNodeNo & ".xml"
                         ' The id ends with the row count of the whole query result, not the count
                         ' of the filtered rows.
                         DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo) & "_" & CStr(j) & "_" & CStr(drChartData.Rows.Count)
@@ -502,8 +502,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
+                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
                         DivId = "Bar_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
 
                         If IO.File.Exists(FileName) Then
@@ -694,8 +694,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & CInt(UserID) & NoOfNodeNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
+                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
                         DivId = "Line_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
                         If IO.File.Exists(FileName) Then
                             Try
