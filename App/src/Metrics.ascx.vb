@@ -841,7 +841,7 @@ Public Class Controls_Metrics
         If TPList = "Y" Then
             ' Get Dropdown Current Time Period ' 
             CurTP = "'" & iYear & "'"
-            TP_List = "'" & CInt(iYear - 3) & "','" & CInt(iYear - 2) & "','" & CInt(iYear - 1) & "','" & CInt(iYear) & "','" & CInt(iYear + 1) & "'"
+            TP_List = "'" & (iYear - 3) & "','" & (iYear - 2) & "','" & (iYear - 1) & "','" & iYear & "','" & (iYear + 1) & "'"
         ElseIf TPList = "Q" Then
             datMyDate = DateTime.Now
             iMonth = datMyDate.Month
@@ -854,7 +854,7 @@ Public Class Controls_Metrics
             ElseIf iMonth >= 10 And iMonth <= 12 Then
                 CurTP = "'Q4-" & iYear & "'"
             End If
-            TP_List = "'Q4-" & CInt(iYear - 1) & "','Q1-" & CInt(iYear) & "','Q2-" & CInt(iYear) & "','Q3-" & CInt(iYear) & "','Q4-" & CInt(iYear) & "','Q1-" & CInt(iYear + 1) & "'"
+            TP_List = "'Q4-" & (iYear - 1) & "','Q1-" & iYear & "','Q2-" & iYear & "','Q3-" & iYear & "','Q4-" & iYear & "','Q1-" & (iYear + 1) & "'"
         ElseIf TPList = "M" Then
             datMyDate = DateTime.Now
             iMonth = datMyDate.Month
@@ -864,7 +864,7 @@ Public Class Controls_Metrics
             Else
                 CurTP = "'" & iMonth & "-" & iYear & "'"
             End If
-            TP_List = "'12-" & CInt(iYear - 1) & "','01-" & CInt(iYear) & "','02-" & CInt(iYear) & "','03-" & CInt(iYear) & "','04-" & CInt(iYear) & "','05-" & CInt(iYear) & "','06-" & CInt(iYear) & "','07-" & CInt(iYear) & "','08-" & CInt(iYear) & "','09-" & CInt(iYear) & "','10-" & CInt(iYear) & "','11-" & CInt(iYear) & "','12-" & CInt(iYear) & "','01-" & CInt(iYear + 1) & "'"
+            TP_List = "'12-" & (iYear - 1) & "','01-" & iYear & "','02-" & iYear & "','03-" & iYear & "','04-" & iYear & "','05-" & iYear & "','06-" & iYear & "','07-" & iYear & "','08-" & iYear & "','09-" & iYear & "','10-" & iYear & "','11-" & iYear & "','12-" & iYear & "','01-" & (iYear + 1) & "'"
         ElseIf TPList = "W" Then
             ' A fixed en-US culture keeps week numbers independent of the server's culture. Its
             ' rule counts from the week holding January 1, with weeks starting on Sunday.
@@ -885,13 +885,13 @@ Public Class Controls_Metrics
             Do
 
                 If iWeekCount = 0 Then
-                    TP_List = "'52-" & CInt(iYear - 1) & "'"
+                    TP_List = "'52-" & (iYear - 1) & "'"
                 ElseIf iWeekCount > 0 And iWeekCount < 10 Then
-                    TP_List = TP_List & ",'0" & CInt(iWeekCount) & "-" & iYear & "'"
+                    TP_List = TP_List & ",'0" & iWeekCount & "-" & iYear & "'"
                 ElseIf iWeekCount >= 10 And iWeekCount < 52 Then
-                    TP_List = TP_List & ",'" & CInt(iWeekCount) & "-" & iYear & "'"
+                    TP_List = TP_List & ",'" & iWeekCount & "-" & iYear & "'"
                 ElseIf iWeekCount = 53 Then
-                    TP_List = TP_List & ",'53-" & CInt(iYear + 1) & "'"
+                    TP_List = TP_List & ",'53-" & (iYear + 1) & "'"
                 End If
                 iWeekCount = iWeekCount + 1
             Loop While iWeekCount <= 53
