@@ -873,7 +873,7 @@ Public Class Controls_Metrics
             myCWR = myCI.DateTimeFormat.CalendarWeekRule
             myFDOW = myCI.DateTimeFormat.FirstDayOfWeek
 
-            iWeek = myCal.GetWeekOfYear(System.DateTime.Now, myCWR, myFDOW).ToString()
+            iWeek = myCal.GetWeekOfYear(System.DateTime.Now, myCWR, myFDOW)
             If iWeek < 10 Then
                 CurTP = "'0" & iWeek & "-" & iYear & "'"
             Else
