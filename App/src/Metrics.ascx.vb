@@ -798,7 +798,6 @@ Public Class Controls_Metrics
         Dim CheckExistArrayList As New ArrayList
         Dim GetNodeList As New ArrayList
         Dim SelectedNode As New ArrayList
-        Dim UserNode As ArrayList
         Dim UserNodeDR As DataTable
         Dim i, j, k, l As Integer
         UserNodeDR = obj_Matrix.Nodes_Under_Control(UserID)
@@ -817,8 +816,7 @@ Public Class Controls_Metrics
             Next
         End If
 
-        UserNode = CheckExistArrayList
-        Return UserNode
+        Return CheckExistArrayList
     End Function
 
     ''' <summary>
