@@ -132,7 +132,7 @@ Public Class Controls_Metrics
         Dim TotalBalance As Double = 0
         Dim MinimumValue As String
         Dim MaxArrayValue As Short
-        Dim NoOfNodeNo As Integer
+        Dim GroupTableNo As Integer
         Dim MaxOfNodeNo As Short
         Dim chartcol As String
         Dim curChartCol As String
@@ -179,10 +179,10 @@ Public Class Controls_Metrics
         NewXMLDataFile = New System.Text.StringBuilder
         ' Each row is one metric group. Column 0 is the table number and column 1 the meta group.
         For m = 0 To drGroupBy_No.Rows.Count - 1
-            NoOfNodeNo = drGroupBy_No.Rows(m)(0)
+            GroupTableNo = drGroupBy_No.Rows(m)(0)
             ' In the definition rows, column 1 is the column name, column 2 the display header and
             ' column 4 the chart type.
-            DrCol = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and meta_group='" & drGroupBy_No.Rows(m)(1) & "'")
+            DrCol = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and meta_group='" & drGroupBy_No.Rows(m)(1) & "'")
             chartcol = ""
             For i = 0 To DrCol.Length - 1
                 ' The chart type comes from the first definition row, so all rows of one group
@@ -206,10 +206,10 @@ Public Class Controls_Metrics
             If StaNodeNo <> "" Then
                 ' TimePeriodList is called for its side effect. It sets CurTP, which the data
                 ' query and every caption below read.
-                SelTP = obj_Matrix.GetTimePeriod(NoOfNodeNo)
+                SelTP = obj_Matrix.GetTimePeriod(GroupTableNo)
                 SelTP = TimePeriodList(SelTP)
                 If Chart_Type = 1 Then
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, NoOfNodeNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     ' Date categories start at weekly rows and step to monthly, then quarterly,
                     ' then yearly while more than 40 rows remain. The yearly set is used whatever
@@ -294,7 +294,7 @@ Public Class Controls_Metrics
 
                         For p = 0 To DrCol.Length - 1
 
-                            DrColumnHeader = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and COLUMN_NAME='" & DrCol(p).Item(1) & "'")
+                            DrColumnHeader = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and COLUMN_NAME='" & DrCol(p).Item(1) & "'")
                             XMLDataFile.Append("<dataset seriesName=""" & XmlText(DrColumnHeader(0)(2)) & """ >" & vbCrLf)
                             For i = 0 To drhold.Length - 1
                                 ' The base series is written as its raw value and every other
@@ -321,9 +321,9 @@ Public Class Controls_Metrics
                         ' The name joins TimePeriod_No, which is always 0 here, then the user id
                         ' and the table number, e.g. user 12 and table 3 give StaChart0123.xml.
                         ' AppPath must build the same name as a relative URL.
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        DivId = "Sta_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        DivId = "Sta_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         ' When the file already exists, a failed delete or write is ignored and
                         ' the div below is still emitted. When the file is new, a failed write
                         ' propagates to Page_Error.
@@ -365,7 +365,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 2 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, NoOfNodeNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
                     XMLDataFile = New StringBuilder
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
@@ -389,7 +389,7 @@ Public Class Controls_Metrics
                     ' number.
                     For j = 0 To DrCol.Length - 1
                         XMLDataFile = New StringBuilder
-                        DrColumnHeader = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
+                        DrColumnHeader = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
                         XMLDataFile.Append("<graph palette=""2"" caption=""" & XmlText(DrColumnHeader(0)(2)) & "-" & IIf(CurTP = "'I'", "", CurTP) & """ enableSmartLabels=""0"" enableRotation=""0"" plotBorderColor=""FFFFFF"" plotBorderThickness=""1"" showValues=""1"" numberSuffix="""" shadowXShift=""10"" shadowYShift=""5"" shadowAlpha=""60"" pie3DRadius=""60"">")
 
                         ' The pie has no empty check. With no rows it still writes a graph with no
@@ -406,11 +406,11 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</graph>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & j.ToString & UserID & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & NoOfNodeNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
                         ' The id ends with the row count of the whole query result, not the count
                         ' of the filtered rows.
-                        DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo) & "_" & CStr(j) & "_" & CStr(drChartData.Rows.Count)
+                        DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(drChartData.Rows.Count)
                         If IO.File.Exists(FileName) Then
                             Try
                                 IO.File.Delete(FileName)
@@ -442,7 +442,7 @@ Public Class Controls_Metrics
 
                 ElseIf Chart_Type = 3 Then
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, NoOfNodeNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
@@ -491,7 +491,7 @@ Public Class Controls_Metrics
                             ' Since j still indexes drhold at j + 1, the remaining series stay
                             ' matched to their columns.
                             If DrCol(j)(1).ToString.IndexOf("ID") = -1 Then
-                                DrColumnHeader = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
+                                DrColumnHeader = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
                                 XMLDataFile.Append("-<dataset seriesName=""" & XmlText(DrColumnHeader(0)(2)) & """ >" & vbCrLf)
                                 For i = 0 To drhold.Length - 1
                                     ' CInt rounds to the nearest integer, with halves going to
@@ -502,9 +502,9 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        DivId = "Bar_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        DivId = "Bar_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
 
                         If IO.File.Exists(FileName) Then
                             Try
@@ -537,7 +537,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 5 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, NoOfNodeNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
 
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
@@ -555,7 +555,7 @@ Public Class Controls_Metrics
                             End If
                         End If
                     End If
-                    DivId = "Grid_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
+                    DivId = "Grid_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                     If drhold.Length > 0 Then
 
                         Dim chkDecimal As Boolean = False
@@ -576,7 +576,7 @@ Public Class Controls_Metrics
                         NewXMLDataFile.Append("<tr>")
                         NewXMLDataFile.Append("<td class='TDBorder'>&nbsp;</td>")
                         For p = 0 To DrCol.Length - 1
-                            DrColumnHeader = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and COLUMN_NAME='" & DrCol(p).Item(1) & "'")
+                            DrColumnHeader = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and COLUMN_NAME='" & DrCol(p).Item(1) & "'")
                             NewXMLDataFile.Append("<td class='TDColorBorder'><font size=""1"" face=""Verdana, Arial, Helvetica, sans-serif"">" & HtmlText(DrColumnHeader(0)(2)) & "</font></td>")
                         Next
                         XMLDataFile.Append("</tr>")
@@ -641,7 +641,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 4 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, NoOfNodeNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
@@ -685,7 +685,7 @@ Public Class Controls_Metrics
                         XMLDataFile.Append("</categories>" & vbCrLf)
                         For j = 0 To DrCol.Length - 1
                             If DrCol(j)(1).ToString.IndexOf("ID") = -1 Then
-                                DrColumnHeader = ColumnDefTable.Select("tableno='" & NoOfNodeNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
+                                DrColumnHeader = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and COLUMN_NAME='" & DrCol(j).Item(1) & "'")
                                 XMLDataFile.Append("-<dataset seriesName=""" & XmlText(DrColumnHeader(0)(2)) & """ >" & vbCrLf)
                                 For i = 0 To drhold.Length - 1
                                     XMLDataFile.Append("<set value=""" & CInt(drhold(i)(j + 1)) & """/>" & vbCrLf)
@@ -694,9 +694,9 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & UserID & NoOfNodeNo & ".xml"
-                        DivId = "Line_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(NoOfNodeNo)
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        DivId = "Line_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         If IO.File.Exists(FileName) Then
                             Try
                                 IO.File.Delete(FileName)
