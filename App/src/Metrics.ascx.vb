@@ -127,7 +127,7 @@ Public Class Controls_Metrics
         Dim NewXMLDataFile As System.Text.StringBuilder
         Dim Col_Name As String
         Dim i, j As Integer
-        Dim cateList, FilterNodeNo, StaNodeNo, TotalColumn As String
+        Dim cateList, FilterNodeNo, ColumnNameList, TotalColumn As String
         Dim NodeNo_No As Double
         Dim TotalBalance As Double = 0
         Dim MinimumValue As String
@@ -168,7 +168,7 @@ Public Class Controls_Metrics
 
         SharedValues.ShIDList = cateList
 
-        StaNodeNo = ""
+        ColumnNameList = ""
         SelTP = ""
         FileName = ""
         DivId = ""
@@ -186,7 +186,7 @@ Public Class Controls_Metrics
             chartcol = ""
             For i = 0 To DrCol.Length - 1
                 ' The chart type comes from the first definition row, so all rows of one group
-                ' share one type. An empty group leaves StaNodeNo empty and skips drawing, even
+                ' share one type. An empty group leaves ColumnNameList empty and skips drawing, even
                 ' though Chart_Type keeps the previous group's value.
                 Chart_Type = DrCol(0)(4)
                 If chartcol = "" Then
@@ -194,22 +194,22 @@ Public Class Controls_Metrics
                     ' The category column is the first non-empty SHOW_X among the group's rows.
                     chartcol = DrCol(i)("SHOW_X")
                 End If
-                If StaNodeNo = "" Then
+                If ColumnNameList = "" Then
                     ' This builds a comma list of the group's column names, e.g. SALES,COST. The
                     ' data columns of drhold follow this order from index 1, with index 0 holding
                     ' the category.
-                    StaNodeNo = DrCol(i).Item(1).ToString()
+                    ColumnNameList = DrCol(i).Item(1).ToString()
                 Else
-                    StaNodeNo = StaNodeNo & "," & DrCol(i).Item(1).ToString
+                    ColumnNameList = ColumnNameList & "," & DrCol(i).Item(1).ToString
                 End If
             Next
-            If StaNodeNo <> "" Then
+            If ColumnNameList <> "" Then
                 ' TimePeriodList is called for its side effect. It sets CurTP, which the data
                 ' query and every caption below read.
                 SelTP = obj_Matrix.GetTimePeriod(GroupTableNo)
                 SelTP = TimePeriodList(SelTP)
                 If Chart_Type = 1 Then
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     ' Date categories start at weekly rows and step to monthly, then quarterly,
                     ' then yearly while more than 40 rows remain. The yearly set is used whatever
@@ -365,7 +365,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 2 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
                     XMLDataFile = New StringBuilder
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
@@ -442,7 +442,7 @@ Public Class Controls_Metrics
 
                 ElseIf Chart_Type = 3 Then
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
@@ -537,7 +537,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 5 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
 
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
@@ -641,7 +641,7 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 4 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(StaNodeNo, chartcol, cateList, GroupTableNo, CurTP)
+                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
                     drhold = drChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
@@ -727,7 +727,7 @@ Public Class Controls_Metrics
                 End If
             End If
             ' This reset ensures each group queries only its own columns.
-            StaNodeNo = ""
+            ColumnNameList = ""
             SelTP = ""
         Next
 
