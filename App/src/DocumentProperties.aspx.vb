@@ -415,7 +415,7 @@ Partial Class Document_DocumentProperties
         Next
         If Len(LatestDocRef) > 0 Then
             'Compare the readable digits and store in the counter value
-            For i = 1 To CInt(LatestDocRef.Length)
+            For i = 1 To LatestDocRef.Length
                 If Mid(LatestDocRef, i, 1) <> Mid(DOC_REF_FMT, i, 1) Then
                     CounterValue = CounterValue & Mid(LatestDocRef, i, 1)
                 End If
