@@ -1083,9 +1083,9 @@ Partial Class Document_DocumentProperties
     End Sub
 
     Private Sub DELETE_DOCUMENT(ByVal REFNUMBER As Integer)
-        Dim resulst As Integer
-        resulst = oDocument.Delete_MMDocument(REFNUMBER)
-        If resulst = -1 Then
+        Dim result As Integer
+        result = oDocument.Delete_MMDocument(REFNUMBER)
+        If result = -1 Then
             Throw New ApplicationException("Document " & REFNUMBER & " could not be deleted.")
         End If
     End Sub
