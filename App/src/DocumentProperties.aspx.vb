@@ -1024,11 +1024,7 @@ Partial Class Document_DocumentProperties
     End Sub
 
     Private Function CreateScript(ByVal URL As String, ByVal Height As Integer, ByVal Width As Integer, ByVal Type As String, ByVal RefNo As Integer, Optional ByVal GridItemID As String = "") As String
-        Dim strScript As String
-        Dim strScript1 As String
-        strScript = "var Win = window.open('" & URL & "?id=" & GridItemID & "&Type=" & Type & "&RefNo=" & RefNo & "','','width=" & Width & ",height=" & Height & ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0');"
-        strScript1 = strScript
-        CreateScript = strScript1
+        CreateScript = "var Win = window.open('" & URL & "?id=" & GridItemID & "&Type=" & Type & "&RefNo=" & RefNo & "','','width=" & Width & ",height=" & Height & ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0');"
     End Function
 
     Protected Sub ImgForReadDoc_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgForReadDoc.Click
