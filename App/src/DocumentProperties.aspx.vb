@@ -433,15 +433,14 @@ Partial Class Document_DocumentProperties
     End Function
 
     Private Sub TraverseUpwardTreeForNode()
-        Dim strDocRefFmt, strCreateDocRef As String
+        Dim strDocRefFmt As String
         Dim intParentNode As Integer
 
         intParentNode = MMDoc.GetParentNodeForChild(drpDocumentNode.SelectedValue)
         strDocRefFmt = MMDoc.GetDocumentReferenceFormat(intParentNode, drpDocumentClass.SelectedValue)
 
         If Len(strDocRefFmt) > 0 Then
-            strCreateDocRef = CreateNewDocReference(strDocRefFmt)
-            txtDocumentReference.Text = strCreateDocRef
+            txtDocumentReference.Text = CreateNewDocReference(strDocRefFmt)
         Else
             GetParentNodeAndRefFormat(intParentNode)
         End If
@@ -484,7 +483,7 @@ Partial Class Document_DocumentProperties
     End Sub
 
     Private Sub GetParentNodeAndRefFormat(ByVal NODE_TO As Integer)
-        Dim strDocRefFmt, strCreateDocRef As String
+        Dim strDocRefFmt As String
         Dim intParentNode As Integer
 
         intParentNode = MMDoc.GetParentNodeForChild(NODE_TO)
@@ -492,8 +491,7 @@ Partial Class Document_DocumentProperties
         If intParentNode <> 0 Then
             strDocRefFmt = MMDoc.GetDocumentReferenceFormat(intParentNode, drpDocumentClass.SelectedValue)
             If Len(strDocRefFmt) > 0 Then
-                strCreateDocRef = CreateNewDocReference(strDocRefFmt)
-                txtDocumentReference.Text = strCreateDocRef
+                txtDocumentReference.Text = CreateNewDocReference(strDocRefFmt)
             Else
                 GetParentNodeAndRefFormat(intParentNode)
             End If
