@@ -400,7 +400,7 @@ Partial Class Document_DocumentProperties
         Dim strZeros As String = ""
         Dim CounterValue As String = ""
         Dim CurrentDocRef As String = ""
-        Dim LatestDocRef, DOC_REF_NO_TYPE, NewDocRef, NoValue As String
+        Dim LatestDocRef, DOC_REF_NO_TYPE, NoValue As String
 
         LatestDocRef = MMDoc.GetDocumentReference(DOC_REF_FMT)
         'Determine what kind of doc ref number is being used. Number digits, characters, or special (can be delimited)
@@ -422,12 +422,10 @@ Partial Class Document_DocumentProperties
             Next
 
             'Get the next counter value
-            NewDocRef = Replace(LatestDocRef, CounterValue, Trim(strZeros.PadLeft(CounterLength - Len((CDbl(CounterValue) + 1).ToString), "0") & (CInt(CounterValue) + 1)))
-            CreateNewDocReference = NewDocRef
+            CreateNewDocReference = Replace(LatestDocRef, CounterValue, Trim(strZeros.PadLeft(CounterLength - Len((CDbl(CounterValue) + 1).ToString), "0") & (CInt(CounterValue) + 1)))
         Else
             CounterValue = 0
-            NewDocRef = Replace(DOC_REF_FMT, CurrentDocRef.PadLeft(CounterLength, "?"), Trim(strZeros.PadLeft(CounterLength - Len((CDbl(CounterValue) + 1).ToString), "0") & (CInt(CounterValue) + 1)))
-            CreateNewDocReference = NewDocRef
+            CreateNewDocReference = Replace(DOC_REF_FMT, CurrentDocRef.PadLeft(CounterLength, "?"), Trim(strZeros.PadLeft(CounterLength - Len((CDbl(CounterValue) + 1).ToString), "0") & (CInt(CounterValue) + 1)))
         End If
 
     End Function
