@@ -103,7 +103,7 @@ Public Class Nodes_AddNewNodeType
 
         If Not Request.QueryString("TypeCode") Is Nothing Then
 
-            CreationDetail = oNodeType.GetCreationDetailsForNodeType(Request.QueryString("TypeCode").ToString)
+            CreationDetail = oNodeType.GetCreationDetailsForNodeType(Request.QueryString("TypeCode"))
 
             ' An empty stored detail is shown as if the current user created the type now.
             If Len(CreationDetail) > 0 Then
@@ -116,7 +116,7 @@ Public Class Nodes_AddNewNodeType
                                           " on " & _
                                             Format(Now(), "dd/MM/yyyy") & _
                                           " at " & _
-                                            Format(Now(), "HH:mm tt").ToString
+                                            Format(Now(), "HH:mm tt")
 
             End If
         Else
@@ -126,7 +126,7 @@ Public Class Nodes_AddNewNodeType
                                           " on " & _
                                             Format(Now(), "dd/MM/yyyy") & _
                                           " at " & _
-                                            Format(Now(), "HH:mm tt").ToString
+                                            Format(Now(), "HH:mm tt")
 
         End If
 
