@@ -360,7 +360,7 @@ Public Class Controls_Alerts
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             ' The item opens only when exactly one matching alert exists. Zero or several show the
             ' error label instead.
-            If AlertCount = CType(1, Integer) Then
+            If AlertCount = 1 Then
                 Response.Redirect("Document/DocumentProperties.aspx?RefNo=" & AlertRefNo)
             Else
                 lblNoAlert.Text = "Error while performing db operation"
@@ -368,7 +368,7 @@ Public Class Controls_Alerts
             End If
         ElseIf AlertType = "T" Or AlertType = "I" Then
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
-            If AlertCount = CType(1, Integer) Then
+            If AlertCount = 1 Then
                 Response.Redirect("Table/DataTableContentDefinition.aspx?RefNo=" & AlertRefNo)
             Else
                 lblNoAlert.Text = "Error while performing db operation"
@@ -376,7 +376,7 @@ Public Class Controls_Alerts
             End If
         ElseIf AlertType = "N" Or AlertType = "P" Then
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
-            If AlertCount = CType(1, Integer) Then
+            If AlertCount = 1 Then
                 Response.Redirect("Nodes/NodesProperties.aspx?NodeID=" & AlertRefNo)
             Else
                 lblNoAlert.Text = "Error while performing db operation"
@@ -403,7 +403,7 @@ Public Class Controls_Alerts
             recordID = seperator(2).ToString
             NodeID = oCommon.GET_NODE_FOR_NODE_TP_ID(seperator(0).ToString, seperator(1).ToString, seperator(2).ToString)
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
-            If AlertCount = CType(1, Integer) Then
+            If AlertCount = 1 Then
                 Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & seperator(0).ToString & "&NodeNo=" & NodeID & "&TimePeriod=" & seperator(1).ToString & "&ID=" & seperator(2).ToString)
             Else
                 lblNoAlert.Text = "Error while performing db operation"
