@@ -202,10 +202,8 @@ Public Class Controls_Alerts
     End Sub
 
     Private Function ListAlertDetailTypeWise(ByVal USER_ID As Integer, ByVal ALERT_TYPE As String, Optional ByVal ALERT_REF As String = "") As DataSet
-        Dim ds As New DataSet
         oAlert = New Alert(Provider, connection)
-        ds = oAlert.GetAlterTypeDetail_TypeWise(USER_ID, ALERT_TYPE, ALERT_REF)
-        Return ds
+        Return oAlert.GetAlterTypeDetail_TypeWise(USER_ID, ALERT_TYPE, ALERT_REF)
     End Function
 
     'LISTS ALL ALERT TYPE AND THERE DETAILS
