@@ -396,13 +396,13 @@ Public Class Controls_Alerts
             ' For O, Q and E the reference is "table^time period^record". A value with fewer than
             ' three parts throws at seperator(1) or seperator(2).
             seperator = AlertRefNo.Split("^"c)
-            TableNo = seperator(0).ToString
-            TimePeriod = seperator(1).ToString
-            recordID = seperator(2).ToString
-            NodeID = oCommon.GET_NODE_FOR_NODE_TP_ID(seperator(0).ToString, seperator(1).ToString, seperator(2).ToString)
+            TableNo = seperator(0)
+            TimePeriod = seperator(1)
+            recordID = seperator(2)
+            NodeID = oCommon.GET_NODE_FOR_NODE_TP_ID(seperator(0), seperator(1), seperator(2))
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             If AlertCount = 1 Then
-                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & seperator(0).ToString & "&NodeNo=" & NodeID & "&TimePeriod=" & seperator(1).ToString & "&ID=" & seperator(2).ToString)
+                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & seperator(0) & "&NodeNo=" & NodeID & "&TimePeriod=" & seperator(1) & "&ID=" & seperator(2))
             Else
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
