@@ -387,22 +387,22 @@ Public Class Controls_Alerts
         ElseIf AlertType = "R" Or AlertType = "A" Or AlertType = "C" Then
             Response.Redirect("Document/DocumentRejectionApproval.aspx?DOC_NO=" & AlertRefNo & "&MODE_TYPE=" & AlertType)
         ElseIf AlertType = "O" Or AlertType = "Q" Or AlertType = "E" Then
-            Dim seperator() As String = Nothing
+            Dim RefParts() As String = Nothing
             Dim recordID As String
             Dim NodeID As String = ""
             Dim TableNo As String = ""
             Dim TimePeriod As String = ""
             recordID = ""
             ' For O, Q and E the reference is "table^time period^record". A value with fewer than
-            ' three parts throws at seperator(1) or seperator(2).
-            seperator = AlertRefNo.Split("^"c)
-            TableNo = seperator(0)
-            TimePeriod = seperator(1)
-            recordID = seperator(2)
-            NodeID = oCommon.GET_NODE_FOR_NODE_TP_ID(seperator(0), seperator(1), seperator(2))
+            ' three parts throws at RefParts(1) or RefParts(2).
+            RefParts = AlertRefNo.Split("^"c)
+            TableNo = RefParts(0)
+            TimePeriod = RefParts(1)
+            recordID = RefParts(2)
+            NodeID = oCommon.GET_NODE_FOR_NODE_TP_ID(RefParts(0), RefParts(1), RefParts(2))
             AlertCount = oCommon.DEL_ALERT_EXIST_FOR_ALERT_REF(UserID, AlertRefNo, AlertType)
             If AlertCount = 1 Then
-                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & seperator(0) & "&NodeNo=" & NodeID & "&TimePeriod=" & seperator(1) & "&ID=" & seperator(2))
+                Response.Redirect("Table/EditDataSheet.aspx?TableNo=" & RefParts(0) & "&NodeNo=" & NodeID & "&TimePeriod=" & RefParts(1) & "&ID=" & RefParts(2))
             Else
                 lblNoAlert.Text = "Error while performing db operation"
                 lblNoAlert.Visible = True
