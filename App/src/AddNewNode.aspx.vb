@@ -589,7 +589,6 @@ Public Class Nodes_AddNewNode
 
         Dim p As New Panel
         Dim childpanel As Panel
-        Dim FinalStr1 As String
 
         Dim chlddiv As NodeControls
 
@@ -670,8 +669,7 @@ Public Class Nodes_AddNewNode
         FinalStr = FinalStr & "</span><br /><div style=""text-align:right;""><input name=""ctl00$ContentPlaceHolder1$btnNewChild"" type=""button"" id=""ctl00_ContentPlaceHolder1_btnNewChild"" value=""New Child"" class=""gButton"" onclick=""javascript:window.open('NewChildNode.aspx','ADDNewNodeWindow','height=150,width=350,status=0,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0'); "" /></div>"
         FinalStr = "</td></tr></table></td><td style=""vertical-align:top; height:100%; text-align:center; width:34% ""><table border=""0"" style=""text-align:left; width:100%; height:100%;border:1px;border-color:Gray; border-style:solid;""><tr><td style=""vertical-align:top; height:100%;""><span  class=""gNormalText"" style=""position:absolute; margin-top:-10px;background-color:#FFFFFF"">   Child:   </span><table  style=""text-align:left;width:100%;""><tr><td></td></tr></table> <div id=""ctl00_ContentPlaceHolder1_PanelChild"" style=""height:100%;width:100%;overflow:auto;text-align:center;""><span id=""ctl00_ContentPlaceHolder1_ChildControl"">" & FinalStr
         FinalStr = FinalStr & "</td></tr>	</table></td></tr></table>"
-        FinalStr1 = FinalStr_Parent & FinalStr_Sibl & FinalStr
-        Return FinalStr1
+        Return FinalStr_Parent & FinalStr_Sibl & FinalStr
     End Function
 
     Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
