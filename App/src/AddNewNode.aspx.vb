@@ -167,25 +167,25 @@ Public Class Nodes_AddNewNode
     ''' </summary>
     Private Sub GetAddSiblingsOnPS(ByVal NodeNum As Integer) 'ParentSibling
         Dim dr As DataRow
-        Dim p As String = ""
-        Dim s As String = ""
+        Dim ParentNodeNums As String = ""
+        Dim SiblingNodeNums As String = ""
         ' Joins the first column of every row with commas, for example rows 12 and 15 give
         ' "12,15". An empty table gives "0".
         If SharedValues.TempParentTable.Rows.Count > 0 Then
-            p = SharedValues.TempParentTable.Rows(0).Item(0)
+            ParentNodeNums = SharedValues.TempParentTable.Rows(0).Item(0)
             For i As Integer = 1 To SharedValues.TempParentTable.Rows.Count - 1
-                p = p & "," & SharedValues.TempParentTable.Rows(i).Item(0)
+                ParentNodeNums = ParentNodeNums & "," & SharedValues.TempParentTable.Rows(i).Item(0)
             Next
         Else
-            p = 0
+            ParentNodeNums = 0
         End If
         If SharedValues.TempSiblingTable.Rows.Count > 0 Then
-            s = SharedValues.TempSiblingTable.Rows(0).Item(0)
+            SiblingNodeNums = SharedValues.TempSiblingTable.Rows(0).Item(0)
             For i As Integer = 1 To SharedValues.TempSiblingTable.Rows.Count - 1
-                s = s & "," & SharedValues.TempSiblingTable.Rows(i).Item(0)
+                SiblingNodeNums = SiblingNodeNums & "," & SharedValues.TempSiblingTable.Rows(i).Item(0)
             Next
         Else
-            s = 0
+            SiblingNodeNums = 0
         End If
 
 
@@ -198,7 +198,7 @@ Public Class Nodes_AddNewNode
             RemoveNodesFromTable(SharedValues.TempAvailableParent, r.Item("Node_Num"))
         Next
         CommonNodes = New MM_CommonFunctions.CommonFunctions(Connection.Provider, Connection.Strings)
-        SharedValues.TempAvailableSibling = CommonNodes.Get_Childs_For_Properties(p, s, SharedValues.NodeNum, Me.Page.User.Identity.Name)
+        SharedValues.TempAvailableSibling = CommonNodes.Get_Childs_For_Properties(ParentNodeNums, SiblingNodeNums, SharedValues.NodeNum, Me.Page.User.Identity.Name)
 
         ' A node now offered as an available sibling is removed from the chosen siblings, so it
         ' never appears in both lists.
