@@ -129,35 +129,35 @@ Partial Public Class Searches_SpecificItemSearch
         WordArray(10) = "TO"
         WordArray(11) = "AS"
         WordArray(12) = ""
-        Dim Number1 As Integer
-        Dim Number2 As Integer
+        Dim QuoteStart As Integer
+        Dim PhraseLength As Integer
         Dim EndNumber As Integer
 
         ' The loop runs while the remaining text is non-empty, since a non-zero Length converts to
         ' True. It stops at the first quote that has no closing partner.
         While SearchString.Length
-            Number1 = SearchString.IndexOf("""")
-            If Number1 <> -1 Then
-                ' Number2 is measured from the character after the opening quote, so it equals the
-                ' phrase length. For `ab "cd ef" gh`, Number1 is 3 and Number2 is 5, giving the
+            QuoteStart = SearchString.IndexOf("""")
+            If QuoteStart <> -1 Then
+                ' PhraseLength is measured from the character after the opening quote, so it equals the
+                ' phrase length. For `ab "cd ef" gh`, QuoteStart is 3 and PhraseLength is 5, giving the
                 ' phrase "cd ef".
-                Number2 = SearchString.Substring(Number1 + 1, (SearchString.Length - (Number1 + 1))).IndexOf("""")
-                If Number2 <> -1 Then
+                PhraseLength = SearchString.Substring(QuoteStart + 1, (SearchString.Length - (QuoteStart + 1))).IndexOf("""")
+                If PhraseLength <> -1 Then
                     ' The phrase is cut from the typed text. Phrases therefore keep their original
                     ' case on every provider, while single words are upper-cased unless the
                     ' provider is Oracle.
-                    PhraseArrayList.Add(SearchString.Substring(Number1 + 1, Number2))
+                    PhraseArrayList.Add(SearchString.Substring(QuoteStart + 1, PhraseLength))
                 Else
                     Exit While
                 End If
 
-                ' The cut starts at Number1 + Number2 + 3. That skips the opening quote, the
+                ' The cut starts at QuoteStart + PhraseLength + 3. That skips the opening quote, the
                 ' phrase, the closing quote and one more character, normally the separating space.
                 ' In the example above that is index 11, leaving "gh". When the closing quote is
                 ' the last character, as in `"ab"` (4 - 5 = -1), the remaining length would be
                 ' negative, so the string is emptied instead.
-                If ((SearchString.Length - (Number2 + Number1 + 3)) > 0) Then
-                    SearchString = SearchString.Substring(Number2 + Number1 + 3, (SearchString.Length - (Number2 + Number1 + 3)))
+                If ((SearchString.Length - (PhraseLength + QuoteStart + 3)) > 0) Then
+                    SearchString = SearchString.Substring(PhraseLength + QuoteStart + 3, (SearchString.Length - (PhraseLength + QuoteStart + 3)))
                 Else
                     SearchString = ""
                 End If
