@@ -131,7 +131,7 @@ Partial Public Class Searches_SpecificItemSearch
         WordArray(12) = ""
         Dim QuoteStart As Integer
         Dim PhraseLength As Integer
-        Dim EndNumber As Integer
+        Dim WordIndex As Integer
 
         ' The loop runs while the remaining text is non-empty, since a non-zero Length converts to
         ' True. It stops at the first quote that has no closing partner.
@@ -182,12 +182,12 @@ Partial Public Class Searches_SpecificItemSearch
         arrayTemp = Phrase.Split(" ")
         WordFound = False
 
-        For EndNumber = 0 To arrayTemp.Length - 1
+        For WordIndex = 0 To arrayTemp.Length - 1
 
             For i = 0 To WordArray.Length - 1
                 ' The blank entry at the end of the list matches the empty tokens that runs of
                 ' spaces produce, so those tokens are dropped as well.
-                If arrayTemp(EndNumber) = WordArray(i) Then
+                If arrayTemp(WordIndex) = WordArray(i) Then
                     WordFound = True
                     Exit For
                 End If
@@ -197,7 +197,7 @@ Partial Public Class Searches_SpecificItemSearch
             ' in TotalPoint and in each result it hits.
             If WordFound = False Then
 
-                WordArrayList.Add(arrayTemp(EndNumber))
+                WordArrayList.Add(arrayTemp(WordIndex))
 
             Else
                 WordFound = False
