@@ -96,7 +96,7 @@ Partial Public Class Searches_SpecificItemSearch
     Protected Sub Make_SearchString(ByVal SearchString As String)
         Dim arrayTemp As Array
         Dim i As Integer
-        Dim Phrase As String
+        Dim WordText As String
 
         Dim WordFound As Boolean
 
@@ -104,9 +104,9 @@ Partial Public Class Searches_SpecificItemSearch
         ' Only the non-Oracle path upper-cases the text. Under Oracle the words reach the match
         ' queries in the case typed, and only stop words typed in capitals match the list below.
         If Provider = "Oracle" Then
-            Phrase = SearchString
+            WordText = SearchString
         Else
-            Phrase = SearchString.ToUpper
+            WordText = SearchString.ToUpper
         End If
 
         PhraseArrayList = New ArrayList
@@ -171,15 +171,15 @@ Partial Public Class Searches_SpecificItemSearch
                 ' Each quoted phrase is removed, with its quotes, from the working text so its
                 ' words are not scored again as single words. On the upper-cased path the phrase
                 ' is stored in typed case, so it has to be upper-cased too before it can be found.
-                Phrase = Phrase.Replace("""" & PhraseArrayList(i) & """", "")
+                WordText = WordText.Replace("""" & PhraseArrayList(i) & """", "")
             Else
-                Phrase = Phrase.Replace(CStr("""" & PhraseArrayList(i) & """").ToUpper, "")
+                WordText = WordText.Replace(CStr("""" & PhraseArrayList(i) & """").ToUpper, "")
             End If
         Next
         ' Splitting on a single space turns a run of spaces into empty tokens. An opening quote
         ' with no closing partner was left in place by the loop above, so it stays attached to the
         ' word beside it.
-        arrayTemp = Phrase.Split(" ")
+        arrayTemp = WordText.Split(" ")
         WordFound = False
 
         For WordIndex = 0 To arrayTemp.Length - 1
