@@ -756,7 +756,6 @@ Partial Public Class Searches_SpecificItemSearch
     ''' Doc_Type, and anything not listed returns an empty name.
     ''' </summary>
     Private Function ImageName(ByVal ResultType As Object) As String
-        Dim Name As String
         Dim ReturnValue As String = ""
         If ResultType = "Tables" Then
             ReturnValue = "Table.gif"
@@ -810,9 +809,7 @@ Partial Public Class Searches_SpecificItemSearch
         ElseIf ResultType = "" Then
             ReturnValue = "Document.ico"
         End If
-        Name = ReturnValue
-
-        Return Name
+        Return ReturnValue
     End Function
     ''' <summary>
     ''' Any unhandled error on this page, such as a non-numeric user name or a missing Mainpage,
