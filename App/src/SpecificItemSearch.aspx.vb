@@ -469,7 +469,7 @@ Partial Public Class Searches_SpecificItemSearch
     ''' </summary>
     Protected Sub Result_table()
         Dim ResultTable As DataTable
-        Dim ResultDataTable As DataRow
+        Dim ResultRow As DataRow
         Dim Match As Boolean
         Dim sbString As New System.Text.StringBuilder()
         Dim i As Integer
@@ -496,28 +496,28 @@ Partial Public Class Searches_SpecificItemSearch
         ResultTable.Columns.Add("TABLENO", GetType(String))
         ResultTable.Columns.Add("Submission_Date", GetType(DateTime))
         For i = 0 To WordTable.Rows.Count - 1
-            ResultDataTable = ResultTable.NewRow()
-            ResultDataTable.Item("ResultId") = WordTable.Rows(i).Item("ResultId")
-            ResultDataTable.Item("Point") = WordTable.Rows(i).Item("WordPoint")
-            ResultDataTable.Item("Desc") = WordTable.Rows(i).Item("Desc")
-            ResultDataTable.Item("Multi_Rec") = WordTable.Rows(i).Item("Multi_Rec")
-            ResultDataTable.Item("Sharable") = WordTable.Rows(i).Item("Sharable")
-            ResultDataTable.Item("Tab_Synopsis") = WordTable.Rows(i).Item("Tab_Synopsis")
-            ResultDataTable.Item("Node_Type") = WordTable.Rows(i).Item("Node_Type")
-            ResultDataTable.Item("Node_Synopsis") = WordTable.Rows(i).Item("Node_Synopsis")
-            ResultDataTable.Item("Doc_Ref") = WordTable.Rows(i).Item("Doc_Ref")
-            ResultDataTable.Item("Doc_Type") = WordTable.Rows(i).Item("Doc_Type")
-            ResultDataTable.Item("Doc_Status") = WordTable.Rows(i).Item("Doc_Status")
-            ResultDataTable.Item("Version") = WordTable.Rows(i).Item("Version")
-            ResultDataTable.Item("Doc_Synopsis") = WordTable.Rows(i).Item("Doc_Synopsis")
-            ResultDataTable.Item("Timeperiod") = WordTable.Rows(i).Item("Timeperiod")
-            ResultDataTable.Item("Id") = WordTable.Rows(i).Item("Id")
-            ResultDataTable.Item("Submission_Date") = WordTable.Rows(i).Item("Submission_Date")
+            ResultRow = ResultTable.NewRow()
+            ResultRow.Item("ResultId") = WordTable.Rows(i).Item("ResultId")
+            ResultRow.Item("Point") = WordTable.Rows(i).Item("WordPoint")
+            ResultRow.Item("Desc") = WordTable.Rows(i).Item("Desc")
+            ResultRow.Item("Multi_Rec") = WordTable.Rows(i).Item("Multi_Rec")
+            ResultRow.Item("Sharable") = WordTable.Rows(i).Item("Sharable")
+            ResultRow.Item("Tab_Synopsis") = WordTable.Rows(i).Item("Tab_Synopsis")
+            ResultRow.Item("Node_Type") = WordTable.Rows(i).Item("Node_Type")
+            ResultRow.Item("Node_Synopsis") = WordTable.Rows(i).Item("Node_Synopsis")
+            ResultRow.Item("Doc_Ref") = WordTable.Rows(i).Item("Doc_Ref")
+            ResultRow.Item("Doc_Type") = WordTable.Rows(i).Item("Doc_Type")
+            ResultRow.Item("Doc_Status") = WordTable.Rows(i).Item("Doc_Status")
+            ResultRow.Item("Version") = WordTable.Rows(i).Item("Version")
+            ResultRow.Item("Doc_Synopsis") = WordTable.Rows(i).Item("Doc_Synopsis")
+            ResultRow.Item("Timeperiod") = WordTable.Rows(i).Item("Timeperiod")
+            ResultRow.Item("Id") = WordTable.Rows(i).Item("Id")
+            ResultRow.Item("Submission_Date") = WordTable.Rows(i).Item("Submission_Date")
             ' WordTable names this column "TableNo". DataTable column lookup falls back to a
             ' case-insensitive match, so "TABLENO" still finds it.
-            ResultDataTable.Item("TABLENO") = WordTable.Rows(i).Item("TABLENO")
-            ResultDataTable.Item("Type") = WordTable.Rows(i).Item("Type")
-            ResultTable.Rows.Add(ResultDataTable)
+            ResultRow.Item("TABLENO") = WordTable.Rows(i).Item("TABLENO")
+            ResultRow.Item("Type") = WordTable.Rows(i).Item("Type")
+            ResultTable.Rows.Add(ResultRow)
 
             ResultTable.AcceptChanges()
         Next
@@ -538,28 +538,28 @@ Partial Public Class Searches_SpecificItemSearch
             Next
             If Match = False Then
 
-                ResultDataTable = ResultTable.NewRow()
-                ResultDataTable.Item("ResultId") = PhraseTable.Rows(i).Item("ResultId")
-                ResultDataTable.Item("Point") = PhraseTable.Rows(i).Item("PhrasePoint")
-                ResultDataTable.Item("Desc") = PhraseTable.Rows(i).Item("Desc")
-                ResultDataTable.Item("Multi_Rec") = PhraseTable.Rows(i).Item("Multi_Rec")
-                ResultDataTable.Item("Sharable") = PhraseTable.Rows(i).Item("Sharable")
-                ResultDataTable.Item("Tab_Synopsis") = PhraseTable.Rows(i).Item("Tab_Synopsis")
-                ResultDataTable.Item("Node_Type") = PhraseTable.Rows(i).Item("Node_Type")
-                ResultDataTable.Item("Node_Synopsis") = PhraseTable.Rows(i).Item("Node_Synopsis")
-                ResultDataTable.Item("Doc_Ref") = PhraseTable.Rows(i).Item("Doc_Ref")
-                ResultDataTable.Item("Doc_Type") = PhraseTable.Rows(i).Item("Doc_Type")
-                ResultDataTable.Item("Doc_Status") = PhraseTable.Rows(i).Item("Doc_Status")
-                ResultDataTable.Item("Version") = PhraseTable.Rows(i).Item("Version")
-                ResultDataTable.Item("Doc_Synopsis") = PhraseTable.Rows(i).Item("Doc_Synopsis")
-                ResultDataTable.Item("Timeperiod") = PhraseTable.Rows(i).Item("Timeperiod")
-                ResultDataTable.Item("Id") = PhraseTable.Rows(i).Item("Id")
-                ResultDataTable.Item("Type") = PhraseTable.Rows(i).Item("Type")
-                ResultDataTable.Item("Submission_Date") = PhraseTable.Rows(i).Item("Submission_Date")
+                ResultRow = ResultTable.NewRow()
+                ResultRow.Item("ResultId") = PhraseTable.Rows(i).Item("ResultId")
+                ResultRow.Item("Point") = PhraseTable.Rows(i).Item("PhrasePoint")
+                ResultRow.Item("Desc") = PhraseTable.Rows(i).Item("Desc")
+                ResultRow.Item("Multi_Rec") = PhraseTable.Rows(i).Item("Multi_Rec")
+                ResultRow.Item("Sharable") = PhraseTable.Rows(i).Item("Sharable")
+                ResultRow.Item("Tab_Synopsis") = PhraseTable.Rows(i).Item("Tab_Synopsis")
+                ResultRow.Item("Node_Type") = PhraseTable.Rows(i).Item("Node_Type")
+                ResultRow.Item("Node_Synopsis") = PhraseTable.Rows(i).Item("Node_Synopsis")
+                ResultRow.Item("Doc_Ref") = PhraseTable.Rows(i).Item("Doc_Ref")
+                ResultRow.Item("Doc_Type") = PhraseTable.Rows(i).Item("Doc_Type")
+                ResultRow.Item("Doc_Status") = PhraseTable.Rows(i).Item("Doc_Status")
+                ResultRow.Item("Version") = PhraseTable.Rows(i).Item("Version")
+                ResultRow.Item("Doc_Synopsis") = PhraseTable.Rows(i).Item("Doc_Synopsis")
+                ResultRow.Item("Timeperiod") = PhraseTable.Rows(i).Item("Timeperiod")
+                ResultRow.Item("Id") = PhraseTable.Rows(i).Item("Id")
+                ResultRow.Item("Type") = PhraseTable.Rows(i).Item("Type")
+                ResultRow.Item("Submission_Date") = PhraseTable.Rows(i).Item("Submission_Date")
                 ' As above, "TABLENO" finds PhraseTable's "TableNo" column through the
                 ' case-insensitive fallback.
-                ResultDataTable.Item("TABLENO") = PhraseTable.Rows(i).Item("TABLENO")
-                ResultTable.Rows.Add(ResultDataTable)
+                ResultRow.Item("TABLENO") = PhraseTable.Rows(i).Item("TABLENO")
+                ResultTable.Rows.Add(ResultRow)
 
                 ResultTable.AcceptChanges()
 
