@@ -913,12 +913,7 @@ Public Class Controls_Documents
 
     Private Function CreateScript(ByVal URL As String, ByVal Height As Integer, ByVal Width As Integer, ByVal Type As String, ByVal RefNo As Integer, Optional ByVal GridItemID As String = "") As String
 
-        Dim ReturnString As String
-
-        Dim script As String
-        script = "'" & URL & "?Type=" & Type & "&RefNo=" & RefNo & "','','width=" & Width & ",height=" & Height & ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0';"
-        ReturnString = script
-        Return ReturnString
+        Return "'" & URL & "?Type=" & Type & "&RefNo=" & RefNo & "','','width=" & Width & ",height=" & Height & ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0';"
 
 
     End Function
