@@ -1315,16 +1315,16 @@ Public Class Controls_Documents
 
         Dim BulkDocStatus As String = drpStatus.SelectedValue
         Dim BulkNode As String = drpOwningNode.SelectedValue
-        Dim NoDocChecked As Boolean = False
+        Dim AnyDocChecked As Boolean = False
 
         For i = 0 To SharedValues.SharedDocCheckedDT.Rows.Count - 1
             If SharedValues.SharedDocCheckedDT.Rows(i).Item("CHECKED_STATUS").ToString.ToUpper = "Y" Then
-                NoDocChecked = True
+                AnyDocChecked = True
                 Exit For
             End If
         Next
 
-        If NoDocChecked Then
+        If AnyDocChecked Then
             lblNoDocChecked.Visible = False
 
             Dim dtDocDetail As DataTable
