@@ -161,18 +161,18 @@ Public Class Controls_Documents
     End Sub
 
     Private Sub ShowDocCheckedOutToMe()
-        Dim dr As DataTable
+        Dim dt As DataTable
         MMDocGrd = New DocGrid
         AddHandler MMDocGrd.ImageClick, AddressOf Me.MMDocGrd_ImageClick
         AddHandler MMDocGrd.ICommand, AddressOf Me.MMDocGrd_ICommand
         MMDocGrd.VisibleGridHeader = True
 
-        dr = oDocument.Select_Document_Checkedout_To_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue))
+        dt = oDocument.Select_Document_Checkedout_To_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue))
 
         If Not IsNothing(Request.QueryString("FEV")) Then
             If UpdateStatus.Value = "N" Then
                 SharedValues.SharedDocCheckedDT = New DataTable
-                TempDT = dr.Copy()
+                TempDT = dt.Copy()
                 TempDT.Columns.Add("CHECKED_STATUS", GetType(System.String))
                 For i = 0 To TempDT.Rows.Count - 1
                     TempDT.Rows(i).Item("CHECKED_STATUS") = "N"
@@ -183,14 +183,14 @@ Public Class Controls_Documents
 
             End If
         End If
-        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dr)
+        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dt)
 
         For j = 0 To MMPanel.Controls.Count - 1
             MMPanel.Controls.RemoveAt(0)
         Next
 
-        If dr.Rows.Count > 0 Then
-            SetActionImage(MMDocGrd, dr)
+        If dt.Rows.Count > 0 Then
+            SetActionImage(MMDocGrd, dt)
             lblNoDocument.Visible = False
         Else
             lblNoDocument.Visible = True
@@ -256,22 +256,22 @@ Public Class Controls_Documents
     End Sub
 
     Private Sub ShowDocCreatedByMe()
-        Dim dr As DataTable
+        Dim dt As DataTable
         MMDocGrd = New DocGrid
         AddHandler MMDocGrd.ImageClick, AddressOf Me.MMDocGrd_ImageClick
         AddHandler MMDocGrd.ICommand, AddressOf Me.MMDocGrd_ICommand
         MMDocGrd.VisibleGridHeader = True
 
         If IsNothing(Request.QueryString("FEV")) Then
-            dr = oDocument.Select_Document_Created_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), "N")
+            dt = oDocument.Select_Document_Created_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), "N")
         Else
-            dr = oDocument.Select_Document_Created_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
+            dt = oDocument.Select_Document_Created_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
         End If
 
         If Not IsNothing(Request.QueryString("FEV")) Then
             If UpdateStatus.Value = "N" Then
                 SharedValues.SharedDocCheckedDT = New DataTable
-                TempDT = dr.Copy()
+                TempDT = dt.Copy()
                 TempDT.Columns.Add("CHECKED_STATUS", GetType(System.String))
                 For i = 0 To TempDT.Rows.Count - 1
                     TempDT.Rows(i).Item("CHECKED_STATUS") = "N"
@@ -283,12 +283,12 @@ Public Class Controls_Documents
             End If
         End If
 
-        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dr)
+        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dt)
         For j = 0 To MMPanel.Controls.Count - 1
             MMPanel.Controls.RemoveAt(0)
         Next
-        If dr.Rows.Count > 0 Then
-            SetActionImage(MMDocGrd, dr)
+        If dt.Rows.Count > 0 Then
+            SetActionImage(MMDocGrd, dt)
             lblNoDocument.Visible = False
         Else
             lblNoDocument.Visible = True
@@ -363,21 +363,21 @@ Public Class Controls_Documents
     End Sub
 
     Private Sub ShowDocLastSubmittedByMe()
-        Dim dr As DataTable
+        Dim dt As DataTable
         MMDocGrd = New DocGrid
         AddHandler MMDocGrd.ImageClick, AddressOf Me.MMDocGrd_ImageClick
         AddHandler MMDocGrd.ICommand, AddressOf Me.MMDocGrd_ICommand
         MMDocGrd.VisibleGridHeader = True
         If IsNothing(Request.QueryString("FEV")) Then
-            dr = oDocument.Select_Document_Last_Submitted_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), "N")
+            dt = oDocument.Select_Document_Last_Submitted_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), "N")
         Else
-            dr = oDocument.Select_Document_Last_Submitted_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
+            dt = oDocument.Select_Document_Last_Submitted_By_Me(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
         End If
 
         If Not IsNothing(Request.QueryString("FEV")) Then
             If UpdateStatus.Value = "N" Then
                 SharedValues.SharedDocCheckedDT = New DataTable
-                TempDT = dr.Copy()
+                TempDT = dt.Copy()
                 TempDT.Columns.Add("CHECKED_STATUS", GetType(System.String))
                 For i = 0 To TempDT.Rows.Count - 1
                     TempDT.Rows(i).Item("CHECKED_STATUS") = "N"
@@ -388,12 +388,12 @@ Public Class Controls_Documents
 
             End If
         End If
-        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dr)
+        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dt)
         For j = 0 To MMPanel.Controls.Count - 1
             MMPanel.Controls.RemoveAt(0)
         Next
-        If dr.Rows.Count > 0 Then
-            SetActionImage(MMDocGrd, dr)
+        If dt.Rows.Count > 0 Then
+            SetActionImage(MMDocGrd, dt)
             lblNoDocument.Visible = False
         Else
             lblNoDocument.Visible = True
@@ -615,21 +615,21 @@ Public Class Controls_Documents
     End Sub
 
     Private Sub ShowDocNeedToReviewApprove()
-        Dim dr As DataTable
+        Dim dt As DataTable
         MMDocGrd = New DocGrid
         AddHandler MMDocGrd.ImageClick, AddressOf Me.MMDocGrd_ImageClick
         AddHandler MMDocGrd.ICommand, AddressOf Me.MMDocGrd_ICommand
         MMDocGrd.VisibleGridHeader = True
         If IsNothing(Request.QueryString("FEV")) Then
-            dr = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), Nothing, "N")
+            dt = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), Nothing, "N")
         Else
-            dr = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
+            dt = oDocument.Select_Document_Need_Review_Approve(UserID, IIf(drpDocumentType.SelectedValue = "-1", Nothing, drpDocumentType.SelectedValue), IIf(drpDocumentClass.SelectedValue = "-1", Nothing, drpDocumentClass.SelectedValue), IIf(chkShowHiddenDoc.Checked = True, "Y", "N"))
         End If
 
         If Not IsNothing(Request.QueryString("FEV")) Then
             If UpdateStatus.Value = "N" Then
                 SharedValues.SharedDocCheckedDT = New DataTable
-                TempDT = dr.Copy()
+                TempDT = dt.Copy()
                 TempDT.Columns.Add("CHECKED_STATUS", GetType(System.String))
                 For i = 0 To TempDT.Rows.Count - 1
                     TempDT.Rows(i).Item("CHECKED_STATUS") = "N"
@@ -641,12 +641,12 @@ Public Class Controls_Documents
             End If
         End If
 
-        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dr)
+        SharedValues.SharedSearchDoc = oSearch.GetSerchItem(dt)
         For j = 0 To MMPanel.Controls.Count - 1
             MMPanel.Controls.RemoveAt(0)
         Next
-        If dr.Rows.Count > 0 Then
-            SetActionImage(MMDocGrd, dr)
+        If dt.Rows.Count > 0 Then
+            SetActionImage(MMDocGrd, dt)
             lblNoDocument.Visible = False
         Else
             lblNoDocument.Visible = True
