@@ -121,17 +121,17 @@ Public Class Controls_Documents
             End If
 
         Else
-            If drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-1" Then
+            If drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-1" Then
                 ShowDocCheckedOutToMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-2" Then
+            ElseIf drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-2" Then
                 ShowDocCreatedByMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-3" Then
+            ElseIf drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-3" Then
                 ShowDocLastSubmittedByMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-4" Then
+            ElseIf drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-4" Then
                 ShowDocNeedToReviewApprove()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-5" Then
+            ElseIf drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) And ViewState("DocumentNode").ToString = "-5" Then
                 ShowGrantedDocument()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CStr(ViewState("DocumentNode")) Then
+            ElseIf drpDocumentAccess.SelectedValue = CStr(ViewState("DocumentNode")) Then
                 TraverseNodeTreeForNode()
             End If
         End If
