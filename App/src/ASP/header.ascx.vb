@@ -30,8 +30,7 @@ Public Class main_controls_header_ascx
     ''' </summary>
     Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
         Get
-            Dim result As Boolean = False
-            Return result
+            Return False
         End Get
     End Property
 
