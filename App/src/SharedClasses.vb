@@ -4,7 +4,6 @@ Imports System.Net
 Imports System.Web.HttpContext
 
 
-'Enhancements 050510
 'Added class item_graph & selectgraph
 Public Class Item_Graph
     Inherits List(Of SelectGraph)
@@ -131,14 +130,12 @@ Public Class SelectGraph
 
 End Class
 
-'Enhancements 050510
 Public Module Connection
     ''' <summary>
     ''' Returns Nothing when the appSettings key is absent.
     ''' </summary>
     Public ReadOnly Property Strings() As Object
         Get
-            'Enhancements 050510
             'return connection string from web.config
             Return (System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
         End Get
@@ -146,13 +143,11 @@ Public Module Connection
 
     Public ReadOnly Property Provider() As Object
         Get
-            'Enhancements 050510
             'return provider from web.config
             Return (System.Configuration.ConfigurationManager.AppSettings("Provider"))
         End Get
     End Property
 
-    'Enhancements 050510
     'Added Superadmin password to enable actions like Checking in of documents04
     Public ReadOnly Property SuperAdminPassword() As Object
         Get
