@@ -74,8 +74,8 @@ Partial Public Class Nodes_NodeStatusReporting
         TraverseNodeTreeForNode(ParamNodeNum, UserId)
         CreateHeader(ParamNodeNum, UserId)
 
-        Dim CurrentDate As Array = StatusDate.Split("/")
-        StatusFirstDate = CurrentDate(1) & "/" & CurrentDate(0) & "/" & CurrentDate(2)
+        Dim DateParts As Array = StatusDate.Split("/")
+        StatusFirstDate = DateParts(1) & "/" & DateParts(0) & "/" & DateParts(2)
         Dim SubNodeStatusBuffer As String = Show_SubNodeStatus(ParamNodeNum)
         HttpContext.Current.Session("ExportToWord" & ParamNodeNum) = ExportToWord
         Return SubNodeStatusBuffer
