@@ -89,7 +89,7 @@ Partial Public Class test_Test
     ''' below returns an empty string.
     ''' </summary>
     Function TP_MMSUBGRID(ByVal TP_MainTab As String, ByVal TPType_MainTab As String, ByVal TPType_DownTab As String) As String
-        Dim Quarters As Array
+        Dim PeriodParts As Array
         Dim TimePeriod As String = ""
 
         If TPType_MainTab = "Y" And TPType_DownTab = "Y" Then
@@ -110,17 +110,17 @@ Partial Public Class test_Test
             TimePeriod = TP_MainTab.Substring(3, 4)
 
         ElseIf TPType_MainTab = "M" And TPType_DownTab = "Q" Then
-            Quarters = TP_MainTab.Split("-")
+            PeriodParts = TP_MainTab.Split("-")
             ' Months must be two-digit with a leading zero; "5-YYYY" matches no quarter and yields
             ' an empty string.
-            If Quarters(0) = "01" Or Quarters(0) = "02" Or Quarters(0) = "03" Then
-                TimePeriod = "Q1-" & Quarters(1)
-            ElseIf Quarters(0) = "04" Or Quarters(0) = "05" Or Quarters(0) = "06" Then
-                TimePeriod = "Q2-" & Quarters(1)
-            ElseIf Quarters(0) = "07" Or Quarters(0) = "08" Or Quarters(0) = "09" Then
-                TimePeriod = "Q3-" & Quarters(1)
-            ElseIf Quarters(0) = "10" Or Quarters(0) = "11" Or Quarters(0) = "12" Then
-                TimePeriod = "Q4-" & Quarters(1)
+            If PeriodParts(0) = "01" Or PeriodParts(0) = "02" Or PeriodParts(0) = "03" Then
+                TimePeriod = "Q1-" & PeriodParts(1)
+            ElseIf PeriodParts(0) = "04" Or PeriodParts(0) = "05" Or PeriodParts(0) = "06" Then
+                TimePeriod = "Q2-" & PeriodParts(1)
+            ElseIf PeriodParts(0) = "07" Or PeriodParts(0) = "08" Or PeriodParts(0) = "09" Then
+                TimePeriod = "Q3-" & PeriodParts(1)
+            ElseIf PeriodParts(0) = "10" Or PeriodParts(0) = "11" Or PeriodParts(0) = "12" Then
+                TimePeriod = "Q4-" & PeriodParts(1)
             End If
         ElseIf TPType_MainTab = "M" And TPType_DownTab = "M" Then
             TimePeriod = TP_MainTab
@@ -130,17 +130,17 @@ Partial Public Class test_Test
             TimePeriod = TP_MainTab.Substring(3, 4)
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "Q" Then
             ' Week periods are "WW-YYYY"; CInt throws if the week part is not numeric.
-            Quarters = TP_MainTab.Split("-")
+            PeriodParts = TP_MainTab.Split("-")
             ' Quarters are fixed 13-week blocks, e.g. week 27 gives "Q3-YYYY"; week 53 or above
             ' matches no block and yields an empty string.
-            If CInt(Quarters(0)) >= 1 And CInt(Quarters(0)) <= 13 Then
-                TimePeriod = "Q1-" & Quarters(1)
-            ElseIf CInt(Quarters(0)) >= 14 And CInt(Quarters(0)) <= 26 Then
-                TimePeriod = "Q2-" & Quarters(1)
-            ElseIf CInt(Quarters(0)) >= 27 And CInt(Quarters(0)) <= 39 Then
-                TimePeriod = "Q3-" & Quarters(1)
-            ElseIf CInt(Quarters(0)) >= 40 And CInt(Quarters(0)) <= 52 Then
-                TimePeriod = "Q4-" & Quarters(1)
+            If CInt(PeriodParts(0)) >= 1 And CInt(PeriodParts(0)) <= 13 Then
+                TimePeriod = "Q1-" & PeriodParts(1)
+            ElseIf CInt(PeriodParts(0)) >= 14 And CInt(PeriodParts(0)) <= 26 Then
+                TimePeriod = "Q2-" & PeriodParts(1)
+            ElseIf CInt(PeriodParts(0)) >= 27 And CInt(PeriodParts(0)) <= 39 Then
+                TimePeriod = "Q3-" & PeriodParts(1)
+            ElseIf CInt(PeriodParts(0)) >= 40 And CInt(PeriodParts(0)) <= 52 Then
+                TimePeriod = "Q4-" & PeriodParts(1)
             End If
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "M" Then
 
