@@ -46,7 +46,7 @@ Partial Public Class test_Test
 #End Region
     Public Function MMDATASUBGRID(ByVal Table_No As Integer, ByVal Col_Name As String, ByVal TimePeriod As String) As DataTable
         Dim childnode As System.Data.DataTable
-        Dim DtChild, DtCol, DtData As System.Data.DataTable
+        Dim DtChild, DtCol As System.Data.DataTable
         Dim node As String = ""
         Dim Col As String = ""
         Dim DownTableNo As Integer
@@ -80,8 +80,7 @@ Partial Public Class test_Test
         MainTP = oDgDe.TIMEPERIOD_MMTABLEDEF(Table_No)
         DownTP = oDgDe.TIMEPERIOD_MMTABLEDEF(DownTableNo)
         PostTP = TP_MMSUBGRID(TP, MainTP, DownTP)
-        DtData = oDgDe.MMDATASUBGRID(DownTableNo, node, Col, PostTP)
-        Return DtData
+        Return oDgDe.MMDATASUBGRID(DownTableNo, node, Col, PostTP)
     End Function
 
     ''' <summary>
