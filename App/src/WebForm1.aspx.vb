@@ -122,11 +122,9 @@ Partial Class test_WebForm1
             dr = dt.NewRow()
             dt.Rows.Add(dr)
 
-            Dim XmlString As String
-            XmlString = getTableXml(dt)
             ' Packs four parts separated by "[##]": the grid XML, then comma-separated labels,
             ' widths and alignments, all in the same column order.
-            hdnXmlString.Value = XmlString + "[##]" + ColumnLabels + "[##]" + ColumnWidthList + "[##]" + ColAlignList
+            hdnXmlString.Value = getTableXml(dt) + "[##]" + ColumnLabels + "[##]" + ColumnWidthList + "[##]" + ColAlignList
         Else
             ' A value of 0 stands in for the packed string when the table has no column
             ' definitions.
