@@ -453,7 +453,7 @@ Public Class Controls_Documents
         Dim dtChildDoc As DataTable
         Dim DocumentCount As Integer
         Dim noDocArr As ArrayList
-        Dim dsGrid As DocGrid
+        Dim NodeDocGrid As DocGrid
         Dim HeaderText As String
         Dim NodePath As String
         Dim Arr As New ArrayList
@@ -501,16 +501,16 @@ Public Class Controls_Documents
         HeaderText = OwnerNodeDataRow.Item("Node_Desc")
         If dtChildDoc.Rows.Count > 0 Then
             DocumentCount = dtChildDoc.Rows.Count
-            dsGrid = New DocGrid
-            AddHandler dsGrid.ImageClick, AddressOf Me.MMDocGrd_ImageClick
-            AddHandler dsGrid.ICommand, AddressOf Me.MMDocGrd_ICommand
+            NodeDocGrid = New DocGrid
+            AddHandler NodeDocGrid.ImageClick, AddressOf Me.MMDocGrd_ImageClick
+            AddHandler NodeDocGrid.ICommand, AddressOf Me.MMDocGrd_ICommand
             OwnerNodeDataRow = oCommFuntion.SELECT_MMNODES_INFO_FOR_NODE(drpDocumentAccess.SelectedValue).Rows(0)
-            dsGrid.HeaderText = HeaderText & "(" & DocumentCount & ")"
-            dsGrid.VisibleGridHeader = True
-            dsGrid.VisibleHeader = False
-            dsGrid.Binded = False
-            dsGrid.HideAllOnMinimize = False
-            SetActionImage(dsGrid, dtChildDoc)
+            NodeDocGrid.HeaderText = HeaderText & "(" & DocumentCount & ")"
+            NodeDocGrid.VisibleGridHeader = True
+            NodeDocGrid.VisibleHeader = False
+            NodeDocGrid.Binded = False
+            NodeDocGrid.HideAllOnMinimize = False
+            SetActionImage(NodeDocGrid, dtChildDoc)
             lblNoDocument.Visible = False
         Else
             lblNoDocument.Visible = True
@@ -563,21 +563,21 @@ Public Class Controls_Documents
                 SharedValues.SharedChildDoc.Rows.Add(rowDC)
                 SharedValues.SharedChildDoc.AcceptChanges()
 
-                dsGrid = New DocGrid
-                AddHandler dsGrid.ImageClick, AddressOf Me.MMDocGrd_ImageClick
-                AddHandler dsGrid.ICommand, AddressOf Me.MMDocGrd_ICommand
-                dsGrid.VisibleGridHeader = True
-                dsGrid.VisibleHeader = True
-                dsGrid.Binded = False
-                dsGrid.ChildNo = (i + 1)
-                dsGrid.HeaderText = HeaderText
+                NodeDocGrid = New DocGrid
+                AddHandler NodeDocGrid.ImageClick, AddressOf Me.MMDocGrd_ImageClick
+                AddHandler NodeDocGrid.ICommand, AddressOf Me.MMDocGrd_ICommand
+                NodeDocGrid.VisibleGridHeader = True
+                NodeDocGrid.VisibleHeader = True
+                NodeDocGrid.Binded = False
+                NodeDocGrid.ChildNo = (i + 1)
+                NodeDocGrid.HeaderText = HeaderText
                 If dtChildDoc.Rows.Count > 0 Then
                     DocumentCount = dtChildDoc.Rows.Count
-                    dsGrid.HeaderText = HeaderText & " (" & DocumentCount & ")"
-                    SetActionImage(dsGrid, dtChildDoc)
+                    NodeDocGrid.HeaderText = HeaderText & " (" & DocumentCount & ")"
+                    SetActionImage(NodeDocGrid, dtChildDoc)
                 Else
-                    dsGrid.HeaderText = HeaderText & " (0)"
-                    MMPanel.Controls.Add(dsGrid)
+                    NodeDocGrid.HeaderText = HeaderText & " (0)"
+                    MMPanel.Controls.Add(NodeDocGrid)
                 End If
             End If
         Next
