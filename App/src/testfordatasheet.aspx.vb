@@ -197,8 +197,7 @@ Partial Public Class Table_TestforDatasheet
 
             If vValid_Format.Length > 0 Then
                 If vValid_Format.IndexOf("#") = 0 Then
-                    Update_Calc_return_Value = Val(CtrlText.Replace(",", "")).ToString(vValid_Format)
-                    Return Update_Calc_return_Value
+                    Return Val(CtrlText.Replace(",", "")).ToString(vValid_Format)
                 End If
 
                 Do While j > 0
