@@ -116,7 +116,7 @@ Public Class Controls_Metrics
         Dim DrCol() As DataRow
         Dim DrColumnHeader() As DataRow
         Dim ColumnDefTable As DataTable
-        Dim drChartData As DataTable
+        Dim dtChartData As DataTable
         Dim CategoryValue As String
         Dim AppPath As String
         Dim FileName As String
@@ -209,21 +209,21 @@ Public Class Controls_Metrics
                 SelTP = obj_Matrix.GetTimePeriod(GroupTableNo)
                 SelTP = TimePeriodList(SelTP)
                 If Chart_Type = 1 Then
-                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
-                    drhold = drChartData.Select()
+                    dtChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
+                    drhold = dtChartData.Select()
                     ' Date categories start at weekly rows and step to monthly, then quarterly,
                     ' then yearly while more than 40 rows remain. The yearly set is used whatever
                     ' its size. Categories that don't start with DATE use every row.
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
-                        drhold = drChartData.Select("id like '%" & chartcol & "W%'")
+                        drhold = dtChartData.Select("id like '%" & chartcol & "W%'")
 
                         If drhold.Length > 40 Then
-                            drhold = drChartData.Select("id like '%" & chartcol & "M%'")
+                            drhold = dtChartData.Select("id like '%" & chartcol & "M%'")
                             If drhold.Length > 40 Then
-                                drhold = drChartData.Select("id like '%" & chartcol & "Q%'")
+                                drhold = dtChartData.Select("id like '%" & chartcol & "Q%'")
                                 If drhold.Length > 40 Then
-                                    drhold = drChartData.Select("id like '%" & chartcol & "Y%'")
+                                    drhold = dtChartData.Select("id like '%" & chartcol & "Y%'")
                                 End If
                             End If
                         End If
@@ -365,20 +365,20 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 2 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
+                    dtChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
                     XMLDataFile = New StringBuilder
-                    drhold = drChartData.Select()
+                    drhold = dtChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
-                        drhold = drChartData.Select("id like '%" & chartcol & "W%'")
+                        drhold = dtChartData.Select("id like '%" & chartcol & "W%'")
 
                         ' The pie chart steps to a coarser period above 10 slices rather than 40.
                         If drhold.Length > 10 Then
-                            drhold = drChartData.Select("id like '%" & chartcol & "M%'")
+                            drhold = dtChartData.Select("id like '%" & chartcol & "M%'")
                             If drhold.Length > 10 Then
-                                drhold = drChartData.Select("id like '%" & chartcol & "Q%'")
+                                drhold = dtChartData.Select("id like '%" & chartcol & "Q%'")
                                 If drhold.Length > 10 Then
-                                    drhold = drChartData.Select("id like '%" & chartcol & "Y%'")
+                                    drhold = dtChartData.Select("id like '%" & chartcol & "Y%'")
                                 End If
                             End If
 
@@ -410,7 +410,7 @@ Public Class Controls_Metrics
                         AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
                         ' The id ends with the row count of the whole query result, not the count
                         ' of the filtered rows.
-                        DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(drChartData.Rows.Count)
+                        DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(dtChartData.Rows.Count)
                         If IO.File.Exists(FileName) Then
                             Try
                                 IO.File.Delete(FileName)
@@ -442,18 +442,18 @@ Public Class Controls_Metrics
 
                 ElseIf Chart_Type = 3 Then
 
-                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
-                    drhold = drChartData.Select()
+                    dtChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
+                    drhold = dtChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
-                        drhold = drChartData.Select("id like '%" & chartcol & "W%'")
+                        drhold = dtChartData.Select("id like '%" & chartcol & "W%'")
 
                         If drhold.Length > 40 Then
-                            drhold = drChartData.Select("id like '%" & chartcol & "M%'")
+                            drhold = dtChartData.Select("id like '%" & chartcol & "M%'")
                             If drhold.Length > 40 Then
-                                drhold = drChartData.Select("id like '%" & chartcol & "Q%'")
+                                drhold = dtChartData.Select("id like '%" & chartcol & "Q%'")
                                 If drhold.Length > 40 Then
-                                    drhold = drChartData.Select("id like '%" & chartcol & "Y%'")
+                                    drhold = dtChartData.Select("id like '%" & chartcol & "Y%'")
                                 End If
                             End If
 
@@ -537,20 +537,20 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 5 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
+                    dtChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
 
-                    drhold = drChartData.Select()
+                    drhold = dtChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
-                        drhold = drChartData.Select("id like '%" & chartcol & "W%'")
+                        drhold = dtChartData.Select("id like '%" & chartcol & "W%'")
 
                         ' The grid steps to a coarser period above 13 rows.
                         If drhold.Length > 13 Then
-                            drhold = drChartData.Select("id like '%" & chartcol & "M%'")
+                            drhold = dtChartData.Select("id like '%" & chartcol & "M%'")
                             If drhold.Length > 13 Then
-                                drhold = drChartData.Select("id like '%" & chartcol & "Q%'")
+                                drhold = dtChartData.Select("id like '%" & chartcol & "Q%'")
                                 If drhold.Length > 13 Then
-                                    drhold = drChartData.Select("id like '%" & chartcol & "Y%'")
+                                    drhold = dtChartData.Select("id like '%" & chartcol & "Y%'")
                                 End If
                             End If
                         End If
@@ -641,18 +641,18 @@ Public Class Controls_Metrics
                 ElseIf Chart_Type = 4 Then
 
 
-                    drChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
-                    drhold = drChartData.Select()
+                    dtChartData = obj_Matrix.FindMatricData(ColumnNameList, chartcol, cateList, GroupTableNo, CurTP)
+                    drhold = dtChartData.Select()
                     If UCase(Microsoft.VisualBasic.Left(chartcol, 4)) = "DATE" Then
 
-                        drhold = drChartData.Select("id like '%" & chartcol & "W%'")
+                        drhold = dtChartData.Select("id like '%" & chartcol & "W%'")
 
                         If drhold.Length > 40 Then
-                            drhold = drChartData.Select("id like '%" & chartcol & "M%'")
+                            drhold = dtChartData.Select("id like '%" & chartcol & "M%'")
                             If drhold.Length > 40 Then
-                                drhold = drChartData.Select("id like '%" & chartcol & "Q%'")
+                                drhold = dtChartData.Select("id like '%" & chartcol & "Q%'")
                                 If drhold.Length > 40 Then
-                                    drhold = drChartData.Select("id like '%" & chartcol & "Y%'")
+                                    drhold = dtChartData.Select("id like '%" & chartcol & "Y%'")
                                 End If
                             End If
 
