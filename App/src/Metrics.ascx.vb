@@ -141,7 +141,7 @@ Public Class Controls_Metrics
         Dim BaseFontSize As String
         Dim m, p As Integer
         Dim ColumnTotal As Double
-        Dim drGroupBy_No As New DataTable
+        Dim dtGroupBy_No As New DataTable
         Dim cn As Integer = 0
         GroupBy_NodeList = New ArrayList
         ' The order matters: parent nodes give the table list, which gives the column definitions
@@ -152,8 +152,8 @@ Public Class Controls_Metrics
 
         SharedValues.ShMMColumnDefData = ColumnDefTable
 
-        drGroupBy_No = obj_Matrix.FindTableNo_GroupByMeta(NodeList)
-        SharedValues.ShTblListGroupByMeta = drGroupBy_No
+        dtGroupBy_No = obj_Matrix.FindTableNo_GroupByMeta(NodeList)
+        SharedValues.ShTblListGroupByMeta = dtGroupBy_No
         GroupBy_NodeList = SubNodeList()
         cateList = ""
         ' cn is 0, so every node is included. This produces a quoted SQL-style list, e.g. nodes 4
@@ -178,11 +178,11 @@ Public Class Controls_Metrics
         XMLDataFile = New System.Text.StringBuilder
         NewXMLDataFile = New System.Text.StringBuilder
         ' Each row is one metric group. Column 0 is the table number and column 1 the meta group.
-        For m = 0 To drGroupBy_No.Rows.Count - 1
-            GroupTableNo = drGroupBy_No.Rows(m)(0)
+        For m = 0 To dtGroupBy_No.Rows.Count - 1
+            GroupTableNo = dtGroupBy_No.Rows(m)(0)
             ' In the definition rows, column 1 is the column name, column 2 the display header and
             ' column 4 the chart type.
-            DrCol = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and meta_group='" & drGroupBy_No.Rows(m)(1) & "'")
+            DrCol = ColumnDefTable.Select("tableno='" & GroupTableNo & "' and meta_group='" & dtGroupBy_No.Rows(m)(1) & "'")
             chartcol = ""
             For i = 0 To DrCol.Length - 1
                 ' The chart type comes from the first definition row, so all rows of one group
@@ -323,7 +323,7 @@ Public Class Controls_Metrics
                         ' AppPath must build the same name as a relative URL.
                         FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
                         AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        DivId = "Sta_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
+                        DivId = "Sta_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         ' When the file already exists, a failed delete or write is ignored and
                         ' the div below is still emitted. When the file is new, a failed write
                         ' propagates to Page_Error.
@@ -410,7 +410,7 @@ Public Class Controls_Metrics
                         AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
                         ' The id ends with the row count of the whole query result, not the count
                         ' of the filtered rows.
-                        DivId = "Pie_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(dtChartData.Rows.Count)
+                        DivId = "Pie_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(dtChartData.Rows.Count)
                         If IO.File.Exists(FileName) Then
                             Try
                                 IO.File.Delete(FileName)
@@ -504,7 +504,7 @@ Public Class Controls_Metrics
                         XMLDataFile.Append("</chart>")
                         FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
                         AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        DivId = "Bar_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
+                        DivId = "Bar_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
 
                         If IO.File.Exists(FileName) Then
                             Try
@@ -555,7 +555,7 @@ Public Class Controls_Metrics
                             End If
                         End If
                     End If
-                    DivId = "Grid_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
+                    DivId = "Grid_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                     If drhold.Length > 0 Then
 
                         Dim chkDecimal As Boolean = False
@@ -696,7 +696,7 @@ Public Class Controls_Metrics
                         XMLDataFile.Append("</chart>")
                         FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
                         AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        DivId = "Line_" & drGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
+                        DivId = "Line_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         If IO.File.Exists(FileName) Then
                             Try
                                 IO.File.Delete(FileName)
