@@ -21,7 +21,7 @@ Partial Public Class Table_TestforDatasheet
         Dim str2 As String = ""
         Dim otherstr As String = ""
         Dim DD_dategiven As String = ""
-        Dim M_MNth As String = ""
+        Dim MM_dategiven As String = ""
 
 
         ' Any parse failure, such as a missing comma or parenthesis, is caught, and the function
@@ -90,28 +90,28 @@ Partial Public Class Table_TestforDatasheet
                 VbsExpression = Expression.Substring(0, Expression.IndexOf("MONTH"))
                 DateDiff = Expression.Substring(Expression.IndexOf("MONTH"))
                 str = DateDiff.Substring(DateDiff.IndexOf("(") + 1)
-                M_MNth = str.Substring(0, str.IndexOf(")"))
+                MM_dategiven = str.Substring(0, str.IndexOf(")"))
                 ' This follows the same split rule as DAY. For example, MONTH(DATE3-1) becomes
                 ' MONTH("DATE3")-1.
-                If M_MNth.Contains("+") Then
-                    str1 = M_MNth.Substring(0, M_MNth.IndexOf("+"))
-                    str2 = M_MNth.Substring(M_MNth.IndexOf("+"))
+                If MM_dategiven.Contains("+") Then
+                    str1 = MM_dategiven.Substring(0, MM_dategiven.IndexOf("+"))
+                    str2 = MM_dategiven.Substring(MM_dategiven.IndexOf("+"))
                     If str1 <> "NOW" And str1 <> "TODAY" Then
                         str1 = Chr(34) + str1 + Chr(34)
                     End If
                     Month = "MONTH(" + str1 + ")" + str2
-                ElseIf M_MNth.Contains("-") Then
-                    str1 = M_MNth.Substring(0, M_MNth.IndexOf("-"))
-                    str2 = M_MNth.Substring(M_MNth.IndexOf("-"))
+                ElseIf MM_dategiven.Contains("-") Then
+                    str1 = MM_dategiven.Substring(0, MM_dategiven.IndexOf("-"))
+                    str2 = MM_dategiven.Substring(MM_dategiven.IndexOf("-"))
                     If str1 <> "NOW" And str1 <> "TODAY" Then
                         str1 = Chr(34) + str1 + Chr(34)
                     End If
                     Month = "MONTH(" + str1 + ")" + str2
                 Else
-                    If M_MNth <> "NOW" And M_MNth <> "TODAY" Then
-                        M_MNth = Chr(34) + M_MNth + Chr(34)
+                    If MM_dategiven <> "NOW" And MM_dategiven <> "TODAY" Then
+                        MM_dategiven = Chr(34) + MM_dategiven + Chr(34)
                     End If
-                    Month = "MONTH(" + M_MNth + ")"
+                    Month = "MONTH(" + MM_dategiven + ")"
                 End If
                 otherstr = DateDiff.Substring(DateDiff.IndexOf(")") + 1)
                 Expression = VbsExpression + Month + otherstr
