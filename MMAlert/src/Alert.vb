@@ -101,15 +101,13 @@ Public Class Alert
 
 #Region "DELETE"
     Public Function DELETE_MMALERT(ByVal REFNUMBER As Integer) As Integer
-        Dim counter As Integer = 0
         Dim request As New PrivaNor.DataRequest(_Provider)
         request.RequestCommand = "DEL_MMALERTS"
         request.RequestCommandType = System.Data.CommandType.StoredProcedure
         request.AddParameter("REFNUMBER", REFNUMBER, PrivaNor.DataRequest.datatype.Int32)
         request.RequestTransactional = False
         ' Returns whatever the helper's ExecuteNonQuery reports, unchanged.
-        counter = _Helper.ExecuteNonQuery(request)
-        Return counter
+        Return _Helper.ExecuteNonQuery(request)
     End Function
 
 #End Region
