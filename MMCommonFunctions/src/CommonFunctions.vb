@@ -69,18 +69,15 @@ Public Class CommonFunctions
         Return ht
     End Function
     Public Function SELECT_SIBLING_NODES(ByVal CREATED_BY As Integer, Optional ByVal TYPE As String = Nothing) As DataTable
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_SIBLING_NODES"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("CREATED_BY", CREATED_BY, DataRequest.datatype.ctypenumber)
         dr.AddParameter("TYPE", TYPE, DataRequest.datatype.ctypestringN)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function DELETE_MMWATCHES(ByVal USER_ID As Integer, ByVal WATCH_TYPE As String, ByVal ITEM_NO As Integer) As Integer
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "DEL_MMWATCHES"
@@ -89,8 +86,7 @@ Public Class CommonFunctions
         dr.AddParameter("WATCH_TYPE", WATCH_TYPE, DataRequest.datatype.ctypechar)
         dr.AddParameter("ITEM_NO", ITEM_NO, DataRequest.datatype.ctypenumber)
         dr.RequestTransactional = False
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
     Public Function GetWatchDetailForItemNo(ByVal USER_ID As Integer, ByVal WATCH_TYPE As String, ByVal ITEM_NO As Integer) As System.Data.IDataReader
         Dim dr As DataRequest
@@ -151,7 +147,6 @@ Public Class CommonFunctions
 
     End Function
     Public Function UPDATE_MMWATCHES(ByVal USER_ID As Integer, ByVal WATCH_TYPE As String, ByVal ITEM_NO As Integer, ByVal STATUS_TO_SEND As String, ByVal SEND_TYPE As String, ByVal EXTERNAL_EMAIL As String) As Integer
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "UPD_MMWATCHES"
@@ -163,11 +158,9 @@ Public Class CommonFunctions
         dr.AddParameter("SEND_TYPE", SEND_TYPE, DataRequest.datatype.ctypestring)
         dr.AddParameter("EXTERNAL_EMAIL", EXTERNAL_EMAIL, DataRequest.datatype.ctypestring)
         dr.RequestTransactional = False
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
     Public Function INSERT_MMWATCHES(ByVal USER_ID As Integer, ByVal WATCH_TYPE As String, ByVal ITEM_NO As Integer, ByVal STATUS_TO_SEND As String, ByVal SEND_TYPE As String, ByVal EXTERNAL_EMAIL As String) As Integer
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "INS_MMWATCHES"
@@ -179,58 +172,48 @@ Public Class CommonFunctions
         dr.AddParameter("SEND_TYPE", SEND_TYPE, DataRequest.datatype.ctypechar)
         dr.AddParameter("EXTERNAL_EMAIL", EXTERNAL_EMAIL, DataRequest.datatype.ctypestring)
         dr.RequestTransactional = False
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
 
 
     Public Function SELECT_MMNODES_BASENODELIST(ByVal USER_ID As Integer) As DataTable
-        Dim dtBaseNodeList As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODES_BASENODELIST"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        dtBaseNodeList = _Helper.ExecuteDataTable(dr)
-        Return dtBaseNodeList
+        Return _Helper.ExecuteDataTable(dr)
 
     End Function
     Public Function SELECT_ALL_NODES_INFO_USER(ByVal USER_ID As Integer, Optional ByVal NODE_NUM As String = Nothing) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_ALL_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     ' Functions added for NP
     Public Function SEL_ALL_NODES_FOR_NP(ByVal USER_ID As Integer, Optional ByVal NODE_NUM As String = Nothing) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_ALL_NODES_FOR_NP"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_SIB_NODES_INFO_USER(ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SELECT_SIB_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_CHILDNODES_OF_BASE(ByVal OWNEDBY As Integer, Optional ByVal TYPE As String = Nothing) As DataTable
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
@@ -238,85 +221,70 @@ Public Class CommonFunctions
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("OWNED_BY", OWNEDBY, DataRequest.datatype.ctypenumber)
         dr.AddParameter("TYPE", TYPE, DataRequest.datatype.ctypestring)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
 
     End Function
 
     Public Function SELECT_SIBLING_NODES_INFO_USER(ByVal USER_ID As Integer, ByVal NODE_NUM As Integer) As DataTable
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_SIBLING_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_PARENT_NODES_INFO_USER(ByVal USER_ID As Integer, ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_PARENT_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     ' Functions added for NP (character)
     Public Function SEL_PARENT_NODE_NP(ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_PARENT_NODE_NP"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SEL_SIBLING_NODE_NP(ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_SIBLING_NODE_NP"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SEL_SIBLING_ON_BASE_NP(ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_SIBLING_ON_BASE_NP"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SEL_CHILD_NODE_NP(ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_CHILD_NODE_NP"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_CHILD_NODES_INFO_USER(ByVal USER_ID As Integer, ByVal NODE_NUM As Integer) As DataTable
-        Dim dt As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_CHILD_NODES_INFO_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function Check_Node_For_Data(ByVal Node_Num As Integer) As Boolean
         Dim dr As DataRequest
@@ -345,36 +313,30 @@ Public Class CommonFunctions
         End If
     End Function
     Public Function SELECT_NODES_INFO(ByVal NODE_NUM As Integer) As DataTable
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_NODES_INFO"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_MMNODES_BASE(ByVal USER_ID As String) As DataTable
         ' if user is superuser/masteruser display all base nodes
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODES_BASE"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_MMNODES_TYPE_BASE(ByVal USER_ID As Integer, ByVal NODE_TYPE As String) As DataTable
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODES_TYPE_BASE"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_TYPE", NODE_TYPE, DataRequest.datatype.ctypestring)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_MMNODESTRUCTURE_CHILDNODES(ByVal NODE_NUM As Integer, ByVal User_ID As String, Optional ByVal IsNodeIAccess As Boolean = False) As DataTable
         ' to fetch all the childs of a particular nodenum even if it's type get changed
@@ -398,19 +360,16 @@ Public Class CommonFunctions
     End Function
     Public Function SELECT_MMNODESTRUCTURE_PARENTNODES(ByVal NODE_NUM As Integer, ByVal User_ID As String) As DataTable
         ' to fetch all the parent of a particular nodenum even if it's type get changed
-        Dim dt As DataTable
         Dim dr As DataRequest = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODESTRUC_PARENTNODES"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
         dr.AddParameter("USER_ID", User_ID, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_MMNODESTRUCTURE_TYPE_CHILDNODES(ByVal NODE_NUM As Integer, ByVal NODE_TYPE As String) As DataTable
         ' to get the childs of particular node of a specific type
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
@@ -418,25 +377,21 @@ Public Class CommonFunctions
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
         dr.AddParameter("NODE_TYPE", NODE_TYPE, DataRequest.datatype.ctypestring)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     Public Function SELECT_MMNODES_INFO_FOR_NODE(ByVal NODE_NUM As Integer) As DataTable
         ' to get node information for particular node from mmnodes table
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODES_INFO_FOR_NODE"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SELECT_MMNODES_INFO_WITH_GRANTS(ByVal NODE_NUM As Integer, ByVal USER_ID As Integer) As DataTable
         ' to fetch all the parents and childs of a particular nodenum for the user with access
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
@@ -444,8 +399,7 @@ Public Class CommonFunctions
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.ctypenumber)
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function GET_NODE_FOR_NODE_TP_ID(ByVal TABNO As String, ByVal TP As String, ByVal ID As String) As String
         ' fetches the Node_no of a particular record based on the table no, timeperiod and ID
@@ -473,7 +427,6 @@ Public Class CommonFunctions
 
     Public Function SELECT_BASE_NODES_OF_ZEROTH_DEPTH(ByVal OWNEDBY As Integer, Optional ByVal TYPE As String = Nothing) As DataTable
         ' to get all the nodes that are owned by user, or are child of node owned by user and type is base node
-        Dim oDT As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr = New DataRequest(Me._Provider)
@@ -481,8 +434,7 @@ Public Class CommonFunctions
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("OWNED_BY", OWNEDBY, DataRequest.datatype.ctypenumber)
         dr.AddParameter("TYPE", TYPE, DataRequest.datatype.ctypestringN)
-        oDT = _Helper.ExecuteDataTable(dr)
-        Return oDT
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     Public Function GetDocumentSynopsis(ByVal DOC_NO As Integer) As String
@@ -597,12 +549,10 @@ Public Class CommonFunctions
     End Function
     Public Function CheckDocStatus(ByVal DocNO As Integer) As DataTable
         Dim mmr As DataRequest
-        Dim dt As DataTable
         mmr = New DataRequest(Me._Provider)
         mmr.RequestCommand = "SELECT DOC_STATUS FROM MMDOCUMENT WHERE DOC_NO=" & DocNO
         mmr.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(mmr)
-        Return dt
+        Return _Helper.ExecuteDataTable(mmr)
     End Function
     Public Function SEL_GRANTED_RESOURCE_FOR_USER(ByVal UserID As String, ByVal GrantType As String) As DataTable
         Dim mmr As DataRequest
@@ -680,12 +630,10 @@ Public Class CommonFunctions
     End Function
     Public Function SEL_ALLMMDATA() As DataTable
         Dim mmr As DataRequest
-        Dim dt As DataTable
         mmr = New DataRequest(Me._Provider)
         mmr.RequestCommand = "SELECT * FROM MMDATA WHERE 1=2"
         mmr.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(mmr)
-        Return dt
+        Return _Helper.ExecuteDataTable(mmr)
     End Function
     Public Function GRANTS_DISPLAY_LOCK_CONDITION2(ByVal GRANT_REF As String, ByVal GRANT_TYPE As String, ByVal CREATED_BY As String) As Boolean
         Dim dt As New DataTable
@@ -783,7 +731,6 @@ Public Class CommonFunctions
     End Function
     Public Function GRANT_DELETE_MMGRANT(ByVal Grant_Set As String, ByVal Grant_Code As String, ByVal GRANT_TYPE As String, ByVal GRANT_REF As String) As Integer
         ' delete mmgrant
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommandType = CommandType.StoredProcedure
@@ -792,12 +739,10 @@ Public Class CommonFunctions
         dr.AddParameter("G_CODE", Grant_Code, DataRequest.datatype.ctypestring)
         dr.AddParameter("G_TYPE", GRANT_TYPE, DataRequest.datatype.ctypechar)
         dr.AddParameter("G_REF", GRANT_REF, DataRequest.datatype.ctypestring)
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
     Public Function GRANT_INSERT_MMGRANT(ByVal GRANT_SET As String, ByVal GRANT_CODE As String, ByVal GRANT_TYPE As String, ByVal GRANT_REF As String, ByVal GRANT_LEVEL As String, ByVal GRANT_DOWN As String, ByVal G_USER As String) As Integer
         ' insert grant
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "INS_MMGRANTS"
@@ -809,13 +754,10 @@ Public Class CommonFunctions
         dr.AddParameter("G_Level", GRANT_LEVEL, DataRequest.datatype.ctypechar)
         dr.AddParameter("G_Down", GRANT_DOWN, DataRequest.datatype.ctypechar)
         dr.AddParameter("G_USER", G_USER, DataRequest.datatype.ctypestring)
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
     Public Function ExecuteTransactionsForMMGrants(ByRef TransactionList As ArrayList) As Integer
-        Dim iAffectedRows As Integer
-        iAffectedRows = _Helper.ExecuteNonQueryTransactional(TransactionList)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQueryTransactional(TransactionList)
     End Function
     Public Function Get_Childs_For_Properties(ByVal ParentNodeArray As String, ByVal ExcludeNode As Integer, ByVal OwnedBy As Integer) As DataTable
         Dim dr As DataRequest
@@ -909,35 +851,29 @@ Public Class CommonFunctions
         Return mime
     End Function
     Public Function GetAllGrantedNodesForUser(ByVal USER_ID As Integer) As DataTable
-        Dim dtGrantedNodes As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_GRANTEDNODES_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        dtGrantedNodes = _Helper.ExecuteDataTable(dr)
-        Return dtGrantedNodes
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function GetAllGrantedTableForUser(ByVal USER_ID As Integer) As DataTable
-        Dim dtGrantedTable As DataTable
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_GRANTEDTABLE_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
-        dtGrantedTable = _Helper.ExecuteDataTable(dr)
-        Return dtGrantedTable
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function GetDocumentFiles(ByVal Node As Integer, ByVal DocType As Integer) As DataTable
         Dim dr As DataRequest
-        Dim dt As DataTable
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_PLAN_DOC_ON_NODES"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("NODENUM", Node, DataRequest.datatype.ctypenumber)
         dr.AddParameter("DOC_TYPE", DocType, DataRequest.datatype.ctypenumber)
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function DeleteRecordFromMMdata(ByVal tabno As Integer) As Boolean
         Dim dr As DataRequest
@@ -968,7 +904,6 @@ Public Class CommonFunctions
     End Function
     Public Function GetDataLinkCol(ByVal TBLNO As Integer) As DataTable
         Dim dr As DataRequest
-        Dim dt As DataTable
         dr = New DataRequest(Me._Provider)
         Dim qury As String
         If _Provider = "Oracle" Then
@@ -978,8 +913,7 @@ Public Class CommonFunctions
         End If
         dr.RequestCommand = qury
         dr.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function CheckRecordIsExist(ByVal TBLNO As Integer, ByVal TIME_PERIOD As String, ByVal id As String) As Integer
         Dim dr As DataRequest
@@ -1048,27 +982,23 @@ Public Class CommonFunctions
     End Function
     Public Function GetAllTabels() As DataTable
         Dim dr As DataRequest
-        Dim dt As DataTable
         dr = New DataRequest(Me._Provider)
         Dim QUERY As String = "Select * from MMTABLEDEF where  DATA_CONNECT_PARAM is not NULL"
         Try
             dr.RequestCommand = QUERY
             dr.RequestCommandType = CommandType.Text
-            dt = _Helper.ExecuteDataTable(dr)
-            Return dt
+            Return _Helper.ExecuteDataTable(dr)
         Catch ex As Exception
             Return Nothing
         End Try
     End Function
     Public Function CheckUserStatus(ByVal USERID As Integer) As DataTable
         Dim dr As DataRequest
-        Dim dt As DataTable
         dr = New DataRequest(Me._Provider)
         Dim QUERY As String = "Select * from MMUSER where  USER_ACTIVE='Y' AND USER_ID=" & USERID
         dr.RequestCommand = QUERY
         dr.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(dr)
-        Return dt
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Sub DeleteFromMMalert(ByVal tableno As String)
         Dim dr As DataRequest
@@ -1214,7 +1144,6 @@ Public Class CommonFunctions
         Return False
     End Function
     Public Function Select_Alert_Information(ByVal USER_ID As Integer, Optional ByVal ALERT_REF As String = Nothing, Optional ByVal ALERT_TYPE As String = Nothing) As DataTable
-        Dim dtExistingORNew As DataTable = Nothing
         Dim dr As DataRequest
         Dim SQL_QUERY As String
         SQL_QUERY = "SELECT USER_ID,ALERT_TYPE,ALERT_REF,ALERT_DESC,CREATE_DATE,VERSION FROM MMALERTS WHERE ALERT_REF = '" & Replace(ALERT_REF, "'", "''") & "' AND USER_ID = " & USER_ID
@@ -1224,15 +1153,13 @@ Public Class CommonFunctions
         End If
         dr.RequestCommand = SQL_QUERY
         dr.RequestCommandType = CommandType.Text
-        dtExistingORNew = _Helper.ExecuteDataTable(dr)
-        Return dtExistingORNew
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     Public Function UpdateOwnerforAlert(ByVal ALERT_REF As String, ByVal USER_ID As Integer, ByVal dt1 As DataTable) As Integer
         Dim dr As DataRequest
         Dim i As Integer
         Dim arraylist As ArrayList
-        Dim iAffectedRows As Integer = 0
         arraylist = New ArrayList
 
         dr = New DataRequest(Me._Provider)
@@ -1272,8 +1199,7 @@ Public Class CommonFunctions
             dr.RequestCommit = True
         End If
 
-        iAffectedRows = _Helper.ExecuteNonQueryTransactional(arraylist)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQueryTransactional(arraylist)
 
     End Function
 
@@ -1295,13 +1221,11 @@ Public Class CommonFunctions
     End Function
     Public Function SMTP_SELECT_ADMIN_USER() As DataTable
         ' Selects the ADMIN User used for SMTP reporting
-        Dim dtAdminUser As DataTable = Nothing
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SMTP_SEL_ADMIN_USER"
         dr.RequestCommandType = CommandType.StoredProcedure
-        dtAdminUser = _Helper.ExecuteDataTable(dr)
-        Return dtAdminUser
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     Public Function SMTP_ALERT_EXISTS_FOR_USER(ByVal USER_ID As Integer, ByVal ALERT_REF As String) As Boolean
@@ -1325,17 +1249,14 @@ Public Class CommonFunctions
         Return bResult
     End Function
     Public Function SMTP_DELETE_MMALERT_FOR_USER(ByVal USER_ID As Integer, ByVal ALERT_REF As String) As Integer
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SMTP_DEL_MMALERT_FOR_USER"
         dr.AddParameter("USER_ID", USER_ID, DataRequest.datatype.ctypenumber)
         dr.AddParameter("ALERT_REF", ALERT_REF, DataRequest.datatype.ctypestring)
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
     Public Function SMTP_INSERT_MMALERT_FOR_USER(ByVal USER_ID As Integer, ByVal ALERT_TYPE As String, ByVal ALERT_REF As String, ByVal ALERT_DESC As String, ByVal CREATE_DATE As Date, ByVal VERSION As String) As Integer
-        Dim iAffectedRows As Integer = 0
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SMTP_INS_MMALERT_FOR_USER"
@@ -1346,8 +1267,7 @@ Public Class CommonFunctions
         dr.AddParameter("ALERT_DESC", ALERT_DESC, DataRequest.datatype.ctypestring)
         dr.AddParameter("CREATE_DATE", CREATE_DATE, DataRequest.datatype.ctypedate)
         dr.AddParameter("VERSION", VERSION, DataRequest.datatype.ctypestring)
-        iAffectedRows = _Helper.ExecuteNonQuery(dr)
-        Return iAffectedRows
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
 
 
@@ -1459,43 +1379,35 @@ Public Class CommonFunctions
     Public Function Get_BLOB_Entry(ByVal Doc_No As String) As String
         Dim dr As DataRequest
         Dim Str As String = "select Doc_Blob  from mmdocblob where Doc_No= " & CInt(Doc_No).ToString()
-        Dim strResult As String
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = Str
         dr.RequestCommandType = CommandType.Text
-        strResult = _Helper.ExecuteAndReadString(dr, "Doc_Blob")
-        Return strResult
+        Return _Helper.ExecuteAndReadString(dr, "Doc_Blob")
     End Function
 
 
     Public Function SERVICE_DOC_APPRPV_SEL_MMDOCREVIEW_FOR_DOC(ByVal Doc_No As Integer) As DataTable
-        Dim dt1 As DataTable = Nothing
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SVR_APRVDOC_SELDOCRVWFOR_DOC"
         dr.RequestCommandType = CommandType.StoredProcedure
         dr.AddParameter("DOC_NO", Doc_No, DataRequest.datatype.ctypenumber)
-        dt1 = _Helper.ExecuteDataTable(dr)
-        Return dt1
+        Return _Helper.ExecuteDataTable(dr)
 
     End Function
     Public Function SERVICE_DOC_APPRPV_SEL_MMDOCREVIEW_FOR_DOC_LOGIC(ByVal Doc_No As Integer) As DataTable
-        Dim dt1 As DataTable = Nothing
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SELECT * FROM MMDOCREVIEW WHERE SERVICE_DONE IS NOT NULL AND NEXT_ACTION IS NOT NULL AND DOC_NO =" & Doc_No
         dr.RequestCommandType = CommandType.Text
-        dt1 = _Helper.ExecuteDataTable(dr)
-        Return dt1
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function SERVICE_DOC_APPRPV_SEL_MMDOCREVIEW_LOGIC(ByVal Doc_No As Integer) As DataTable
-        Dim dt1 As DataTable = Nothing
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         dr.RequestCommand = "SELECT * FROM MMDOCREVIEW WHERE STATUS IN('C','P') AND DOC_NO=" & Doc_No
         dr.RequestCommandType = CommandType.Text
-        dt1 = _Helper.ExecuteDataTable(dr)
-        Return dt1
+        Return _Helper.ExecuteDataTable(dr)
     End Function
     Public Function InsertInToMMdataService(ByVal strColName As String, ByVal StrValueList As String, ByVal tabno As Integer, ByVal NODE_NUM As Integer, ByVal ID As String, ByVal TIME_PERIOD As String, ByVal VISIT_FREQ_DAYS As Integer, ByVal ASSIGN_USER_ID As String, ByVal NEXT_VISIT_DATE As DateTime, ByVal HTCheck As Hashtable) As Boolean
         Dim dr As DataRequest
