@@ -11,7 +11,6 @@ Partial Public NotInheritable Class Document
 #Region "Document Class Details"
     Public Function UPDATE_MMDOCUMENTCLASS(ByVal DOC_CLASS As String, ByVal CLASS_DESC As String, ByVal CLASS_ACTIVE As String, _
                                 ByVal DOC_TYPE As String) As Integer
-        Dim RowsAffected As Integer = 0
         Dim DR As New DataRequest(Me._Provider)
 
 
@@ -25,13 +24,10 @@ Partial Public NotInheritable Class Document
 
         DR.RequestTransactional = False
 
-        RowsAffected = _Helper.ExecuteNonQuery(DR)
-
-        Return RowsAffected
+        Return _Helper.ExecuteNonQuery(DR)
     End Function
 
     Public Function DELETE_MMDOCUMENTCLASS(ByVal DOC_CLASS As String) As Integer
-        Dim RowsAffected As Integer = 0
         Dim DR As New DataRequest(Me._Provider)
 
 
@@ -41,9 +37,7 @@ Partial Public NotInheritable Class Document
 
         DR.RequestTransactional = False
 
-        RowsAffected = _Helper.ExecuteNonQuery(DR)
-
-        Return RowsAffected
+        Return _Helper.ExecuteNonQuery(DR)
     End Function
 
     Public Function DocumentClassCodeExists(ByVal DOC_CLASS As String) As Boolean
@@ -135,7 +129,6 @@ Partial Public NotInheritable Class Document
     End Function
 
     Public Function DCT_INSERT_MMNODECLASS(ByVal NODE_NUM As Integer, ByVal DOC_CLASS As String, ByVal REF_FMT As String, ByVal CREATE_DATE As Date, ByVal CREATED_BY As String, ByVal TEMPLATE_NAME As String, ByVal TEMPLATE() As Byte) As Integer
-        Dim RowsAffected As Integer = 0
         Dim DR As New DataRequest(Me._Provider)
 
         Try
@@ -151,9 +144,7 @@ Partial Public NotInheritable Class Document
             ' and reference format.
             DR.AddParameter("TEMPLATE", TEMPLATE, DataRequest.datatype.Binary)
 
-            RowsAffected = _Helper.ExecuteNonQuery(DR)
-
-            Return RowsAffected
+            Return _Helper.ExecuteNonQuery(DR)
 
         Catch exp As Exception
             Return -1
@@ -161,7 +152,6 @@ Partial Public NotInheritable Class Document
     End Function
 
     Public Function DCT_UPDATE_MMNODECLASS(ByVal NODE_NUM As Integer, ByVal DOC_CLASS As String, ByVal REF_FMT As String, ByVal TEMPLATE() As Byte, ByVal TEMPLATE_NAME As String) As Integer
-        Dim RowsAffected As Integer = 0
         Dim DR As New DataRequest(Me._Provider)
 
         Try
@@ -176,9 +166,7 @@ Partial Public NotInheritable Class Document
             DR.AddParameter("TEMPLATE", TEMPLATE, DataRequest.datatype.Binary)
             DR.AddParameter("TEMPLATE_NAME", TEMPLATE_NAME, DataRequest.datatype.VarChar)
 
-            RowsAffected = _Helper.ExecuteNonQuery(DR)
-
-            Return RowsAffected
+            Return _Helper.ExecuteNonQuery(DR)
         Catch exp As Exception
             Return -1
         End Try
@@ -186,7 +174,6 @@ Partial Public NotInheritable Class Document
     End Function
 
     Public Function DCT_DELETE_MMNODECLASS(ByVal NODE_NUM As Integer, ByVal DOC_CLASS As String) As Integer
-        Dim RowsAffected As Integer = 0
         Dim dr As New DataRequest(Me._Provider)
 
 
@@ -197,9 +184,7 @@ Partial Public NotInheritable Class Document
 
         dr.RequestTransactional = False
 
-        RowsAffected = _Helper.ExecuteNonQuery(dr)
-
-        Return RowsAffected
+        Return _Helper.ExecuteNonQuery(dr)
     End Function
 
     ''' <summary>
@@ -207,8 +192,6 @@ Partial Public NotInheritable Class Document
     ''' DCT_IsRecord_In_MMNODECLASS and passes the table through unchecked, so it may be Nothing.
     ''' </summary>
     Public Function DCT_GetNodeClassForNode(ByVal NODE_NUM As Integer, ByVal DOC_CLASS As String) As DataTable
-        Dim result As DataTable = Nothing
-
         Dim dr As New DataRequest(Me._Provider)
         dr.RequestCommand = "SEL_MMNODECLASS_FOR_NODEDOC"
         dr.RequestCommandType = CommandType.StoredProcedure
@@ -216,9 +199,7 @@ Partial Public NotInheritable Class Document
         dr.AddParameter("DOC_CLASS", DOC_CLASS, DataRequest.datatype.VarChar)
 
         dr.RequestTransactional = False
-        result = _Helper.ExecuteDataTable(dr)
-
-        Return result
+        Return _Helper.ExecuteDataTable(dr)
     End Function
 
     Public Function DCT_IsRecord_In_MMNODECLASS(ByVal NODE_NUM As Integer, ByVal DOC_CLASS As String) As Boolean
