@@ -131,7 +131,6 @@ Partial Public NotInheritable Class Document
 
     Public Function SELECT_DOCHIST_FOR_DOC_VERSION(ByVal DOC_NO As Integer, ByVal VERSION As String) As DataTable
 
-        Dim dt As DataTable = Nothing
         Dim myDataRequest As New DataRequest(_Provider)
 
         ' VERSION is trimmed and its quotes doubled as in DOCExistsInMMDOCHIST. Here an empty
@@ -139,9 +138,7 @@ Partial Public NotInheritable Class Document
         myDataRequest.RequestCommand = "Select * from MMDOCHIST" & " Where DOC_NO = " & DOC_NO & " AND VERSION = '" & VERSION.Trim.Replace("'", "''") & "'"
 
         myDataRequest.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(myDataRequest)
-
-        Return dt
+        Return _Helper.ExecuteDataTable(myDataRequest)
 
     End Function
     Public Function Select_Document_Status(ByVal DOC_NO As Integer) As String
@@ -225,15 +222,13 @@ Partial Public NotInheritable Class Document
         'This was created for working on same things in merge
         'So in getsourcetable method we call this function and comapre with documents 
         'that we have in current selected node
-        Dim dt As DataTable = Nothing
         Dim myDataRequest As New DataRequest(_Provider)
 
         ' The IN list comes only from FormatNodeNumList, so every node number has already been
         ' reduced to a plain integer before it is joined into the text.
         myDataRequest.RequestCommand = "SELECT DOC_NO,DOC_STATUS FROM MMDOCUMENT WHERE NODE_NUM IN (" & FormatNodeNumList(NodeNumList) & ")"
         myDataRequest.RequestCommandType = CommandType.Text
-        dt = _Helper.ExecuteDataTable(myDataRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(myDataRequest)
     End Function
 
     ''' <summary>
@@ -255,14 +250,12 @@ Partial Public NotInheritable Class Document
 
     Public Function GetDocumentDetailForDoc(ByVal DOC_NO As Integer) As DataTable
         'This was created to get a current document
-        Dim dt As DataTable = Nothing
         Dim myDataRequest As New DataRequest(_Provider)
 
         myDataRequest.RequestCommand = "SEL_MMDOCUMENT_FOR_DOC"
         myDataRequest.RequestCommandType = CommandType.StoredProcedure
         myDataRequest.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.integer)
-        dt = _Helper.ExecuteDataTable(myDataRequest)
-        Return dt
+        Return _Helper.ExecuteDataTable(myDataRequest)
     End Function
     Public Function GetDocumentLastStatusDetails(ByVal USER_CODE As String, ByVal DOC_NO As Integer) As String
         Dim dr As New DataRequest(_Provider)
@@ -468,8 +461,6 @@ Partial Public NotInheritable Class Document
     Public Function GET_DOC_BLOB(ByVal DOC_NO As Integer) As DataTable
         'fetches the stored files of the document in datatable
 
-        Dim myDataTable As New DataTable
-
         '*** Create instance of data request
         Dim myDataRequest As New DataRequest(_Provider)
 
@@ -480,9 +471,7 @@ Partial Public NotInheritable Class Document
         myDataRequest.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.char)
         myDataRequest.RequestTransactional = False
 
-        myDataTable = _Helper.ExecuteDataTable(myDataRequest)
-
-        Return myDataTable
+        Return _Helper.ExecuteDataTable(myDataRequest)
 
     End Function
 
@@ -516,7 +505,6 @@ Partial Public NotInheritable Class Document
                                            ByVal CREATED_BY As String, ByVal DOC_TYPE As String) As Integer
         '*** return the number of rows affected
 
-        Dim QueryResult As Integer = 0
         '*** Create instance of data request
         Dim myDataRequest As New DataRequest(_Provider)
 
@@ -535,10 +523,7 @@ Partial Public NotInheritable Class Document
         myDataRequest.RequestTransactional = False
 
 
-        QueryResult = _Helper.ExecuteNonQuery(myDataRequest)
-
-
-        Return QueryResult
+        Return _Helper.ExecuteNonQuery(myDataRequest)
 
 
     End Function
