@@ -99,7 +99,6 @@ Partial Public NotInheritable Class Document
     Public Function INSERT_UPDATE_MMDOCREVIEWBLOB(ByRef TransList As ArrayList, ByVal USER_ID As String, ByVal DOC_NO As Integer, _
                                                   ByVal VERSION As String, _
                                                   ByVal DOC_BLOB() As Byte, ByVal BLOB_NAME As String, ByVal MODE As String) As Integer
-        Dim RET_VAL As Integer
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
         RequestObj.RequestCommand = "INS_UPD_DOC_RVW_BLOB"
         RequestObj.RequestCommandType = CommandType.StoredProcedure
@@ -109,8 +108,7 @@ Partial Public NotInheritable Class Document
         RequestObj.AddParameter("MODE", MODE, PrivaNor.DataRequest.datatype.str)
         RequestObj.AddParameter("DOC_BLOB", DOC_BLOB, PrivaNor.DataRequest.datatype.image)
         RequestObj.AddParameter("BLOB_NAME", BLOB_NAME, PrivaNor.DataRequest.datatype.str)
-        RET_VAL = _Helper.ExecuteNonQuery(RequestObj)
-        INSERT_UPDATE_MMDOCREVIEWBLOB = RET_VAL
+        INSERT_UPDATE_MMDOCREVIEWBLOB = _Helper.ExecuteNonQuery(RequestObj)
     End Function
 
     ''' <summary>
@@ -218,7 +216,6 @@ Partial Public NotInheritable Class Document
     ''' only if the helper returns Nothing.
     ''' </summary>
     Public Function SELECT_DOCRVWCOMMENT_FOR_REVIEWER(ByVal DOC_NO As Integer, ByVal VERSION As String) As DataTable
-        Dim RetData As DataTable
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         SELECT_DOCRVWCOMMENT_FOR_REVIEWER = Nothing
@@ -227,15 +224,13 @@ Partial Public NotInheritable Class Document
         RequestObj.AddParameter("DOC_NO", DOC_NO, PrivaNor.DataRequest.datatype.number)
         RequestObj.AddParameter("VERSION", VERSION, PrivaNor.DataRequest.datatype.str)
 
-        RetData = _Helper.ExecuteDataTable(RequestObj)
-        Return RetData
+        Return _Helper.ExecuteDataTable(RequestObj)
     End Function
     ''' <summary>
     ''' Runs immediately. The queued form with the same procedure and parameters is
     ''' DELETE_MMALERT_FOR_DOC_REVIEW.
     ''' </summary>
     Public Function DELETE_MMALERT_FOR_DOC_REVIEW_BYAUTHOR(ByVal USER_ID As String, ByVal ALERT_REF As String, ByVal ACTION_TYPE As String, Optional ByVal TransactionCommit As Boolean = False) As Integer
-        Dim RetVal As Integer
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         RequestObj.RequestCommand = "DEL_MMALERT_FOR_DOC_RVW"
@@ -244,8 +239,7 @@ Partial Public NotInheritable Class Document
         RequestObj.AddParameter("USER_ID", USER_ID, PrivaNor.DataRequest.datatype.str)
         RequestObj.AddParameter("ALERT_REF", ALERT_REF, PrivaNor.DataRequest.datatype.str)
         RequestObj.AddParameter("ACTION_TYPE", ACTION_TYPE, PrivaNor.DataRequest.datatype.str)
-        RetVal = _Helper.ExecuteNonQuery(RequestObj)
-        DELETE_MMALERT_FOR_DOC_REVIEW_BYAUTHOR = RetVal
+        DELETE_MMALERT_FOR_DOC_REVIEW_BYAUTHOR = _Helper.ExecuteNonQuery(RequestObj)
     End Function
     ''' <summary>
     ''' Queued form of DELETE_MMALERT_FOR_DOC_REVIEW_BYAUTHOR. It sends the same three keys to the
@@ -272,15 +266,12 @@ Partial Public NotInheritable Class Document
         TransList.Add(RequestObj)
     End Sub
     Public Function SELECT_MMDOC_FOR_DOC_RVW(ByVal DOC_NO As Integer) As DataTable
-        Dim RetData As DataTable
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         RequestObj.RequestCommand = "SEL_MMDOCUMENT_FOR_DOC"
         RequestObj.RequestCommandType = CommandType.StoredProcedure
         RequestObj.AddParameter("DOC_NO", DOC_NO, PrivaNor.DataRequest.datatype.number)
-        RetData = _Helper.ExecuteDataTable(RequestObj)
-
-        Return RetData
+        Return _Helper.ExecuteDataTable(RequestObj)
     End Function
     ''' <summary>
     ''' Built as text SQL with quotes doubled, as in SELECT_MAX_COMMENTNO_IN_DOCREVIEWCOMMENT.
@@ -288,15 +279,12 @@ Partial Public NotInheritable Class Document
     ''' has for it.
     ''' </summary>
     Public Function SELECT_DOCRVW_FOR_USERID(ByVal USER_ID As String) As DataTable
-        Dim RetData As DataTable = Nothing
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         RequestObj.RequestCommand = "SELECT DISTINCT DOC_NO FROM MMDOCREVIEW WHERE USER_ID = '" & Replace(USER_ID, "'", "''") & "'"
         RequestObj.RequestCommandType = CommandType.Text
 
-        RetData = _Helper.ExecuteDataTable(RequestObj)
-
-        Return RetData
+        Return _Helper.ExecuteDataTable(RequestObj)
     End Function
     ''' <summary>
     ''' Queued form of DELETE_MMALERT_FOR_DOC_REVIEW_NOPENDING_BYAUTHOR, keyed only by USER_ID.
@@ -317,14 +305,12 @@ Partial Public NotInheritable Class Document
     ''' Runs at once and returns the helper's ExecuteNonQuery result.
     ''' </summary>
     Public Function DELETE_MMALERT_FOR_DOC_REVIEW_NOPENDING_BYAUTHOR(ByVal USER_ID As String, Optional ByVal TransactionCommit As Boolean = False) As Integer
-        Dim RetVal As Integer
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         RequestObj.RequestCommand = "DEL_ALERT_FORDOCRVW_NOPENDING"
         RequestObj.RequestCommandType = CommandType.StoredProcedure
         RequestObj.AddParameter("USER_ID", USER_ID, PrivaNor.DataRequest.datatype.str)
-        RetVal = _Helper.ExecuteNonQuery(RequestObj)
-        DELETE_MMALERT_FOR_DOC_REVIEW_NOPENDING_BYAUTHOR = RetVal
+        DELETE_MMALERT_FOR_DOC_REVIEW_NOPENDING_BYAUTHOR = _Helper.ExecuteNonQuery(RequestObj)
     End Function
     ''' <summary>
     ''' TransList is ByVal here, but ArrayList is a reference type, so Add still changes the
@@ -352,7 +338,6 @@ Partial Public NotInheritable Class Document
     Public Function INSERT_MMALERT_FOR_DOC_REVIEW_BYAUTHOR(ByVal USER_ID As Integer, ByVal ALERT_TYPE As String, _
                                                  ByVal ALERT_REF As String, ByVal ALERT_DESC As String, _
                                                  ByVal CREATE_DATE As DateTime, ByVal VERSION As String) As Integer
-        Dim RetVal As Integer
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
         RequestObj.RequestCommand = "INS_MMALERT_FOR_DOC_RVW"
         RequestObj.RequestCommandType = CommandType.StoredProcedure
@@ -362,8 +347,7 @@ Partial Public NotInheritable Class Document
         RequestObj.AddParameter("ALERT_DESC", ALERT_DESC, PrivaNor.DataRequest.datatype.str)
         RequestObj.AddParameter("CREATE_DATE", CREATE_DATE, PrivaNor.DataRequest.datatype.datetime)
         RequestObj.AddParameter("VERSION", VERSION, PrivaNor.DataRequest.datatype.str)
-        RetVal = _Helper.ExecuteNonQuery(RequestObj)
-        INSERT_MMALERT_FOR_DOC_REVIEW_BYAUTHOR = RetVal
+        INSERT_MMALERT_FOR_DOC_REVIEW_BYAUTHOR = _Helper.ExecuteNonQuery(RequestObj)
     End Function
     ''' <summary>
     ''' Queued counterpart of INSERT_MMALERT_FOR_DOC_REVIEW_BYAUTHOR, using the same procedure and
@@ -414,15 +398,12 @@ Partial Public NotInheritable Class Document
     ''' returned as it is, Nothing included.
     ''' </summary>
     Public Function SERVICE_WATCH_DOC_SEL_MMDOC() As DataTable
-        Dim RetData As DataTable = Nothing
         Dim RequestObj As New PrivaNor.DataRequest(_Provider)
 
         RequestObj.RequestCommand = "SVR_WATCH_DOC_SEL_MMDOC"
         RequestObj.RequestCommandType = CommandType.StoredProcedure
 
-        RetData = _Helper.ExecuteDataTable(RequestObj)
-
-        Return RetData
+        Return _Helper.ExecuteDataTable(RequestObj)
     End Function
     ''' <summary>
     ''' Same contract as SELECT_MMUSER_FOR_DOCRVW: Nothing covers both a missing table and zero
