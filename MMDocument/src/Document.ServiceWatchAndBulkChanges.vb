@@ -153,15 +153,13 @@ Partial Public NotInheritable Class Document
         Return Nothing
     End Function
     Public Function SERVICE_WATCH_NODE_SEL_NODESTAT() As DataTable
-        Dim dtTable As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SVR_WATCH_NODE_SEL_NODESTAT"
         objRequest.RequestCommandType = CommandType.StoredProcedure
 
         ' Unlike the other readers, this one passes the helper's result through unchanged, so
         ' callers can receive an empty table.
-        dtTable = _Helper.ExecuteDataTable(objRequest)
-        Return dtTable
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 #End Region
 #Region "DB_Document"
@@ -324,7 +322,6 @@ Partial Public NotInheritable Class Document
     ''' DocStatus and Old_Doc_Status are always sent, even when they are Nothing or empty.
     ''' </summary>
     Public Function UPD_DOC_STATUS_BULK_CHANGE(ByVal DocNo As Integer, Optional ByVal DocStatus As String = Nothing, Optional ByVal DocStatusBy As String = Nothing, Optional ByVal Old_Doc_Status As String = "") As Integer
-        Dim iReturn As Integer
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "UPD_DOC_STATUS_BULK"
         objRequest.RequestCommandType = CommandType.StoredProcedure
@@ -339,13 +336,10 @@ Partial Public NotInheritable Class Document
             objRequest.AddParameter("DOC_STATUS_BY", DocStatusBy, DataRequest.datatype.nvchar)
         End If
         objRequest.AddParameter("OLD_DOC_STATUS", Old_Doc_Status, DataRequest.datatype.nvchar)
-        iReturn = _Helper.ExecuteNonQuery(objRequest)
-
-        Return iReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     Public Function UPD_DOC_OWNED_NODE_BULK_CHANGE(ByVal NodeOwned As Integer, ByVal DocNo As Integer) As Integer
-        Dim iReturn As Integer
         Dim objRequest As New DataRequest(_Provider)
 
         objRequest.RequestCommand = "UPD_NODE_OWNED_DOC_BULK"
@@ -356,9 +350,7 @@ Partial Public NotInheritable Class Document
         objRequest.AddParameter("DOC_NO", DocNo, DataRequest.datatype.num)
 
 
-        iReturn = _Helper.ExecuteNonQuery(objRequest)
-
-        Return iReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
 #End Region
