@@ -24,7 +24,6 @@ Partial Public NotInheritable Class Document
 
 
         ' The value from ExecuteNonQuery is returned to the caller without any check.
-        Dim UPD_MMDOCUMENT_ret As Integer = 0
 
         Dim Request As New DataRequest(_Provider)
 
@@ -49,8 +48,7 @@ Partial Public NotInheritable Class Document
         ' place.
         Request.RequestTransactional = False
 
-        UPD_MMDOCUMENT_ret = _Helper.ExecuteNonQuery(Request)
-        Return UPD_MMDOCUMENT_ret
+        Return _Helper.ExecuteNonQuery(Request)
     End Function
 
     ''' <summary>
@@ -58,8 +56,6 @@ Partial Public NotInheritable Class Document
     ''' </summary>
     Public Function Update_MMDocBLOB(ByVal DOC_NO As Integer, ByVal BLOB() As Byte) As Integer
 
-
-        Dim UPD_MMDOCBLOB_ret As Integer = 0
 
         Dim Request As New DataRequest(_Provider)
 
@@ -71,8 +67,7 @@ Partial Public NotInheritable Class Document
 
         Request.RequestTransactional = False
 
-        UPD_MMDOCBLOB_ret = _Helper.ExecuteNonQuery(Request)
-        Return UPD_MMDOCBLOB_ret
+        Return _Helper.ExecuteNonQuery(Request)
     End Function
 
     ''' <summary>
@@ -82,8 +77,6 @@ Partial Public NotInheritable Class Document
                                      ByVal DOC_TYPE As Integer, ByVal CREATE_DATE As Date, ByVal CREATED_BY As String, ByVal SUBMISSION_URL As String, _
                                      ByVal SUBMISSION_DATE As Date, ByVal SUBMISSION_BY As String, ByVal NODE_NUM As Integer, ByVal DOC_BLOB() As Byte) As Integer
 
-
-        Dim UPD_MMDOCHIST_ret As Integer = 0
 
         Dim Request As New DataRequest(_Provider)
 
@@ -107,8 +100,7 @@ Partial Public NotInheritable Class Document
 
         Request.RequestTransactional = False
 
-        UPD_MMDOCHIST_ret = _Helper.ExecuteNonQuery(Request)
-        Return UPD_MMDOCHIST_ret
+        Return _Helper.ExecuteNonQuery(Request)
     End Function
 
     ''' <summary>
@@ -118,7 +110,6 @@ Partial Public NotInheritable Class Document
     Public Function Select_Document_Created_By_Me(ByVal USERID As String, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Created_By_Me As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOCUMENT_CREATED_BY_ME"
@@ -130,14 +121,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Created_By_Me = _Helper.ExecuteDataTable(Request)
-        Return Document_Created_By_Me
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Document_Created_By_Me_Nodal(ByVal USERID As String, ByVal NODE_NUM As Integer, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Created_By_Me As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOC_CREATED_BY_ME_NODAL"
@@ -150,14 +139,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Created_By_Me = _Helper.ExecuteDataTable(Request)
-        Return Document_Created_By_Me
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_All_Document_For_Node(ByVal NODE_NUM As Integer, Optional ByVal DOC_TYPE As String = Nothing) As DataTable
 
 
-        Dim All_Document_For_Node As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_All_DOC_NODAL"
@@ -167,8 +154,7 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("DOC_TYPE", DOC_TYPE, DataRequest.datatype.dint)
 
         Request.RequestTransactional = False
-        All_Document_For_Node = _Helper.ExecuteDataTable(Request)
-        Return All_Document_For_Node
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     ''' <summary>
@@ -178,7 +164,6 @@ Partial Public NotInheritable Class Document
     Public Function Select_Document_Checkedout_To_Me_Node(ByVal USERID As String, ByVal NODE_NUM As Integer, Optional ByVal DOCTYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing) As DataTable
 
 
-        Dim Document_Checkedout_To_Me_Node As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOC_CHKED_TO_ME_NODE"
@@ -189,14 +174,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("DOCTYPE", DOCTYPE, DataRequest.datatype.dint)
         Request.AddParameter("DOC_CLASS", DOC_CLASS, DataRequest.datatype.dVarChar)
         Request.RequestTransactional = False
-        Document_Checkedout_To_Me_Node = _Helper.ExecuteDataTable(Request)
-        Return Document_Checkedout_To_Me_Node
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Document_Checkedout_To_Me(ByVal USERID As String, Optional ByVal DOCTYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing) As DataTable
 
 
-        Dim Document_Checkedout_To_Me As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOCUMENT_CHECKED_TO_ME"
@@ -206,14 +189,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("DOCTYPE", DOCTYPE, DataRequest.datatype.dVarChar)
         Request.AddParameter("DOC_CLASS", DOC_CLASS, DataRequest.datatype.dVarChar)
         Request.RequestTransactional = False
-        Document_Checkedout_To_Me = _Helper.ExecuteDataTable(Request)
-        Return Document_Checkedout_To_Me
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Document_Last_Submitted_By_Me(ByVal USERID As String, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Last_Submitted_By_Me As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOCUMENT_LAST_SUB_BY_ME"
@@ -225,14 +206,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Last_Submitted_By_Me = _Helper.ExecuteDataTable(Request)
-        Return Document_Last_Submitted_By_Me
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Document_Last_Submitted_By_Me_Nodal(ByVal USERID As String, ByVal NODE_NUM As Integer, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Last_Submitted_By_Me As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOC_LAST_SUB_BY_ME_NODAL"
@@ -245,14 +224,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Last_Submitted_By_Me = _Helper.ExecuteDataTable(Request)
-        Return Document_Last_Submitted_By_Me
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Document_Need_Review_Approve(ByVal USERID As String, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Need_Review_Approve As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOC_NEED_REVIEW_APPROVE"
@@ -264,14 +241,12 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Need_Review_Approve = _Helper.ExecuteDataTable(Request)
-        Return Document_Need_Review_Approve
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     Public Function Select_Doc_Need_Review_Approve_Nodal(ByVal USERID As String, ByVal NODE_NUM As Integer, Optional ByVal DOC_TYPE As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal SHOW_HIDDEN As String = "N") As DataTable
 
 
-        Dim Document_Need_Review_Approve_Nodal As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOC_REVIEW_APROV_NODAL"
@@ -284,8 +259,7 @@ Partial Public NotInheritable Class Document
         Request.AddParameter("SHOW_HIDDEN", SHOW_HIDDEN, DataRequest.datatype.dVarChar)
 
         Request.RequestTransactional = False
-        Document_Need_Review_Approve_Nodal = _Helper.ExecuteDataTable(Request)
-        Return Document_Need_Review_Approve_Nodal
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     ''' <summary>
@@ -294,7 +268,6 @@ Partial Public NotInheritable Class Document
     Public Function Select_Document_On_Nodes(ByVal NodeNum As Integer, Optional ByVal Doc_Type As String = Nothing, Optional ByVal DOC_CLASS As String = Nothing, Optional ByVal ShowHidden As String = "") As DataTable
 
 
-        Dim Document_On_Nodes As New DataTable
         Dim Request As New DataRequest(_Provider)
 
         Request.RequestCommand = "SEL_DOCUMENT_ON_NODES"
@@ -309,8 +282,7 @@ Partial Public NotInheritable Class Document
             Request.AddParameter("SHOW_HIDDEN", ShowHidden, DataRequest.datatype.dVarChar)
         End If
         Request.RequestTransactional = False
-        Document_On_Nodes = _Helper.ExecuteDataTable(Request)
-        Return Document_On_Nodes
+        Return _Helper.ExecuteDataTable(Request)
     End Function
 
     ''' <summary>
