@@ -72,17 +72,13 @@ Partial Public NotInheritable Class Document
     ''' </summary>
     Public Function Delete_MMDocument(ByVal DOC_NO As Integer) As Integer
 
-        Dim iRecordAffected As Integer = 0
-
         Dim obj As New DataRequest(_Provider)
         obj.RequestCommand = "DEL_MMDOCUMENT"
         obj.RequestCommandType = CommandType.StoredProcedure
         obj.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.Number)
         obj.RequestTransactional = False
 
-        iRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return iRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
@@ -112,7 +108,6 @@ Partial Public NotInheritable Class Document
     Public Function GETDOCUMENT_MMDOCTEXT() As DataTable
         Dim obj As DataRequest
         Dim GETMMDOC_STR As String = ""
-        Dim resDataTable As DataTable
 
         obj = New DataRequest(_Provider)
         ' Only rows whose DOCPROCESSED is still null are returned. UPD_PROCESSED_MMDOCUMENT
@@ -120,16 +115,12 @@ Partial Public NotInheritable Class Document
         GETMMDOC_STR = "SELECT * FROM MMDOCUMENT WHERE (DOC_STATUS = 'I' OR DOC_STATUS = 'R' OR DOC_STATUS = 'A' OR DOC_STATUS = 'H' OR DOC_STATUS = 'C' OR DOC_STATUS = 'D') AND (DOCPROCESSED is null)"
         obj.RequestCommand = GETMMDOC_STR
         obj.RequestCommandType = CommandType.Text
-        resDataTable = _Helper.ExecuteDataTable(obj)
-
-
-        Return resDataTable
+        Return _Helper.ExecuteDataTable(obj)
     End Function
 
     Public Function UPD_SYNOPSIS_MMDOCUMENT(ByVal SYNOPSIS As String, ByVal DOC_NO As Integer) As Integer
 
         Dim obj As DataRequest
-        Dim lRecordAffected As Integer
         Dim sSql As String = ""
 
         obj = New DataRequest(_Provider)
@@ -137,16 +128,13 @@ Partial Public NotInheritable Class Document
         obj.RequestCommand = sSql
         obj.RequestCommandType = CommandType.Text
 
-        lRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return lRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
     Public Function UPD_PROCESSED_MMDOCUMENT(ByVal DOCSIZE As String, ByVal STORESIZE As String, ByVal DOC_NO As String) As Integer
 
         Dim obj As DataRequest
-        Dim lRecordAffected As Integer
         Dim sSql As String = ""
 
         obj = New DataRequest(_Provider)
@@ -159,15 +147,11 @@ Partial Public NotInheritable Class Document
         obj.RequestCommand = sSql
         obj.RequestCommandType = CommandType.Text
 
-        lRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return lRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
     Public Function Delete_MMDocBLOB(ByVal DOC_NO As Integer) As Integer
-
-        Dim iRecordAffected As Integer = 0
 
         Dim obj As New DataRequest(_Provider)
         obj.RequestCommand = "DELETE_MMDocBLOB"
@@ -175,9 +159,7 @@ Partial Public NotInheritable Class Document
         obj.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.Number)
         obj.RequestTransactional = False
 
-        iRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return iRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
@@ -200,7 +182,6 @@ Partial Public NotInheritable Class Document
 
     Public Function Insert_Emp(ByVal EmpID As String, ByVal JoinDate As String) As Integer
         Dim obj As DataRequest
-        Dim lRecordAffected As Integer = 0
 
         obj = New DataRequest(_Provider)
 
@@ -209,9 +190,7 @@ Partial Public NotInheritable Class Document
         obj.RequestCommand = "Insert into tblEmp(EmpID,JoinTime) Values('" & Replace(EmpID, "'", "''") & "','" & Replace(JoinDate, "'", "''") & "')"
 
         obj.RequestCommandType = CommandType.Text
-        lRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return lRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
@@ -261,8 +240,6 @@ Partial Public NotInheritable Class Document
 
     Public Function Delete_MMDOCHIST(ByVal DOC_NO As Integer, ByVal VERSION As String) As Integer
 
-        Dim iRecordAffected As Integer = 0
-
         Dim obj As New DataRequest(_Provider)
         obj.RequestCommand = "DEL_MMDOCHIST"
         obj.RequestCommandType = CommandType.StoredProcedure
@@ -272,9 +249,7 @@ Partial Public NotInheritable Class Document
         obj.AddParameter("VERSION", VERSION, DataRequest.datatype.VarChar)
         obj.RequestTransactional = False
 
-        iRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return iRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
@@ -337,8 +312,6 @@ Partial Public NotInheritable Class Document
 
     Public Function Insert_MMDocBLOB(ByVal DOC_NO As Integer, ByVal BLOB() As Byte) As Integer
 
-        Dim iRecordAffected As Integer = 0
-
         Dim obj As New DataRequest(_Provider)
         obj.RequestCommand = "INS_MMDOCBLOB"
         obj.RequestCommandType = CommandType.StoredProcedure
@@ -346,9 +319,7 @@ Partial Public NotInheritable Class Document
         obj.AddParameter("DOC_BLOB", BLOB, DataRequest.datatype.Blob)
         obj.RequestTransactional = False
 
-        iRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return iRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
@@ -434,8 +405,6 @@ Partial Public NotInheritable Class Document
                                       ByVal NODE_NUM As Integer, _
                                       ByVal BLOB As BitArray) As Integer
 
-        Dim iRecordAffected As Integer = 0
-
         Dim obj As New DataRequest(_Provider)
         obj.RequestCommand = "INS_MMDOCHIST"
         obj.RequestCommandType = CommandType.StoredProcedure
@@ -460,9 +429,7 @@ Partial Public NotInheritable Class Document
         obj.AddParameter("DOC_BLOB", BlobBytes, DataRequest.datatype.Blob)
         obj.RequestTransactional = False
 
-        iRecordAffected = _Helper.ExecuteNonQuery(obj)
-
-        Return iRecordAffected
+        Return _Helper.ExecuteNonQuery(obj)
 
     End Function
 
