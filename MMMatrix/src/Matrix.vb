@@ -514,7 +514,6 @@ Public Class Matrix : Implements IDisposable
     Public Function Nodes_Under_Control(ByVal USER_ID As Integer) As DataTable
 
         Dim Req_Nodeno As New DataRequest(_Provider)
-        Dim DT_NodeNo As DataTable
 
         Req_Nodeno.RequestCommand = "SEL_NODENO"
         Req_Nodeno.RequestCommandType = CommandType.StoredProcedure
@@ -522,9 +521,7 @@ Public Class Matrix : Implements IDisposable
         Req_Nodeno.AddParameter("USER_ID", USER_ID, DataRequest.datatype.number)
 
         Req_Nodeno.RequestTransactional = False
-        DT_NodeNo = _Helper.ExecuteDataTable(Req_Nodeno)
-
-        Return DT_NodeNo
+        Return _Helper.ExecuteDataTable(Req_Nodeno)
 
     End Function
     Public Function Table_List(ByVal Arr_ParentNode As ArrayList) As ArrayList
@@ -600,7 +597,6 @@ Public Class Matrix : Implements IDisposable
     Public Function FindMatricData(ByVal strColList As String, ByVal MetaLike As String, ByVal NodeList As String, ByVal TabNo As Integer, ByVal TPList As String) As DataTable
         Dim ObjReq As New DataRequest(_Provider)
         Dim StrSql As String
-        Dim DtMatricData As New DataTable
 
         ObjReq.RequestCommandType = CommandType.Text
         StrSql = "SELECT NODE_NO," & strColList & ",ID FROM MMDATA " & _
@@ -609,31 +605,24 @@ Public Class Matrix : Implements IDisposable
 
         ObjReq.RequestCommand = StrSql
 
-        DtMatricData = _Helper.ExecuteDataTable(ObjReq)
-        Return DtMatricData
+        Return _Helper.ExecuteDataTable(ObjReq)
     End Function
     Public Function GetTimePeriod(ByVal TABLE_NO As Integer) As String
-        Dim Str_Period As String = ""
         Dim Req As New DataRequest(_Provider)
 
         Req.RequestCommand = "Select TIME_PERIOD from MMTABLEDEF Where TABLENO = " & TABLE_NO
         Req.RequestCommandType = CommandType.Text
         Req.RequestTransactional = False
-        Str_Period = _Helper.ExecuteAndReadString(Req, "TIME_PERIOD")
-
-        Return Str_Period
+        Return _Helper.ExecuteAndReadString(Req, "TIME_PERIOD")
 
     End Function
     Public Function NodeDesc(ByVal NODE_NO As Integer) As String
-        Dim Str_Desc As String = ""
         Dim Req As New DataRequest(_Provider)
 
         Req.RequestCommand = "Select NODE_DESC from MMNODES Where NODE_NUM = " & NODE_NO
         Req.RequestCommandType = CommandType.Text
         Req.RequestTransactional = False
-        Str_Desc = _Helper.ExecuteAndReadString(Req, "NODE_DESC")
-
-        Return Str_Desc
+        Return _Helper.ExecuteAndReadString(Req, "NODE_DESC")
 
     End Function
     Public Sub Dispose() Implements IDisposable.Dispose
