@@ -55,7 +55,6 @@ Public Class Nodes : Implements IDisposable
                                                 ByVal Owner As Integer, _
                                                 ByVal Icon() As Byte, _
                                                 ByVal IconType As String) As Integer
-        Dim intReturn As Integer = 0
 
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "INS_MMNODES_GET_IDENTITY"
@@ -73,8 +72,7 @@ Public Class Nodes : Implements IDisposable
 
         ' Reads the NODEID column of the procedure's result. The structure methods treat -1 as a
         ' failed insert.
-        intReturn = _Helper.ExecuteAndReadInteger(objRequest, "NODEID")
-        Return intReturn
+        Return _Helper.ExecuteAndReadInteger(objRequest, "NODEID")
 
     End Function
     Public Function GET_CHILD_COUNTS(ByVal NODENUM As Integer, ByVal CREATEDBY As Integer) As DataTable
@@ -147,7 +145,6 @@ Public Class Nodes : Implements IDisposable
                                    ByVal Icon() As Byte, _
                                    ByVal Icon_Type As String) As Integer
 
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "UPD_MMNODES"
         objRequest.RequestCommandType = CommandType.StoredProcedure
@@ -159,26 +156,22 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("OWNED_BY", OwnedBy, DataRequest.datatype.mmint)
         objRequest.AddParameter("ICON", Icon, DataRequest.datatype.mmimage)
         objRequest.AddParameter("ICON_TYPE", Icon_Type, DataRequest.datatype.mmchar)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
 
     End Function
 
     Public Function DELETE_MMNODES(ByVal NODE_NUM As Integer) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "DEL_MMNODES"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 #End Region
 
 #Region " MM Structure "
 
     Public Function INSERT_MMNODESTRUCTURE(ByVal NODE_FROM As Integer, ByVal NODE_TO As Integer, ByVal LINK_TYPE As String, ByVal CREATE_DATE As Date, ByVal CREATED_BY As Integer) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "INS_MMNODESTRUCTURE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
@@ -187,11 +180,9 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("LINK_TYPE", LINK_TYPE, DataRequest.datatype.newstring1)
         objRequest.AddParameter("CREATE_DATE", CREATE_DATE, DataRequest.datatype.mmdatetime)
         objRequest.AddParameter("CREATED_BY", CREATED_BY, DataRequest.datatype.mmint)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     Public Function UPDATE_MMNODESTRUCTURE(ByVal NODE_FROM As Integer, ByVal NODE_TO As Integer, ByVal LINK_TYPE As String, ByVal CREATE_DATE As Date, ByVal CREATED_BY As Integer) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "UPD_MMNODESTRUCTURE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
@@ -200,18 +191,15 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("LINK_TYPE", LINK_TYPE, DataRequest.datatype.newstring1)
         objRequest.AddParameter("CREATE_DATE", CREATE_DATE, DataRequest.datatype.mmdatetime)
         objRequest.AddParameter("CREATED_BY", CREATED_BY, DataRequest.datatype.mmint)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     Public Function DELETE_MMNODESTRUCTURE(ByVal NODE_FROM As Integer, ByVal NODE_TO As Integer) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "DEL_MMNODESTRUCTURE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_FROM", NODE_FROM, DataRequest.datatype.mmint)
         objRequest.AddParameter("NODE_TO", NODE_TO, DataRequest.datatype.mmint)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 #End Region
 
@@ -262,16 +250,14 @@ Public Class Nodes : Implements IDisposable
         objRequest.RequestCommand = "SEL_NODE_DISP_INFO"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        Dim objIDR As IDataReader = _Helper.ExecuteReader(objRequest)
-        Return objIDR
+        Return _Helper.ExecuteReader(objRequest)
     End Function
     Public Function GetNodalDisplayInformationforNode(ByVal NODE_NUM As Integer) As IDataReader
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_INFO_FOR_NODE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        Dim objIDR As IDataReader = _Helper.ExecuteReader(objRequest)
-        Return objIDR
+        Return _Helper.ExecuteReader(objRequest)
     End Function
     ''' <summary>
     ''' True when the two nodes share at least one parent. For example, parents {1,2} and {2,9} give
@@ -327,12 +313,10 @@ Public Class Nodes : Implements IDisposable
         Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     Public Function GetAllActiveUsers() As DataTable
-        Dim myTable As New DataTable
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_ACTIVE_USERS"
         objRequest.RequestCommandType = CommandType.StoredProcedure
-        myTable = _Helper.ExecuteDataTable(objRequest)
-        Return myTable
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     ''' <summary>
     ''' Both branches return the count as text. Zero becomes "0" through implicit conversion.
@@ -372,8 +356,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.RequestCommand = "SEL_NODETYPES"
 
-        Dim myTable As DataTable = _Helper.ExecuteDataTable(objRequest)
-        Return myTable
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     'SEL_MMNODESTRUCTURE_OWNEDBY
@@ -975,19 +958,16 @@ Public Class Nodes : Implements IDisposable
         Return (strResult)
     End Function
     Public Function DELETE_NODETYPE(ByVal TYPE_CODE As String) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest = New DataRequest(_Provider)
         objRequest.RequestCommand = "DEL_MMNODETYPE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("TYPE_CODE", TYPE_CODE, DataRequest.datatype.mmchar)
         objRequest.RequestTransactional = False
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     Public Function INSERT_MMNODETYPE(ByVal TYPE_CODE As String, ByVal TYPE_DESC As String, ByVal TYPE_CLASS As String, ByVal ACTIVE As String, ByVal CREATE_DATE As Date, ByVal CREATED_BY As String) As Integer
-        Dim intReturn As Integer
         Dim intReturn1 As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "INS_MMNODETYPE"
@@ -999,8 +979,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("CREATE_DATE", CREATE_DATE, DataRequest.datatype.mmdatetime)
         objRequest.AddParameter("CREATED_BY", CREATED_BY, DataRequest.datatype.mmchar)
         objRequest.RequestTransactional = False
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     ''' <summary>
@@ -1034,7 +1013,6 @@ Public Class Nodes : Implements IDisposable
     End Function
 
     Public Function UPDATE_MMNODETYPE(ByVal TYPE_CODE As String, ByVal TYPE_DESC As String, ByVal TYPE_CLASS As String, ByVal ACTIVE As String) As Integer
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "UPD_MMNODETYPE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
@@ -1043,19 +1021,16 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("TYPE_CLASS", TYPE_CLASS, DataRequest.datatype.mmchar)
         objRequest.AddParameter("ACTIVE", ACTIVE, DataRequest.datatype.newstring1)
         objRequest.RequestTransactional = False
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     Public Function SELECT_PARENT_NODE(ByVal NODE_FROM As Integer) As Integer
 
-        Dim intReturn As Integer = 0
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_NODE_PARENT"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_FROM", NODE_FROM, DataRequest.datatype.mmint)
-        intReturn = _Helper.ExecuteAndReadInteger(objRequest, "NODE_FROM")
-        Return intReturn
+        Return _Helper.ExecuteAndReadInteger(objRequest, "NODE_FROM")
     End Function
 
     ''' <summary>
@@ -1063,7 +1038,6 @@ Public Class Nodes : Implements IDisposable
     ''' on the last only.
     ''' </summary>
     Public Function DELETE_MMPARENT_CHILD_NODES(ByVal NODE_NUM As Integer, ByVal NODE_FROM As Integer, ByVal NODE_TO As Integer) As Integer
-        Dim intReturn As Integer = 0
         Dim strCommand As String = Nothing
         Dim objRequest As DataRequest
         strCommand = "DEL_MMNODES;DEL_MMNODESTRUCT"
@@ -1094,8 +1068,7 @@ Public Class Nodes : Implements IDisposable
                 End If
                 myList.Add(objRequest)
             Next
-            intReturn = _Helper.ExecuteNonQueryTransactional(myList)
-            Return intReturn
+            Return _Helper.ExecuteNonQueryTransactional(myList)
         End If
     End Function
 
@@ -1336,32 +1309,26 @@ Public Class Nodes : Implements IDisposable
     ''' text.
     ''' </summary>
     Private Function SELECT_ONE_LEVEL_CHILDS(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SELECT * FROM MMNODESTRUCTURE NS, MMNODES ND WHERE NS.NODE_FROM = " & NODE_NUM & " AND LINK_TYPE = 'P' AND NS.NODE_TO = ND.NODE_NUM AND ND.NODE_STATUS NOT IN ('D')"
         objRequest.RequestCommandType = CommandType.Text
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function SELECT_NODE_DETAIL_FOR_NODE(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_NODES_INFO"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     Public Function SELECT_USER_DETAIL_FOR_USER(ByVal USER_ID As String) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         ' CInt throws on a non-numeric USER_ID, and on success only digits reach the SQL text.
         objRequest.RequestCommand = "SELECT * FROM MMUSER WHERE USER_ID = " & CInt(USER_ID)
         objRequest.RequestCommandType = CommandType.Text
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
     ''' <summary>
@@ -1386,12 +1353,10 @@ Public Class Nodes : Implements IDisposable
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "DELETE FROM MMALERTS WHERE ALERT_REF = '" & Replace(ALERT_REF, "'", "''") & "' AND ALERT_TYPE='S' AND USER_ID = " & USER_ID
         objRequest.RequestCommandType = CommandType.Text
-        Dim intReturn As Integer = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     Public Function INSERT_ALERT_FOR_NODE_STATUS(ByVal ALERT_REF As String, ByVal USER_ID As Integer, ByVal ALERT_DESC As String) As Integer
 
-        Dim intRetVal As Integer
         Dim objRequest As New DataRequest(_Provider)
         Dim sqlString As String
         ' The alert create date is sent as text with month first, then day, then a four-digit
@@ -1409,27 +1374,22 @@ Public Class Nodes : Implements IDisposable
 
         objRequest.RequestCommand = sqlString
         objRequest.RequestCommandType = CommandType.Text
-        intRetVal = _Helper.ExecuteNonQuery(objRequest)
-        Return intRetVal
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     Public Function SELECT_NODE_STATUS_FOR_NODE(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_NODE_STATUS_FOR_NODE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     Public Function GET_NODE_STATUS_FOR_NODE(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_NODE_STATUS_FOR_NODE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     ''' <summary>
     ''' Rows(0) requires the procedure to return a row, and an empty result throws.
@@ -1444,23 +1404,19 @@ Public Class Nodes : Implements IDisposable
     End Function
 
     Public Function SEL_NODE_DESC_FOR_NODE_STATUS(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_INFO_FOR_NODE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     Public Function SEL_SUB_NODE_STATUS_FOR_NODE(ByVal NODE_NUM As Integer, ByVal STATUS_DATE As String) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SEL_SUB_NOD_STAT_FOR_NODE"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("NODE_NUM", NODE_NUM, DataRequest.datatype.mmint)
         objRequest.AddParameter("STATUS_DATE", STATUS_DATE)
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
     ''' <summary>
     ''' STATUS_DATE travels as text (mmchar). IS_NODE_STATUS_EXISTS_FOR_NODE passes it the same way,
@@ -1469,7 +1425,6 @@ Public Class Nodes : Implements IDisposable
     Public Function INS_UPD_NODE_STATUS_FOR_NODE(ByVal NODE_NUM As Integer, ByVal STATUS_DATE As String, ByVal STATUS_BY As Integer, _
                             ByVal STATUS As String, ByVal ACTION As String) As Integer
 
-        Dim intReturn As Integer
         Dim nodeStatDate As String
         nodeStatDate = STATUS_DATE
         Dim objRequest As New DataRequest(_Provider)
@@ -1480,8 +1435,7 @@ Public Class Nodes : Implements IDisposable
         objRequest.AddParameter("STATUS_BY", STATUS_BY, DataRequest.datatype.mmint)
         objRequest.AddParameter("STATUS", STATUS, DataRequest.datatype.mmvarchar)
         objRequest.AddParameter("ACTION", ACTION, DataRequest.datatype.mmchar)
-        intReturn = _Helper.ExecuteNonQuery(objRequest)
-        Return intReturn
+        Return _Helper.ExecuteNonQuery(objRequest)
     End Function
 
     Public Function IS_NODE_STATUS_EXISTS_FOR_NODE(ByVal NODE_NUM As Integer, ByVal STATUS_DATE As String) As Boolean
@@ -1503,7 +1457,6 @@ Public Class Nodes : Implements IDisposable
     End Function
 
     Public Function SEL_NODE_STATUS_PARENT_FOR_NODE(ByVal NODE_NUM As Integer) As DataTable
-        Dim retVal As DataTable = Nothing
         Dim strSql As String
         ' NODE_TO = n with 'P' gives the parents of n, each with its owner. Parents with status
         ' 'D' are left out.
@@ -1511,8 +1464,7 @@ Public Class Nodes : Implements IDisposable
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = strSql
         objRequest.RequestCommandType = CommandType.Text
-        retVal = _Helper.ExecuteDataTable(objRequest)
-        Return retVal
+        Return _Helper.ExecuteDataTable(objRequest)
     End Function
 
 
