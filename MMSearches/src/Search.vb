@@ -19,7 +19,6 @@ Public Class Search
 
     Public Function Match_Node_Result(ByVal NodeList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As New DataTable
         Dim request As DataRequest
         Dim retStr As String = ""
         request = New DataRequest(_Provider)
@@ -28,8 +27,7 @@ Public Class Search
         sqlStr += NodeList & ")"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Node_AdvResult(ByVal NodeList As String, ByVal SearchWord As String, ByVal SearchSynopsis As Boolean, ByVal IncludeDeleted As Boolean, ByVal OwnedBy As Integer, _
@@ -37,7 +35,6 @@ Public Class Search
         SearchWord = Replace(SearchWord, "'", "''")
         FDate = Replace(FDate, "'", "''")
         SDate = Replace(SDate, "'", "''")
-        Dim retData As New DataTable
         Dim request As DataRequest
         Dim retStr As String = ""
         request = New DataRequest(_Provider)
@@ -70,13 +67,11 @@ Public Class Search
         End If
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Doc_Result(ByVal DocList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As DataRequest
         Dim retStr As String = ""
         request = New DataRequest(_Provider)
@@ -87,13 +82,11 @@ Public Class Search
         sqlStr += DocList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
     'SubMission Date--------------------------------
     Public Function Match_Doc_SpecResult(ByVal DocList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As DataRequest
         Dim retStr As String = ""
         request = New DataRequest(_Provider)
@@ -104,8 +97,7 @@ Public Class Search
         sqlStr += DocList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Doc_AdvResult(ByVal DocList As String, ByVal SearchWord As String, ByVal SearchSynopsis As Boolean, ByVal IncludeDeleted As Boolean, ByVal OwnedBy As Integer, _
@@ -115,7 +107,6 @@ Public Class Search
         FDate = Replace(FDate, "'", "''")
         SDate = Replace(SDate, "'", "''")
 
-        Dim retData As DataTable
         Dim request As DataRequest
         Dim retStr As String = ""
         request = New DataRequest(_Provider)
@@ -217,13 +208,11 @@ Public Class Search
 
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Tab_Result(ByVal TabList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT TABLENO,TABLE_NAME,MULTI_REC,SHARABLE,SYNOPSIS"
         sqlStr += " FROM MMTABLEDEF WHERE TABLE_NAME LIKE '%" & SearchWord & "%' AND ACTIVE='Y' AND NODE_NO IN("
@@ -231,13 +220,11 @@ Public Class Search
         sqlStr += "OR (SHARABLE='Y' AND TABLE_NAME LIKE '%" & SearchWord & "%' AND ACTIVE='Y')"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Tab_SpecResult(ByVal TabList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT TABLENO,TABLE_NAME,MULTI_REC,SHARABLE,SYNOPSIS"
         sqlStr += " FROM MMTABLEDEF WHERE TABLE_NAME LIKE '%" & SearchWord & "%' AND ACTIVE='Y' AND TABLENO IN("
@@ -245,60 +232,51 @@ Public Class Search
         sqlStr += "OR (SHARABLE='Y' AND TABLE_NAME LIKE '%" & SearchWord & "%' AND ACTIVE='Y')"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_User_SpecResult(ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT USER_ID,USER_NAME,USER_CODE"
         sqlStr += " FROM MMUSER WHERE USER_CODE LIKE '%" & SearchWord & "%' "
         sqlStr += "OR (USER_NAME LIKE '%" & SearchWord & "%')"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_NodeType_SpecResult(ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT TYPE_CODE,TYPE_DESC"
         sqlStr += " FROM MMNODETYPE WHERE TYPE_CODE LIKE '%" & SearchWord & "%' "
         sqlStr += "OR (TYPE_DESC LIKE '%" & SearchWord & "%')"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
     'Doc Class-H------------------------------------
     Public Function Match_DocClass_SpecResult(ByVal DocClassList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT DOC_CLASS,CLASS_DESC"
         sqlStr += " FROM MMDOCCLASS WHERE DOC_CLASS LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & DocClassList & ")"
         sqlStr += "OR (CLASS_DESC LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & DocClassList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_TableDocClass_SpecResult(ByVal TableDocClassList As String, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT DOC_CLASS, CLASS_DESC, TABLENO"
         sqlStr += " FROM MMTABLEDOCCLASS WHERE CLASS_DESC LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & TableDocClassList & ")"
         sqlStr += "OR (CLASS_DESC LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & TableDocClassList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_Tab_AdvResult(ByVal TabList As String, ByVal SearchWord As String, ByVal SearchSynopsis As Boolean, ByVal IncludeDeleted As Boolean, ByVal OwnedBy As Integer, _
@@ -306,7 +284,6 @@ Public Class Search
         SearchWord = Replace(SearchWord, "'", "''")
         FDate = Replace(FDate, "'", "''")
         SDate = Replace(SDate, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT TABLENO,TABLE_NAME,MULTI_REC,SHARABLE,SYNOPSIS"
         sqlStr += " FROM MMTABLEDEF WHERE (TABLE_NAME LIKE '%" & SearchWord & "%'"
@@ -352,13 +329,11 @@ Public Class Search
         sqlStr += ")"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_MMData_Result(ByVal TableList As ArrayList, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String
         Dim strTableList As String = MakeTableList(TableList)
@@ -367,13 +342,11 @@ Public Class Search
         sqlStr += strTableList & ")"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function Match_MMData_AdvResult(ByVal TableList As ArrayList, ByVal SearchWord As String) As DataTable
         SearchWord = Replace(SearchWord, "'", "''")
-        Dim retData As DataTable
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String
         Dim strTableList As String = MakeTableList(TableList)
@@ -412,17 +385,14 @@ Public Class Search
         sqlStr += strTableList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function GetAllUser() As DataTable
         Dim request As New DataRequest(_Provider)
         request.RequestCommand = "SEL_MMUSER_ALL"
         request.RequestCommandType = CommandType.StoredProcedure
-        Dim retData As DataTable
-        retData = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     Public Function GetSerchItem(ByVal itemList As DataTable) As ArrayList
@@ -529,8 +499,7 @@ Public Class Search
         Dim request As New DataRequest(_Provider)
         request.RequestCommand = "select tableno from mmtabledef where node_no in (" & retStr & ")"
         request.RequestCommandType = CommandType.Text
-        Dim retData As DataTable = _Helper.ExecuteDataTable(request)
-        Return retData
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
 
