@@ -72,8 +72,6 @@ Public Class User
     Public Function INSERT_MMUSER(ByVal UserCode As String, ByVal UserName As String, ByVal Department As String, ByVal UserPassword As String, ByVal Active As String, ByVal CreatedDate As Date, ByVal CreatedBy As Integer, ByVal UserType As String, ByVal Email As String) As Integer
 
 
-        Dim Retval As Integer = 0
-
         Dim request As PrivaNor.DataRequest
 
         request = New PrivaNor.DataRequest(_Provider)
@@ -99,8 +97,7 @@ Public Class User
 
         End With
 
-        Retval = _Helper.ExecuteNonQuery(request)
-        Return Retval
+        Return _Helper.ExecuteNonQuery(request)
     End Function
 
     ''' <summary>
@@ -134,8 +131,6 @@ Public Class User
     ''' </summary>
     Public Function UPDATE_MMUSER(ByVal UserID As Integer, ByVal UserCode As String, ByVal UserName As String, ByVal Department As String, ByVal UserPassword As String, ByVal Active As String, ByVal UserType As String, ByVal Email As String) As Integer
 
-        Dim Retval As Integer = 0
-
         Dim request As PrivaNor.DataRequest
         request = New PrivaNor.DataRequest(_Provider)
 
@@ -158,15 +153,12 @@ Public Class User
 
         End With
 
-        Retval = _Helper.ExecuteNonQuery(request)
-        Return Retval
+        Return _Helper.ExecuteNonQuery(request)
 
     End Function
 
 
     Public Function DELETE_MMUSER(ByVal USER_ID As Integer) As Integer
-        Dim Retval As Integer = 0
-
         Dim request As PrivaNor.DataRequest
         request = New PrivaNor.DataRequest(_Provider)
 
@@ -182,8 +174,7 @@ Public Class User
 
         End With
 
-        Retval = _Helper.ExecuteNonQuery(request)
-        Return Retval
+        Return _Helper.ExecuteNonQuery(request)
 
     End Function
 
@@ -215,7 +206,6 @@ Public Class User
     End Function
 
     Public Function GetUniqueDepartments() As DataTable
-        Dim dt As New DataTable
         Dim request As PrivaNor.DataRequest
         request = New PrivaNor.DataRequest(_Provider)
 
@@ -227,13 +217,11 @@ Public Class User
 
         End With
 
-        dt = _Helper.ExecuteDataTable(request)
-        Return dt
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
 
     Public Function GetAllLanmetecUsers() As DataSet
-        Dim dt As New DataSet
         Dim request As New PrivaNor.DataRequest(_Provider)
 
 
@@ -242,12 +230,10 @@ Public Class User
         request.RequestTransactional = False
 
 
-        dt = _Helper.ExecuteDataSet(request)
-        Return dt
+        Return _Helper.ExecuteDataSet(request)
     End Function
 
     Public Function GetAllUserFavourites(ByVal UserID As String) As DataTable
-        Dim dt As New DataTable
         Dim request As PrivaNor.DataRequest
 
         request = New PrivaNor.DataRequest(_Provider)
@@ -257,8 +243,7 @@ Public Class User
         request.AddParameter("USER_ID", UserID, PrivaNor.DataRequest.datatype.num)
         request.RequestTransactional = False
 
-        dt = _Helper.ExecuteDataTable(request)
-        Return dt
+        Return _Helper.ExecuteDataTable(request)
     End Function
 
     ''' <summary>
@@ -282,7 +267,6 @@ Public Class User
     End Function
 
     Public Function GetUserNameForUserCode(ByVal UserCode As String) As String
-        Dim UserName As String = ""
         Dim request As New PrivaNor.DataRequest(_Provider)
 
         request.RequestCommandType = CommandType.Text
@@ -290,9 +274,7 @@ Public Class User
         ' 'O''Brien'.
         request.RequestCommand = "Select USER_NAME from MMUSER where USER_CODE='" & Replace(UserCode, "'", "''") + "'"
 
-        UserName = _Helper.ExecuteAndReadString(request, "USER_NAME")
-
-        Return UserName
+        Return _Helper.ExecuteAndReadString(request, "USER_NAME")
     End Function
 
 
@@ -331,27 +313,21 @@ Public Class User
     End Function
 
     Public Function GetLastLoginTimeOfUser(ByVal UserID As String) As String
-        Dim retstring As String = ""
-
         Dim request As New PrivaNor.DataRequest(_Provider)
 
         request.RequestCommandType = CommandType.Text
         request.RequestCommand = "SELECT LAST_LOGIN from MMUSER WHERE USER_ID =" & Val(UserID)
 
-        retstring = _Helper.ExecuteAndReadString(request, "LAST_LOGIN")
-        Return retstring
+        Return _Helper.ExecuteAndReadString(request, "LAST_LOGIN")
     End Function
 
     Public Function GetLoginUsername(ByVal userid As Integer) As String
-        Dim retstring As String = ""
-
         Dim request As New PrivaNor.DataRequest(_Provider)
 
         request.RequestCommandType = CommandType.Text
         request.RequestCommand = "SELECT USER_NAME from MMUSER WHERE USER_ID =" & userid
 
-        retstring = _Helper.ExecuteAndReadString(request, "USER_NAME")
-        Return retstring
+        Return _Helper.ExecuteAndReadString(request, "USER_NAME")
     End Function
 
     ''' <summary>
@@ -408,16 +384,12 @@ Public Class User
     End Function
 
     Public Function GetUserCodeForUserId(ByVal UserId As Integer) As String
-        Dim UserCode As String = ""
-
         Dim request As New PrivaNor.DataRequest(_Provider)
 
         request.RequestCommandType = CommandType.Text
         request.RequestCommand = "Select USER_CODE from MMUSER where USER_ID=" & UserId
 
-        UserCode = _Helper.ExecuteAndReadString(request, "USER_CODE")
-
-        Return UserCode
+        Return _Helper.ExecuteAndReadString(request, "USER_CODE")
     End Function
 
     Public Function GetActiveUsers_Exclude_CurLogin(ByVal UserID As Integer) As DataTable
@@ -469,8 +441,6 @@ Public Class User
 
     Public Function UpdateMyView(ByVal UserID As Integer, ByVal MMView As String) As Integer
 
-        Dim Retval As Integer = 0
-
         Dim request As PrivaNor.DataRequest
 
         request = New PrivaNor.DataRequest(_Provider)
@@ -486,8 +456,7 @@ Public Class User
 
         End With
 
-        Retval = _Helper.ExecuteNonQuery(request)
-        Return Retval
+        Return _Helper.ExecuteNonQuery(request)
 
     End Function
 
