@@ -433,9 +433,7 @@ Public Class User
 
         request.RequestCommandType = CommandType.Text
 
-        Dim r As Object
-        r = _Helper.ExecuteAndReadInteger(request, "ConCount")
-        Return CInt(r)
+        Return _Helper.ExecuteAndReadInteger(request, "ConCount")
     End Function
 
 
