@@ -482,8 +482,8 @@ Public Class User
                     ' Sections 1 to 4 must have all their fields. A short one raises
                     ' IndexOutOfRangeException, which the Catch turns into "".
                     Dim values() As String = sMyView.Split("^"c)
-                    Dim strpage As String = values(0).ToString
-                    Dim st As String = values(1).ToString
+                    Dim strpage As String = values(0)
+                    Dim st As String = values(1)
 
                     ' Any of '$', ',' or '|' ends a field, so a value containing one of them
                     ' shifts every later field in that section.
@@ -491,26 +491,26 @@ Public Class User
                     Dim vAM As String = stvalues(1)
                     Dim vATV As String = stvalues(2)
 
-                    Dim strnodal As String = values(2).ToString
+                    Dim strnodal As String = values(2)
                     Dim nodalvalues() As String = strnodal.Split(delim)
                     Dim vNM As String = nodalvalues(1)
                     Dim vNAV As String = nodalvalues(2)
                     Dim vNTV As String = nodalvalues(3)
                     Dim vNLV As String = nodalvalues(4)
 
-                    Dim strdetail As String = values(3).ToString
+                    Dim strdetail As String = values(3)
                     Dim detailvalues() As String = strdetail.Split(delim)
                     Dim vDM As String = detailvalues(1)
                     Dim vDAV As String = detailvalues(2)
                     Dim vDTV As String = detailvalues(3)
 
-                    Dim strdetNodLight As String = values(4).ToString
+                    Dim strdetNodLight As String = values(4)
                     Dim detNodLightvalues() As String = strdetNodLight.Split(delim)
                     Dim vDetNodeLightView As String = detNodLightvalues(1)
                     Dim vDetNodeLightAV As String = detNodLightvalues(2)
                     Dim vDetNodeLightTV As String = detNodLightvalues(3)
 
-                    Dim strLanmetecView As String = values(5).ToString
+                    Dim strLanmetecView As String = values(5)
                     Dim stLanmetecView() As String = strLanmetecView.Split(delim)
 
                     Dim vLanmetecView As String
