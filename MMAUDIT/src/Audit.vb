@@ -7,8 +7,7 @@ Public NotInheritable Class Audit
 
     Public Sub New(ByVal Provider As String, ByVal Connection As String)
         MyBase.New()
-        Dim pstrProvider = Provider
-        Select Case pstrProvider
+        Select Case Provider
             Case "Oracle"
                 _Provider = "Oracle"
                 _Helper = New MM_Oracle_DBConnection.OracleDataHelper()
