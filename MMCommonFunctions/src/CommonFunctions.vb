@@ -613,7 +613,7 @@ Public Class CommonFunctions
         End If
     End Function
     Public Function GRANTS_DISPLAY_LOCK_CONDITION(ByVal GRANT_REF As String, ByVal GRANT_TYPE As String, ByVal CREATED_BY As String) As Boolean
-        Dim ahri As Integer
+        Dim iValue As Integer
         Dim mmr As DataRequest
         mmr = New DataRequest(Me._Provider)
         mmr.RequestCommand = "SEL_NEW_MMGRANT_CONDITION"
@@ -621,8 +621,8 @@ Public Class CommonFunctions
         mmr.AddParameter("GRANT_TYPE", GRANT_TYPE, DataRequest.datatype.ctypechar)
         mmr.AddParameter("Created_by", CREATED_BY, DataRequest.datatype.ctypestring)
         mmr.AddParameter("GRANT_REF", GRANT_REF, DataRequest.datatype.ctypestring)
-        ahri = _Helper.ExecuteAndReadInteger(mmr, "Return Value")
-        If ahri = 1 Then
+        iValue = _Helper.ExecuteAndReadInteger(mmr, "Return Value")
+        If iValue = 1 Then
             Return True
         Else
             Return False
@@ -947,21 +947,21 @@ Public Class CommonFunctions
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
         Dim ColList As Array
-        Dim VlueList As Array
+        Dim ValueList As Array
         Dim i As Integer
         Dim columnvaluepairs As String = ""
         Dim StrQuery As String
         Dim b As Boolean
         Dim today As Date = Now()
         ColList = strColName.Split(",")
-        VlueList = StrValueList.Split(",")
+        ValueList = StrValueList.Split(",")
         StrQuery = "update MMDATA set "
 
         For i = 0 To ColList.Length - 1
             If columnvaluepairs = "" Then
-                columnvaluepairs = ColList(i) & " = " & VlueList(i)
+                columnvaluepairs = ColList(i) & " = " & ValueList(i)
             Else
-                columnvaluepairs = columnvaluepairs & "," & ColList(i) & " = " & VlueList(i)
+                columnvaluepairs = columnvaluepairs & "," & ColList(i) & " = " & ValueList(i)
             End If
         Next
         StrQuery = StrQuery & columnvaluepairs & " where tableno=" & tabno & " and  TIMEPERIOD='" & Replace(TIME_PERIOD, "'", "''") & "' and id='" & Replace(ID, "'", "''") & "'"
@@ -1610,32 +1610,32 @@ Public Class CommonFunctions
         End If
     End Function
     Public Function chkversionnumber(ByVal VERSION As String, ByVal DOC_NO As Integer) As Boolean
-        Dim dt As DataSet
+        Dim ds As DataSet
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
-        Dim delquery As String = "SELECT VERSION FROM MMDOCHIST WHERE VERSION ='" & Replace(VERSION, "'", "''") & "'and DOC_NO=" & DOC_NO
-        dr.RequestCommand = delquery
+        Dim query As String = "SELECT VERSION FROM MMDOCHIST WHERE VERSION ='" & Replace(VERSION, "'", "''") & "'and DOC_NO=" & DOC_NO
+        dr.RequestCommand = query
         dr.RequestCommandType = CommandType.Text
-        dt = New DataSet
-        dt = _Helper.executeDataSet(dr)
-        If dt Is Nothing Then
+        ds = New DataSet
+        ds = _Helper.executeDataSet(dr)
+        If ds Is Nothing Then
             Return True
-        ElseIf dt.Tables(0).Rows.Count > 0 Then
+        ElseIf ds.Tables(0).Rows.Count > 0 Then
             Return True
         Else
             Return False
         End If
     End Function
     Public Function CheckDocHist(ByVal DOC_NO As Integer) As Boolean
-        Dim dt As DataSet
+        Dim ds As DataSet
         Dim dr As DataRequest
         dr = New DataRequest(Me._Provider)
-        Dim delquery As String = "SELECT COUNT(*) as DocHist FROM MMDOCHIST WHERE DOC_NO=" & DOC_NO
-        dr.RequestCommand = delquery
+        Dim query As String = "SELECT COUNT(*) as DocHist FROM MMDOCHIST WHERE DOC_NO=" & DOC_NO
+        dr.RequestCommand = query
         dr.RequestCommandType = CommandType.Text
-        dt = New DataSet
-        dt = _Helper.executeDataSet(dr)
-        If dt.Tables(0).Rows(0)(0) > 0 Then
+        ds = New DataSet
+        ds = _Helper.executeDataSet(dr)
+        If ds.Tables(0).Rows(0)(0) > 0 Then
             Return True
         Else
             Return False
