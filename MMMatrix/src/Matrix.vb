@@ -8,7 +8,7 @@ Public Class Matrix : Implements IDisposable
     Dim _Provider As String
     Dim _UserId As String
     'Constructor create the respective DBHelper object
-    Public Sub New(ByVal provider As String, ByVal connection As String, ByVal UserId As String) 'phase ii Dic-2012
+    Public Sub New(ByVal provider As String, ByVal connection As String, ByVal UserId As String)
         Select Case provider
             Case "Oracle"
                 _Provider = "Oracle"
