@@ -304,7 +304,7 @@ Public Class Matrix : Implements IDisposable
         Dim ArrNode As New ArrayList
         Dim ArrList_MaxValue As New ArrayList
         Dim x As Integer
-        Dim Str_X() As String
+        Dim Str_RGB() As String
         Dim j As Integer
 
         Dim Font As New Font("Arial", 7, System.Drawing.FontStyle.Bold)
@@ -340,9 +340,9 @@ Public Class Matrix : Implements IDisposable
 
             For i = 0 To Value.Count - 1
 
-                Str_X = Arr_Color(i Mod Arr_Color.Length).Split(",") 'get X value
+                Str_RGB = Arr_Color(i Mod Arr_Color.Length).Split(",") 'get RGB value
 
-                Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
+                Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_RGB(0)), Convert.ToInt16(Str_RGB(1)), Convert.ToInt16(Str_RGB(2)))
                 Dim n As New System.Drawing.SolidBrush(c)
 
                 g.FillRectangles(n, New Rectangle() {New Rectangle(iBmapWidth - 35, (10 * (i + 1)) + 10 + (i * 3), 10, 10)}) 'fill the rectangle
@@ -354,8 +354,8 @@ Public Class Matrix : Implements IDisposable
 
                 For j = 0 To DT_Data.Columns.Count - 2
 
-                    Str_X = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get X value
-                    Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
+                    Str_RGB = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get RGB value
+                    Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_RGB(0)), Convert.ToInt16(Str_RGB(1)), Convert.ToInt16(Str_RGB(2)))
                     Dim n As New System.Drawing.SolidBrush(c)
                     g.FillRectangles(n, New Rectangle() {New Rectangle(Barx, iBmapHeight - 40 - CInt(DT_Data.Rows(x).Item(j + 1).ToString), 10, CInt(DT_Data.Rows(x).Item(j + 1).ToString))})
                     n.Dispose()
@@ -416,8 +416,8 @@ Public Class Matrix : Implements IDisposable
 
             For j = 0 To DT_Data.Columns.Count - 2
 
-                Dim Str_X() As String = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get X value
-                Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
+                Dim Str_RGB() As String = Arr_Color(j Mod Arr_Color.Length).Split(",") 'get RGB value
+                Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_RGB(0)), Convert.ToInt16(Str_RGB(1)), Convert.ToInt16(Str_RGB(2)))
                 m_brush = New SolidBrush(c)
 
 
@@ -484,16 +484,16 @@ Public Class Matrix : Implements IDisposable
                 ArrSortData.Reverse() 'To make the accending to descending order
 
                 For j = 0 To ArrSortData.Count - 1
-                    Dim Str_X() As String = Arr_Color(j Mod Arr_Color.Length).Split(",")
-                    Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X(0)), Convert.ToInt16(Str_X(1)), Convert.ToInt16(Str_X(2)))
+                    Dim Str_RGB() As String = Arr_Color(j Mod Arr_Color.Length).Split(",")
+                    Dim c As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_RGB(0)), Convert.ToInt16(Str_RGB(1)), Convert.ToInt16(Str_RGB(2)))
                     Dim n As New System.Drawing.SolidBrush(c)
                     g.FillRectangles(n, New Rectangle() {New Rectangle(10, (10 * (i + 1)) + y1, CInt(ArrSortData(j)) + 2, 10)})
 
                 Next
 
                 If i < Value.Count Then
-                Dim Str_X1() As String = Arr_Color(i Mod Arr_Color.Length).Split(",")
-                Dim c1 As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_X1(0)), Convert.ToInt16(Str_X1(1)), Convert.ToInt16(Str_X1(2)))
+                Dim Str_RGB1() As String = Arr_Color(i Mod Arr_Color.Length).Split(",")
+                Dim c1 As System.Drawing.Color = System.Drawing.Color.FromArgb(Convert.ToInt16(Str_RGB1(0)), Convert.ToInt16(Str_RGB1(1)), Convert.ToInt16(Str_RGB1(2)))
                 Dim n1 As New System.Drawing.SolidBrush(c1)
                 g.FillRectangles(n1, New Rectangle() {New Rectangle(15 + iMaxValue, (10 * (i + 1)) + y1, 10, 10)}) 'fill the rectangle
                 g.DrawString(Value(i), Font, Brushes.Black, 25 + iMaxValue, (10 * (i + 1)) + y1)
