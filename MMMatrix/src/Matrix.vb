@@ -395,24 +395,24 @@ Public Class Matrix : Implements IDisposable
 
         If DT_Data.Rows.Count > 0 Then
 
-            Dim m_a As Double = -3.6		' 360/100
+            Dim DegreesPerPercent As Double = -3.6		' 360/100
 
             Dim m_Bi As New Bitmap(200, 170, PixelFormat.Format16bppArgb1555)
             Dim m_g As Graphics = Graphics.FromImage(m_Bi)
             Dim m_brush As SolidBrush
-            Dim r2 As Single = 10
-            Dim r1 As Single = 10
-            Dim r0 As Single = 150
-            Dim r As Single = 150
-            Dim m_start As Single = 0
-            Dim m_of As Single = 0
+            Dim PieX As Single = 10
+            Dim PieY As Single = 10
+            Dim PieWidth As Single = 150
+            Dim PieHeight As Single = 150
+            Dim StartAngle As Single = 0
+            Dim SweepAngle As Single = 0
             Dim m_p1 As String = "100" 'percentage 
-            Dim m_p2 As Integer = 100 'percentage 
-            Dim m_c As Integer = 0
-            Dim m_n As Integer
+            Dim MaxPercent As Integer = 100 'percentage 
+            Dim PercentTotal As Integer = 0
+            Dim SlicePercent As Integer
             Dim j As Integer
             m_g.Clear(Color.White)
-            m_start = 0
+            StartAngle = 0
 
             For j = 0 To DT_Data.Columns.Count - 2
 
@@ -421,16 +421,16 @@ Public Class Matrix : Implements IDisposable
                 m_brush = New SolidBrush(c)
 
 
-                m_n = DT_Data.Compute("SUM(" & DT_Data.Columns(j + 1).ColumnName & ")", "").ToString
+                SlicePercent = DT_Data.Compute("SUM(" & DT_Data.Columns(j + 1).ColumnName & ")", "").ToString
 
-                m_c = m_c + m_n
-                If m_c > m_p2 Then
-                    m_n = Math.Max(0, m_n - (m_c - m_p2))
+                PercentTotal = PercentTotal + SlicePercent
+                If PercentTotal > MaxPercent Then
+                    SlicePercent = Math.Max(0, SlicePercent - (PercentTotal - MaxPercent))
                 End If
-                m_of = m_a * m_n
-                m_g.FillPie(m_brush, r2, r1, r0, r, m_start, m_of)
+                SweepAngle = DegreesPerPercent * SlicePercent
+                m_g.FillPie(m_brush, PieX, PieY, PieWidth, PieHeight, StartAngle, SweepAngle)
                 m_brush.Dispose()
-                m_start = m_start + m_a * m_n
+                StartAngle = StartAngle + DegreesPerPercent * SlicePercent
             Next
 
             m_Bi.Save(Str_Stream, System.Drawing.Imaging.ImageFormat.Gif)
