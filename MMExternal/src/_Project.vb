@@ -99,15 +99,15 @@ Public Module _Project
             If Not dt Is Nothing Then
                 Path = BuildTempPath(AppDomain.CurrentDomain.BaseDirectory & "temp\", FileName)
                 If System.IO.File.Exists(Path) Then System.IO.File.Delete(Path)
-                Dim Filect As System.IO.FileStream = New System.IO.FileStream(Path, System.IO.FileMode.CreateNew)
-                Writer = New System.IO.BinaryWriter(Filect)
+                Dim FileStream As System.IO.FileStream = New System.IO.FileStream(Path, System.IO.FileMode.CreateNew)
+                Writer = New System.IO.BinaryWriter(FileStream)
                 blb = CType(dt.Rows(0)(1), Byte())
                 For i = 0 To blb.Length - 1
                     Writer.Write(blb(i))
                 Next
                 Writer.Close()
-                Filect.Close()
-                Filect.Dispose()
+                FileStream.Close()
+                FileStream.Dispose()
             End If
             System.Threading.Thread.Sleep(3000)
             With msproject
