@@ -408,11 +408,11 @@ Public Class Nodes : Implements IDisposable
                 ' owner holds one 'P' alert per node.
                 sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(Owner, BaseNum)
                 If sExists = True Then
-                    Dim nDeleted As Integer = objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, BaseNum)
+                    objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, BaseNum)
                 End If
 
                 Msg = "You have been set to control node (" & BaseNum & ") - " & NodeDesc
-                Dim newAlert As Integer = objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", BaseNum, Msg, System.DateTime.Now, "")
+                objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", BaseNum, Msg, System.DateTime.Now, "")
 
             End If
         End If
@@ -436,12 +436,12 @@ Public Class Nodes : Implements IDisposable
                                 Dim sExists As Boolean = False
                                 sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
                                 If sExists = True Then
-                                    Dim nDeleted As Integer = objCommon.SMTP_DELETE_MMALERT_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
+                                    objCommon.SMTP_DELETE_MMALERT_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
                                 End If
 
 
                                 Msg = "You have been set to control node (" & newChildNodeNum & ") - " & objRow("NODE_DESC").ToString
-                                Dim newAlert As Integer = objCommon.SMTP_INSERT_MMALERT_FOR_USER(objRow("OWNED_BY"), "P", newChildNodeNum, Msg, System.DateTime.Now, "")
+                                objCommon.SMTP_INSERT_MMALERT_FOR_USER(objRow("OWNED_BY"), "P", newChildNodeNum, Msg, System.DateTime.Now, "")
 
                             End If
 
@@ -657,12 +657,12 @@ Public Class Nodes : Implements IDisposable
                     Dim sExists As Boolean = False
                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(Owner, rowAdded)
                     If sExists = True Then
-                        Dim nDeleted As Integer = objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, rowAdded)
+                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, rowAdded)
                     End If
 
 
                     Msg = "You have been set to control node (" & rowAdded & ") - " & Description
-                    Dim newAlert As Integer = objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", rowAdded, Msg, System.DateTime.Now, "")
+                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", rowAdded, Msg, System.DateTime.Now, "")
 
                 End If
             End If
@@ -698,12 +698,12 @@ Public Class Nodes : Implements IDisposable
                                     Dim sExists As Boolean = False
                                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
                                     If sExists = True Then
-                                        Dim nDeleted As Integer = objCommon.SMTP_DELETE_MMALERT_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
+                                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
                                     End If
 
 
                                     Msg = "You have been set to control node (" & newChildNodeNum.ToString & ") - " & objRow("NODE_DESC").ToString
-                                    Dim newAlert As Integer = objCommon.SMTP_INSERT_MMALERT_FOR_USER(objRow("OWNED_BY"), "P", newChildNodeNum, Msg, System.DateTime.Now, "")
+                                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(objRow("OWNED_BY"), "P", newChildNodeNum, Msg, System.DateTime.Now, "")
 
                                 End If
 
@@ -1144,12 +1144,12 @@ Public Class Nodes : Implements IDisposable
                     Dim sExists As Boolean = False
                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(CInt(Owner), rowAdded)
                     If sExists = True Then
-                        Dim nDeleted As Integer = objCommon.SMTP_DELETE_MMALERT_FOR_USER(CInt(Owner), rowAdded)
+                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(CInt(Owner), rowAdded)
                     End If
 
 
                     Dim Msg As String = "You have been set to control node (" & rowAdded & ") - " & Description
-                    Dim newAlert As Integer = objCommon.SMTP_INSERT_MMALERT_FOR_USER(CInt(Owner), "P", rowAdded, Msg, System.DateTime.Now, "")
+                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(CInt(Owner), "P", rowAdded, Msg, System.DateTime.Now, "")
 
                 End If
             End If
