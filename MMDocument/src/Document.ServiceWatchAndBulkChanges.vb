@@ -223,7 +223,6 @@ Partial Public NotInheritable Class Document
     Public Sub SERVICE_DOC_APPROV_UPD_MMDOCUMENT(ByVal DOC_NO As Integer, ByVal CONDITION As String, Optional ByVal STATUS As String = "", Optional ByVal SERVICE As String = "")
         Dim objRequest As New DataRequest(_Provider)
         Dim sSql As String = ""
-        Dim num As Integer
         ' STATUS goes into the SQL text, so doubling single quotes keeps a value such as O'K
         ' inside its literal. The default "" writes DOC_STATUS=''.
         Dim safeStatus As String = Replace(STATUS, "'", "''")
@@ -246,7 +245,7 @@ Partial Public NotInheritable Class Document
         objRequest.RequestCommandType = CommandType.Text
         objRequest.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.num)
 
-        num = _Helper.ExecuteNonQuery(objRequest)
+        _Helper.ExecuteNonQuery(objRequest)
     End Sub
 
     ''' <summary>
@@ -277,7 +276,6 @@ Partial Public NotInheritable Class Document
     Public Sub SERVICE_DOC_APPROV_UPD_MMDOCRVW(ByVal DOC_NO As Integer)
         Dim objRequest As New DataRequest(_Provider)
         Dim sSql As String = ""
-        Dim num As Integer
 
 
         ' Puts the review rows of this DOC_NO up for approval (STATUS 'P', NEXT_ACTION 'A', SERVICE_DONE
@@ -289,7 +287,7 @@ Partial Public NotInheritable Class Document
         objRequest.RequestCommandType = CommandType.Text
         objRequest.AddParameter("DOC_NO", DOC_NO, DataRequest.datatype.num)
 
-        num = _Helper.ExecuteNonQuery(objRequest)
+        _Helper.ExecuteNonQuery(objRequest)
     End Sub
     ''' <summary>
     ''' Same request as the queued overload, but it executes immediately and discards the helper's
