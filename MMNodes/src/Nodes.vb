@@ -635,7 +635,7 @@ Public Class Nodes : Implements IDisposable
                                            ByVal ParentTable As DataTable, _
                                            ByVal SiblingTable As DataTable, _
                                            ByVal ChildTable As DataTable)
-        Dim rowAdded As Integer
+        Dim newNodeNum As Integer
         Dim newChildNodeNum As Integer
         Dim Msg As String
 
@@ -644,8 +644,8 @@ Public Class Nodes : Implements IDisposable
         Dim objUser As MM_User.User = New MM_User.User(_Provider, ConfigurationSettings.AppSettings("ConnectionString"))
         Dim mySQL As String = Nothing
 
-        rowAdded = INSERT_MMNODES_GET_IDENTITY(Description, NodeType, Synposis, Status, CreateDate, CreatedBy, Owner, Icon, IconType)
-        If (rowAdded <> -1) Then
+        newNodeNum = INSERT_MMNODES_GET_IDENTITY(Description, NodeType, Synposis, Status, CreateDate, CreatedBy, Owner, Icon, IconType)
+        If (newNodeNum <> -1) Then
             CreateTableStructure()
 
             If (CreatedBy <> Owner) Then
@@ -655,14 +655,14 @@ Public Class Nodes : Implements IDisposable
                 If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                     Dim sExists As Boolean = False
-                    sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(Owner, rowAdded)
+                    sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(Owner, newNodeNum)
                     If sExists = True Then
-                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, rowAdded)
+                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(Owner, newNodeNum)
                     End If
 
 
-                    Msg = "You have been set to control node (" & rowAdded & ") - " & Description
-                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", rowAdded, Msg, System.DateTime.Now, "")
+                    Msg = "You have been set to control node (" & newNodeNum & ") - " & Description
+                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(Owner, "P", newNodeNum, Msg, System.DateTime.Now, "")
 
                 End If
             End If
@@ -674,7 +674,7 @@ Public Class Nodes : Implements IDisposable
             NewRow("Type") = NodeType
             NewRow("Status") = "Active"
             NewRow("Create Date") = CreateDate
-            NewRow("Node No.") = rowAdded
+            NewRow("Node No.") = newNodeNum
             NewRow("Relation") = "Base"
             TempNewNode.Rows.Add(NewRow)
 
@@ -732,12 +732,12 @@ Public Class Nodes : Implements IDisposable
             If MainTable.Rows.Count > 0 Then    '''''''''''''''''''''''''''''''''''''Deeted Records 
                 For Each TR As DataRow In MainTable.Rows
                     Dim linkNode As Integer = CInt(TR.Item("Node_Num"))
-                    If MyDataTable.Select("NODE_FROM='" & rowAdded & "' AND NODE_TO='" & linkNode & "'").Length > 0 Then
-                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & rowAdded & "' AND NODE_TO='" & linkNode & "';"
-                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & linkNode & "' AND NODE_TO='" & rowAdded & "';"
-                    ElseIf MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & rowAdded & "'").Length > 0 Then
-                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & rowAdded & "' AND NODE_TO='" & linkNode & "';"
-                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & linkNode & "' AND NODE_TO='" & rowAdded & "';"
+                    If MyDataTable.Select("NODE_FROM='" & newNodeNum & "' AND NODE_TO='" & linkNode & "'").Length > 0 Then
+                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & newNodeNum & "' AND NODE_TO='" & linkNode & "';"
+                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & linkNode & "' AND NODE_TO='" & newNodeNum & "';"
+                    ElseIf MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & newNodeNum & "'").Length > 0 Then
+                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & newNodeNum & "' AND NODE_TO='" & linkNode & "';"
+                        mySQL = mySQL & " DELETE FROM MMNODESTRUCTURE WHERE NODE_FROM='" & linkNode & "' AND NODE_TO='" & newNodeNum & "';"
                     End If
                 Next
             End If
@@ -745,19 +745,19 @@ Public Class Nodes : Implements IDisposable
             If ParentTable.Rows.Count > 0 Then
                 For Each TR As DataRow In ParentTable.Rows
                     Dim linkNode As Integer = CInt(TR.Item("Node_Num"))
-                    If MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & rowAdded & "'  AND LINK_TYPE='P'").Length = 0 Then
+                    If MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & newNodeNum & "'  AND LINK_TYPE='P'").Length = 0 Then
                         If _Provider = "Oracle" Then
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & linkNode & "','" & rowAdded & "','P',getdate(),'" & Owner & "');"
+                                             "VALUES('" & linkNode & "','" & newNodeNum & "','P',getdate(),'" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & rowAdded & "','" & linkNode & "','C',getdate(),'" & Owner & "');"
+                                             "VALUES('" & newNodeNum & "','" & linkNode & "','C',getdate(),'" & Owner & "');"
                         Else
                             ' StructureDate is a Date, so concatenating it produces text in the
                             ' current culture's date format.
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & linkNode & "','" & rowAdded & "','P','" & StructureDate & "','" & Owner & "');"
+                                             "VALUES('" & linkNode & "','" & newNodeNum & "','P','" & StructureDate & "','" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & rowAdded & "','" & linkNode & "','C','" & StructureDate & "','" & Owner & "');"
+                                             "VALUES('" & newNodeNum & "','" & linkNode & "','C','" & StructureDate & "','" & Owner & "');"
                         End If
 
                     End If
@@ -767,17 +767,17 @@ Public Class Nodes : Implements IDisposable
             If ChildTable.Rows.Count > 0 Then
                 For Each TR As DataRow In ChildTable.Rows
                     Dim linkNode As Integer = CInt(TR.Item("Node_Num"))
-                    If MyDataTable.Select("NODE_TO='" & rowAdded & "' AND NODE_FROM='" & linkNode & "' AND LINK_TYPE='C'").Length = 0 Then
+                    If MyDataTable.Select("NODE_TO='" & newNodeNum & "' AND NODE_FROM='" & linkNode & "' AND LINK_TYPE='C'").Length = 0 Then
                         If _Provider = "Oracle" Then
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                           "VALUES('" & linkNode & "','" & rowAdded & "','C',getdate(),'" & Owner & "');"
+                                           "VALUES('" & linkNode & "','" & newNodeNum & "','C',getdate(),'" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                           "VALUES('" & rowAdded & "','" & linkNode & "','P',getdate(),'" & Owner & "');"
+                                           "VALUES('" & newNodeNum & "','" & linkNode & "','P',getdate(),'" & Owner & "');"
                         Else
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                           "VALUES('" & linkNode & "','" & rowAdded & "','C','" & StructureDate & "','" & Owner & "');"
+                                           "VALUES('" & linkNode & "','" & newNodeNum & "','C','" & StructureDate & "','" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                           "VALUES('" & rowAdded & "','" & linkNode & "','P','" & StructureDate & "','" & Owner & "');"
+                                           "VALUES('" & newNodeNum & "','" & linkNode & "','P','" & StructureDate & "','" & Owner & "');"
                         End If
 
                     End If
@@ -787,17 +787,17 @@ Public Class Nodes : Implements IDisposable
             If SiblingTable.Rows.Count > 0 Then
                 For Each TR As DataRow In SiblingTable.Rows
                     Dim linkNode As Integer = CInt(TR.Item("Node_Num"))
-                    If MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & rowAdded & "' AND LINK_TYPE='S'").Length = 0 Then
+                    If MyDataTable.Select("NODE_FROM='" & linkNode & "' AND NODE_TO='" & newNodeNum & "' AND LINK_TYPE='S'").Length = 0 Then
                         If _Provider = "Oracle" Then
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & linkNode & "','" & rowAdded & "','S',getdate(),'" & Owner & "');"
+                                             "VALUES('" & linkNode & "','" & newNodeNum & "','S',getdate(),'" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                              "VALUES('" & rowAdded & "','" & linkNode & "','S',getdate(),'" & Owner & "');"
+                                              "VALUES('" & newNodeNum & "','" & linkNode & "','S',getdate(),'" & Owner & "');"
                         Else
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                             "VALUES('" & linkNode & "','" & rowAdded & "','S','" & StructureDate & "','" & Owner & "');"
+                                             "VALUES('" & linkNode & "','" & newNodeNum & "','S','" & StructureDate & "','" & Owner & "');"
                             mySQL = mySQL & "INSERT INTO MMNODESTRUCTURE(NODE_FROM,NODE_TO,LINK_TYPE,CREATE_DATE,CREATED_BY)" & _
-                                              "VALUES('" & rowAdded & "','" & linkNode & "','S','" & StructureDate & "','" & Owner & "');"
+                                              "VALUES('" & newNodeNum & "','" & linkNode & "','S','" & StructureDate & "','" & Owner & "');"
                         End If
 
                     End If
@@ -1128,13 +1128,13 @@ Public Class Nodes : Implements IDisposable
     ''' Returns the new node number, or -1 if the insert failed.
     ''' </summary>
     Public Function CREATENODEANDRELATION(ByVal ParentNode As Integer, ByVal Description As String, ByVal Type As String, ByVal Owner As String, ByVal LoggedUser As String, ByVal CreateDate As Date)
-        Dim rowAdded As Integer
+        Dim newNodeNum As Integer
         Dim objCommon As CommonFunctions = New CommonFunctions(_Provider, ConfigurationSettings.AppSettings("ConnectionString"))
         Dim objUser As MM_User.User = New MM_User.User(_Provider, ConfigurationSettings.AppSettings("ConnectionString"))
 
-        rowAdded = INSERT_MMNODES_GET_IDENTITY(Description, Type, Nothing, "A", System.DateTime.Now, LoggedUser, Owner, Nothing, Nothing)
+        newNodeNum = INSERT_MMNODES_GET_IDENTITY(Description, Type, Nothing, "A", System.DateTime.Now, LoggedUser, Owner, Nothing, Nothing)
 
-        If (rowAdded <> -1) Then
+        If (newNodeNum <> -1) Then
             If (CInt(LoggedUser) <> CInt(Owner)) Then
                 Dim UseDetails As New DataTable
                 UseDetails = objUser.GetUserDetailsUserID(CInt(Owner))
@@ -1142,14 +1142,14 @@ Public Class Nodes : Implements IDisposable
                 If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                     Dim sExists As Boolean = False
-                    sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(CInt(Owner), rowAdded)
+                    sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(CInt(Owner), newNodeNum)
                     If sExists = True Then
-                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(CInt(Owner), rowAdded)
+                        objCommon.SMTP_DELETE_MMALERT_FOR_USER(CInt(Owner), newNodeNum)
                     End If
 
 
-                    Dim Msg As String = "You have been set to control node (" & rowAdded & ") - " & Description
-                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(CInt(Owner), "P", rowAdded, Msg, System.DateTime.Now, "")
+                    Dim Msg As String = "You have been set to control node (" & newNodeNum & ") - " & Description
+                    objCommon.SMTP_INSERT_MMALERT_FOR_USER(CInt(Owner), "P", newNodeNum, Msg, System.DateTime.Now, "")
 
                 End If
             End If
@@ -1163,15 +1163,15 @@ Public Class Nodes : Implements IDisposable
             ' The node row and this display row use the current time. The two link rows below use
             ' the CreateDate argument.
             NewRow("Create Date") = System.DateTime.Now
-            NewRow("Node No.") = rowAdded
+            NewRow("Node No.") = newNodeNum
             NewRow("Relation") = "Child"
             TempNewNode.Rows.Add(NewRow)
             ' Each link row is written by its own call, outside any shared transaction. The parent
             ' gets 'P' toward the child, and the child gets 'C' toward the parent.
-            INSERT_MMNODESTRUCTURE(ParentNode, rowAdded, "P", CreateDate, CInt(LoggedUser))
-            INSERT_MMNODESTRUCTURE(rowAdded, ParentNode, "C", CreateDate, CInt(LoggedUser))
+            INSERT_MMNODESTRUCTURE(ParentNode, newNodeNum, "P", CreateDate, CInt(LoggedUser))
+            INSERT_MMNODESTRUCTURE(newNodeNum, ParentNode, "C", CreateDate, CInt(LoggedUser))
         End If
-        Return rowAdded
+        Return newNodeNum
     End Function
 
     ''' <summary>
