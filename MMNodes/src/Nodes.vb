@@ -399,10 +399,10 @@ Public Class Nodes : Implements IDisposable
         ' Alerts are raised only when someone other than the acting user becomes owner. Rows(0)
         ' requires the owner to exist, and an empty user result throws.
         If (Owner <> 0 AndAlso User <> Owner) Then
-            Dim UseDetails As New DataTable
-            UseDetails = objUser.GetUserDetailsUserID(Owner)
+            Dim UserDetails As New DataTable
+            UserDetails = objUser.GetUserDetailsUserID(Owner)
 
-            If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
+            If (UserDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
                 Dim sExists As Boolean = False
                 ' Any earlier alert for this owner and node is removed before the new one, so the
                 ' owner holds one 'P' alert per node.
@@ -428,10 +428,10 @@ Public Class Nodes : Implements IDisposable
                     ' usable for links below.
                     If newChildNodeNum <> -1 Then
                         If Not (CInt(objRow("CREATE_BY")) = CInt(objRow("OWNED_BY"))) Then
-                            Dim UseDetails As New DataTable
-                            UseDetails = objUser.GetUserDetailsUserID(objRow("OWNED_BY"))
+                            Dim UserDetails As New DataTable
+                            UserDetails = objUser.GetUserDetailsUserID(objRow("OWNED_BY"))
 
-                            If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
+                            If (UserDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                                 Dim sExists As Boolean = False
                                 sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
@@ -649,10 +649,10 @@ Public Class Nodes : Implements IDisposable
             CreateTableStructure()
 
             If (CreatedBy <> Owner) Then
-                Dim UseDetails As New DataTable
-                UseDetails = objUser.GetUserDetailsUserID(Owner)
+                Dim UserDetails As New DataTable
+                UserDetails = objUser.GetUserDetailsUserID(Owner)
 
-                If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
+                If (UserDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                     Dim sExists As Boolean = False
                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(Owner, newNodeNum)
@@ -690,10 +690,10 @@ Public Class Nodes : Implements IDisposable
                         If newChildNodeNum <> -1 Then
                             NewRow = TempNewNode.NewRow()
                             If Not (CInt(objRow("CREATE_BY")) = CInt(objRow("OWNED_BY"))) Then
-                                Dim UseDetails As New DataTable
-                                UseDetails = objUser.GetUserDetailsUserID(objRow("OWNED_BY"))
+                                Dim UserDetails As New DataTable
+                                UserDetails = objUser.GetUserDetailsUserID(objRow("OWNED_BY"))
 
-                                If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
+                                If (UserDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                                     Dim sExists As Boolean = False
                                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(objRow("OWNED_BY"), newChildNodeNum)
@@ -1136,10 +1136,10 @@ Public Class Nodes : Implements IDisposable
 
         If (newNodeNum <> -1) Then
             If (CInt(LoggedUser) <> CInt(Owner)) Then
-                Dim UseDetails As New DataTable
-                UseDetails = objUser.GetUserDetailsUserID(CInt(Owner))
+                Dim UserDetails As New DataTable
+                UserDetails = objUser.GetUserDetailsUserID(CInt(Owner))
 
-                If (UseDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
+                If (UserDetails.Rows(0).Item("USER_ACTIVE").ToString.ToUpper = "Y") Then
 
                     Dim sExists As Boolean = False
                     sExists = objCommon.SMTP_ALERT_EXISTS_FOR_USER(CInt(Owner), newNodeNum)
