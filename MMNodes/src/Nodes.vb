@@ -1268,8 +1268,8 @@ Public Class Nodes : Implements IDisposable
         Dim nodeAlerts As DataTable = SELECT_ONE_LEVEL_CHILDS(REQUEST_NODE_NUM)
         Dim dt As DataTable
         Dim dt2 As DataTable
-        Dim alertName As String
-        Dim forDesc As String
+        Dim delegateDesc As String
+        Dim delegateTo As String
         Dim thisDR As DataRow
         Dim newRow As DataRow
         dt = New DataTable
@@ -1281,18 +1281,18 @@ Public Class Nodes : Implements IDisposable
                     dt2 = Me.SEL_NODE_DESC_FOR_NODE_STATUS(thisDR("NODE_TO"))
                     If Not dt2 Is Nothing Then
                         alertUser = dt2.Rows(0).Item("OWNED_BY")
-                        forDesc = ""
-                        alertName = ""
+                        delegateTo = ""
+                        delegateDesc = ""
 
                         Dim objUser As MM_User.User = New MM_User.User(_Provider, ConfigurationSettings.AppSettings("ConnectionString"))
 
                         Dim oofdataTable As DataTable = objUser.SEL_EXIST_OOF_USER_DETAILS(CInt(alertUser))
                         If oofdataTable.Rows.Count > 0 Then
                             newRow = dt.NewRow()
-                            forDesc = oofdataTable.Rows(0).Item("FORWARD_USER_ID").ToString
-                            alertName = oofdataTable.Rows(0).Item("FORWARD_DESC").ToString
-                            newRow("DELEGATETO") = forDesc
-                            newRow("DELEGATEDESC") = alertName
+                            delegateTo = oofdataTable.Rows(0).Item("FORWARD_USER_ID").ToString
+                            delegateDesc = oofdataTable.Rows(0).Item("FORWARD_DESC").ToString
+                            newRow("DELEGATETO") = delegateTo
+                            newRow("DELEGATEDESC") = delegateDesc
                             dt.Rows.Add(newRow)
                         End If
                     End If
