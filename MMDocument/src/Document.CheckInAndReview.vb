@@ -13,7 +13,7 @@ Partial Public NotInheritable Class Document
     'BLOB UPDATES FOR CHECKIN
     Public Sub CopyMMdocumentToMmDocHistForCheckIn(ByVal DOC_NO As Integer, ByRef RequestObjList As ArrayList, Optional ByVal Version As String = Nothing)
         Dim DocRequest As DataRequest
-        Dim dtrowdt As DataTable
+        Dim dtDocument As DataTable
         Dim dt As DataTable
         Dim Node_num As Integer = 0
         Dim DOC_BLOB() As Byte = Nothing
@@ -27,7 +27,7 @@ Partial Public NotInheritable Class Document
         ' Both reads run at once and outside any transaction. Only the history insert is queued.
         ' The history row therefore holds the version and file as they were when this method was
         ' called, before any queued request in the same batch runs.
-        dtrowdt = _Helper.ExecuteDataTable(RequestObj)
+        dtDocument = _Helper.ExecuteDataTable(RequestObj)
 
         'get blob data
         RequestObj = Nothing
@@ -53,21 +53,21 @@ Partial Public NotInheritable Class Document
         DocRequest.RequestCommandType = CommandType.StoredProcedure
         ' DOC_NO must exist in MMDOCUMENT. The first row is read without a count check, so an
         ' unknown document makes this line throw instead of queueing an insert.
-        DocRequest.AddParameter("DOC_NO", IIf(IsDBNull(dtrowdt.Rows(0).Item("DOC_NO")), Nothing, dtrowdt.Rows(0).Item("DOC_NO")), DataRequest.datatype._Integer)
-        DocRequest.AddParameter("VERSION", IIf(IsDBNull(dtrowdt.Rows(0).Item("VERSION")), Nothing, dtrowdt.Rows(0).Item("VERSION")), DataRequest.datatype._varchar)
-        DocRequest.AddParameter("DOC_REF", IIf(IsDBNull(dtrowdt.Rows(0).Item("DOC_REF")), Nothing, dtrowdt.Rows(0).Item("DOC_REF")), DataRequest.datatype._varchar)
-        DocRequest.AddParameter("DOC_DESC", IIf(IsDBNull(dtrowdt.Rows(0).Item("DOC_DESC")), Nothing, dtrowdt.Rows(0).Item("DOC_DESC")), DataRequest.datatype._varchar)
-        DocRequest.AddParameter("DOC_TYPE", IIf(IsDBNull(dtrowdt.Rows(0).Item("DOC_TYPE")), Nothing, dtrowdt.Rows(0).Item("DOC_TYPE")), DataRequest.datatype._Integer)
-        DocRequest.AddParameter("SYNOPSIS", IIf(IsDBNull(dtrowdt.Rows(0).Item("SYNOPSIS")), Nothing, dtrowdt.Rows(0).Item("SYNOPSIS")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("DOC_NO", IIf(IsDBNull(dtDocument.Rows(0).Item("DOC_NO")), Nothing, dtDocument.Rows(0).Item("DOC_NO")), DataRequest.datatype._Integer)
+        DocRequest.AddParameter("VERSION", IIf(IsDBNull(dtDocument.Rows(0).Item("VERSION")), Nothing, dtDocument.Rows(0).Item("VERSION")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("DOC_REF", IIf(IsDBNull(dtDocument.Rows(0).Item("DOC_REF")), Nothing, dtDocument.Rows(0).Item("DOC_REF")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("DOC_DESC", IIf(IsDBNull(dtDocument.Rows(0).Item("DOC_DESC")), Nothing, dtDocument.Rows(0).Item("DOC_DESC")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("DOC_TYPE", IIf(IsDBNull(dtDocument.Rows(0).Item("DOC_TYPE")), Nothing, dtDocument.Rows(0).Item("DOC_TYPE")), DataRequest.datatype._Integer)
+        DocRequest.AddParameter("SYNOPSIS", IIf(IsDBNull(dtDocument.Rows(0).Item("SYNOPSIS")), Nothing, dtDocument.Rows(0).Item("SYNOPSIS")), DataRequest.datatype._varchar)
         ' The history CREATE_DATE comes from the document's DOC_DATETIME column.
-        DocRequest.AddParameter("CREATE_DATE", IIf(IsDBNull(dtrowdt.Rows(0).Item("DOC_DATETIME")), Nothing, dtrowdt.Rows(0).Item("DOC_DATETIME")), DataRequest.datatype._datetime)
-        DocRequest.AddParameter("CREATED_BY", IIf(IsDBNull(dtrowdt.Rows(0).Item("CREATED_BY")), Nothing, dtrowdt.Rows(0).Item("CREATED_BY")), DataRequest.datatype._varchar)
-        DocRequest.AddParameter("SUBMISSION_URL", IIf(IsDBNull(dtrowdt.Rows(0).Item("SUBMISSION_URL")), Nothing, dtrowdt.Rows(0).Item("SUBMISSION_URL")), DataRequest.datatype._varchar)
-        DocRequest.AddParameter("SUBMISSION_DATE", IIf(IsDBNull(dtrowdt.Rows(0).Item("SUBMISSION_DATE")), Nothing, dtrowdt.Rows(0).Item("SUBMISSION_DATE")), DataRequest.datatype._datetime)
-        DocRequest.AddParameter("SUBMISSION_BY", IIf(IsDBNull(dtrowdt.Rows(0).Item("SUBMISSION_BY")), Nothing, dtrowdt.Rows(0).Item("SUBMISSION_BY")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("CREATE_DATE", IIf(IsDBNull(dtDocument.Rows(0).Item("DOC_DATETIME")), Nothing, dtDocument.Rows(0).Item("DOC_DATETIME")), DataRequest.datatype._datetime)
+        DocRequest.AddParameter("CREATED_BY", IIf(IsDBNull(dtDocument.Rows(0).Item("CREATED_BY")), Nothing, dtDocument.Rows(0).Item("CREATED_BY")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("SUBMISSION_URL", IIf(IsDBNull(dtDocument.Rows(0).Item("SUBMISSION_URL")), Nothing, dtDocument.Rows(0).Item("SUBMISSION_URL")), DataRequest.datatype._varchar)
+        DocRequest.AddParameter("SUBMISSION_DATE", IIf(IsDBNull(dtDocument.Rows(0).Item("SUBMISSION_DATE")), Nothing, dtDocument.Rows(0).Item("SUBMISSION_DATE")), DataRequest.datatype._datetime)
+        DocRequest.AddParameter("SUBMISSION_BY", IIf(IsDBNull(dtDocument.Rows(0).Item("SUBMISSION_BY")), Nothing, dtDocument.Rows(0).Item("SUBMISSION_BY")), DataRequest.datatype._varchar)
         ' Unlike the columns above, NODE_NUM gets no DBNull check, so a database null is passed on
         ' unchanged.
-        DocRequest.AddParameter("NODE_NUM", dtrowdt.Rows(0).Item("NODE_NUM"), DataRequest.datatype._Integer)
+        DocRequest.AddParameter("NODE_NUM", dtDocument.Rows(0).Item("NODE_NUM"), DataRequest.datatype._Integer)
         DocRequest.AddParameter("DOC_BLOB", IIf(Not DOC_BLOB Is Nothing, DOC_BLOB, Nothing), DataRequest.datatype._Binary)
         RequestObjList.Add(DocRequest)
 
