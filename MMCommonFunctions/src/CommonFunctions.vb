@@ -1445,152 +1445,152 @@ Public Class CommonFunctions
         sValueArray = StrValueList.Split(",")
 
         For x = 0 To TbColName.Length - 1
-            If TbColName(x).ToString.ToUpper.StartsWith("ID") Then
-                If sValueArray(x).ToString.Length > 25 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 25) & "'"
+            If TbColName(x).ToUpper.StartsWith("ID") Then
+                If sValueArray(x).Length > 25 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 25) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("TIMEPERIOD") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("TIMEPERIOD") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("VISIT_FREQ_DAYS") Then
-                If sValueArray(x).ToString.Length > 40 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 4) & "'"
+            If TbColName(x).ToUpper.StartsWith("VISIT_FREQ_DAYS") Then
+                If sValueArray(x).Length > 40 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 4) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("ADDRESS") Then
-                If sValueArray(x).ToString.Length > 40 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 40) & "'"
+            If TbColName(x).ToUpper.StartsWith("ADDRESS") Then
+                If sValueArray(x).Length > 40 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 40) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("NAME") Then
-                If sValueArray(x).ToString.Length > 50 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 50) & "'"
+            If TbColName(x).ToUpper.StartsWith("NAME") Then
+                If sValueArray(x).Length > 50 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 50) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("COUNTRY") Then
-                If sValueArray(x).ToString.Length > 40 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 40) & "'"
+            If TbColName(x).ToUpper.StartsWith("COUNTRY") Then
+                If sValueArray(x).Length > 40 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 40) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("URL") Then
-                If sValueArray(x).ToString.Length > 100 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 100) & "'"
+            If TbColName(x).ToUpper.StartsWith("URL") Then
+                If sValueArray(x).Length > 100 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 100) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("EMAIL") Then
-                If sValueArray(x).ToString.Length > 100 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 100) & "'"
+            If TbColName(x).ToUpper.StartsWith("EMAIL") Then
+                If sValueArray(x).Length > 100 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 100) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("FAX") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("FAX") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("PHONE") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("PHONE") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("MOBILE") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("MOBILE") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("VERSION") Then
-                If sValueArray(x).ToString.Length > 10 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 10) & "'"
+            If TbColName(x).ToUpper.StartsWith("VERSION") Then
+                If sValueArray(x).Length > 10 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 10) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("DATE") Then
+            If TbColName(x).ToUpper.StartsWith("DATE") Then
                 Value = Value & "," & sValueArray(x)
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("TIME") And TbColName(x).ToString.Length <= 5 Then
-                If sValueArray(x).ToString.Length > 10 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 10) & "'"
+            If TbColName(x).ToUpper.StartsWith("TIME") And TbColName(x).Length <= 5 Then
+                If sValueArray(x).Length > 10 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 10) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("STATUS") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("STATUS") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("VALUE") Then
-                If sValueArray(x).ToString.Length > 10 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 10) & "'"
+            If TbColName(x).ToUpper.StartsWith("VALUE") Then
+                If sValueArray(x).Length > 10 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 10) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("FLAGS") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("FLAGS") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("NOTES") Then
-                If sValueArray(x).ToString.Length > 400 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 400) & "'"
+            If TbColName(x).ToUpper.StartsWith("NOTES") Then
+                If sValueArray(x).Length > 400 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 400) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("USER_ID") Then
-                If sValueArray(x).ToString.Length > 10 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 10) & "'"
+            If TbColName(x).ToUpper.StartsWith("USER_ID") Then
+                If sValueArray(x).Length > 10 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 10) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("REF") Then
-                If sValueArray(x).ToString.Length > 20 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 20) & "'"
+            If TbColName(x).ToUpper.StartsWith("REF") Then
+                If sValueArray(x).Length > 20 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 20) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("LINE_NO") Then
-                If sValueArray(x).ToString.Length > 5 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 5) & "'"
+            If TbColName(x).ToUpper.StartsWith("LINE_NO") Then
+                If sValueArray(x).Length > 5 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 5) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
             End If
-            If TbColName(x).ToString.ToUpper.StartsWith("DONE_MARKER") Then
-                If sValueArray(x).ToString.Length > 1 Then
-                    Value = Value & "," & sValueArray(x).ToString.Substring(0, 1) & "'"
+            If TbColName(x).ToUpper.StartsWith("DONE_MARKER") Then
+                If sValueArray(x).Length > 1 Then
+                    Value = Value & "," & sValueArray(x).Substring(0, 1) & "'"
                 Else
                     Value = Value & "," & sValueArray(x)
                 End If
