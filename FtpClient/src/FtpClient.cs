@@ -255,12 +255,12 @@ public class FtpClient
 	public string funFTPFirstFile(string strPath)
 	{
 		Connected=true;
-		string ss="";
+		string fileName="";
 		try
 		{
 			FtpFindFirstFile(this.hConnection, strPath, myFileData,0,IntPtr.Zero);
 
-			ss=myFileData.fileName;
+			fileName=myFileData.fileName;
 		
 		}
 		catch(Exception e)
@@ -268,24 +268,24 @@ public class FtpClient
 			Console.Write(e.Message);
 			Connected=false;
 		}
-		return ss;
+		return fileName;
 
 	
 	}
 	public string funFTPNextFile(ulong hFind)
 	{
-		string ss="";
+		string fileName="";
 		try
 		{
 			InternetFindNextFile((IntPtr)(long)hFind,myFileData);
-			ss= myFileData.fileName; 
+			fileName= myFileData.fileName; 
 		
 		}
 		catch(Exception e)
 		{
 			Console.Write(e.Message);
 		}
-		return ss;
+		return fileName;
 	}
 
 	public void funFTPGetDir(string strDir)
