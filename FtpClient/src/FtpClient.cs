@@ -234,7 +234,7 @@ public class FtpClient
 	protected virtual void PutFileImpl(string localFile, string remoteFile)
 	{
 		if (!FtpPutFile(this.hConnection, localFile, remoteFile, 
-			(uint)2 /* BINARY */, IntPtr.Zero))
+			2 /* BINARY */, IntPtr.Zero))
 		{
 			HandleWinInetError("FtpPutFile failed");
 		}
