@@ -296,7 +296,7 @@ public class FtpClient
 		
 			System.Text.StringBuilder sbDir = new System.Text.StringBuilder(256);
 			uint dirLen = 256;
-			bool s=FtpGetCurrentDirectory(this.hConnection, sbDir, ref dirLen);
+			FtpGetCurrentDirectory(this.hConnection, sbDir, ref dirLen);
 		
 		
 		}
