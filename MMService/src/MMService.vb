@@ -194,10 +194,10 @@ Partial Public Class MMService
 
         For Each node In xDoc.DocumentElement.ChildNodes
             If node.Name = "appSettings" Then
-                For Each json As XmlNode In node.ChildNodes
-                    If json.OuterXml.Contains("ProductVersion") Then
+                For Each settingNode As XmlNode In node.ChildNodes
+                    If settingNode.OuterXml.Contains("ProductVersion") Then
 
-                        Version = json.Attributes(1).Value
+                        Version = settingNode.Attributes(1).Value
 
                     End If
 
