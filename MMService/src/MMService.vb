@@ -274,8 +274,7 @@ Partial Public Class MMService
             response.Close()
 
         Catch ex As Exception
-            Dim downLoadFile() As String = Nothing
-            Return downLoadFile
+            Return Nothing
         End Try
 
         Return result.ToString().Split(CChar(vbLf))
