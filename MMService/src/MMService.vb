@@ -215,15 +215,13 @@ Partial Public Class MMService
         Dim pass As String = "<FTP_PASSWORD>"
 
         Dim strFiles As String()
-        Dim files As String
         Dim fnam As String
         Dim vers As String
 
         Try
             strFiles = GetFileList()
-            For Each files In strFiles
-                If files.IndexOf("Lanmetec") <> -1 Then
-                    fnam = files
+            For Each fnam In strFiles
+                If fnam.IndexOf("Lanmetec") <> -1 Then
                     vers = Mid(fnam, 12, Len(fnam) - 15)
 
                     If vers > Version Then
