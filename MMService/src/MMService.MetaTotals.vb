@@ -423,21 +423,21 @@ Partial Public Class MMService
     End Function
 
     Private Function DateToQuarter(ByVal Passdate As Date) As String
-        Dim WeekStr As String = ""
-        WeekStr = CStr(DatePart("yyyy", Passdate))
-        WeekStr = WeekStr + "-"
+        Dim QuarterStr As String = ""
+        QuarterStr = CStr(DatePart("yyyy", Passdate))
+        QuarterStr = QuarterStr + "-"
         ' DatePart "q" is always 1 to 4, so the result looks like yyyy-Q3.
-        WeekStr = WeekStr + "Q" + Right(CStr(DatePart("q", Passdate)), 1)
-        DateToQuarter = WeekStr
+        QuarterStr = QuarterStr + "Q" + Right(CStr(DatePart("q", Passdate)), 1)
+        DateToQuarter = QuarterStr
     End Function
 
     Private Function DateToMonth(ByVal Passdate As Date) As String
-        Dim WeekStr As String = ""
-        WeekStr = CStr(DatePart("yyyy", Passdate))
-        WeekStr = WeekStr + "-"
+        Dim MonthStr As String = ""
+        MonthStr = CStr(DatePart("yyyy", Passdate))
+        MonthStr = MonthStr + "-"
         ' Pads the month to two digits, so month 3 gives yyyy-M03.
-        WeekStr = WeekStr + "M" + Right("0000" + CStr(DatePart("m", Passdate)), 2)
-        DateToMonth = WeekStr
+        MonthStr = MonthStr + "M" + Right("0000" + CStr(DatePart("m", Passdate)), 2)
+        DateToMonth = MonthStr
     End Function
 
     Private Function DateToWeek(ByVal Passdate As Date) As String
