@@ -284,13 +284,12 @@ Partial Public Class MMService
                                 For S2 As Int32 = 0 To MMDataDT.Rows.Count - 1
                                     strNodeNoTmp = CStr(MMDataDT.Rows(S2).Item("NODE_NO"))
                                     strTimePeriodTmp = CStr(MMDataDT.Rows(S2).Item("TIMEPERIOD"))
-                                    ' iTimeIndex walks nodes and iNodeIndex walks time periods, so
-                                    ' (iNodeIndex, iTimeIndex) lines up with the array's (period,
+                                    ' (iTimeIndex, iNodeIndex) lines up with the array's (period,
                                     ' node) dimensions. The write-back loops use the same pairing.
-                                    For iTimeIndex = 0 To NodesDT.Rows.Count - 1
-                                        If strNodeNoTmp = NodesDT.Rows(iTimeIndex).Item("NODE_NO") Then
-                                            For iNodeIndex = 0 To TimePeriodDT.Rows.Count - 1
-                                                If strTimePeriodTmp = TimePeriodDT.Rows(iNodeIndex).Item("TIMEPERIOD") Then
+                                    For iNodeIndex = 0 To NodesDT.Rows.Count - 1
+                                        If strNodeNoTmp = NodesDT.Rows(iNodeIndex).Item("NODE_NO") Then
+                                            For iTimeIndex = 0 To TimePeriodDT.Rows.Count - 1
+                                                If strTimePeriodTmp = TimePeriodDT.Rows(iTimeIndex).Item("TIMEPERIOD") Then
                                                     For iXAxisIndex = 0 To XAxisDT.Rows.Count - 1
                                                         strName = CStr(XAxisDT.Rows(iXAxisIndex).Item("NAME"))
                                                         strType = CStr(XAxisDT.Rows(iXAxisIndex).Item("TYPE"))
@@ -323,20 +322,20 @@ Partial Public Class MMService
                                                                             If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
                                                                                 ' The stored value must convert to a number here, or
                                                                                 ' the exception ends the whole run.
-                                                                                OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) = OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) + MMDataDT.Rows(S2).Item(aArray(iCount))
+                                                                                OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + MMDataDT.Rows(S2).Item(aArray(iCount))
                                                                             End If
                                                                         End If
                                                                         If aArray(iCount).ToString.IndexOf("FLAGS") <> "-1" Then
                                                                             If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
                                                                                 If MMDataDT.Rows(S2).Item(aArray(iCount)) = "Y" Then
-                                                                                    OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) = OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) + 1
+                                                                                    OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + 1
                                                                                 End If
                                                                             End If
                                                                         End If
                                                                     Else
                                                                         If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
                                                                             If MMDataDT.Rows(S2).Item(aArray(iCount)) <> "" Then
-                                                                                OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) = OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) + 1
+                                                                                OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + 1
                                                                             End If
                                                                         End If
                                                                     End If
@@ -347,14 +346,14 @@ Partial Public Class MMService
                                                     ' Setting the loop variable to its last index ends
                                                     ' this loop after the single matching period, since
                                                     ' each period appears once in TimePeriodDT.
-                                                    iNodeIndex = TimePeriodDT.Rows.Count - 1
+                                                    iTimeIndex = TimePeriodDT.Rows.Count - 1
                                                 End If
-                                            Next iNodeIndex
+                                            Next iTimeIndex
                                             ' Ends the node scan after the one matching node, in
                                             ' the same way.
-                                            iTimeIndex = NodesDT.Rows.Count - 1
+                                            iNodeIndex = NodesDT.Rows.Count - 1
                                         End If
-                                    Next iTimeIndex
+                                    Next iNodeIndex
                                 Next S2
 
                                 ' Existing summary data for the table is removed before the new
@@ -362,10 +361,10 @@ Partial Public Class MMService
                                 objTables.SERVICE_DEL_MMDATA(TableList.Rows(k).Item(0))
 
                                 'Writes back data from Array to Table
-                                For iTimeIndex = 0 To NodesDT.Rows.Count - 1
-                                    strNodeNoTmp = CStr(NodesDT.Rows(iTimeIndex).Item("NODE_NO"))
-                                    For iNodeIndex = 0 To TimePeriodDT.Rows.Count - 1
-                                        strTimePeriodTmp = CStr(TimePeriodDT.Rows(iNodeIndex).Item("TIMEPERIOD"))
+                                For iNodeIndex = 0 To NodesDT.Rows.Count - 1
+                                    strNodeNoTmp = CStr(NodesDT.Rows(iNodeIndex).Item("NODE_NO"))
+                                    For iTimeIndex = 0 To TimePeriodDT.Rows.Count - 1
+                                        strTimePeriodTmp = CStr(TimePeriodDT.Rows(iTimeIndex).Item("TIMEPERIOD"))
                                         For iXAxisIndex = 0 To XAxisDT.Rows.Count - 1
                                             strName = CStr(XAxisDT.Rows(iXAxisIndex).Item("NAME"))
                                             strType = CStr(XAxisDT.Rows(iXAxisIndex).Item("TYPE"))
@@ -381,9 +380,9 @@ Partial Public Class MMService
                                                 If CreateStr = "" Then
                                                     ' Each total is written as a quoted literal, so an
                                                     ' empty cell becomes ''.
-                                                    CreateStr = "'" & OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) & "'"
+                                                    CreateStr = "'" & OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) & "'"
                                                 Else
-                                                    CreateStr = CreateStr & "," & "'" & OutputValuesArray(iNodeIndex, iTimeIndex, iXAxisIndex, iCount) & "'"
+                                                    CreateStr = CreateStr & "," & "'" & OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) & "'"
                                                 End If
                                             Next
                                             ' Entries built from a null date or an empty value
