@@ -22,9 +22,7 @@ Partial Public Class MMService
     ''' 90000 gives "01:00:00".
     ''' </summary>
     Private Function SecondsToTime(ByVal dSeconds As Double) As String
-        Dim strRet As String
-        strRet = Format(DateAdd("s", dSeconds, "00:00:00"), "HH:mm:ss")
-        Return strRet
+        Return Format(DateAdd("s", dSeconds, "00:00:00"), "HH:mm:ss")
     End Function
 
     ''' <summary>
