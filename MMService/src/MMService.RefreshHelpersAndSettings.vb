@@ -127,7 +127,7 @@ Partial Public Class MMService
         Dim ThisInst As DateTime
         Dim LastDay As Integer
         ThisInst = Now
-        LastDay = CInt(DateTime.DaysInMonth(ThisInst.Year, Now.Month))
+        LastDay = DateTime.DaysInMonth(ThisInst.Year, Now.Month)
         Return LastDay
     End Function
 
