@@ -597,7 +597,7 @@ Module ExternalDataRefresh
                 If SqlStr.LastIndexOf("@EMONTH@") >= 0 Then
                     EndMonth = Now.Month
                     EndYear = Now.Year
-                    EndDays = isLastDayOfMonth()
+                    EndDays = LastDayOfMonth()
                     CalEndDate = EndDays & "/" & EndMonth & "/" & EndYear
                     SqlStr = SqlStr.Replace("@EMONTH@", CalEndDate)
                     SqlStr = ReplaceRemainingMacros(SqlStr)
@@ -656,7 +656,7 @@ Module ExternalDataRefresh
         Return Result
     End Function
 
-    Friend Function isLastDayOfMonth() As String
+    Friend Function LastDayOfMonth() As String
         Dim EndDays As Integer
         EndDays = System.DateTime.DaysInMonth(Now.Year, Now.Month)
         Return EndDays

@@ -67,7 +67,7 @@ Partial Public Class MMService
                     Dim EYear As String = Now.Year
                     Dim Ending As String
                     ' Returns the number of days as text, e.g. "29" for February 2024.
-                    EDate = isLastDayOfMonth()
+                    EDate = LastDayOfMonth()
                     Ending = EDate + "/" + EMonth + "/" + EYear
                     SqlStr = SqlStr.Replace("@EMONTH@", Ending)
                     SqlStr = ChkSqlStrForMicro(SqlStr)
@@ -123,7 +123,7 @@ Partial Public Class MMService
         Return SqlStr
     End Function
 
-    Friend Function isLastDayOfMonth() As String
+    Friend Function LastDayOfMonth() As String
         Dim ThisInst As DateTime
         Dim LastDay As Integer
         ThisInst = Now
