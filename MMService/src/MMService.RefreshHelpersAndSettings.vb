@@ -125,10 +125,8 @@ Partial Public Class MMService
 
     Friend Function LastDayOfMonth() As String
         Dim ThisInst As DateTime
-        Dim LastDay As Integer
         ThisInst = Now
-        LastDay = DateTime.DaysInMonth(ThisInst.Year, Now.Month)
-        Return LastDay
+        Return DateTime.DaysInMonth(ThisInst.Year, Now.Month)
     End Function
 
     Public Function FirstDayOfQuarter(ByVal DateIn As Date) As Date
