@@ -657,9 +657,7 @@ Module ExternalDataRefresh
     End Function
 
     Friend Function LastDayOfMonth() As String
-        Dim EndDays As Integer
-        EndDays = System.DateTime.DaysInMonth(Now.Year, Now.Month)
-        Return EndDays
+        Return System.DateTime.DaysInMonth(Now.Year, Now.Month)
     End Function
 
     Public Function FirstDayOfQuarter(ByVal DateIn As Date) As Date
