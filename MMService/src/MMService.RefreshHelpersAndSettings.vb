@@ -314,10 +314,9 @@ Partial Public Class MMService
         Try
             Dim ch_char As String
             Dim i As Integer
-            Dim myStr As String = ColStr
             Dim Tab_Col As DataColumn
 
-            For Each ch_char In myStr.Split(","c)
+            For Each ch_char In ColStr.Split(","c)
 
                 ' A repeated name makes Columns.Add throw. The error is logged and the
                 ' remaining names are not added.
