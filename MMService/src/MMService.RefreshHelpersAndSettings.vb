@@ -324,7 +324,7 @@ Partial Public Class MMService
                     Tab_Col = New DataColumn
 
                     Tab_Col.DataType = System.Type.GetType("System.String")
-                    Tab_Col.ColumnName = ch_char.ToString
+                    Tab_Col.ColumnName = ch_char
                     Ret_Tab.Columns.Add(Tab_Col)
                 End If
 
