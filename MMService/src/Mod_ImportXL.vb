@@ -151,7 +151,7 @@ Module Mod_ImportXL
                 If ColName <> "" Then
                     DcCol = New DataColumn
                     DcCol.DataType = System.Type.GetType("System.String")
-                    DcCol.ColumnName = ColName.ToString
+                    DcCol.ColumnName = ColName
                     Ret_Tab.Columns.Add(DcCol)
                 End If
             Next
