@@ -40,18 +40,18 @@ Partial Public Class MMService
         Dim File_temp As String = ""
         Dim contImportType As ArrayList = New ArrayList()
         Dim dtContImportType As DataTable = New DataTable()
-        Dim IMP As String = ""
-        Dim doc_id As String = ""
+        Dim DocSize As String = ""
+        Dim StoreSize As String = ""
         Dim impt As String = ""
         Try
             Dim ObjDocument As MM_Document.Document = New MM_Document.Document(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
             dtContImportType = ObjDocument.GETDOCUMENT_MMDOCTEXT()
             For row = 0 To dtContImportType.Rows.Count - 1
 
-                ' IMP and doc_id are Strings, so 0 becomes "0". They are reset for each row so
+                ' DocSize and StoreSize are Strings, so 0 becomes "0". They are reset for each row so
                 ' that a row with no blob is still marked processed with "0".
-                IMP = 0
-                doc_id = 0
+                DocSize = 0
+                StoreSize = 0
                 DB_BLOB = ObjDocument.GET_DOC_BLOB(dtContImportType.Rows(row).Item(0))
                 impt = dtContImportType.Rows(row).Item(3).ToString()
                 NAME = ObjDocument.GetSubmittedFileName(dtContImportType.Rows(row).Item(0))
@@ -89,9 +89,9 @@ Partial Public Class MMService
                                 w.Write(FILE_BLOB(iCount))
                                 ' Adds the count of decimal digits of each byte value, not 1 per
                                 ' byte. For example, bytes 7, 42 and 255 add 1 + 2 + 3 = 6.
-                                IMP = IMP + FILE_BLOB(iCount).ToString().Length
+                                DocSize = DocSize + FILE_BLOB(iCount).ToString().Length
                             Next
-                            doc_id = IMP
+                            StoreSize = DocSize
                             w.Close()
                             f.Close()
                             f.Dispose()
@@ -185,13 +185,13 @@ Partial Public Class MMService
                         FILE_BLOB = DB_BLOB.Rows(0).Item(1)
                         Dim iCount1 As Integer
                         For iCount1 = 0 To FILE_BLOB.Length - 1
-                            IMP = IMP + FILE_BLOB(iCount1).ToString().Length
+                            DocSize = DocSize + FILE_BLOB(iCount1).ToString().Length
                         Next
-                        doc_id = IMP
+                        StoreSize = DocSize
                     End If
                 End If
                 ' Runs for every row, including rows with no blob, which are stored with "0".
-                ObjDocument.UPD_PROCESSED_MMDOCUMENT(IMP.ToString(), doc_id.ToString(), dtContImportType.Rows(row).Item(0).ToString())
+                ObjDocument.UPD_PROCESSED_MMDOCUMENT(DocSize.ToString(), StoreSize.ToString(), dtContImportType.Rows(row).Item(0).ToString())
             Next
         Catch ex As Exception
             'WRITE ERROR IN EVENTLOG                
