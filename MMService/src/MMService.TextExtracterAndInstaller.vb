@@ -191,7 +191,7 @@ Partial Public Class MMService
                     End If
                 End If
                 ' Runs for every row, including rows with no blob, which are stored with "0".
-                ObjDocument.UPD_PROCESSED_MMDOCUMENT(DocSize.ToString(), StoreSize.ToString(), dtContImportType.Rows(row).Item(0).ToString())
+                ObjDocument.UPD_PROCESSED_MMDOCUMENT(DocSize, StoreSize, dtContImportType.Rows(row).Item(0).ToString())
             Next
         Catch ex As Exception
             'WRITE ERROR IN EVENTLOG                
