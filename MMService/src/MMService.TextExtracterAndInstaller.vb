@@ -132,7 +132,7 @@ Partial Public Class MMService
                         ' A synopsis is written only when none is stored yet. An existing synopsis
                         ' is never replaced here.
                         If IsDBNull(dtContImportType.Rows(row).Item("SYNOPSIS")) Then
-                            Dim StrWasteCounter As Boolean = False
+                            Dim LongRunFound As Boolean = False
                             Dim MarkerStart As Integer = 0
                             Dim CharacterRunlength As Int16 = 0
                             Dim ParseCounter As Integer
@@ -150,7 +150,7 @@ Partial Public Class MMService
                                     End If
                                     CharacterRunlength = CharacterRunlength + 1
                                     If CharacterRunlength > 101 Then
-                                        StrWasteCounter = True
+                                        LongRunFound = True
                                         ParseCounter = SynopsisData.Length
                                     End If
                                 End If
@@ -158,7 +158,7 @@ Partial Public Class MMService
 
                             ' When such a run was found, the synopsis starts at that run.
                             ' Otherwise it starts at the first character.
-                            If StrWasteCounter = True Then
+                            If LongRunFound = True Then
                                 SynopsisData = Mid(SynopsisData, MarkerStart, SynopsisData.Length - MarkerStart + 1)
                             End If
                             ' Caps the stored synopsis at 1000 characters before trimming.
