@@ -104,15 +104,15 @@ Partial Public Class MMService
                             EventLog.WriteEntry("Exception on reading document blob in TextExtracter procedure :" & ex.Message & " in Lanmetec Service")
                         End Try
 
-                        Dim tt As TextExtractor.TextExtractorObj
-                        tt = New TextExtractor.TextExtractorObj
+                        Dim extractor As TextExtractor.TextExtractorObj
+                        extractor = New TextExtractor.TextExtractorObj
                         Dim TextExtracted As String = Nothing
                         Dim SynopsisData As String = Nothing
 
                         Try
                             ' If extraction throws, the placeholder text below is stored as both
                             ' the text and the synopsis.
-                            TextExtracted = tt.ExtractText2(File_temp)
+                            TextExtracted = extractor.ExtractText2(File_temp)
                             TextExtracted = TextExtracted.Replace("\", "/")
                             TextExtracted = TextExtracted.Replace("'", "")
                             ' Only CR+LF pairs are removed here. Any other control characters are
