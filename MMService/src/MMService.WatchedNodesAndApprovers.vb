@@ -388,12 +388,12 @@ Partial Public Class MMService
                     ' A user with a null EMAIL still gets the database alert, but no e-mail.
                     If Not IsDBNull(UserDT.Rows(0)("EMAIL")) Then
                         'Added email notification
-                        Dim EmailDT As String = UserDT.Rows(0)("EMAIL").ToString
+                        Dim EmailAddresses As String = UserDT.Rows(0)("EMAIL").ToString
                         Dim str() As String
                         ' The EMAIL field can hold several recipients separated by ";". Two
                         ' entries give a two-element array. A trailing ";" adds an empty last
                         ' element.
-                        str = EmailDT.Split(";"c)
+                        str = EmailAddresses.Split(";"c)
                         Dim FileAttachmentList As New ArrayList
                         Dim SendToList As ArrayList
 
