@@ -395,7 +395,7 @@ Partial Public Class MMService
                         ' element.
                         str = EmailAddresses.Split(";"c)
                         Dim FileAttachmentList As New ArrayList
-                        Dim SendToList As ArrayList
+                        Dim CCMailList As ArrayList
 
 
                         'Attachments for mail
@@ -410,9 +410,9 @@ Partial Public Class MMService
 
                         ' No second recipient list is passed. Only the addresses in str receive
                         ' the mail.
-                        SendToList = Nothing
+                        CCMailList = Nothing
 
-                        objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, str, SendToList, MailSubject, MailMessage, FileAttachmentList, MM_ReadServiceSetting.Service_SMTP_PORT)
+                        objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, str, CCMailList, MailSubject, MailMessage, FileAttachmentList, MM_ReadServiceSetting.Service_SMTP_PORT)
                     End If
                 End If
 
