@@ -28,10 +28,7 @@ Public Module WatchedDocument
     ''' different strings. Returns whatever Insert_Emp returns.
     ''' </summary>
     Public Function WriteToDB(ByVal EventName As String) As Integer
-        Dim ret As Integer
-        ret = ObjDocument.Insert_Emp(EventName & Rnd().ToString, Now.ToString)
-
-        Return ret
+        Return ObjDocument.Insert_Emp(EventName & Rnd().ToString, Now.ToString)
     End Function
 
 End Module
