@@ -21,19 +21,19 @@ Module MM_ReadServiceSetting
         Dim strServer As String
         Dim struser As String
         Dim regKey As Microsoft.Win32.RegistryKey
-        Dim regKey2 As Microsoft.Win32.RegistryKey
+        Dim SmtpKey As Microsoft.Win32.RegistryKey
 
         Try
         regKey = Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec")
-        regKey2 = Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec\SMTP")
+        SmtpKey = Registry.LocalMachine.OpenSubKey("Software\ValriVan\Lanmetec\SMTP")
 
         ' The text is converted to a number and scaled from seconds to milliseconds, e.g. "30"
         ' gives 30000. A missing key or subkey throws.
         Service_SleepTime = regKey.GetValue("SLEEP_TIME").ToString * 1000
 
-        Service_AdminMailID = regKey2.GetValue("SMTP_MAIL_SERVER_MAIL_ADDRESS").ToString
-        Service_SMPT_HOST = regKey2.GetValue("SMTP_HOST_NAME").ToString
-        Service_SMTP_PORT = regKey2.GetValue("SMTP_PORT").ToString
+        Service_AdminMailID = SmtpKey.GetValue("SMTP_MAIL_SERVER_MAIL_ADDRESS").ToString
+        Service_SMPT_HOST = SmtpKey.GetValue("SMTP_HOST_NAME").ToString
+        Service_SMTP_PORT = SmtpKey.GetValue("SMTP_PORT").ToString
 
         Service_DBProvider = regKey.GetValue("DB_PROVIDER").ToString
         Service_TempFolder = regKey.GetValue("MAIL_FOLDER").ToString
@@ -49,7 +49,7 @@ Module MM_ReadServiceSetting
 
         Finally
             If regKey IsNot Nothing Then regKey.Close()
-            If regKey2 IsNot Nothing Then regKey2.Close()
+            If SmtpKey IsNot Nothing Then SmtpKey.Close()
         End Try
     End Sub
 
