@@ -15,7 +15,7 @@ Public NotInheritable Class ErrorLogCreater
         Try
             sw.WriteLine("***************************************")
 
-            sw.WriteLine(DateTime.Now.ToShortDateString().ToString & "    " & DateTime.Now.ToLongTimeString().ToString())
+            sw.WriteLine(DateTime.Now.ToShortDateString() & "    " & DateTime.Now.ToLongTimeString())
 
             sw.WriteLine("  Message   :    " & Exp.Message & "  ")
 
