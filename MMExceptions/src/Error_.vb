@@ -25,7 +25,7 @@ Public Module Error_
         Dim ProductVersionString As String = ConfigurationSettings.AppSettings.Item("ProductVersion")
         Try
             objErrorLog.WriteLine("*************LogID : " & packLogID & "**************************")
-            objErrorLog.WriteLine(System.DateTime.Now.ToShortDateString().ToString() & "    " & DateTime.Now.ToLongTimeString().ToString())
+            objErrorLog.WriteLine(System.DateTime.Now.ToShortDateString() & "    " & DateTime.Now.ToLongTimeString())
             objErrorLog.WriteLine("  Message         :    " & Exp.Message & "  ")
             objErrorLog.WriteLine("  Trace           :    " & Exp.StackTrace & "   ")
             objErrorLog.WriteLine("  Source          :    " & Exp.Source & "   ")
