@@ -87,7 +87,7 @@ Public Module Error_
                 SReader = New StreamReader(LogFile)
                 MailBody = SReader.ReadToEnd()
                 ' Module-level, so this holds the last mailed text across all requests.
-                MailMsg = MailBody.ToString()
+                MailMsg = MailBody
                 objmail = CreateObject("MM_Mail.Mail")
                 objmail.SendMailToMultipleReceipent(mailserv, MailServerMailAddress, Recipients, Nothing, MailSubject, Environment.NewLine + MailBody, Nothing, MailServerPort)
 
