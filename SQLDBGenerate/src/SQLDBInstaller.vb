@@ -38,7 +38,7 @@ Public Class SQLDBInstaller
             boolOfficeFound = 1
             objOfficeRegKey12.Close()
         End If
-        Dim SysDir As String = System.Environment.SystemDirectory.ToString
+        Dim SysDir As String = System.Environment.SystemDirectory
 
         If boolOfficeFound = 0 Then
             Select Case MsgBox("Warning: Lanmetec requires office to be installed on this machine. Abort and install office now?", MsgBoxStyle.YesNo, "Office not found!!!")
