@@ -194,7 +194,7 @@ Public Class SQLDBInstaller
         objDBRegKey.SetValue("DB_USERNAME", MSSQLDBCreate.UserName)
         objDBRegKey.SetValue("DB_PASSWORD", MSSQLDBCreate.Password)
 
-        If (MSSQLDBCreate.DBProvider.ToString.Trim = "Oracle") Then
+        If (MSSQLDBCreate.DBProvider.Trim = "Oracle") Then
             objDBRegKey.SetValue("ORA_SERVICENAME", MSSQLDBCreate.OracleServiceName)
         Else
             objDBRegKey.SetValue("DB_SERVER", MSSQLDBCreate.Server)
