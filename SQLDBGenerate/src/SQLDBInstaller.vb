@@ -75,13 +75,13 @@ Public Class SQLDBInstaller
                             version = MSSQLDBCreate.SqlVersion
                             Select Case version
                                 Case "8"
-                                    Dim tr2k3 As StreamReader
-                                    tr2k3 = File.OpenText(SysDir & "\Lanmetec\MMInstallTemp\MMDBScript2k.sql")
-                                    fileText = tr2k3.ReadToEnd
+                                    Dim tr2k As StreamReader
+                                    tr2k = File.OpenText(SysDir & "\Lanmetec\MMInstallTemp\MMDBScript2k.sql")
+                                    fileText = tr2k.ReadToEnd
                                     If dbname <> "" Then
                                         fileText = fileText.Replace("Lanmetec", dbname)
                                     End If
-                                    tr2k3.Close()
+                                    tr2k.Close()
                                     File.WriteAllText(SysDir & "\Lanmetec\MMInstallTemp\MMDBScript2k.sql", fileText)
                                     .FileName = SysDir & "\Lanmetec\MMInstallTemp\osql.exe"
                                     .Arguments = "/U " & MSSQLDBCreate.UserName & " /P " & MSSQLDBCreate.Password & " /S " & MSSQLDBCreate.Server & " /i " & SysDir & "\Lanmetec\MMInstallTemp\MMDBScript2k.sql"
