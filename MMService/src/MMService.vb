@@ -161,15 +161,15 @@ Partial Public Class MMService
                 Dim strSystemPath As String
                 strSystemPath = Environment.SystemDirectory.ToString()
 
-                Dim psi01 As ProcessStartInfo
-                psi01 = New ProcessStartInfo
-                With psi01
+                Dim psi As ProcessStartInfo
+                psi = New ProcessStartInfo
+                With psi
                     .FileName = "msiexec.exe"
                     .Arguments = " /i """ + Filepathproperty + "MMUpdater\Runupdate.msi""" + " /qb"
                     .UseShellExecute = False
                     .ErrorDialog = True
                 End With
-                Process.Start(psi01)
+                Process.Start(psi)
                 Threading.Thread.Sleep(90000)
                 System.IO.File.Delete(Filepathproperty & "MMupdater\" & "Runupdate.msi")
             End If
