@@ -19,14 +19,14 @@ Module LaunchIIS
             Dim ApplicationName As String
             Console.Write("Getting Value From Registry.............")
             Console.WriteLine("*")
-            Dim strBuff As String = CStr(Key.GetValue("Path"))
+            Dim strPath As String = CStr(Key.GetValue("Path"))
             ' Drops the trailing backslash. An empty or missing Path value throws here, and the
             ' outer Catch reports it.
-            strBuff = Microsoft.VisualBasic.Left(strBuff, strBuff.Length - 1)
+            strPath = Microsoft.VisualBasic.Left(strPath, strPath.Length - 1)
             ' Mid is 1-based and LastIndexOf 0-based, so +2 starts just past the last backslash:
             ' "C:\Apps\Lanmetec" gives index 7, start 9, "Lanmetec". An oversized length is
             ' clipped by Mid.
-            ApplicationName = Mid(strBuff, strBuff.LastIndexOf("\") + 2, strBuff.Length - (strBuff.LastIndexOf("\")))
+            ApplicationName = Mid(strPath, strPath.LastIndexOf("\") + 2, strPath.Length - (strPath.LastIndexOf("\")))
 
 
             LanmetecIIS = New Directoryservices.DirectorYEntry("IIS://localhost/W3SVC/1/Root")      'ADsPath for lanmetec vertual Directory
