@@ -2,11 +2,11 @@ Imports Microsoft.Win32
 
 Module LaunchIIS
     Sub Main()
-        Dim LanmetecIIS As Directoryservices.DirectorYEntry  'Declare an object to bind to by using DirectoryEntry.
-        Dim Entry As Directoryservices.DirectoryEntry
+        Dim LanmetecIIS As DirectoryServices.DirectoryEntry  'Declare an object to bind to by using DirectoryEntry.
+        Dim Entry As DirectoryServices.DirectoryEntry
         Console.Write("Loading IIS Directory Entries...........")
         Console.WriteLine("*")
-        LanmetecIIS = New Directoryservices.DirectorYEntry("IIS://localhost/W3SVC/1/Root")      'ADsPath for lanmetec vertual Directory
+        LanmetecIIS = New DirectoryServices.DirectoryEntry("IIS://localhost/W3SVC/1/Root")      'ADsPath for lanmetec vertual Directory
         Console.Write("Reading Entry From Registry.............")
         Console.WriteLine("*")
         ' A missing key ends the program without any message.
@@ -29,7 +29,7 @@ Module LaunchIIS
             ApplicationName = Mid(strPath, strPath.LastIndexOf("\") + 2, strPath.Length - (strPath.LastIndexOf("\")))
 
 
-            LanmetecIIS = New Directoryservices.DirectorYEntry("IIS://localhost/W3SVC/1/Root")      'ADsPath for lanmetec vertual Directory
+            LanmetecIIS = New DirectoryServices.DirectoryEntry("IIS://localhost/W3SVC/1/Root")      'ADsPath for lanmetec vertual Directory
             Try
                 ' If the lookup fails, only a message is printed and the page is still opened.
                 Entry = LanmetecIIS.Children.Find(ApplicationName, "IIsWebVirtualDir")
