@@ -28,7 +28,7 @@ Partial Public Class MMService
 #Region "External table Refresh"
     Public Sub External_Data_Refersh()
         Try
-            Dim i, j, k, TNo, OwnerID, NodeNo As Integer
+            Dim i, j, k, TNo, DefaultReview, NodeNo As Integer
             Dim FormatT, LCn, strTPeriod, UserName, Iditem, DataStr As String
             Dim LinkColArr, ExtClnArr, FormatArr As ArrayList
             Dim strCols As Array
@@ -80,9 +80,9 @@ Partial Public Class MMService
                     End If
 
                     If Not IsDBNull(dr("DEFAULT_REVIEW")) Then
-                        OwnerID = dr("DEFAULT_REVIEW")
+                        DefaultReview = dr("DEFAULT_REVIEW")
                     Else
-                        OwnerID = 0
+                        DefaultReview = 0
                     End If
 
                     If Not IsDBNull(dr("TABLE_OWNER")) Then
@@ -93,7 +93,7 @@ Partial Public Class MMService
 
 
                     Dim TrgDate As Date = Now
-                    TriggerDate = TrgDate.AddDays(OwnerID)
+                    TriggerDate = TrgDate.AddDays(DefaultReview)
                     strCols = LCn.Split(",")
                     dtAllDta = objCommonFunc.SEL_ALLMMDATA()
 
@@ -241,7 +241,7 @@ Partial Public Class MMService
                                                 Iditem = IdValue
                                             End If
                                             If err <> 1 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 1 Then
@@ -255,7 +255,7 @@ Partial Public Class MMService
 
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If RecExi <> 1 AndAlso err <> 1 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 2 Then
@@ -268,10 +268,10 @@ Partial Public Class MMService
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If err <> 1 AndAlso RecExi = 0 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             ElseIf err <> 1 Then
-                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate)
+                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 3 Then
@@ -284,10 +284,10 @@ Partial Public Class MMService
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If err <> 1 AndAlso RecExi = 0 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             ElseIf err <> 1 Then
-                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, OwnerID, UserName, TriggerDate)
+                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate)
                                                 err = 0
                                             End If
                                         End If
@@ -298,9 +298,9 @@ Partial Public Class MMService
                                 ExArrlist.Insert(count, "Connection to Data Source for table  " & dr("TABLE_NAME") & "as detailed below.")
                             End If
                         ElseIf dr("DATA_CONNECT_TYPE") = "P" Then
-                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), OwnerID, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "P")
+                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), DefaultReview, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "P")
                         ElseIf dr("DATA_CONNECT_TYPE") = "S" Then
-                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), OwnerID, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "S")
+                            REFRESH_DATA(dtLinkCol, dr("TABLENO"), dr("TABLE_NAME"), dr("NODE_NO"), dr("TIME_PERIOD"), DefaultReview, dr("TABLE_OWNER"), dr("DATA_CONNECT_REFRESH_TYPE"), "S")
                         End If
                     End If
                     Catch ex As Exception
