@@ -29,7 +29,7 @@ Partial Public Class MMService
     Public Sub External_Data_Refersh()
         Try
             Dim i, j, k, TNo, DefaultReview, NodeNo As Integer
-            Dim FormatT, LCn, strTPeriod, UserName, Iditem, DataStr As String
+            Dim FormatT, LCn, strTPeriod, TableOwner, Iditem, DataStr As String
             Dim LinkColArr, ExtClnArr, FormatArr As ArrayList
             Dim strCols As Array
             Dim dtAllDta, dtOwnerDet As DataTable
@@ -86,9 +86,9 @@ Partial Public Class MMService
                     End If
 
                     If Not IsDBNull(dr("TABLE_OWNER")) Then
-                        UserName = dr("TABLE_OWNER")
+                        TableOwner = dr("TABLE_OWNER")
                     Else
-                        UserName = ""
+                        TableOwner = ""
                     End If
 
 
@@ -241,7 +241,7 @@ Partial Public Class MMService
                                                 Iditem = IdValue
                                             End If
                                             If err <> 1 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 1 Then
@@ -255,7 +255,7 @@ Partial Public Class MMService
 
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If RecExi <> 1 AndAlso err <> 1 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 2 Then
@@ -268,10 +268,10 @@ Partial Public Class MMService
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If err <> 1 AndAlso RecExi = 0 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             ElseIf err <> 1 Then
-                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate)
+                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate)
                                                 err = 0
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 3 Then
@@ -284,10 +284,10 @@ Partial Public Class MMService
                                             End If
                                             RecExi = objCommonFunc.CheckRecordIsExist(dr("TABLENO"), strTPeriod, Iditem)
                                             If err <> 1 AndAlso RecExi = 0 Then
-                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate, REMOVECOLLIST)
+                                                SUCC = objCommonFunc.InsertInToMMdataService(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate, REMOVECOLLIST)
                                                 err = 0
                                             ElseIf err <> 1 Then
-                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, UserName, TriggerDate)
+                                                SUCC = objCommonFunc.UpdateRecordInMMdata(LCn, DataStr, dr("TABLENO"), NodeNo, Iditem, strTPeriod, DefaultReview, TableOwner, TriggerDate)
                                                 err = 0
                                             End If
                                         End If
