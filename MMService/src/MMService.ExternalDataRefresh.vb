@@ -35,7 +35,7 @@ Partial Public Class MMService
             Dim dtAllDta, dtOwnerDet As DataTable
             Dim TriggerDate, CDate2 As Date
             Dim IdNo, IdValue As Object
-            Dim DtFileRecived() As String
+            Dim TimeStampParts() As String
             objCommonFunc = New CommonFunctions(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
             objPesudoTab = New BrateZo.ReRowCalculationUpTree(MM_ReadServiceSetting.Service_DBProvider, MM_ReadServiceSetting.Service_DBConnection)
             If Not (IsNothing(objCommonFunc.GetAllTabels())) Then
@@ -235,8 +235,8 @@ Partial Public Class MMService
                                                 IsDeleted = True
                                             End If
                                             System.Threading.Thread.Sleep(100)
-                                            DtFileRecived = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                            Iditem = String.Concat(DtFileRecived)
+                                            TimeStampParts = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                            Iditem = String.Concat(TimeStampParts)
                                             If IdValue <> "" Then
                                                 Iditem = IdValue
                                             End If
@@ -246,8 +246,8 @@ Partial Public Class MMService
                                             End If
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 1 Then
                                             System.Threading.Thread.Sleep(100)
-                                            DtFileRecived = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                            Iditem = String.Concat(DtFileRecived)
+                                            TimeStampParts = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                            Iditem = String.Concat(TimeStampParts)
 
                                             If IdValue <> "" Then
                                                 Iditem = IdValue
@@ -261,8 +261,8 @@ Partial Public Class MMService
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 2 Then
                                             System.Threading.Thread.Sleep(100)
                                             ' MERGE WITH THE EXISTING META DATA TABLE DATA TABLE
-                                            DtFileRecived = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                            Iditem = String.Concat(DtFileRecived)
+                                            TimeStampParts = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                            Iditem = String.Concat(TimeStampParts)
                                             If IdValue <> "" Then
                                                 Iditem = IdValue
                                             End If
@@ -277,8 +277,8 @@ Partial Public Class MMService
                                         ElseIf dr("DATA_CONNECT_REFRESH_TYPE") = 3 Then
                                             System.Threading.Thread.Sleep(100)
                                             ' MERGE AND CREATE NEW DAY TABLE ALSO
-                                            DtFileRecived = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                            Iditem = String.Concat(DtFileRecived)
+                                            TimeStampParts = New String() {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                            Iditem = String.Concat(TimeStampParts)
                                             If IdValue <> "" Then
                                                 Iditem = IdValue
                                             End If
