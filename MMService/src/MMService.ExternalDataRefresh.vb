@@ -92,8 +92,7 @@ Partial Public Class MMService
                     End If
 
 
-                    Dim TrgDate As Date = Now
-                    TriggerDate = TrgDate.AddDays(DefaultReview)
+                    TriggerDate = Now.AddDays(DefaultReview)
                     strCols = LCn.Split(",")
                     dtAllDta = objCommonFunc.SEL_ALLMMDATA()
 
