@@ -474,7 +474,7 @@ Module ExternalDataRefresh
 
                             If IsDeleted = False Then
 
-                                SUCC = objCommonFunc.DeleteRecordFromMMdata(CInt(TableNO))
+                                SUCC = objCommonFunc.DeleteRecordFromMMdata(TableNO)
                                 IsDeleted = True
                             End If
                             System.Threading.Thread.Sleep(100)
@@ -488,7 +488,7 @@ Module ExternalDataRefresh
                             System.Threading.Thread.Sleep(100)
                             Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
                             stID = String.Concat(sti)
-                            RecExi = objCommonFunc.CheckRecordIsExist(CInt(TableNO), TIME_PERIOD, stID)
+                            RecExi = objCommonFunc.CheckRecordIsExist(TableNO, TIME_PERIOD, stID)
 
                             If RecExi <> 1 AndAlso err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
@@ -498,7 +498,7 @@ Module ExternalDataRefresh
                             System.Threading.Thread.Sleep(100)
                             Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
                             stID = String.Concat(sti)
-                            RecExi = objCommonFunc.CheckRecordIsExist(CInt(TableNO), TIME_PERIOD, stID)
+                            RecExi = objCommonFunc.CheckRecordIsExist(TableNO, TIME_PERIOD, stID)
                             If RecExi = 0 AndAlso err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                                 err = 0
