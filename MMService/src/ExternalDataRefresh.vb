@@ -706,7 +706,7 @@ Module ExternalDataRefresh
         Dim ALERTS As String = ""
         Dim FROMMAIL As String
         Dim NODATE As Date
-        Dim MailTest As MM_Mail.Mail
+        Dim objMail As MM_Mail.Mail
         Dim FromMailAddress As String = ""
         Dim ToMailAddress As String = ""
         FROMMAIL = ""
@@ -731,8 +731,8 @@ Module ExternalDataRefresh
 
                 Dim splitmailid() As String = Mailadd.Split(";")
 
-                MailTest = New MM_Mail.Mail
-                MailTest.SendMailToMultipleReceipent(FromMailAddress, ToMailAddress, splitmailid, Nothing, ALERTS, ALERTS, Nothing, 25)
+                objMail = New MM_Mail.Mail
+                objMail.SendMailToMultipleReceipent(FromMailAddress, ToMailAddress, splitmailid, Nothing, ALERTS, ALERTS, Nothing, 25)
 
 
             End If
