@@ -230,8 +230,8 @@ Module ExternalDataRefresh
                                             IsDeleted = True
                                         End If
                                         System.Threading.Thread.Sleep(100)
-                                        Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                        stID = String.Concat(sti)
+                                        Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                        stID = String.Concat(TimeStampParts)
                                         If err <> 1 Then
                                             SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, CInt(MMRow("TABLENO")), curNodeno, stID, TIMEPERIOD, DefaultReview, TABLE_OWNER, supdate)
                                             err = 0
@@ -240,8 +240,8 @@ Module ExternalDataRefresh
                                     ElseIf MMRow("DATA_CONNECT_REFRESH_TYPE") = 1 Then
 
                                         System.Threading.Thread.Sleep(100)
-                                        Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                        stID = String.Concat(sti)
+                                        Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                        stID = String.Concat(TimeStampParts)
                                         RecExi = objCommonFunc.CheckRecordIsExist(CInt(MMRow("TABLENO")), TIMEPERIOD, stID)
 
                                         If RecExi <> 1 AndAlso err <> 1 Then
@@ -254,8 +254,8 @@ Module ExternalDataRefresh
                                     ElseIf MMRow("DATA_CONNECT_REFRESH_TYPE") = 2 Then
 
                                         System.Threading.Thread.Sleep(100)
-                                        Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                                        stID = String.Concat(sti)
+                                        Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                                        stID = String.Concat(TimeStampParts)
                                         RecExi = objCommonFunc.CheckRecordIsExist(CInt(MMRow("TABLENO")), TIMEPERIOD, stID)
 
                                         If RecExi = 0 AndAlso err <> 1 Then
@@ -478,16 +478,16 @@ Module ExternalDataRefresh
                                 IsDeleted = True
                             End If
                             System.Threading.Thread.Sleep(100)
-                            Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                            stID = String.Concat(sti)
+                            Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                            stID = String.Concat(TimeStampParts)
                             If err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
                                 err = 0
                             End If
                         ElseIf DATA_CONNECT_REFRESH_TYPE = 1 Then
                             System.Threading.Thread.Sleep(100)
-                            Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                            stID = String.Concat(sti)
+                            Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                            stID = String.Concat(TimeStampParts)
                             RecExi = objCommonFunc.CheckRecordIsExist(TableNO, TIME_PERIOD, stID)
 
                             If RecExi <> 1 AndAlso err <> 1 Then
@@ -496,8 +496,8 @@ Module ExternalDataRefresh
                             End If
                         ElseIf DATA_CONNECT_REFRESH_TYPE = 2 Then
                             System.Threading.Thread.Sleep(100)
-                            Dim sti As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
-                            stID = String.Concat(sti)
+                            Dim TimeStampParts As String() = New String(12) {Now.Day, "-", Now.Month, "-", Now.Year, "-", Now.Hour, ":", Now.Minute, ":", Now.Second, ":", Now.Millisecond}
+                            stID = String.Concat(TimeStampParts)
                             RecExi = objCommonFunc.CheckRecordIsExist(TableNO, TIME_PERIOD, stID)
                             If RecExi = 0 AndAlso err <> 1 Then
                                 SUCC = objCommonFunc.InsertInToMMdata(LinkColumnNames, ValuesString, TableNO, NODE_NUM, stID, TIME_PERIOD, REVIEW_PERIOD, TABLEOWNERID, supdate)
