@@ -201,8 +201,8 @@ Module ExternalDataRefresh
                                     ElseIf TIMEPERIOD = "Y" Then
                                         TIMEPERIOD = Now.Year.ToString
                                     ElseIf TIMEPERIOD = "Q" Then
-                                        Dim qq As String = CStr(FirstDayOfQuarter(Now))
-                                        Dim qparts As Array = qq.Split("/")
+                                        Dim QuarterStart As String = CStr(FirstDayOfQuarter(Now))
+                                        Dim qparts As Array = QuarterStart.Split("/")
                                         If qparts(0) >= 1 And qparts(0) <= 3 Then
                                             TIMEPERIOD = "Q1" & "-" & qparts(2)
                                         ElseIf qparts(0) >= 4 And qparts(0) <= 6 Then
@@ -448,8 +448,8 @@ Module ExternalDataRefresh
                         ElseIf TIME_PERIOD = "Y" Then
                             TIME_PERIOD = Now.Year.ToString
                         ElseIf TIME_PERIOD = "Q" Then
-                            Dim qq As String = CStr(FirstDayOfQuarter(Now))
-                            Dim qparts As Array = qq.Split("/")
+                            Dim QuarterStart As String = CStr(FirstDayOfQuarter(Now))
+                            Dim qparts As Array = QuarterStart.Split("/")
                             If qparts(0) >= 1 And qparts(0) <= 3 Then
                                 TIME_PERIOD = "Q1" & "-" & qparts(2)
                             ElseIf qparts(0) >= 4 And qparts(0) <= 6 Then
