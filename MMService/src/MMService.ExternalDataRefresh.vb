@@ -204,18 +204,18 @@ Partial Public Class MMService
                                         ElseIf strTPeriod = "Y" Then
                                             strTPeriod = Now.Year.ToString
                                         ElseIf strTPeriod = "Q" Then
-                                            Dim output As String
-                                            output = FirstDayOfQuarter(Now)
-                                            Dim arrs As Array = output.Split("/")
-                                            If arrs(0) >= 1 And arrs(0) <= 3 Then
-                                                strTPeriod = "Q1-" & arrs(2)
-                                            ElseIf arrs(0) >= 4 And arrs(0) <= 6 Then
+                                            Dim QuarterStart As String
+                                            QuarterStart = FirstDayOfQuarter(Now)
+                                            Dim qparts As Array = QuarterStart.Split("/")
+                                            If qparts(0) >= 1 And qparts(0) <= 3 Then
+                                                strTPeriod = "Q1-" & qparts(2)
+                                            ElseIf qparts(0) >= 4 And qparts(0) <= 6 Then
 
-                                                strTPeriod = "Q2-" & arrs(2)
-                                            ElseIf arrs(0) >= 7 And arrs(0) <= 9 Then
-                                                strTPeriod = "Q3-" & arrs(2)
-                                            ElseIf arrs(0) >= 10 And arrs(0) <= 12 Then
-                                                strTPeriod = "Q4-" & arrs(2)
+                                                strTPeriod = "Q2-" & qparts(2)
+                                            ElseIf qparts(0) >= 7 And qparts(0) <= 9 Then
+                                                strTPeriod = "Q3-" & qparts(2)
+                                            ElseIf qparts(0) >= 10 And qparts(0) <= 12 Then
+                                                strTPeriod = "Q4-" & qparts(2)
                                             End If
                                         ElseIf strTPeriod = "M" Then
                                             Dim cmonth As String
