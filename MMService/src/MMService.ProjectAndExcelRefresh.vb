@@ -8,7 +8,7 @@ Partial Public Class MMService
         Dim ValueStr As String = ""
         Dim arValue As Array
         Dim arColumn As Array
-        Dim arValueColumn As Array
+        Dim qparts As Array
         Dim counter As Integer
         Dim col_cnt As Integer
         Dim RevID As String
@@ -18,7 +18,7 @@ Partial Public Class MMService
         Dim arMMColumn As New System.Collections.ArrayList
         Dim DefaultReview As Integer
         Dim strUpdate As String
-        Dim Cur_date As String
+        Dim QuarterStart As String
 
         Try
             If dtLinkCol.Rows.Count > 0 Then
@@ -163,19 +163,19 @@ Partial Public Class MMService
                                 ElseIf TIME_PERIOD = "Y" Then
                                     TIME_PERIOD = Now.Year.ToString
                                 ElseIf TIME_PERIOD = "Q" Then
-                                    Cur_date = FirstDayOfQuarter(Now)
+                                    QuarterStart = FirstDayOfQuarter(Now)
                                     ' This assumes the quarter start date's string form is
                                     ' month/day/year. For example, "4/1/<year>" splits to month 4
                                     ' and gives "Q2-<year>".
-                                    arValueColumn = Cur_date.Split("/")
-                                    If arValueColumn(0) >= 1 And arValueColumn(0) <= 3 Then
-                                        TIME_PERIOD = "Q1-" & arValueColumn(2)
-                                    ElseIf arValueColumn(0) >= 4 And arValueColumn(0) <= 6 Then
-                                        TIME_PERIOD = "Q2-" & arValueColumn(2)
-                                    ElseIf arValueColumn(0) >= 7 And arValueColumn(0) <= 9 Then
-                                        TIME_PERIOD = "Q3-" & arValueColumn(2)
-                                    ElseIf arValueColumn(0) >= 10 And arValueColumn(0) <= 12 Then
-                                        TIME_PERIOD = "Q4-" & arValueColumn(2)
+                                    qparts = QuarterStart.Split("/")
+                                    If qparts(0) >= 1 And qparts(0) <= 3 Then
+                                        TIME_PERIOD = "Q1-" & qparts(2)
+                                    ElseIf qparts(0) >= 4 And qparts(0) <= 6 Then
+                                        TIME_PERIOD = "Q2-" & qparts(2)
+                                    ElseIf qparts(0) >= 7 And qparts(0) <= 9 Then
+                                        TIME_PERIOD = "Q3-" & qparts(2)
+                                    ElseIf qparts(0) >= 10 And qparts(0) <= 12 Then
+                                        TIME_PERIOD = "Q4-" & qparts(2)
                                     End If
                                 ElseIf TIME_PERIOD = "M" Then
                                     Dim mon As String = Now.Month
