@@ -56,28 +56,28 @@ Partial Public Class MMService
                 ' The review date is now plus DEFAULT_REVIEW days. With 7, it falls a week from
                 ' the refresh.
                 Today = Now.AddDays(DefaultReview)
-                Dim connStrTime As String
+                Dim FileName As String
                 Dim tableName_Rev As String
                 ' A numeric ConnStr goes through CreateAndSaveFile, and its result is used as the
                 ' source. An empty result skips the whole refresh.
                 If IsNumeric(ConnStr) Then
-                    connStrTime = CreateAndSaveFile(ConnStr)
+                    FileName = CreateAndSaveFile(ConnStr)
                 Else
-                    connStrTime = ConnStr
+                    FileName = ConnStr
                 End If
-                If connStrTime <> "" Then
+                If FileName <> "" Then
 
                     ' Any type other than "P" or "S" leaves dtExtData empty, so nothing is
                     ' written.
                     If DATA_CONNECT_TYPE = "P" Then
-                        dtExtData = Get_Mpp_data(connStrTime)
+                        dtExtData = Get_Mpp_data(FileName)
                     ElseIf DATA_CONNECT_TYPE = "S" Then
                         tableName_Rev = SqlStr
-                        dtExtData = Get_XL_Range_Columns(connStrTime, tableName_Rev)
+                        dtExtData = Get_XL_Range_Columns(FileName, tableName_Rev)
                     End If
-                    If IsNumeric(connStrTime) Then
-                        If File.Exists(connStrTime) = True Then
-                            File.Delete(connStrTime)
+                    If IsNumeric(FileName) Then
+                        If File.Exists(FileName) = True Then
+                            File.Delete(FileName)
                         End If
                     End If
                     If IsNothing(dtExtData) Then
