@@ -57,7 +57,7 @@ Partial Public Class MMService
                 ' the refresh.
                 Today = Now.AddDays(DefaultReview)
                 Dim FileName As String
-                Dim tableName_Rev As String
+                Dim xlRange As String
                 ' A numeric ConnStr goes through CreateAndSaveFile, and its result is used as the
                 ' source. An empty result skips the whole refresh.
                 If IsNumeric(ConnStr) Then
@@ -72,8 +72,8 @@ Partial Public Class MMService
                     If DATA_CONNECT_TYPE = "P" Then
                         dtExtData = Get_Mpp_data(FileName)
                     ElseIf DATA_CONNECT_TYPE = "S" Then
-                        tableName_Rev = SqlStr
-                        dtExtData = Get_XL_Range_Columns(FileName, tableName_Rev)
+                        xlRange = SqlStr
+                        dtExtData = Get_XL_Range_Columns(FileName, xlRange)
                     End If
                     If IsNumeric(FileName) Then
                         If File.Exists(FileName) = True Then
