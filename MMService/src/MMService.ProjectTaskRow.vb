@@ -18,7 +18,7 @@ Partial Public Class MMService
     ''' Adds one row to MyTable for this task. Each name in ArrColList is both the task field to
     ''' read and the column to write, so every name must exist as a column in MyTable.
     ''' </summary>
-    Private Sub Task(ByVal objMSTask As MSProject.Task, ByRef ArrColList As ArrayList)
+    Private Sub AddTaskRow(ByVal objMSTask As MSProject.Task, ByRef ArrColList As ArrayList)
 
         Dim dr As DataRow
         Dim i As Integer

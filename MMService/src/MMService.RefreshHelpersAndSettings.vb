@@ -508,7 +508,7 @@ Partial Public Class MMService
                 ' file just opened.
                 For Each p In objPrjApp.Projects
                     For Each t In p.Tasks
-                        Task(t, c_myarcol_Mppcol)
+                        AddTaskRow(t, c_myarcol_Mppcol)
                     Next
                 Next
                 For j = 0 To Me.ArrColList.Count - 1

@@ -43,7 +43,7 @@ Module Mod_ImportMPP
                 Else
                     'Iterate all the table column including standard and custom field and add those column name in a variable
                     For index = 1 To count
-                        ' Fields are matched in Task by their field name, and a titled field's
+                        ' Fields are matched in AddTaskRow by their field name, and a titled field's
                         ' column is then given its title. An untitled
                         ' field keeps its field name with the first six characters dropped by Mid
                         ' from position 7; a name of the form pjTaskText1 becomes Text1 and then
@@ -68,8 +68,8 @@ Module Mod_ImportMPP
                 For Each aProject As MSProject.Project In MSApp.Projects
                     'Iterate all the tasks within the current project
                     For Each aTask As MSProject.Task In aProject.Tasks
-                        'Calling the Task procedure for getting value for each column
-                        Task(aTask, ArrColObjectList)
+                        'Calling the AddTaskRow procedure for getting value for each column
+                        AddTaskRow(aTask, ArrColObjectList)
                     Next aTask
                 Next aProject
                 'Give each column the title of its field
@@ -96,7 +96,7 @@ Module Mod_ImportMPP
 
         End Try
     End Function
-    Private Sub Task(ByVal objMSTask As MSProject.Task, ByRef ArrColList As ArrayList)
+    Private Sub AddTaskRow(ByVal objMSTask As MSProject.Task, ByRef ArrColList As ArrayList)
         Dim newDataRow As DataRow
         Dim index As Integer
         Try
