@@ -463,7 +463,7 @@ Partial Public Class MMService
     End Sub
     Private Function Get_Mpp_data(ByVal filePath As String) As DataTable
         Dim objPrjApp As MSProject.ApplicationClass
-        Dim c_myarcol_Mppcol As New ArrayList
+        Dim ArrColObjectList As New ArrayList
         Dim j As Integer
         Dim objProject As MSProject.Project
         Dim stmpColNames As String = ""
@@ -485,20 +485,20 @@ Partial Public Class MMService
                     For j = 1 To RetCol
                         If Len(objProject.TaskTables(1).TableFields(j).Title) <> 0 Then
                             Me.ArrColList.Add(objProject.TaskTables(1).TableFields(j).Title)
-                            ' c_myarcol_Mppcol keeps the field name (the PjField constant minus
+                            ' ArrColObjectList keeps the field name (the PjField constant minus
                             ' its first six characters) in the same order as ArrColList.
-                            c_myarcol_Mppcol.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
+                            ArrColObjectList.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
                         Else
                             ' With no title, the column is named after the PjField constant minus
                             ' its first six characters, so "pjTaskName" becomes "Name".
                             Me.ArrColList.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
-                            c_myarcol_Mppcol.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
+                            ArrColObjectList.Add(Mid(CType(objProject.TaskTables(1).TableFields(j).Field, MSProject.PjField).ToString, 7))
                         End If
                     Next
                 End If
 
                 ' Columns are filled by field name, then given the field's title.
-                CreateDataTable(c_myarcol_Mppcol)
+                CreateDataTable(ArrColObjectList)
                 'Used to create the DataTable and fill the data
                 Dim p As MSProject.Project
                 Dim t As MSProject.Task
@@ -508,12 +508,12 @@ Partial Public Class MMService
                 ' file just opened.
                 For Each p In objPrjApp.Projects
                     For Each t In p.Tasks
-                        AddTaskRow(t, c_myarcol_Mppcol)
+                        AddTaskRow(t, ArrColObjectList)
                     Next
                 Next
                 For j = 0 To Me.ArrColList.Count - 1
-                    If MyTable.Columns.Contains(c_myarcol_Mppcol(j)) AndAlso Not MyTable.Columns.Contains(Me.ArrColList(j)) Then
-                        MyTable.Columns(c_myarcol_Mppcol(j)).ColumnName = Me.ArrColList(j)
+                    If MyTable.Columns.Contains(ArrColObjectList(j)) AndAlso Not MyTable.Columns.Contains(Me.ArrColList(j)) Then
+                        MyTable.Columns(ArrColObjectList(j)).ColumnName = Me.ArrColList(j)
                     End If
                 Next
 
