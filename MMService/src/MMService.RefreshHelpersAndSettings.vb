@@ -337,7 +337,7 @@ Partial Public Class MMService
 
     Private Function Get_XL_Range_Columns(ByVal FileName As String, ByVal RangeName As String) As DataTable
         Dim c_myarr_RangeCol As New ArrayList
-        Dim stmp As String = ""
+        Dim ColumnStr As String = ""
         Dim Rowindex As Integer
         Dim RangeEle As Excel.Range
         Dim k As Integer
@@ -386,9 +386,9 @@ Partial Public Class MMService
                         ' 1, which is "AB" (the 28th column). Only two-letter columns are covered.
                         If ColOffset + k > 25 Then
                             Quotient = Math.DivRem(ColOffset + k, 26, Rem_value)
-                            stmp = stmp & "," & Chr(65 + Quotient - 1) & "" & Chr(Rem_value + 65)
+                            ColumnStr = ColumnStr & "," & Chr(65 + Quotient - 1) & "" & Chr(Rem_value + 65)
                         Else
-                            stmp = stmp & "," & Chr(65 + ColOffset + k)
+                            ColumnStr = ColumnStr & "," & Chr(65 + ColOffset + k)
                         End If
                     Next
 
@@ -396,7 +396,7 @@ Partial Public Class MMService
             Next
 
             Ret_Tab = New DataTable
-            CreateDataTable(stmp)
+            CreateDataTable(ColumnStr)
             ' Excel is closed before ImportXL, which reads the same file separately through the
             ' Jet provider.
             WkBk.Close()
