@@ -16,7 +16,7 @@ Module Mod_ImportXL
         Dim oRng As Excel.Range
         Dim Addr As String
         Dim ColumnStr As String = ""
-        Dim Colcount As Integer
+        Dim Rem_value As Integer
         Dim m As Integer
         Dim k As Integer
         Dim icol As Integer
@@ -48,12 +48,12 @@ Module Mod_ImportXL
                     icol = oRng.Column - 1
                     For k = 0 To oRng.Columns.Count - 1
                         ' icol + k is a zero-based column index. Past 25 it takes two letters,
-                        ' e.g. 27 gives m = 1 and Colcount = 1, so "AB". Two letters reach index
+                        ' e.g. 27 gives m = 1 and Rem_value = 1, so "AB". Two letters reach index
                         ' 701 ("ZZ").
                         If icol + k > 25 Then
                             m = (icol + k) \ 26
-                            Colcount = (icol + k) Mod 26
-                            ColumnStr = ColumnStr & "," & Chr(m - 1 + 65) & Chr(Colcount + 65)
+                            Rem_value = (icol + k) Mod 26
+                            ColumnStr = ColumnStr & "," & Chr(m - 1 + 65) & Chr(Rem_value + 65)
                         Else
                             ColumnStr = ColumnStr & "," & Chr(icol + k + 65)
                         End If
