@@ -25,7 +25,7 @@ Partial Public Class MMService
         Dim strSCTH As String
 
         Dim iCount As Integer
-        Dim aArray As ArrayList
+        Dim ColArray As ArrayList
         Dim bArray As ArrayList
 
         Dim i As Object = 0
@@ -78,7 +78,7 @@ Partial Public Class MMService
                 If TableList.Rows.Count > 0 Then
                     For k = 0 To TableList.Rows.Count - 1
                         TransForItem = New ArrayList
-                        aArray = New ArrayList
+                        ColArray = New ArrayList
                         bArray = New ArrayList
 
                         ' Reset per table. More than 99 distinct grouping columns would run past
@@ -101,7 +101,7 @@ Partial Public Class MMService
                             If ColumnList.Rows.Count > 0 Then
                                 For K1 = 0 To ColumnList.Rows.Count - 1
                                     ' Columns whose name contains ID are not summarised and get no
-                                    ' slot in aArray or bArray.
+                                    ' slot in ColArray or bArray.
                                     If ColumnList.Rows(K1).Item(0).ToString.ToUpper.IndexOf("ID") = "-1" Then
                                         If agg_ElementsStr = "" Then
                                             agg_ElementsStr = ColumnList.Rows(K1).Item(0)
@@ -130,7 +130,7 @@ Partial Public Class MMService
                                             i = i + 1
                                             DataArray(i) = ColumnList.Rows(K1).Item(1)
                                         End If
-                                        aArray.Add(ColumnList.Rows(K1).Item(0))
+                                        ColArray.Add(ColumnList.Rows(K1).Item(0))
                                         bArray.Add(0)
                                     End If
 
@@ -272,7 +272,7 @@ Partial Public Class MMService
                                 ' spare slot. Unfilled cells stay Nothing. Adding a number to
                                 ' Nothing gives that number, and concatenating Nothing gives an
                                 ' empty string.
-                                OutputValuesArray = New Object(TimePeriodDT.Rows.Count, NodesDT.Rows.Count, XAxisDT.Rows.Count, aArray.Count) {}
+                                OutputValuesArray = New Object(TimePeriodDT.Rows.Count, NodesDT.Rows.Count, XAxisDT.Rows.Count, ColArray.Count) {}
 
                                 strNodeNoTmp = ""
                                 strTimePeriodTmp = ""
@@ -312,29 +312,29 @@ Partial Public Class MMService
                                                             ' value in that column, bucketed the same way for
                                                             ' date types, equals the entry key.
                                                             If strValue = strKey Then
-                                                                For iCount = 0 To aArray.Count - 1
+                                                                For iCount = 0 To ColArray.Count - 1
                                                                     ' Columns named with VALUE are summed and columns
                                                                     ' named with FLAGS count "Y" entries. A name
                                                                     ' containing both goes through both branches. Every
                                                                     ' other column counts non-empty entries.
-                                                                    If Not (aArray(iCount).ToString.IndexOf("VALUE") = "-1") Or Not (aArray(iCount).ToString.IndexOf("FLAGS") = -1) Then
-                                                                        If aArray(iCount).ToString.IndexOf("VALUE") <> "-1" Then
-                                                                            If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
+                                                                    If Not (ColArray(iCount).ToString.IndexOf("VALUE") = "-1") Or Not (ColArray(iCount).ToString.IndexOf("FLAGS") = -1) Then
+                                                                        If ColArray(iCount).ToString.IndexOf("VALUE") <> "-1" Then
+                                                                            If IsDBNull(MMDataDT.Rows(S2).Item(ColArray(iCount))) = False Then
                                                                                 ' The stored value must convert to a number here, or
                                                                                 ' the exception ends the whole run.
-                                                                                OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + MMDataDT.Rows(S2).Item(aArray(iCount))
+                                                                                OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + MMDataDT.Rows(S2).Item(ColArray(iCount))
                                                                             End If
                                                                         End If
-                                                                        If aArray(iCount).ToString.IndexOf("FLAGS") <> "-1" Then
-                                                                            If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
-                                                                                If MMDataDT.Rows(S2).Item(aArray(iCount)) = "Y" Then
+                                                                        If ColArray(iCount).ToString.IndexOf("FLAGS") <> "-1" Then
+                                                                            If IsDBNull(MMDataDT.Rows(S2).Item(ColArray(iCount))) = False Then
+                                                                                If MMDataDT.Rows(S2).Item(ColArray(iCount)) = "Y" Then
                                                                                     OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + 1
                                                                                 End If
                                                                             End If
                                                                         End If
                                                                     Else
-                                                                        If IsDBNull(MMDataDT.Rows(S2).Item(aArray(iCount))) = False Then
-                                                                            If MMDataDT.Rows(S2).Item(aArray(iCount)) <> "" Then
+                                                                        If IsDBNull(MMDataDT.Rows(S2).Item(ColArray(iCount))) = False Then
+                                                                            If MMDataDT.Rows(S2).Item(ColArray(iCount)) <> "" Then
                                                                                 OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) = OutputValuesArray(iTimeIndex, iNodeIndex, iXAxisIndex, iCount) + 1
                                                                             End If
                                                                         End If
@@ -371,7 +371,7 @@ Partial Public Class MMService
                                             strKey = CStr(XAxisDT.Rows(iXAxisIndex).Item("KEY"))
                                             strColHeader = ""
                                             CreateStr = ""
-                                            For iCount = 0 To aArray.Count - 1
+                                            For iCount = 0 To ColArray.Count - 1
                                                 If strColHeader = "" Then
                                                     strColHeader = ColumnList.Rows(iCount).Item(0)
                                                 Else
