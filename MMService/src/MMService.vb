@@ -369,9 +369,7 @@ Partial Public Class MMService
                                     TransForWatchDoc = New ArrayList
                                     ObjDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchDoc, CInt(WatchDR("USER_ID")), CInt(ALERT_REF), ALERT_DESC, DocumentDR("VERSION"), "D")
                                     ObjDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForWatchDoc, CInt(DocumentDR("DOC_NO")))
-                                    Dim returnValue As Integer
-                                    returnValue = ObjDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchDoc)
-                                    If returnValue = -1 Then
+                                    If ObjDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchDoc) = -1 Then
                                         EventLog.WriteEntry("Error occured while processing DB operation in MMservice in lanmetec")
                                         Exit Sub
                                     End If
