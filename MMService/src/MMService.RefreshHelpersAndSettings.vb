@@ -207,10 +207,8 @@ Partial Public Class MMService
             ' SendTo.
             Dim SendTo() As String = SendToCSV.Split(";")
             ' The alert text is used as both subject and body.
-            Dim Subj As String = Err_Msg
-            Dim BodyValue As String = Err_Msg
             objMail = New MM_Mail.Mail
-            objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, SendTo, Nothing, Subj, BodyValue, Nothing, MM_ReadServiceSetting.Service_SMTP_PORT)
+            objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, SendTo, Nothing, Err_Msg, Err_Msg, Nothing, MM_ReadServiceSetting.Service_SMTP_PORT)
         End If
     End Sub
 
