@@ -1,9 +1,9 @@
 ' The setup dialog that SQLDBInstaller shows: the database and mail settings. OK keeps them in the shared members
-' that the installer reads and tries a connection with them; Execp tells the installer that the connection failed.
+' that the installer reads and tries a connection with them; ConnectionFailed tells the installer that the connection failed.
 Public Class MSSQLDBCreate
     Inherits Form
 
-    Public Shared Execp As Boolean
+    Public Shared ConnectionFailed As Boolean
     Public Shared DBProvider, SqlVersion, Server, DataBase, UserName, Password, OracleServiceName, SMTP, Port, SleepTime As String
 
     Private cboProvider As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
@@ -56,9 +56,9 @@ Public Class MSSQLDBCreate
         End If
         Try
             con.Open()
-            Execp = False
+            ConnectionFailed = False
         Catch ex As Exception
-            Execp = True
+            ConnectionFailed = True
         Finally
             con.Dispose()
         End Try

@@ -49,7 +49,7 @@ Public Class SQLDBInstaller
         End If
         If objDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            If MSSQLDBCreate.Execp = True Then
+            If MSSQLDBCreate.ConnectionFailed = True Then
                 MsgBox("Install")
                 Throw New InstallException("Connection Couldn't established. Installation will be terminated.")
             Else
