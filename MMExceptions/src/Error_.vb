@@ -14,12 +14,12 @@ Public Module Error_
     ''' </summary>
     Public Sub WriteErrorLog(ByVal Exp As Exception, ByVal Request As DataRequest)
 
-        Dim SubKey As String = "ERROR"
+        Dim SessionKey As String = "ERROR"
         ' The Rnd() prefix makes a name clash within the same second unlikely, since the timestamp
         ' only goes down to seconds.
         Dim packLogID As String = Rnd() & "_" & Format(Now, "MM_dd_yyyy_HH_mm_ss")
         ' Add replaces any earlier value, so the session keeps only the latest log id.
-        HttpContext.Current.Session.Add(SubKey, packLogID)
+        HttpContext.Current.Session.Add(SessionKey, packLogID)
         ' The Exceptions folder must already exist under the application base directory.
         Dim objErrorLog As New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "Exceptions\MMExceptions_" & packLogID & ".txt", True)
         Dim ProductVersionString As String = ConfigurationSettings.AppSettings.Item("ProductVersion")
