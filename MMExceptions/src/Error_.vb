@@ -17,14 +17,14 @@ Public Module Error_
         Dim SessionKey As String = "ERROR"
         ' The Rnd() prefix makes a name clash within the same second unlikely, since the timestamp
         ' only goes down to seconds.
-        Dim packLogID As String = Rnd() & "_" & Format(Now, "MM_dd_yyyy_HH_mm_ss")
+        Dim LogID As String = Rnd() & "_" & Format(Now, "MM_dd_yyyy_HH_mm_ss")
         ' Add replaces any earlier value, so the session keeps only the latest log id.
-        HttpContext.Current.Session.Add(SessionKey, packLogID)
+        HttpContext.Current.Session.Add(SessionKey, LogID)
         ' The Exceptions folder must already exist under the application base directory.
-        Dim objErrorLog As New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "Exceptions\MMExceptions_" & packLogID & ".txt", True)
+        Dim objErrorLog As New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "Exceptions\MMExceptions_" & LogID & ".txt", True)
         Dim ProductVersionString As String = ConfigurationSettings.AppSettings.Item("ProductVersion")
         Try
-            objErrorLog.WriteLine("*************LogID : " & packLogID & "**************************")
+            objErrorLog.WriteLine("*************LogID : " & LogID & "**************************")
             objErrorLog.WriteLine(System.DateTime.Now.ToShortDateString() & "    " & DateTime.Now.ToLongTimeString())
             objErrorLog.WriteLine("  Message         :    " & Exp.Message & "  ")
             objErrorLog.WriteLine("  Trace           :    " & Exp.StackTrace & "   ")
@@ -83,7 +83,7 @@ Public Module Error_
         If mailserv.Length > 1 Then
             Try
                 ' Must match the path the log was written to above.
-                LogFile = System.AppDomain.CurrentDomain.BaseDirectory & "Exceptions\MMExceptions_" & packLogID & ".txt"
+                LogFile = System.AppDomain.CurrentDomain.BaseDirectory & "Exceptions\MMExceptions_" & LogID & ".txt"
                 SReader = New StreamReader(LogFile)
                 MailBody = SReader.ReadToEnd()
                 ' Module-level, so this holds the last mailed text across all requests.
