@@ -26,12 +26,12 @@ Module MM_MailSend
         Dim fileNameTempath As String
         Dim FileNameTemp As String = ""
         Dim AttachmentList As New ArrayList
-        Dim objDocumentList As MM_Document.Document
+        Dim objDoc As MM_Document.Document
         Dim dtTemp As DataTable
 
-        objDocumentList = New MM_Document.Document(Service_DBProvider, Service_DBConnection)
-        dtTemp = objDocumentList.GET_DOC_BLOB(DocNo)
-        fileNameTempath = objDocumentList.GetSubmittedFileName(DocNo)
+        objDoc = New MM_Document.Document(Service_DBProvider, Service_DBConnection)
+        dtTemp = objDoc.GET_DOC_BLOB(DocNo)
+        fileNameTempath = objDoc.GetSubmittedFileName(DocNo)
 
         If Not dtTemp Is Nothing AndAlso dtTemp.Rows.Count > 0 Then
 
