@@ -142,21 +142,21 @@ Public Class Mail
       Dim fileNameTempath As String
       Dim fileStream As FileStream
       Dim AttachmentList As New ArrayList
-      Dim fileNameTempathDummy As String = ""
+      Dim TempFilePath As String = ""
 
       byteDta = BinaryFileData
       fileNameTempath = FilePathToByAttached
 
       ' Creates Unique File Name.
       fileNameTempath = Replace(Replace(Now.ToString(), "/", ""), ":", "_") & Mid(fileNameTempath, fileNameTempath.LastIndexOf("\") + 2)
-      fileNameTempathDummy = Me._tempfolder & "\" & fileNameTempath
+      TempFilePath = Me._tempfolder & "\" & fileNameTempath
 
       ' Two calls in the same second build the same name; a GUID prefix keeps CreateNew from
       ' failing.
-      If System.IO.File.Exists(fileNameTempathDummy) Then fileNameTempathDummy = Me._tempfolder & "\" & Guid.NewGuid().ToString("N") & "_" & fileNameTempath
+      If System.IO.File.Exists(TempFilePath) Then TempFilePath = Me._tempfolder & "\" & Guid.NewGuid().ToString("N") & "_" & fileNameTempath
 
       ' create a write stream
-      fileStream = New System.IO.FileStream(fileNameTempathDummy, System.IO.FileMode.CreateNew)
+      fileStream = New System.IO.FileStream(TempFilePath, System.IO.FileMode.CreateNew)
 
       Dim binaryWriter As New System.IO.BinaryWriter(fileStream)
       Try
@@ -176,7 +176,7 @@ Public Class Mail
       End Try
 
 
-      AttachmentList.Add(fileNameTempathDummy)
+      AttachmentList.Add(TempFilePath)
       Return AttachmentList
    End Function
 
