@@ -209,15 +209,12 @@ FAIL_SEND:
         Dim br As BinaryWriter
         Dim Filename As String
 
-        Dim data() As Byte = Nothing
         Dim fullFilePath As String
 
         Dim newFilePath As String = ""
 
 
         Dim attachmentList As New ArrayList
-
-        data = BinaryFileData
 
         Dim fs As FileStream
 
@@ -248,8 +245,8 @@ FAIL_SEND:
 
         Try
             Dim ctr As Integer
-            For ctr = 0 To data.Length - 1
-                br.Write(data(ctr))
+            For ctr = 0 To BinaryFileData.Length - 1
+                br.Write(BinaryFileData(ctr))
             Next
         Finally
             br.Close()
