@@ -138,13 +138,11 @@ Public Class Mail
    ''' holding that full path.
    ''' </summary>
    Public Function CreatedFileToBeAttached(ByVal FilePathToByAttached As String, ByVal BinaryFileData() As Byte) As ArrayList
-      Dim byteDta() As Byte = Nothing
       Dim fileNameTempath As String
       Dim fileStream As FileStream
       Dim AttachmentList As New ArrayList
       Dim TempFilePath As String = ""
 
-      byteDta = BinaryFileData
       fileNameTempath = FilePathToByAttached
 
       ' Creates Unique File Name.
@@ -164,8 +162,8 @@ Public Class Mail
       ' writing into the file
       Dim bytePosition As Integer
 
-      For bytePosition = 0 To byteDta.Length - 1
-         binaryWriter.Write(byteDta(bytePosition))
+      For bytePosition = 0 To BinaryFileData.Length - 1
+         binaryWriter.Write(BinaryFileData(bytePosition))
       Next bytePosition
 
       Finally
