@@ -17,9 +17,9 @@ Partial Public Class MMService
         Scope = 1
         Dim RetTrans As Integer
         Try
-            Dim objAdminDB As Object = New PseudoTables(Service_DBProvider, Service_DBConnection)
+            Dim objPseudoTables As Object = New PseudoTables(Service_DBProvider, Service_DBConnection)
             Scope = 2
-            MMDataDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMDATA
+            MMDataDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMDATA
             Scope = 3
             If Not MMDataDT Is Nothing Then
                 Scope = 4
@@ -38,7 +38,7 @@ Partial Public Class MMService
                     Scope = 6
                     If DONE_MARKER <> "Y" And DateTime.Now >= SCHEDULED_FINISH Then
                         Scope = 7
-                        TableDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(DR.Item("TABLENO")))
+                        TableDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMTABLEDEF(CInt(DR.Item("TABLENO")))
                         Scope = 8
                         If Not TableDT Is Nothing Then
                             For Each DRT As DataRow In TableDT.Rows
@@ -47,7 +47,7 @@ Partial Public Class MMService
                                 If Not IsDBNull(DR.Item("ASSIGNED_USER_ID")) Then
                                     If DR.Item("ASSIGNED_USER_ID") <> "" Then
                                         Scope = 10
-                                        UserDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMUSER(CInt(DRT.Item("TABLE_OWNER")))
+                                        UserDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMUSER(CInt(DRT.Item("TABLE_OWNER")))
                                         ' Rows(0) assumes the lookup returned at least one
                                         ' row; an empty table throws, and the catch ends the
                                         ' whole run.
@@ -61,7 +61,7 @@ Partial Public Class MMService
                                 ' This is also reached when the owner was fetched but is
                                 ' inactive, so the same owner is queried again.
                                 If RecOWner = False Then
-                                    UserDT = objAdminDB.SERVICE_DATA_ITEM_SEL_MMUSER(CInt(DRT.Item("TABLE_OWNER")))
+                                    UserDT = objPseudoTables.SERVICE_DATA_ITEM_SEL_MMUSER(CInt(DRT.Item("TABLE_OWNER")))
                                 End If
                                 Scope = 12
                                 ALERT_TYPE = "Q"
@@ -71,13 +71,13 @@ Partial Public Class MMService
                                         ' The alert key is TABLENO^TIMEPERIOD^ID, the same key
                                         ' built for the new alert below, so an earlier alert
                                         ' for the item is removed before one is added.
-                                        objAdminDB.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, DR.Item("TABLENO") & "^" & DR.Item("TIMEPERIOD") & "^" & _
+                                        objPseudoTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, DR.Item("TABLENO") & "^" & DR.Item("TIMEPERIOD") & "^" & _
                                         DR.Item("ID"), CInt(DRT.Item("TABLE_OWNER")), ALERT_TYPE, True)
-                                        RetTrans = objAdminDB.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
+                                        RetTrans = objPseudoTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
                                         Scope = 14
                                     Else
                                         Scope = 15
-                                        objAdminDB.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, DR.Item("TABLENO") & "^" & DR.Item("TIMEPERIOD") & "^" & _
+                                        objPseudoTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, DR.Item("TABLENO") & "^" & DR.Item("TIMEPERIOD") & "^" & _
                                         DR.Item("ID"), CInt(DRT.Item("TABLE_OWNER")), ALERT_TYPE, False)
                                         Scope = 16
                                     End If
@@ -89,8 +89,8 @@ Partial Public Class MMService
                                         ALERT_DESC = "Allocated data task should have been completed on " & DR.Item("SCHEDULED_FINISH") & " according to event table " & _
                                         DRT.Item("TABLE_NAME") & ". ID is " & DR.Item("ID") & " and name of " & DR.Item("NAME") & "."
                                         Scope = 18
-                                        objAdminDB.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CInt(DRT.Item("TABLE_OWNER")), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
-                                        RetTrans = objAdminDB.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
+                                        objPseudoTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CInt(DRT.Item("TABLE_OWNER")), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
+                                        RetTrans = objPseudoTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem)
                                         Scope = 19
                                         Scope = 20
                                         If Not IsDBNull(UserDT.Rows(0).Item("EMAIL")) Then
