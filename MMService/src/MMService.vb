@@ -376,7 +376,7 @@ Partial Public Class MMService
                                 End If
 
                                 If (IsDBNull(UserDT.Rows(0)("EMAIL")) = False) Then
-                                    Dim Splitvariable() As String = UserDT.Rows(0)("EMAIL").ToString.Split(";")
+                                    Dim Recipients() As String = UserDT.Rows(0)("EMAIL").ToString.Split(";")
                                     Dim AttachmentFiles As New ArrayList
                                     Try
                                         AttachmentFiles = objMail.FileAttachmentListForDoc(DocumentDR("DOC_NO"))
@@ -385,7 +385,7 @@ Partial Public Class MMService
                                     MailSubject = "New version of document available: " & DocumentDR("DOC_REF") & " - " & DocumentDR("DOC_DESC")
                                     MailMessage = "Hello," & vbCrLf & vbCrLf & "This is an automated notice to report that actions have been assigned to you, or alerts/watches have been updated.  This action or alert is as follows: " & vbCrLf & vbCrLf & ALERT_DESC
                                     MailMessage = MailMessage & vbCrLf & vbCrLf & "Please connect to Lanmetec and review your alerts."
-                                    objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, Splitvariable, Nothing, MailSubject, MailMessage, AttachmentFiles, MM_ReadServiceSetting.Service_SMTP_PORT)
+                                    objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, Recipients, Nothing, MailSubject, MailMessage, AttachmentFiles, MM_ReadServiceSetting.Service_SMTP_PORT)
                                 End If
                             End If
 
