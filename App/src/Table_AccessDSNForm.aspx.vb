@@ -180,13 +180,13 @@ Public Class Table_AccessDSNForm
         Dim drives() As String = Nothing
         Dim dv As Integer
 
-        Dim node As Integer
+        Dim driveIndex As Integer
         Dim dbpath As String = Mid(fpath, fpath.LastIndexOf("\") + 2)
         drives = Directory.GetLogicalDrives()
         dv = drives.Length
-        For node = 0 To dv - 1
-            If File.Exists(drives(node) & dbpath) = True Then
-                mapeddbpath = drives(node) & dbpath
+        For driveIndex = 0 To dv - 1
+            If File.Exists(drives(driveIndex) & dbpath) = True Then
+                mapeddbpath = drives(driveIndex) & dbpath
                 setMapnetworkPathForAccessDB = mapeddbpath
                 Exit Function
             End If
