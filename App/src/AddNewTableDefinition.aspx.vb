@@ -40,7 +40,7 @@ Partial Class Table_AddNewTableDefinition
             drpType.Attributes.Add("onChange", "JavaScript:ShowButtonsOnConnection();")
             drpNode.Attributes.Add("onChange", "JavaScript:ValidateNode();")
 
-            Dim intUserAccessLevel As String
+            Dim UserAccessLevel As String
 
 
             'Check if we are working with a new/existing table
@@ -79,14 +79,14 @@ Partial Class Table_AddNewTableDefinition
             End If
             'fill the nodes in the dropdown
             fillNode()
-            intUserAccessLevel = oCommonFunction.GET_GRANT_FOR_NODE(TableId, "D", TableId)
-            If intUserAccessLevel <> "" Then
+            UserAccessLevel = oCommonFunction.GET_GRANT_FOR_NODE(TableId, "D", TableId)
+            If UserAccessLevel <> "" Then
                 'usr has individual grants for this table override node grants
             Else
-                intUserAccessLevel = oCommonFunction.GET_GRANTLAVEL_FOR_NODE(oCommonFunction.GET_NODENO_FOR_TABLE(TableId), UserId)
+                UserAccessLevel = oCommonFunction.GET_GRANTLAVEL_FOR_NODE(oCommonFunction.GET_NODENO_FOR_TABLE(TableId), UserId)
             End If
 
-            If intUserAccessLevel = "V" Then
+            If UserAccessLevel = "V" Then
                 btnSave.Visible = False
                 btnContent.Visible = False
             End If
