@@ -285,7 +285,7 @@ Partial Class Searches_AdvanceSearch
     ''' <param name="SearchString">Phrase Arraylist</param>
     ''' <remarks></remarks>
     Protected Sub Cal_PharasePoint(ByVal SearchString As ArrayList)
-        Dim dgItem, j, aa As Integer
+        Dim PhraseIndex, j, aa As Integer
         Dim dt As DataTable
         Dim FlagChk As Boolean
         Dim Type As String
@@ -313,23 +313,23 @@ Partial Class Searches_AdvanceSearch
         PhraseTable.Columns.Add("Submission_Date", GetType(Date))
 
 
-        For dgItem = 0 To PhraseArrayList.Count - 1
+        For PhraseIndex = 0 To PhraseArrayList.Count - 1
             For j = 0 To TypeList.Count - 1
                 ' FlagChk starts false for each kind searched.
                 FlagChk = False
                 If TypeList(j) = "Nodes" Then
-                    dt = objSearch.Match_Node_AdvResult(NodeList, PhraseArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Nodes"
+                    dt = objSearch.Match_Node_AdvResult(NodeList, PhraseArrayList(PhraseIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Nodes"
                 ElseIf TypeList(j) = "Documents" Or TypeList(j) = "TableDocData" Or TypeList(j) = "AllDocumentText" Or TypeList(j) = "DocumentText" Then
                     If SearchDocData = False Then
-                        dt = objSearch.Match_Doc_AdvResult(NodeList, PhraseArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, False, TypeList(j), SearchDocAndDocData)
+                        dt = objSearch.Match_Doc_AdvResult(NodeList, PhraseArrayList(PhraseIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, False, TypeList(j), SearchDocAndDocData)
                     Else
-                        dt = objSearch.Match_Doc_AdvResult(NodeList, PhraseArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, True, TypeList(j), SearchDocAndDocData)
+                        dt = objSearch.Match_Doc_AdvResult(NodeList, PhraseArrayList(PhraseIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, True, TypeList(j), SearchDocAndDocData)
                     End If
                     Type = "Documents"
                 ElseIf TypeList(j) = "Tables" Then
-                    dt = objSearch.Match_Tab_AdvResult(NodeList, PhraseArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Tables"
+                    dt = objSearch.Match_Tab_AdvResult(NodeList, PhraseArrayList(PhraseIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Tables"
                 ElseIf TypeList(j) = "TablesData" Then
-                    dt = objSearch.Match_MMData_AdvResult(tablist, PhraseArrayList(dgItem)) : Type = "TablesData"
+                    dt = objSearch.Match_MMData_AdvResult(tablist, PhraseArrayList(PhraseIndex)) : Type = "TablesData"
                 End If
 
                 For i As Integer = 0 To dt.Rows.Count - 1
@@ -400,7 +400,7 @@ Partial Class Searches_AdvanceSearch
                 Next i
             Next j
 
-        Next dgItem
+        Next PhraseIndex
 
     End Sub
 
@@ -412,7 +412,7 @@ Partial Class Searches_AdvanceSearch
     ''' <remarks></remarks>
     Protected Sub Cal_WordPoint(ByVal SearchString As ArrayList)
 
-        Dim dgItem, j, bb, N As Integer
+        Dim WordIndex, j, bb, N As Integer
         Dim dt As DataTable
         Dim FlagChk As Boolean
         Dim Type As String
@@ -440,24 +440,24 @@ Partial Class Searches_AdvanceSearch
         WordTable.Columns.Add("Submission_Date", GetType(Date))
 
 
-        For dgItem = 0 To WordArrayList.Count - 1
+        For WordIndex = 0 To WordArrayList.Count - 1
 
             For j = 0 To TypeList.Count - 1
                 FlagChk = False
                 If TypeList(j) = "Nodes" Then
-                    dt = objSearch.Match_Node_AdvResult(NodeList, WordArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Nodes"
+                    dt = objSearch.Match_Node_AdvResult(NodeList, WordArrayList(WordIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Nodes"
                 ElseIf TypeList(j) = "Documents" Or TypeList(j) = "TableDocData" Or TypeList(j) = "DocumentText" Or TypeList(j) = "AllDocumentText" Then
 
                     If SearchDocData = False Then
-                        dt = objSearch.Match_Doc_AdvResult(NodeList, WordArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, False, TypeList(j), SearchDocAndDocData)
+                        dt = objSearch.Match_Doc_AdvResult(NodeList, WordArrayList(WordIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, False, TypeList(j), SearchDocAndDocData)
                     Else
-                        dt = objSearch.Match_Doc_AdvResult(NodeList, WordArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, True, TypeList(j), SearchDocAndDocData)
+                        dt = objSearch.Match_Doc_AdvResult(NodeList, WordArrayList(WordIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate, True, TypeList(j), SearchDocAndDocData)
                     End If
                     Type = "Documents"
 
                 ElseIf TypeList(j) = "Tables" Then
 
-                    dt = objSearch.Match_Tab_AdvResult(NodeList, WordArrayList(dgItem), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Tables"
+                    dt = objSearch.Match_Tab_AdvResult(NodeList, WordArrayList(WordIndex), SearchSynopsis, IncludeDeleted, OwnedBy, FDate, SDate) : Type = "Tables"
 
                     For N = 0 To dt.Rows.Count - 1
 
@@ -466,7 +466,7 @@ Partial Class Searches_AdvanceSearch
                     Next
 
                 ElseIf TypeList(j) = "TablesData" Then
-                    dt = objSearch.Match_MMData_AdvResult(tablist, WordArrayList(dgItem)) : Type = "TablesData"
+                    dt = objSearch.Match_MMData_AdvResult(tablist, WordArrayList(WordIndex)) : Type = "TablesData"
                 End If
 
                 For i As Integer = 0 To dt.Rows.Count - 1
@@ -537,7 +537,7 @@ Partial Class Searches_AdvanceSearch
                 Next i
 
             Next j
-        Next dgItem
+        Next WordIndex
 
 
     End Sub
