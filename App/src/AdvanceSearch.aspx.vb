@@ -216,12 +216,12 @@ Partial Class Searches_AdvanceSearch
         Dim pos As Integer
 
 
-        Dim str() As String
+        Dim StopWords() As String
         Dim str1 As String
 
         ' Thirteen entries, the last one empty. Consecutive spaces split into empty strings, and
         ' the empty entry drops them. Comparison is exact and case-sensitive.
-        str = New String(12) {"THE", "ON", "AT", "IT", "IS", "A", "BY", "AND", "OR", "IN", "TO", "AS", ""}
+        StopWords = New String(12) {"THE", "ON", "AT", "IT", "IS", "A", "BY", "AND", "OR", "IN", "TO", "AS", ""}
         ' Get the Phrase in the Serach String
         Dim PosSec As Integer
         Dim j As Integer
@@ -264,8 +264,8 @@ Partial Class Searches_AdvanceSearch
 
         FlagChk = False
         For i As Integer = 0 To SearchByWordList.Length - 1
-            For y As Integer = 0 To str.Length - 1
-                If SearchByWordList(i) = str(y) Then
+            For y As Integer = 0 To StopWords.Length - 1
+                If SearchByWordList(i) = StopWords(y) Then
                     FlagChk = True
                     Exit For
                 End If
