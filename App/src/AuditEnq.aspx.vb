@@ -208,7 +208,7 @@ Partial Public Class Admin_AuditEnq
 
     End Sub
 
-    Protected Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnenquiry.Click
+    Protected Sub btnenquiry_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnenquiry.Click
 
         LoadAuditEvents()
     End Sub
