@@ -103,7 +103,7 @@ Partial Public Class Admin_AuditEnq
         Dim txtItemRef As String
         Dim txtEvent As String
         Dim strSearchTerm As String
-        Dim SMTPVersion As String
+        Dim SearchVersion As String
 
 
         txtSearchUser = ""
@@ -113,7 +113,7 @@ Partial Public Class Admin_AuditEnq
         txtEvent = ""
         txtItemRef = ""
         strSearchTerm = ""
-        SMTPVersion = ""
+        SearchVersion = ""
 
 
         If drpUser.SelectedValue = "-1" Then
@@ -144,9 +144,9 @@ Partial Public Class Admin_AuditEnq
         End If
 
         If Len(txtVersion.Text) < 1 Then
-            SMTPVersion = ""
+            SearchVersion = ""
         Else
-            SMTPVersion = txtVersion.Text
+            SearchVersion = txtVersion.Text
         End If
 
         If Len(txtSearchTerm.Text) < 1 Then
@@ -166,7 +166,7 @@ Partial Public Class Admin_AuditEnq
         txtEDate = CDate(txtEDate).ToString("dd MMM yyyy")
 
 
-        rtnTable = oAudit.Get_Audit(txtSearchUser, txtSDate, txtEDate, txtEventType, strSearchTerm, SMTPVersion, txtEvent, txtItemRef)
+        rtnTable = oAudit.Get_Audit(txtSearchUser, txtSDate, txtEDate, txtEventType, strSearchTerm, SearchVersion, txtEvent, txtItemRef)
         rtnTable.Columns.Add("NewEventDetails", GetType(String))
 
         For i As Integer = 0 To rtnTable.Rows.Count - 1
@@ -191,7 +191,7 @@ Partial Public Class Admin_AuditEnq
         hshpara("SEARCH_DATETIME_TO") = txtEDate
         hshpara("SEARCH_TYPE") = txtEventType
         hshpara("SEARCH_REF") = strSearchTerm
-        hshpara("SEARCH_VERSION") = SMTPVersion
+        hshpara("SEARCH_VERSION") = SearchVersion
         hshpara("SEARCH_EVENT") = txtEvent
         hshpara("SEARCH_ITEM_REF") = txtItemRef
 
