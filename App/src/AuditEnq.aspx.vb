@@ -269,7 +269,6 @@ Partial Public Class Admin_AuditEnq
         Dim Provider As String
         Dim rtnInt As Integer
 
-        Dim str As String
         Dim hshpara As Hashtable
         hshpara = CType(Session("Purge"), Hashtable)
 
@@ -280,8 +279,7 @@ Partial Public Class Admin_AuditEnq
         rtnInt = 0
         rtnInt = oAudit.Del_Audit(CStr(hshpara("SEARCH_USER_ID")), CStr(hshpara("SEARCH_DATETIME_FROM")), CStr(hshpara("SEARCH_DATETIME_TO")), CStr(hshpara("SEARCH_TYPE")), CStr(hshpara("SEARCH_REF")), CStr(hshpara("SEARCH_VERSION")), CStr(hshpara("SEARCH_EVENT")), CStr(hshpara("SEARCH_ITEM_REF")))
 
-        str = "Data Purge Successfully!!!"
-        Return str
+        Return "Data Purge Successfully!!!"
     End Function
 
 End Class
