@@ -66,8 +66,8 @@ Partial Public Class Admin_AuditEnq
         If txtToDate.Text = "" Then
             Dim NowDate As Date = Now
             Dim CurrentDate As String = Format(NowDate, "dd/MM/yyyy")
-            txtToDate.Text = CurrentDate.ToString
-            txtFromDate.Text = "01" + Mid(CurrentDate.ToString, 3, 99)
+            txtToDate.Text = CurrentDate
+            txtFromDate.Text = "01" + Mid(CurrentDate, 3, 99)
         End If
 
 
@@ -155,12 +155,12 @@ Partial Public Class Admin_AuditEnq
             strSearchTerm = txtSearchTerm.Text
         End If
 
-        stDate = txtFromDate.Text.ToString
+        stDate = txtFromDate.Text
         SD = stDate.Split("/"c)
         txtSDate = SD(1) & "/" & SD(0) & "/" & SD(2)
         txtSDate = CDate(txtSDate).ToString("dd MMM yyyy")
 
-        stDate1 = txtToDate.Text.ToString
+        stDate1 = txtToDate.Text
         eD = stDate1.Split("/"c)
         txtEDate = eD(1) & "/" & eD(0) & "/" & eD(2)
         txtEDate = CDate(txtEDate).ToString("dd MMM yyyy")
