@@ -116,9 +116,7 @@ Public Class Table_Calculation
         ' Reads the shared column list instead of fields that Page_Load sets.
         Dim oCalculation As Calculation = New BrateZo.Calculation
 
-        Dim StrCapture As String = oCalculation.Parse(Expression, SharedValues.SharedAllColsForTableArrList)
-
-        Return StrCapture
+        Return oCalculation.Parse(Expression, SharedValues.SharedAllColsForTableArrList)
 
     End Function
 
