@@ -650,7 +650,6 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         intLengthUI01 = arlLib01.Length
                         strFormat = FormatArray(j + 1)
                         strXMLString = ""
-                        'For 1922 
                         If strFormat.Chars(0).ToString = "#" Then
                             strResultTextC = strResultTextC.Replace(",", "")
                             strResultTextC = Val(strResultTextC).ToString(strFormat)
@@ -1760,7 +1759,6 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim addPatt As String
         Dim j As Integer
         Dim sChar As Char
-        '''''changes APPLIED for 1922 
         '' Array to store charaters in Char format
         Dim MyArray() As String
         '' Library for Improve efficiency of ArrayIndex
@@ -1835,7 +1833,6 @@ Public Class DataGridDataEntry_DataGridDataEntry
         If check = False Then
             ValidEntry = "Entry does not match format " & format.ToUpper
         Else
-            '''''''''changes APPLIED for 1922 
             If type = "FT" Then
                 ReDim MyArray(format.Length)
                 '''NewColValue Function for Value Formating
