@@ -582,10 +582,10 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim StrStr As String
         Dim intCount As Integer
         Dim MyArray() As String
-        Dim arlLib01 As System.Array
+        Dim InputChars As System.Array
         Dim strXMLString As String
         Dim strFormat As String
-        Dim intLengthUI01 As Integer
+        Dim intInputLength As Integer
         Dim sChar As String
         Dim intCounter As Integer
 
@@ -646,8 +646,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         strResultTextC = DataTab.Rows(i)(j)
                         '***** Mask only Datafield not lookup for formating entery.
                         ReDim MyArray(FormatArray(j + 1).Length)
-                        arlLib01 = strResultTextC.ToCharArray
-                        intLengthUI01 = arlLib01.Length
+                        InputChars = strResultTextC.ToCharArray
+                        intInputLength = InputChars.Length
                         strFormat = FormatArray(j + 1)
                         strXMLString = ""
                         If strFormat.Chars(0).ToString = "#" Then
@@ -656,9 +656,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         Else
                             'Looping Mask From Right Side
                             For intCounter = strFormat.Length To 1 Step -1
-                                If intLengthUI01 > 0 Then
-                                    MyArray(intCounter - 1) = arlLib01(intLengthUI01 - 1)
-                                    intLengthUI01 = intLengthUI01 - 1
+                                If intInputLength > 0 Then
+                                    MyArray(intCounter - 1) = InputChars(intInputLength - 1)
+                                    intInputLength = intInputLength - 1
                                 Else
                                     Exit For
                                 End If
@@ -1762,10 +1762,10 @@ Public Class DataGridDataEntry_DataGridDataEntry
         '' Array to store charaters in Char format
         Dim MyArray() As String
         '' Library for Improve efficiency of ArrayIndex
-        Dim arlLib01 As System.Array
+        Dim InputChars As System.Array
         'Length Actual Mask & UserInput Mask
-        Dim intLengthRM01 As Integer
-        Dim intLengthUI01 As Integer
+        Dim intMaskLength As Integer
+        Dim intInputLength As Integer
         '''pCounters Needed for Looping Out everything
         Dim intCounter As Integer
         Dim itemVal1 As String
@@ -1838,11 +1838,11 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 '''NewColValue Function for Value Formating
                 txt = NewColValue(txt, format)
                 '''Storing into Character into ArrayFormat
-                arlLib01 = txt.ToCharArray
+                InputChars = txt.ToCharArray
                 ''Storing MyUserValue into IntegerVariable
-                intLengthUI01 = arlLib01.Length
+                intInputLength = InputChars.Length
                 '''Storing ActualMask
-                intLengthRM01 = format.Length
+                intMaskLength = format.Length
                 'Storing Values Into the String
                 itemVal1 = ""
                 ''Making Value According to Format
@@ -1852,18 +1852,18 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         ValidEntry = txt.Replace(",", "")
                         ValidEntry = Val(ValidEntry).ToString(format)
                     Else
-                        For intLengthRM01 = format.Length To 1 Step -1
-                            If intLengthUI01 > 0 Then
-                                MyArray(intLengthRM01 - 1) = arlLib01(intLengthUI01 - 1)
-                                intLengthUI01 = intLengthUI01 - 1
+                        For intMaskLength = format.Length To 1 Step -1
+                            If intInputLength > 0 Then
+                                MyArray(intMaskLength - 1) = InputChars(intInputLength - 1)
+                                intInputLength = intInputLength - 1
                             Else
                                 Exit For
                             End If
                         Next
                         ''''Got the member of myuserinput01 value
                         'Series of Special Characters Remain in Array
-                        intLengthRM01 = format.Length
-                        For intCounter = intLengthRM01 To 1 Step -1
+                        intMaskLength = format.Length
+                        For intCounter = intMaskLength To 1 Step -1
                             sChar = format.Chars(intCounter - 1)
                             If sChar = """" Then
 
