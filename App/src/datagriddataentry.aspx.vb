@@ -883,7 +883,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         If Id = "" Then
             Id = Now.Day & "-" & Now.Month & "-" & Now.Year & "-" & Now.Hour & ":" & Now.Minute & ":" & Now.Second & ":" & Now.Millisecond
         End If
-        TempTable = oTable.SEL_DATA_FROM_MMDATA(CInt(tableno), Tp, Id)
+        TempTable = oTable.SEL_DATA_FROM_MMDATA(tableno, Tp, Id)
 
         'Rem the First Row
         If TempTable.Rows.Count > 0 Then
@@ -927,7 +927,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         MyTempTable.AcceptChanges()
         Dim RowCalc As New RowCalculation(Provider, connection)
         Dim checkval As Integer
-        dtCalc = RowCalc.GetColumnCalc(CInt(tableno))
+        dtCalc = RowCalc.GetColumnCalc(tableno)
         Dim ColumnCalc As String
         Dim ColNames As String
         Dim ColFormat As String
@@ -950,7 +950,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 ColumnCalc = Mid(ColumnCalc, 2, 9999)
             End If
             ArAllOperands = GetOperands()
-            Str = ExpressionCalculation(CInt(tableno), Id, Tp, ColumnCalc, ArAllOperands, MyTempTable)
+            Str = ExpressionCalculation(tableno, Id, Tp, ColumnCalc, ArAllOperands, MyTempTable)
             ' $####  |  ####.00
             intPoints = 0
             For Count = Len(ColFormat) To 1 Step -1
