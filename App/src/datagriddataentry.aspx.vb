@@ -149,9 +149,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     End Sub
 
     Function CheckTableActive(ByVal Table_No As Integer) As Integer
-        Dim intTableActive As Integer
-        intTableActive = oDgDe.ACTIVE_MMTABLEDEF(Table_No)
-        Return intTableActive 'Boolian
+        Return oDgDe.ACTIVE_MMTABLEDEF(Table_No) 'Boolian
     End Function
 
     Function GetColumnList(ByVal Table_No As Integer) As String
@@ -397,10 +395,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     End Function
 
     Private Function FormatList(ByVal TableNo As Integer, ByVal ColumnName As String) As String
-        Dim StrFormat As String
-        StrFormat = ""
-        StrFormat = oDgDe.FORMAT_MMCOLUMNDEF(TableNo, ColumnName)
-        Return StrFormat
+        Return oDgDe.FORMAT_MMCOLUMNDEF(TableNo, ColumnName)
     End Function
 
     'A date or time typed in its column's VALID_FORMAT (DD/MM/YYYY where the column has none), as the data pages show it
@@ -413,10 +408,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     End Function
 
     Private Function MandatoryList(ByVal TableNo As Integer, ByVal ColumnName As String) As String
-        Dim StrMand As String
-        StrMand = ""
-        StrMand = oDgDe.MANDATORY_MMCOLUMNDEF(TableNo, ColumnName)
-        Return StrMand
+        Return oDgDe.MANDATORY_MMCOLUMNDEF(TableNo, ColumnName)
     End Function
 
     Private Sub LoadGrid(ByVal Table_No As Integer)
@@ -1008,10 +1000,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
         If MetaCount > 0 Then
             oDgDe.SET_RECALC_MMTABLEDEF(TabNo)
         End If
-        Dim strMsg As String
-        strMsg = "0"
         'For update purpose this value was passed to show section notification
-        Return strMsg
+        Return "0"
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -1069,10 +1059,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 Next
             End If
         Next
-        Dim Result As String
-        Result = StrTextVal & "[##]" & StrTextCode
-
-        Return Result
+        Return StrTextVal & "[##]" & StrTextCode
 
     End Function
 
@@ -1705,9 +1692,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
 #Region "Valid Entry"
     <AjaxPro.AjaxMethod()> _
     Function ajax_ValidEntry(ByVal txt As String, ByVal format As String, ByVal type As String) As String
-        Dim Msg As String = ""
-        Msg = ValidEntry(txt, format, type)
-        Return Msg
+        Return ValidEntry(txt, format, type)
     End Function
 
 
