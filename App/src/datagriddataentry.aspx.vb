@@ -1239,7 +1239,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim CellVal As Object
         Dim strColVal As String
         Dim strColNames, strValue, strID As String
-        Dim X, j As Integer
+        Dim DefaultReview, j As Integer
         Dim NOCol As Integer = 0
         Dim IntC As Integer = 0
         Dim ArrayDeleteRow As ArrayList
@@ -1331,9 +1331,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 PseduoDt = oPseduoTable.Select_Column_MMTableDef(Table_No)
                 If Not IsNothing(PseduoDt) Then
                     If PseduoDt.Rows.Count > 0 Then
-                        X = CType(IIf(IsDBNull(PseduoDt.Rows(0)("DEFAULT_REVIEW")), 0, PseduoDt.Rows(0)("DEFAULT_REVIEW")), Integer)
+                        DefaultReview = CType(IIf(IsDBNull(PseduoDt.Rows(0)("DEFAULT_REVIEW")), 0, PseduoDt.Rows(0)("DEFAULT_REVIEW")), Integer)
                     Else
-                        X = 0
+                        DefaultReview = 0
                     End If
                 End If
                 Dim i As Integer
@@ -1481,7 +1481,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                                 strValue = strValue & "," & "'" & SqlText(SharedValues.SharedDgDe.Rows(i)(SharedValues.SharedDgDe.Columns(j).ColumnName)) & "'"
                             ElseIf SharedValues.SharedDgDe.Columns(j).DataType.ToString = "System.Decimal" Or SharedValues.SharedDgDe.Columns(j).DataType.ToString = "System.Int32" Then
                                 If SharedValues.SharedDgDe.Columns(j).ColumnName = "VISIT_FREQ_DAYS" Then
-                                    strValue = strValue & ", " & CStr(X)
+                                    strValue = strValue & ", " & CStr(DefaultReview)
                                 Else
                                     strValue = strValue & "," & "NULL"
                                 End If
@@ -1499,14 +1499,14 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         End If
                         If blnVisitFreq = False Then
                             strColNames = strColNames & "," & "VISIT_FREQ_DAYS"
-                            strValue = strValue & "," & CStr(X)
+                            strValue = strValue & "," & CStr(DefaultReview)
                         End If
                         If blnAssignedUserId = False Then
                             strColNames = strColNames & "," & "ASSIGNED_USER_ID"
                             strValue = strValue & "," & "'" & Me.Page.User.Identity.Name.Replace("'", "''") & "'"
                         End If
                         If blnNextVisitDate = False Then
-                            Sdate = Now.Date.AddDays(X)
+                            Sdate = Now.Date.AddDays(DefaultReview)
                             strColNames = strColNames & "," & "NEXT_VISIT_DATE"
                             strValue = strValue & "," & "'" & Sdate.ToString("dd MMM yyyy") & "'"
                         End If
