@@ -1243,7 +1243,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim NOCol As Integer = 0
         Dim IntC As Integer = 0
         Dim ArrayDeleteRow As ArrayList
-        Dim Existance, blnTimePeriod, blnID, blnVisitFreq As Boolean
+        Dim blnNodeNo, blnTimePeriod, blnID, blnVisitFreq As Boolean
         Dim blnAssignedUserId As Boolean = False
         Dim blnNextVisitDate As Boolean = False
         Dim strErrorMessage, strValidMessage As String
@@ -1455,14 +1455,14 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         strColVal = ""
                         strColNames = "TABLENO"
                         strValue = Table_No
-                        Existance = False
+                        blnNodeNo = False
                         blnTimePeriod = False
                         blnID = False
                         blnVisitFreq = False
                         For j = 0 To SharedValues.SharedDgDe.Columns.Count - 4
                             strColNames = strColNames & "," & SharedValues.SharedDgDe.Columns(j).ColumnName
                             If SharedValues.SharedDgDe.Columns(j).ColumnName = "NODE_NO" Then
-                                Existance = True
+                                blnNodeNo = True
                             ElseIf SharedValues.SharedDgDe.Columns(j).ColumnName = "TIMEPERIOD" Then
                                 blnTimePeriod = True
                             ElseIf SharedValues.SharedDgDe.Columns(j).ColumnName = "ID" Then
@@ -1492,7 +1492,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         Next
 
                         ' Relate Node value impliments in table
-                        If Existance = False Then
+                        If blnNodeNo = False Then
                             strColNames = strColNames & "," & "NODE_NO"
                             strValue = strValue & "," & CStr(Node_No)
 
