@@ -202,8 +202,8 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim MMType As String = ""
         Dim RowID As Integer
         Dim FieldFormat() As String
-        Dim intkji As Integer
-        Dim intjki As Integer
+        Dim intRow As Integer
+        Dim intCol As Integer
         Dim Doc_Count As Integer
         Dim strArray() As String
         Dim TableNo As String
@@ -240,60 +240,60 @@ Partial Public Class DataGridDataEntry_DataSummary
         strRowXml.Append("<rows>")
         Dim Display_ID As Integer = 1
         'populate the row
-        For intkji = (StartInd - 1) To (FinishInd - 1)
+        For intRow = (StartInd - 1) To (FinishInd - 1)
             strRowXml.Append("<row id=" & Chr(34) & Display_ID & Chr(34) & ">")
             strRowXml.Append("<cell></cell>")
-            For intjki = 0 To DataTab.Columns.Count - 4
-                If IsDBNull(DataTab.Rows(intkji)(intjki)) Then
+            For intCol = 0 To DataTab.Columns.Count - 4
+                If IsDBNull(DataTab.Rows(intRow)(intCol)) Then
                     strRowXml.Append("<cell></cell>")
                 Else
 
-                    If FieldTypeAll.Length - 1 > intjki Then
+                    If FieldTypeAll.Length - 1 > intCol Then
                         Dim str As String
-                        If FieldTypeAll(intjki + 1) = "F" Then
-                            If DataTab.Rows(intkji)(intjki).ToString.Trim = "Y" Then
+                        If FieldTypeAll(intCol + 1) = "F" Then
+                            If DataTab.Rows(intRow)(intCol).ToString.Trim = "Y" Then
                                 FieldData = "Yes"
-                            ElseIf DataTab.Rows(intkji)(intjki).ToString.Trim = "N" Then
+                            ElseIf DataTab.Rows(intRow)(intCol).ToString.Trim = "N" Then
                                 FieldData = "No"
                             Else
-                                FieldData = DataTab.Rows(intkji)(intjki)
+                                FieldData = DataTab.Rows(intRow)(intCol)
                             End If
-                        ElseIf FieldTypeAll(intjki + 1) = "D" Or FieldTypeAll(intjki + 1) = "T" Then
-                            FieldData = DataTab.Rows(intkji)(intjki)
-                            If (FieldDataAll(intjki + 1) <> "") Then
-                                If (FieldDataAll(intjki + 1).ToString.ToUpper = "DD/MM/YY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "dd/MM/yy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "DD/MM/YYYY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "dd/MM/yyyy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "MM/DD/YY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "MM/dd/yy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "MM/DD/YYYY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "MM/dd/yyyy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "DD MMM YY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "dd MMM yy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "DD MMM YYYY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "dd MMM yyyy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "MM DD YY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "MM dd yy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "MM DD YYYY") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "MM dd yyyy")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "HH:MM:SS") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "HH:mm:ss")
-                                ElseIf (FieldDataAll(intjki + 1).ToString.ToUpper = "HH:MM") Then
-                                    FieldData = Format(DataTab.Rows(intkji)(intjki), "HH:mm")
+                        ElseIf FieldTypeAll(intCol + 1) = "D" Or FieldTypeAll(intCol + 1) = "T" Then
+                            FieldData = DataTab.Rows(intRow)(intCol)
+                            If (FieldDataAll(intCol + 1) <> "") Then
+                                If (FieldDataAll(intCol + 1).ToString.ToUpper = "DD/MM/YY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "dd/MM/yy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "DD/MM/YYYY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "dd/MM/yyyy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "MM/DD/YY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "MM/dd/yy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "MM/DD/YYYY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "MM/dd/yyyy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "DD MMM YY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "dd MMM yy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "DD MMM YYYY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "dd MMM yyyy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "MM DD YY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "MM dd yy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "MM DD YYYY") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "MM dd yyyy")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "HH:MM:SS") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "HH:mm:ss")
+                                ElseIf (FieldDataAll(intCol + 1).ToString.ToUpper = "HH:MM") Then
+                                    FieldData = Format(DataTab.Rows(intRow)(intCol), "HH:mm")
                                 End If
-                            ElseIf FieldTypeAll(intjki + 1) = "D" Then
-                                FieldData = Format(DataTab.Rows(intkji)(intjki), "dd/MM/yyyy")
+                            ElseIf FieldTypeAll(intCol + 1) = "D" Then
+                                FieldData = Format(DataTab.Rows(intRow)(intCol), "dd/MM/yyyy")
                             End If
-                        ElseIf (FieldTypeAll(intjki + 1) = "FT" And (FieldDataAll(intjki + 1) <> "")) Then
-                            FieldData = DataTab.Rows(intkji)(intjki)
-                            FieldFormat = New String((FieldDataAll(intjki + 1).Length)) {}
+                        ElseIf (FieldTypeAll(intCol + 1) = "FT" And (FieldDataAll(intCol + 1) <> "")) Then
+                            FieldData = DataTab.Rows(intRow)(intCol)
+                            FieldFormat = New String((FieldDataAll(intCol + 1).Length)) {}
                             Dim chararray() As Char = FieldData.ToCharArray
                             Dim inti As Integer = chararray.Length
                             Dim inte As Integer
                             Dim intchar As String
-                            inte = FieldDataAll(intjki + 1).ToString.Length
-                            intchar = FieldDataAll(intjki + 1)
+                            inte = FieldDataAll(intCol + 1).ToString.Length
+                            intchar = FieldDataAll(intCol + 1)
                             Dim strRet As String = ""
                             If (intchar(0).ToString = "#") Then
                                 FieldData = Val(FieldData).ToString(intchar)
@@ -307,7 +307,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                                     End If
                                     inte = inte - 1
                                 End While
-                                inte = FieldDataAll(intjki + 1).ToString.Length
+                                inte = FieldDataAll(intCol + 1).ToString.Length
                                 While inte > 0
                                     Dim strChar As String
                                     strChar = intchar(inte - 1).ToString()
@@ -324,7 +324,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                                     inte = inte - 1
                                 End While
 
-                                inte = FieldDataAll(intjki + 1).ToString.Length
+                                inte = FieldDataAll(intCol + 1).ToString.Length
                                 While inte > 0
                                     Dim strChar As String
                                     strChar = intchar(inte - 1).ToString()
@@ -357,7 +357,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                                 FieldData = intchar
                             End If
                         Else
-                            FieldData = DataTab.Rows(intkji)(intjki)
+                            FieldData = DataTab.Rows(intRow)(intCol)
 
                             FieldData = FieldData.Replace("&", "&amp;")
                             FieldData = FieldData.Replace("<", "&lt;")
@@ -370,9 +370,9 @@ Partial Public Class DataGridDataEntry_DataSummary
                 End If
             Next
             If MMType <> "" Then
-                Doc_Count = ObjDataDoc.GetDocCountForTable(MMType, DataTab.Rows(intkji)("TAB_ID"), DataTab.Rows(intkji)("TAB_TIMEPERIOD"))
+                Doc_Count = ObjDataDoc.GetDocCountForTable(MMType, DataTab.Rows(intRow)("TAB_ID"), DataTab.Rows(intRow)("TAB_TIMEPERIOD"))
             Else
-                Doc_Count = ObjDataDoc.GetDocCountForTable(Request.QueryString.Get("TABNO"), DataTab.Rows(intkji)("TAB_ID"), DataTab.Rows(intkji)("TAB_TIMEPERIOD"))
+                Doc_Count = ObjDataDoc.GetDocCountForTable(Request.QueryString.Get("TABNO"), DataTab.Rows(intRow)("TAB_ID"), DataTab.Rows(intRow)("TAB_TIMEPERIOD"))
             End If
 
             If Doc_Count = 0 Then
