@@ -291,12 +291,12 @@ Partial Public Class DataGridDataEntry_DataSummary
                             Dim chararray() As Char = FieldData.ToCharArray
                             Dim inti As Integer = chararray.Length
                             Dim inte As Integer
-                            Dim intchar As String
+                            Dim strFormat As String
                             inte = FieldDataAll(intCol + 1).ToString.Length
-                            intchar = FieldDataAll(intCol + 1)
+                            strFormat = FieldDataAll(intCol + 1)
                             Dim strRet As String = ""
-                            If (intchar(0).ToString = "#") Then
-                                FieldData = Val(FieldData).ToString(intchar)
+                            If (strFormat(0).ToString = "#") Then
+                                FieldData = Val(FieldData).ToString(strFormat)
                             Else
                                 While inte > 0
                                     If inti > 0 Then
@@ -310,11 +310,11 @@ Partial Public Class DataGridDataEntry_DataSummary
                                 inte = FieldDataAll(intCol + 1).ToString.Length
                                 While inte > 0
                                     Dim strChar As String
-                                    strChar = intchar(inte - 1).ToString()
+                                    strChar = strFormat(inte - 1).ToString()
                                     If strChar = Chr(34) Then
                                         inte = inte - 1
                                         While inte > 0
-                                            If intchar(inte - 1).ToString = Chr(34) Then
+                                            If strFormat(inte - 1).ToString = Chr(34) Then
                                                 Exit While
                                             End If
                                             FieldFormat(inte) = ""
@@ -327,7 +327,7 @@ Partial Public Class DataGridDataEntry_DataSummary
                                 inte = FieldDataAll(intCol + 1).ToString.Length
                                 While inte > 0
                                     Dim strChar As String
-                                    strChar = intchar(inte - 1).ToString()
+                                    strChar = strFormat(inte - 1).ToString()
                                     If strChar = "A" Then
                                     ElseIf strChar = "N" Then
                                     ElseIf strChar = "#" Then
@@ -337,24 +337,24 @@ Partial Public Class DataGridDataEntry_DataSummary
                                     ElseIf strChar = Chr(34) Then
                                         inte = inte - 1
                                         While inte > 0
-                                            If intchar(inte - 1).ToString = Chr(34) Then
+                                            If strFormat(inte - 1).ToString = Chr(34) Then
                                                 Exit While
                                             End If
-                                            FieldFormat(inte - 1) = intchar(inte - 1).ToString
+                                            FieldFormat(inte - 1) = strFormat(inte - 1).ToString
                                             inte = inte - 1
                                         End While
                                     End If
                                     inte = inte - 1
                                 End While
-                                intchar = ""
+                                strFormat = ""
                                 Dim i As Integer
 
                                 For i = 0 To FieldFormat.Length() - 1
                                     If Not IsNothing(FieldFormat(i)) Then
-                                        intchar = intchar & FieldFormat(i)
+                                        strFormat = strFormat & FieldFormat(i)
                                     End If
                                 Next
-                                FieldData = intchar
+                                FieldData = strFormat
                             End If
                         Else
                             FieldData = DataTab.Rows(intRow)(intCol)
