@@ -95,8 +95,7 @@ Partial Public Class DataGridDataEntry_DataSummary
     End Sub
 
     Public Function CheckTableActive(ByVal Table_No As Integer) As Integer
-        Dim intActive As Integer = oDgDe.ACTIVE_MMTABLEDEF(Table_No)
-        Return intActive
+        Return oDgDe.ACTIVE_MMTABLEDEF(Table_No)
     End Function
 #End Region
 
@@ -188,7 +187,6 @@ Partial Public Class DataGridDataEntry_DataSummary
 #End Region
 
     Function getTableXml(ByVal DataTab As DataTable, ByVal cur_page As Integer, ByVal PageSize As Integer, ByVal strFieldTypeList As String, Optional ByVal Tab_No As String = "", Optional ByVal FormatList As String = "") As String
-        Dim strXml As String
         Dim strRowXml As New StringBuilder
         Dim NoOfGridRow As Integer
         Dim StartInd As Integer
@@ -212,19 +210,16 @@ Partial Public Class DataGridDataEntry_DataSummary
 
         MMType = Tab_No
 
-        Dim strStr As String = strFieldTypeList
         Dim separator As Char() = New [Char](0) {","}
-        FieldTypeAll = strStr.Split(separator)
+        FieldTypeAll = strFieldTypeList.Split(separator)
 
         strFormatList = Session("strFormatList")
         If Not IsNothing(strFormatList) Then
-            Dim strStr1 As String = strFormatList
             Dim separator1 As Char() = New [Char](0) {"^"}
-            FieldDataAll = strStr1.Split(separator1)
+            FieldDataAll = strFormatList.Split(separator1)
         Else
-            Dim strStr2 As String = FormatList
             Dim separator2 As Char() = New [Char](0) {"^"}
-            FieldDataAll = strStr2.Split(separator2)
+            FieldDataAll = FormatList.Split(separator2)
         End If
 
         ObjDataDoc = New DocumentData(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
@@ -388,8 +383,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         Next
         strRowXml.Append("</rows>")
 
-        strXml = strRowXml.ToString
-        Return strXml
+        Return strRowXml.ToString
     End Function
 
 #Region "GetColumnList"
@@ -398,7 +392,6 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim dtColumndef As New DataTable
         Dim acolName As String = ""
         Dim ColumnName As String
-        Dim ReturnColumnList As String
         Dim dtdocData As DocumentData
 
         dtColumndef = oDgDe.SelColumnsMMColumndef(Table_No)
@@ -470,19 +463,15 @@ Partial Public Class DataGridDataEntry_DataSummary
 
         Session("strFormatList") = strFormatList
         SharedValues.SharedDDColumnNameList = acolName
-        ReturnColumnList = acolName
 
-        Return ReturnColumnList
+        Return acolName
     End Function
 #End Region
 
 #Region "FormatList"
     ' ****************Get Format List****************
     Private Function FormatList(ByVal TableNo As Integer, ByVal ColumnName As String) As String
-        Dim returnstr As String = ""
-        returnstr = oDgDe.FORMAT_MMCOLUMNDEF(TableNo, ColumnName)
-
-        Return returnstr
+        Return oDgDe.FORMAT_MMCOLUMNDEF(TableNo, ColumnName)
     End Function
 #End Region
 
@@ -644,7 +633,6 @@ Partial Public Class DataGridDataEntry_DataSummary
 #Region "Ajax_PageChange"
     <AjaxPro.AjaxMethod(AjaxPro.HttpSessionStateRequirement.ReadWrite)> _
     Public Function Ajax_PageChange(ByVal Cur_page As String, ByVal Tot_page As String, ByVal strFieldTypeList As String, ByVal Pagesize As Integer, Optional ByVal Tab_No As String = "") As String
-        Dim ReturnValue As String
         Dim IsPageChange As Boolean = False
 
         Dim aPageList As String
@@ -659,8 +647,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         End If
 
         aPageList = MakePageList(CInt(Cur_page), CInt(Tot_page))
-        ReturnValue = aPageList & "[##]" & ATableXml
-        Return ReturnValue
+        Return aPageList & "[##]" & ATableXml
     End Function
 #End Region
 
