@@ -779,15 +779,13 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim NodeNo As Integer
         Dim TimePeriod As String
         Dim TabID As String
-        Dim tempstr As String
 
         oDgDe = New BrateZo.Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
         'Get Respective Values from the DataTable
         NodeNo = SharedValues.SharedDataSummary.Rows(RowNo)("NODE_NO")
         TimePeriod = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_TIMEPERIOD")
         TabID = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_ID")
-        tempstr = Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
-        Ajax_OpenDataSheetPanel = tempstr
+        Ajax_OpenDataSheetPanel = Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
     End Function
 #End Region
 
@@ -797,16 +795,13 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim NodeNo As Integer
         Dim TimePeriod As String
         Dim TabID As String
-        Dim tempstr As String
 
         'Get Respective Values from the DataTable
         NodeNo = SharedValues.SharedDataSummary.Rows(RowNo)("NODE_NO")
         TimePeriod = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_TIMEPERIOD")
         TabID = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_ID")
 
-        tempstr = Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
-
-        Ajax_OpenDefineDocumentData = tempstr
+        Ajax_OpenDefineDocumentData = Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
 
     End Function
 #End Region
@@ -817,7 +812,6 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim NodeNo As Integer
         Dim TimePeriod As String
         Dim TabID As String
-        Dim tempstr As String
 
 
         'Get Respective Values from the DataTable
@@ -825,9 +819,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         TimePeriod = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_TIMEPERIOD")
         TabID = SharedValues.SharedDataSummary.Rows(RowNo)("TAB_ID")
 
-        tempstr = Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
-
-        Return tempstr
+        Return Table_No & "[#]" & TimePeriod & "[#]" & TabID & "[#]" & NodeNo
     End Function
 #End Region
 
