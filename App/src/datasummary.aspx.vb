@@ -664,7 +664,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         Dim rowno As Integer
         Dim i As Integer
         Dim TableNo As Integer
-        Dim NodeNo As String
+        Dim TabID As String
         Dim TP As String
         For i = 0 To strChk.Length - 1
             ' Check Grid Page Number and Selected Check Box to calc Actual Row Position
@@ -672,11 +672,11 @@ Partial Public Class DataGridDataEntry_DataSummary
 
             ' Get Column values from the shared data summary
             TableNo = intTabNo
-            NodeNo = SharedValues.SharedDataSummary.Rows(rowno)("TAB_ID")
+            TabID = SharedValues.SharedDataSummary.Rows(rowno)("TAB_ID")
             TP = SharedValues.SharedDataSummary.Rows(rowno)("TAB_TIMEPERIOD")
 
             ' Call Delete Method 
-            oDgDe.DeleteMMData(TableNo, NodeNo, TP)
+            oDgDe.DeleteMMData(TableNo, TabID, TP)
         Next
         ' Check For Inter Table 
         InTable = oDgDe.META_INTABLE(TableNo)
