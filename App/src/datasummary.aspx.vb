@@ -908,7 +908,7 @@ Partial Public Class DataGridDataEntry_DataSummary
 
         If FormatString <> "" And CtrlText <> "" Then
             If FormatString IsNot DBNull.Value Then
-                If Trim(FormatString.ToString) = "MM/DD/YY" Or Trim(FormatString) = "MM/DD/YYYY" Or Trim(FormatString) = "DD/MM/YY" Or Trim(FormatString) = "DD/MM/YYYY" Or Trim(FormatString) = "HH:MM" Or Trim(FormatString) = "HH:MM:SS" Or Trim(FormatString) = "DD MMM YY" Or Trim(FormatString) = "DD MMM YYYY" Or Trim(FormatString) = "MM DDD YY" Or Trim(FormatString) = "MM DDD YYYY" Then
+                If Trim(FormatString) = "MM/DD/YY" Or Trim(FormatString) = "MM/DD/YYYY" Or Trim(FormatString) = "DD/MM/YY" Or Trim(FormatString) = "DD/MM/YYYY" Or Trim(FormatString) = "HH:MM" Or Trim(FormatString) = "HH:MM:SS" Or Trim(FormatString) = "DD MMM YY" Or Trim(FormatString) = "DD MMM YYYY" Or Trim(FormatString) = "MM DDD YY" Or Trim(FormatString) = "MM DDD YYYY" Then
                     If Not CheckDateAndTime(CtrlText, FormatString) Then
                         Return "Error: Entry does not match format  " & CtrlText & ", Where  " & FormatString & "  is the format recorded in VALID_FORMAT "
                     Else
@@ -947,7 +947,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         matchString = "^"
         If (format.Length > 0) Then
             For inti = 0 To format.Length - 1
-                Select Case format.Substring(inti, 1).ToString
+                Select Case format.Substring(inti, 1)
                     Case "A"
                         matchString = matchString & "[A-Z]"
                     Case "N"
@@ -964,11 +964,11 @@ Partial Public Class DataGridDataEntry_DataSummary
                     Case Chr(34)
                         brac = "("
                         For T = inti + 1 To (format.Length - 1)
-                            ch1 = format.Substring(T, 1).ToString()
+                            ch1 = format.Substring(T, 1)
                             If ch1.ToString = Chr(34) Then
                                 Exit For
                             Else
-                                brac = brac & format.Substring(T, 1).ToString()
+                                brac = brac & format.Substring(T, 1)
                             End If
                         Next
                         brac = brac & ")?"
@@ -982,9 +982,9 @@ Partial Public Class DataGridDataEntry_DataSummary
 
         Dim regex_1 As Regex = New Regex(matchString, RegexOptions.IgnoreCase)
         If format.IndexOf("#") > -1 And format.IndexOf(",") > -1 Then
-            CheckTextFreeEntry = regex_1.IsMatch(txt.Replace(",", "").ToString())
+            CheckTextFreeEntry = regex_1.IsMatch(txt.Replace(",", ""))
         Else
-            CheckTextFreeEntry = regex_1.IsMatch(txt.ToString())
+            CheckTextFreeEntry = regex_1.IsMatch(txt)
         End If
         Return CheckTextFreeEntry
     End Function
@@ -995,34 +995,34 @@ Partial Public Class DataGridDataEntry_DataSummary
         Select Case format.ToUpper
             Case "MM/DD/YY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|1[012])[/](0?[1-9]|[12][0-9]|3[01])[/][0-9][0-9]$", RegexOptions.IgnoreCase)
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "MM/DD/YYYY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|1[012])[/](0?[1-9]|[12][0-9]|3[01])[/](19|20)[0-9][0-9]$")
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "DD/MM/YY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[/](0?[1-9]|1[012])[/][0-9][0-9]$")
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "DD/MM/YYYY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[/](0?[1-9]|1[012])[/](19|20)[0-9][0-9]$")
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "HH:MM"
                 Dim regex_1 As Regex = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9])$")
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "HH:MM:SS"
                 Dim regex_1 As Regex = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9]:[0-5][0-9])$")
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "DD MMM YY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[- /.](0?[1-9]|1[012]|jan|feb|mar|apr|may|jun|jul|aug|sep|oct|nov|dec)[- /.][0-9][0-9]\b", RegexOptions.IgnoreCase)
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "DD MMM YYYY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[- /.](0?[1-9]|1[012]|jan|feb|mar|apr|may|jun|jul|aug|sep|oct|nov|dec)[- /.](19|20)[0-9][0-9]\b", RegexOptions.IgnoreCase)
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "MM DDD YY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|1[012])[- /.](0?[1-9]|[12][0-9]|3[01]|sun|mon|tue|wed|thu|fri|sat)[- /.][0-9][0-9]\b", RegexOptions.IgnoreCase)
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
             Case "MM DDD YYYY"
                 Dim regex_1 As Regex = New Regex("^(0?[1-9]|1[012])[- /.](0?[1-9]|[12][0-9]|3[01]|sun|mon|tue|wed|thu|fri|sat)[- /.](19|20)[0-9][0-9]\b", RegexOptions.IgnoreCase)
-                CheckDateAndTime = regex_1.IsMatch(txt.ToString())
+                CheckDateAndTime = regex_1.IsMatch(txt)
         End Select
         Return CheckDateAndTime
     End Function
