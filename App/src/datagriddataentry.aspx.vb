@@ -1703,7 +1703,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim sChar As Char
         If ColFormat.IndexOf("#") = 0 Then
             If Colvalue.Contains(".") = True Then
-                Dim array As System.Array = Colvalue.ToString.Split(".")
+                Dim array As System.Array = Colvalue.Split(".")
                 If array(1).ToString = "00" Then
                     Colvalue = array(0).ToString
                 End If
@@ -1726,7 +1726,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                         '''Repeat the Loop
                     Loop
                     If VarChar <> "" Then
-                        Colvalue = Colvalue.ToString.Replace(VarChar, "")
+                        Colvalue = Colvalue.Replace(VarChar, "")
                     End If
                     VarChar = ""
                 End If
@@ -1798,9 +1798,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
             regexp = New Regex(patt, RegexOptions.IgnoreCase)
 
             If format.IndexOf("#") > -1 And format.IndexOf(",") > -1 Then
-                check = regexp.IsMatch(txt.Replace(",", "").ToString)
+                check = regexp.IsMatch(txt.Replace(",", ""))
             Else
-                check = regexp.IsMatch(txt.ToString)
+                check = regexp.IsMatch(txt)
             End If
 
         ElseIf type = "D" Or type = "T" Then
@@ -1808,10 +1808,10 @@ Public Class DataGridDataEntry_DataGridDataEntry
             Dim UFormat As String = format.ToUpper
             If UFormat = "HH:MM" Then
                 regexp = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9])$")
-                check = regexp.IsMatch(txt.ToString)
+                check = regexp.IsMatch(txt)
             ElseIf UFormat = "HH:MM:SS" Then
                 regexp = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9]:[0-5][0-9])$")
-                check = regexp.IsMatch(txt.ToString)
+                check = regexp.IsMatch(txt)
             End If
         End If
         ValidEntry = ""
