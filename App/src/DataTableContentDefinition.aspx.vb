@@ -61,11 +61,8 @@ Partial Class Table_DataTableContentDefinition
 
     Private Function GetTableDescription(ByVal Table_No As Integer) As String
 
-        Dim TableDesc As String = ""
-
         oPseduoTable = New BrateZo.PseudoTables(Provider, con)
-        TableDesc = oPseduoTable.GetTableDescription(Table_No)
-        Return TableDesc
+        Return oPseduoTable.GetTableDescription(Table_No)
 
     End Function
 
@@ -544,7 +541,6 @@ Partial Class Table_DataTableContentDefinition
                              ByVal ShowX, ByVal EntryLabel, ByVal MaxLen, ByVal Format, ByVal EntryList, ByVal ValidTable, _
                              ByVal ValidCol, ByVal VDisplay, ByVal Mandatory, ByVal Cal, ByVal DataFilter, ByVal ShowSummary) As String
 
-        Dim htmlout As String
         Dim StrID As String
         Dim Allrows() As DataRow
         Dim NewDataRow As DataRow
@@ -742,9 +738,7 @@ Partial Class Table_DataTableContentDefinition
 
 
         MMDataTable1.RenderControl(HTW)
-        htmlout = SW.ToString()
-
-        Return htmlout
+        Return SW.ToString()
 
     End Function
 
@@ -919,9 +913,7 @@ Partial Class Table_DataTableContentDefinition
     ''' This function is not called by any method. Just declared and intialized here
     ''' </summary>
     Function MM_GetFileName(ByVal filename As String) As String
-        Dim filenamestring As String
-        filenamestring = filename.Substring(filename.LastIndexOf("\") + 1)
-        Return filenamestring
+        Return filename.Substring(filename.LastIndexOf("\") + 1)
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -951,13 +943,10 @@ Partial Class Table_DataTableContentDefinition
                 fs.Dispose()
             End If
             Dim projBL As New MMComLib11Vx.CommanClass_MMData
-            Dim proj As String = projBL.MM_GetProjectColumns(FilePath)
-            Return proj
+            Return projBL.MM_GetProjectColumns(FilePath)
         Else
-            Dim docxName As String = DocNo
             Dim projBL As New MMComLib11Vx.CommanClass_MMData
-            Dim proj As String = projBL.MM_GetProjectColumns(docxName)
-            Return proj
+            Return projBL.MM_GetProjectColumns(DocNo)
         End If
 
     End Function
@@ -1010,8 +999,7 @@ Partial Class Table_DataTableContentDefinition
 
     <AjaxPro.AjaxMethod()> _
     Public Function MM_GetProjectColumns(ByVal FilePath As String) As String
-        Dim excel As String = ""
-        Return excel
+        Return ""
     End Function
 
     <AjaxPro.AjaxMethod()> _
