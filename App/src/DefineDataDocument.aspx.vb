@@ -152,7 +152,7 @@ Partial Public Class Document_DefineDataDocument
         Try
             CheckDocumentAccessible = True
         Catch ex As Exception
-            lblError.Text = ex.Message.ToString
+            lblError.Text = ex.Message
             lblError.Visible = True
             CheckDocumentAccessible = False
         End Try
@@ -162,7 +162,7 @@ Partial Public Class Document_DefineDataDocument
         ValidBrowsedDocument = True
         If updFile.HasFile Then
             'Check file extension
-            If Not CheckValidDocumentType(Right(updFile.FileName.ToString, 3), drpDocumentType.SelectedValue.ToString) Then
+            If Not CheckValidDocumentType(Right(updFile.FileName, 3), drpDocumentType.SelectedValue) Then
                 lblError.Text = "WARNING: File selected is a different type than the catalogue assumes."
                 lblError.Visible = True
                 ValidBrowsedDocument = False
