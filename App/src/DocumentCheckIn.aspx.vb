@@ -123,7 +123,7 @@ Public Class Document_DocumentCheckIn
         Dim ValidDoc As Boolean = True
         If FileUpd.HasFile Then
 
-            If CheckValidDocumentType(Right(FileUpd.FileName.ToString, 3), DtDocument.Rows(0)("DOC_TYPE")) <> True Then
+            If CheckValidDocumentType(Right(FileUpd.FileName, 3), DtDocument.Rows(0)("DOC_TYPE")) <> True Then
                 lblError.Text = "WARNING: File selected is a different type than the catalogue assumes."
                 lblError.Visible = True
                 ValidDoc = False
@@ -194,7 +194,7 @@ Public Class Document_DocumentCheckIn
 
             ValidDoc = True
         Catch ex As Exception
-            lblError.Text = ex.Message.ToString
+            lblError.Text = ex.Message
             lblError.Visible = True
             ValidDoc = False
 
@@ -258,7 +258,7 @@ Public Class Document_DocumentCheckIn
 
         DOC_SYNOPSIS = IIf(txtSynopsis.Text.Trim().Trim().Length > 0, txtSynopsis.Text.Trim(), Nothing)
 
-        UPLOAD_FILE_URL = IIf(FileUpd.FileName.ToString().Trim().Length > 0, FileUpd.PostedFile.FileName.ToString().Trim(), Nothing)
+        UPLOAD_FILE_URL = IIf(FileUpd.FileName.Trim().Length > 0, FileUpd.PostedFile.FileName.Trim(), Nothing)
 
         If IsDBNull(DtDocument.Rows(0)("VERSION")) Then
             lblError.Text = "Version is not specified. Please specify a document version"
@@ -289,11 +289,11 @@ Public Class Document_DocumentCheckIn
             End If
             'If the file is being uplaoded from server then only update last modified date
             If Not UPLOAD_FILE_URL Is Nothing Then
-                DOC_LAST_MODIFIED_DATE = System.IO.File.GetLastWriteTime(FileUpd.FileName.ToString())
+                DOC_LAST_MODIFIED_DATE = System.IO.File.GetLastWriteTime(FileUpd.FileName)
             End If
 
             ObjDocument.UpdateMMDocumentForCheckIn(TransactionList, ParamDocNo, DOC_LAST_MODIFIED_DATE, _
-            Now(), "I", UserID, UserID, FileUpd.FileName.ToString(), DOC_VERSION, DOC_SYNOPSIS)
+            Now(), "I", UserID, UserID, FileUpd.FileName, DOC_VERSION, DOC_SYNOPSIS)
             RESULTID = ObjDocument.ExecuteCheckInTransction(TransactionList)
 
             If RESULTID = -1 Then
@@ -373,7 +373,7 @@ Public Class Document_DocumentCheckIn
         DOC_LAST_MODIFIED_DATE = Nothing 'we'll try saving the file lastmodified date
         DOC_VERSION = IIf(txtDocumentVersion.Text.Trim.Trim.Length > 0, txtDocumentVersion.Text.Trim, Nothing)
         DOC_SYNOPSIS = IIf(txtSynopsis.Text.Trim().Trim().Length > 0, txtSynopsis.Text.Trim(), Nothing)
-        UPLOAD_FILE_URL = IIf(FileUpd.FileName.ToString().Trim().Length > 0, FileUpd.PostedFile.FileName.ToString().Trim(), Nothing)
+        UPLOAD_FILE_URL = IIf(FileUpd.FileName.Trim().Length > 0, FileUpd.PostedFile.FileName.Trim(), Nothing)
 
         Try
             Dim RESULTID As Integer = 0
@@ -405,7 +405,7 @@ Public Class Document_DocumentCheckIn
                 End If
 
                 If Not UPLOAD_FILE_URL Is Nothing Then
-                    DOC_LAST_MODIFIED_DATE = System.IO.File.GetLastWriteTime(FileUpd.FileName.ToString())
+                    DOC_LAST_MODIFIED_DATE = System.IO.File.GetLastWriteTime(FileUpd.FileName)
                 End If
 
                 ObjDocument.UpdateMMDocumentForCheckIn(TransactionList, ParamDocNo, DOC_LAST_MODIFIED_DATE, _
