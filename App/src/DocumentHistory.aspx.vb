@@ -25,12 +25,12 @@ Partial Class Document_DocumentHistory
 
     Private Sub LoadDOCHistoryData(ByVal DOC_NO As Int32)
         Dim oDocHistDT As New DataTable
-        Dim VersionNo As String = ""
+        Dim DocRefAndDescription As String = ""
 
         oDocument = New Document(Provider, Connection)
-        VersionNo = oDocument.GetDocRefAndDescriptionForDOCHist(DOC_NO)
-        If (Len(VersionNo) > 0) Then
-            lblDocRefAndDescription.Text = VersionNo
+        DocRefAndDescription = oDocument.GetDocRefAndDescriptionForDOCHist(DOC_NO)
+        If (Len(DocRefAndDescription) > 0) Then
+            lblDocRefAndDescription.Text = DocRefAndDescription
         End If
 
         oDocHistDT = oDocument.GetMMDOCHISTForDocument(DOC_NO)
