@@ -356,11 +356,11 @@ Partial Class Document_DocumentRejectionApproval
             MMDocRejectionApprovGrd.GridReadOnly = True
         End If
         BindDocReviewDataToGrid(ParamModeType)
-        Dim useless As System.IO.StringWriter = New System.IO.StringWriter()
-        Dim hw As New System.Web.UI.HtmlTextWriter(useless)
+        Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
+        Dim hw As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw)
         Dim str As String
-        str = useless.ToString()
+        str = GridWriter.ToString()
         Return (str)
     End Function
 
@@ -407,10 +407,10 @@ Partial Class Document_DocumentRejectionApproval
         MMDocRejectionApprovGrd.DataSource = DtForAjax.DefaultView.ToTable
         MMDocRejectionApprovGrd.GridModeType = GridModeType
         MMDocRejectionApprovGrd.DataBind()
-        Dim useless2 As System.IO.StringWriter = New System.IO.StringWriter()
-        Dim hw2 As New System.Web.UI.HtmlTextWriter(useless2)
+        Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
+        Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw2)
-        ReturnValue = useless2.ToString()
+        ReturnValue = GridWriter.ToString()
 
         'Return to the control
         Return (ReturnValue)
@@ -461,11 +461,11 @@ Partial Class Document_DocumentRejectionApproval
         MMDocRejectionApprovGrd.DataSource = DtForAjax.DefaultView.ToTable
         MMDocRejectionApprovGrd.GridModeType = GridModeType
         MMDocRejectionApprovGrd.DataBind()
-        Dim useless2 As System.IO.StringWriter = New System.IO.StringWriter()
-        Dim hw2 As New System.Web.UI.HtmlTextWriter(useless2)
+        Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
+        Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
 
         MMDocRejectionApprovGrd.RenderControl(hw2)
-        ReturnValue = useless2.ToString()
+        ReturnValue = GridWriter.ToString()
 
         'Return to the control
         Return (ReturnValue)
@@ -539,11 +539,11 @@ Partial Class Document_DocumentRejectionApproval
         MMDocRejectionApprovGrd.DataSource = DtForAjax.DefaultView.ToTable
         MMDocRejectionApprovGrd.GridModeType = GridModeType
         MMDocRejectionApprovGrd.DataBind()
-        Dim useless2 As System.IO.StringWriter = New System.IO.StringWriter()
-        Dim hw2 As New System.Web.UI.HtmlTextWriter(useless2)
+        Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
+        Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw2)
         Dim str As String
-        str = useless2.ToString()
+        str = GridWriter.ToString()
         'Return to the control
         Return (str)
     End Function
