@@ -359,9 +359,7 @@ Partial Class Document_DocumentRejectionApproval
         Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
         Dim hw As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw)
-        Dim str As String
-        str = GridWriter.ToString()
-        Return (str)
+        Return (GridWriter.ToString())
     End Function
 
     ''' <summary>
@@ -377,7 +375,6 @@ Partial Class Document_DocumentRejectionApproval
     <AjaxPro.AjaxMethod()> _
     Public Function DeleteValueTempTable(ByVal CommentNo As String, ByVal DocNo As Integer, ByVal UserID As String, ByVal Version As String, ByVal GridModeType As String) As String
         Dim countRow As Integer
-        Dim ReturnValue As String
         Dim DtForAjax As New DataTable
         Dim CommmentNumber As Integer
 
@@ -410,10 +407,9 @@ Partial Class Document_DocumentRejectionApproval
         Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
         Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw2)
-        ReturnValue = GridWriter.ToString()
 
         'Return to the control
-        Return (ReturnValue)
+        Return (GridWriter.ToString())
     End Function
 
     ''' <summary>
@@ -432,7 +428,6 @@ Partial Class Document_DocumentRejectionApproval
     Public Function UpdateShareTableForValueChange(ByVal Comment As String, ByVal PageTaskSection As String, ByVal Type As String, ByVal ReviewComment As String, ByVal Status As String, ByVal AcceptRejectNotes As String, ByVal GridModeType As String) As String
 
         Dim countRow As Integer
-        Dim ReturnValue As String
         Dim DtForAjax As DataTable
         Try
             ' set the filter string to find the row for the specified instance number
@@ -465,10 +460,9 @@ Partial Class Document_DocumentRejectionApproval
         Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
 
         MMDocRejectionApprovGrd.RenderControl(hw2)
-        ReturnValue = GridWriter.ToString()
 
         'Return to the control
-        Return (ReturnValue)
+        Return (GridWriter.ToString())
     End Function
 
     ''' <summary>
@@ -542,10 +536,8 @@ Partial Class Document_DocumentRejectionApproval
         Dim GridWriter As System.IO.StringWriter = New System.IO.StringWriter()
         Dim hw2 As New System.Web.UI.HtmlTextWriter(GridWriter)
         MMDocRejectionApprovGrd.RenderControl(hw2)
-        Dim str As String
-        str = GridWriter.ToString()
         'Return to the control
-        Return (str)
+        Return (GridWriter.ToString())
     End Function
 
     ''' <summary>
