@@ -870,24 +870,24 @@ Partial Class Document_DocumentRejectionApproval
         Dim dsDocRef As DataTable
         Dim dtForDocReview As DataTable
         Dim dtForUser As DataTable
-        Dim ponditemExist As Boolean
+        Dim PendingItemExist As Boolean
         Dim drDocReview As DataRow
         Dim drDocRvwCmnt As DataRow
         Dim strVersion As String
 
         dtForDocReview = SharedValues.SharedDocRejectionApprovalDt
         dtForDocReview.DefaultView.RowFilter = "STATUS = 'P'"
-        ponditemExist = False
+        PendingItemExist = False
 
 
         For Each drDocReview In dtForDocReview.Rows
             If (CType(drDocReview("STATUS").ToString.ToUpper(), String)) = "P" Then
-                ponditemExist = True
+                PendingItemExist = True
                 Exit For
             End If
         Next
 
-        If ponditemExist = False Then
+        If PendingItemExist = False Then
             TransactionList = New ArrayList
 
             If objDocument.ALERT_EXISTS_FOR_DOC_REVIEW(UserId, ParamDocNo, "P") Then
