@@ -717,7 +717,7 @@ Partial Class Document_DocumentRejectionApproval
             ImageByteData = New Byte((imageLen - 1)) {}
 
             SharedValues.Content = FileUpd.PostedFile.ContentType
-            ImageStrm.Read(ImageByteData, 0, CType(imageLen, Integer))
+            ImageStrm.Read(ImageByteData, 0, imageLen)
             SharedValues.ImageData = ImageByteData
             Dim FileName As String
             FileName = Mid(FileUpd.Value.ToString, FileUpd.Value.ToString.LastIndexOf("\") + 2)
@@ -881,7 +881,7 @@ Partial Class Document_DocumentRejectionApproval
 
 
         For Each drDocReview In dtForDocReview.Rows
-            If (CType(drDocReview("STATUS").ToString.ToUpper(), String)) = "P" Then
+            If (drDocReview("STATUS").ToString.ToUpper()) = "P" Then
                 PendingItemExist = True
                 Exit For
             End If
