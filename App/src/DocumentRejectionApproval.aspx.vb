@@ -511,7 +511,7 @@ Partial Class Document_DocumentRejectionApproval
             SharedValues.SharedDocReviewMaxCommentNo = CommentNumber
         End If
         NewCommentRow = SharedValues.SharedDocRejectionApprovalDt.NewRow
-        NewCommentRow("NUMBER") = AuthorCode.ToString().Trim() + "-" + CommentNumber.ToString()
+        NewCommentRow("NUMBER") = AuthorCode.Trim() + "-" + CommentNumber.ToString()
         NewCommentRow("PAGE_SECTION") = NewRowPageTaskSection
         NewCommentRow("TYPE") = NewRowType
         NewCommentRow("COMMENT") = NewRowReviewComment
@@ -720,7 +720,7 @@ Partial Class Document_DocumentRejectionApproval
             ImageStrm.Read(ImageByteData, 0, imageLen)
             SharedValues.ImageData = ImageByteData
             Dim FileName As String
-            FileName = Mid(FileUpd.Value.ToString, FileUpd.Value.ToString.LastIndexOf("\") + 2)
+            FileName = Mid(FileUpd.Value, FileUpd.Value.LastIndexOf("\") + 2)
             ' Check whether the file is alerady Exist or not
             DocVBLOBDT = objDocument.SELECT_DOC_REVIEW_BLOB(ParamDocNo, lblDocumentVersion.Text, UserId)
             If Not DocVBLOBDT Is Nothing Then
