@@ -369,14 +369,14 @@ Partial Class Document_DocumentReviewApproval
         Dim Status As String = Nothing
         Dim ActionDate, ExpiryDate As Object
         Dim UserId As Integer
-        Dim statusByLogin As Object
+        Dim DocVersion As Object
         Dim ReviewValue, ApproveValue As Object
         Dim ReviewStatus As String = ""
 
         TransactionList = New ArrayList()
 
         DocNo = ParamDocNo
-        statusByLogin = lblDocumentVersion.Text
+        DocVersion = lblDocumentVersion.Text
         Status = drpAction.SelectedValue
         If (drpAction.SelectedValue = "R" Or drpAction.SelectedValue = "A") Then
             ReviewApproveFor = drpAction.SelectedValue
@@ -415,7 +415,7 @@ Partial Class Document_DocumentReviewApproval
                         ReviewedOn = Now
                     End If
 
-                    objDocument.INS_MMDOCREVIEW(TransactionList, DocNo, UserId, ReviewValue, ApproveValue, statusByLogin, ActionDate, Status, ReviewStatus, ReviewedOn, ExpiryDate, False)
+                    objDocument.INS_MMDOCREVIEW(TransactionList, DocNo, UserId, ReviewValue, ApproveValue, DocVersion, ActionDate, Status, ReviewStatus, ReviewedOn, ExpiryDate, False)
                 End If
                 If (RowArray.Item("RECORD_STATUS").ToString() = "M") Then
                     ReviewValue = IIf(RowArray.Item("REVIEW") = True, "Y", "N")
