@@ -152,14 +152,12 @@ Partial Class Document_DocumentReviewApproval
         Dim ForwardUserId As String = ""
         Dim dt As DataTable
         Dim ForwardNmae As String = ""
-        Dim result As String
         dt = objUser.SEL_REV_APROV_OOF_USER(str)
         If dt.Rows.Count > 0 Then
             ForwardUserId = dt.Rows(0).Item("FORWARD_USER_ID").ToString()
             ForwardNmae = dt.Rows(0).Item("FORWARD_DESC").ToString()
         End If
-        result = userStatus & "##" & ForwardUserId & "##" & ForwardNmae
-        Return result
+        Return userStatus & "##" & ForwardUserId & "##" & ForwardNmae
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -253,8 +251,7 @@ Partial Class Document_DocumentReviewApproval
         Dim CustomGridOutput As StringWriter = New StringWriter()
         Dim CustomGridHtmlWriter As HtmlTextWriter = New HtmlTextWriter(CustomGridOutput)
         MMDocRvwApprovGrd.RenderControl(CustomGridHtmlWriter)
-        Dim strGridHtml As String = CustomGridOutput.ToString()
-        Return strGridHtml
+        Return CustomGridOutput.ToString()
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -313,8 +310,7 @@ Partial Class Document_DocumentReviewApproval
         Dim CustomGridOutput As StringWriter = New StringWriter()
         Dim CustomGridHtmlWriter As HtmlTextWriter = New HtmlTextWriter(CustomGridOutput)
         MMDocRvwApprovGrd.RenderControl(CustomGridHtmlWriter)
-        Dim strGridHtml As String = CustomGridOutput.ToString()
-        Return strGridHtml
+        Return CustomGridOutput.ToString()
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -324,7 +320,6 @@ Partial Class Document_DocumentReviewApproval
         objCommon = New CommonFunctions(Provider, connection)
         objUser = New User(Provider, connection)
 
-        Dim strGridHtml As String
         Dim SharedDocReviewApprovalDt As New DataTable
 
         Try
@@ -354,8 +349,7 @@ Partial Class Document_DocumentReviewApproval
         Dim CustomGridOutput As StringWriter = New StringWriter()
         Dim CustomGridHtmlWriter As HtmlTextWriter = New HtmlTextWriter(CustomGridOutput)
         MMDocRvwApprovGrd.RenderControl(CustomGridHtmlWriter)
-        strGridHtml = CustomGridOutput.ToString()
-        Return strGridHtml
+        Return CustomGridOutput.ToString()
     End Function
 
 #End Region
