@@ -807,48 +807,48 @@ Partial Class Nodal_Display_Documents
     Private Sub MMDocGrd_ImageClick(ByVal sender As Object, ByVal e As ZenleVan.MMGrid.MM_Event_Args)
 
         'This is the click event ( e.EventID) for the imagebuttons coming from the image column
-        Dim tempstring As String
-        Dim VariablePassOn As String
+        Dim ImageID As String
+        Dim DocNo As String
         If Not IsNothing(Request.QueryString("FEV")) Then
-            VariablePassOn = sender.parent.parent.Cells(2).Text
+            DocNo = sender.parent.parent.Cells(2).Text
         Else
-            VariablePassOn = sender.parent.parent.Cells(1).Text
+            DocNo = sender.parent.parent.Cells(1).Text
         End If
-        tempstring = sender.ID.ToString()
-        If tempstring = "MMDocPropImg" Then
+        ImageID = sender.ID.ToString()
+        If ImageID = "MMDocPropImg" Then
             If Not IsNothing(Request.QueryString("FEV")) Then
-                Response.Redirect("Document/DocumentProperties.aspx?FEV=MaxNodalDoc&RefNo=" & CType(VariablePassOn, Integer))
+                Response.Redirect("Document/DocumentProperties.aspx?FEV=MaxNodalDoc&RefNo=" & CType(DocNo, Integer))
             Else
-                Response.Redirect("Document/DocumentProperties.aspx?RefNo=" & CType(VariablePassOn, Integer))
+                Response.Redirect("Document/DocumentProperties.aspx?RefNo=" & CType(DocNo, Integer))
             End If
 
-        ElseIf tempstring = "MMBlueEyeImg" Or tempstring = "MMGreenEyeImg" Then
+        ElseIf ImageID = "MMBlueEyeImg" Or ImageID = "MMGreenEyeImg" Then
 
             If Not IsNothing(Request.QueryString("FEV")) Then
-                Response.Redirect("Alert/WatchDocument.aspx?FEV=MaxNodalDoc&NodalRequest=Y&Type=D&RefNo=" & CType(VariablePassOn, Integer))
+                Response.Redirect("Alert/WatchDocument.aspx?FEV=MaxNodalDoc&NodalRequest=Y&Type=D&RefNo=" & CType(DocNo, Integer))
             Else
-                Response.Redirect("Alert/WatchDocument.aspx?Type=D&RefNo=" & CType(VariablePassOn, Integer))
+                Response.Redirect("Alert/WatchDocument.aspx?Type=D&RefNo=" & CType(DocNo, Integer))
             End If
-        ElseIf tempstring = "MMReadInImg" Then
+        ElseIf ImageID = "MMReadInImg" Then
 
-            Response.Redirect("./Document/DocumentTempalteDownload.aspx?NodalDOC=Y&DOC_NO=" & VariablePassOn)
-        ElseIf tempstring = "MMGrantGreenImg" Then
+            Response.Redirect("./Document/DocumentTempalteDownload.aspx?NodalDOC=Y&DOC_NO=" & DocNo)
+        ElseIf ImageID = "MMGrantGreenImg" Then
             If Not IsNothing(Request.QueryString("FEV")) Then
-                Response.Redirect("./Common/Grant.aspx?FEV=MaxNodalDoc&GrantRef=" & VariablePassOn & "&GrantType=D")
+                Response.Redirect("./Common/Grant.aspx?FEV=MaxNodalDoc&GrantRef=" & DocNo & "&GrantType=D")
             Else
-                Response.Redirect("./Common/Grant.aspx?GrantRef=" & VariablePassOn & "&GrantType=D")
+                Response.Redirect("./Common/Grant.aspx?GrantRef=" & DocNo & "&GrantType=D")
             End If
-        ElseIf tempstring = "MMCheckOutImg" Then
-            Response.Redirect("./Document/DocumentTempalteDownload.aspx?DOC_NO=" & VariablePassOn & "&DOC_CHECK_OUT=Y")
-        ElseIf tempstring = "MMCheckInImg" Then
+        ElseIf ImageID = "MMCheckOutImg" Then
+            Response.Redirect("./Document/DocumentTempalteDownload.aspx?DOC_NO=" & DocNo & "&DOC_CHECK_OUT=Y")
+        ElseIf ImageID = "MMCheckInImg" Then
             If Not IsNothing(Request.QueryString("FEV")) Then
-                Response.Redirect("./Document/DocumentCheckIn.aspx?FEV=MaxNodalDoc&DOC_NO=" & CType(VariablePassOn, Integer) & "&CallerPage=MaxNodalDoc")
+                Response.Redirect("./Document/DocumentCheckIn.aspx?FEV=MaxNodalDoc&DOC_NO=" & CType(DocNo, Integer) & "&CallerPage=MaxNodalDoc")
             Else
-                Response.Redirect("./Document/DocumentCheckIn.aspx?DOC_NO=" & CType(VariablePassOn, Integer) & "&CallerPage=Home")
+                Response.Redirect("./Document/DocumentCheckIn.aspx?DOC_NO=" & CType(DocNo, Integer) & "&CallerPage=Home")
             End If
 
-        ElseIf tempstring = "MMDeleteEyeImg" Then
-            DELETE_DOCUMENT(Integer.Parse(VariablePassOn))
+        ElseIf ImageID = "MMDeleteEyeImg" Then
+            DELETE_DOCUMENT(Integer.Parse(DocNo))
             If IsNothing(Request.QueryString("FEV")) Then
                 Response.Redirect("NodalDisplay.aspx?Nodal_ID=" & NodalID)
             Else
