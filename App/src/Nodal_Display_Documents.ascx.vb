@@ -920,10 +920,7 @@ Partial Class Nodal_Display_Documents
 #Region "MM Document Functions"
 
     Private Function CreateScript(ByVal URL As String, ByVal Height As Integer, ByVal Width As Integer, ByVal Type As String, ByVal RefNo As Integer, Optional ByVal GridItemID As String = "") As String
-        Dim constr As String
-        constr = "'" + URL + "?Type=" + Type + "&RefNo=" + CType(RefNo, String) + "','','width=" + CType(Width, String) + ",height=" + CType(Height, String) + ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0';"
-        CreateScript = constr
-        Return CreateScript
+        Return "'" + URL + "?Type=" + Type + "&RefNo=" + CType(RefNo, String) + "','','width=" + CType(Width, String) + ",height=" + CType(Height, String) + ",status=no,toolbar=0,location=0,menubar=0,titlebar=0,resizable=0,addressbar=0';"
     End Function
 
 #End Region
