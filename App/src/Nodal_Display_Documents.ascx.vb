@@ -34,12 +34,12 @@ Partial Class Nodal_Display_Documents
         'Checks if document details page needs to be maximised or minimised.
         If Not IsNothing(Request.QueryString("DM")) Then
 
-            If Request.QueryString("DM").ToString = "MIN" Then
+            If Request.QueryString("DM") = "MIN" Then
                 If Not cs.IsStartupScriptRegistered(Me.GetType(), "MinimizeWindowNodal") Then
                     cs.RegisterStartupScript(Me.GetType(), "MinimizeWindowNodal", "javascript:MinimizeWindowNodal('TDData0','TDData','TDData2');", True)
                 End If
 
-            ElseIf Request.QueryString("DM").ToString = "MAX" Then
+            ElseIf Request.QueryString("DM") = "MAX" Then
 
                 If Request.QueryString("Nodal_ID") <> "" Then
                     Nodal_ID = Request.QueryString("Nodal_ID")
@@ -93,28 +93,28 @@ Partial Class Nodal_Display_Documents
                 LoadUserOwnedByNode()
             End If
             If Not IsNothing(Request.QueryString("DTV")) Then
-                drpDocumentType.SelectedValue = Request.QueryString("DTV").ToString
+                drpDocumentType.SelectedValue = Request.QueryString("DTV")
                 BindGrid_ComboSelectIndexChanged()
             End If
             If Not IsNothing(Request.QueryString("DAV")) Then
-                drpDocumentAccess.SelectedValue = Request.QueryString("DAV").ToString
+                drpDocumentAccess.SelectedValue = Request.QueryString("DAV")
                 BindGrid_ComboSelectIndexChanged()
             End If
 
         Else
-            If drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-1" Then
+            If drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-1" Then
                 ShowDocCheckedOutToMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-2" Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-2" Then
                 ShowDocCreatedByMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-3" Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-3" Then
                 ShowDocLastSubmittedByMe()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-4" Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-4" Then
                 ShowDocNeedToReviewApprove()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-5" Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-5" Then
                 ShowDocForTheNode()
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-6" Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) And Me.ViewState("DocumentNode").ToString = "-6" Then
 
-            ElseIf drpDocumentAccess.SelectedValue.ToString = CType(Me.ViewState("DocumentNode"), String) Then
+            ElseIf drpDocumentAccess.SelectedValue = CType(Me.ViewState("DocumentNode"), String) Then
                 TraverseNodeTreeForNode()
             End If
         End If
@@ -244,7 +244,7 @@ Partial Class Nodal_Display_Documents
         Dim Rettoken As String
         Dim ParentString As String = ""
         NodeArrQue = New Queue
-        ParentString = drpDocumentAccess.SelectedValue.ToString
+        ParentString = drpDocumentAccess.SelectedValue
         DT_ChildNodes = oCommonFunction.SELECT_MMNODESTRUCTURE_CHILDNODES(drpDocumentAccess.SelectedValue, Nothing, False)
 
         If Not DT_ChildNodes Is Nothing AndAlso DT_ChildNodes.Rows.Count > 0 Then
