@@ -16,9 +16,7 @@ Partial Class Table_Editdatasheet
     Inherits System.Web.UI.Page
 #Region "Recalculation"
     Function RequiredFormat(ByVal DateFormat As String, ByVal DateValue As Object)
-        Dim strDocType As Object
-        strDocType = DateValue
-        Return strDocType
+        Return DateValue
     End Function
 
     <AjaxPro.AjaxMethod()> _
@@ -34,9 +32,7 @@ Partial Class Table_Editdatasheet
         Valid_Format = rdr("Valid_Format").ToString()
         rdr.Dispose()
         RowCalcObj.Start_RowCalculation(tabno, tid, TP, ColName, ColValue, Valid_Format)
-        Dim str As String
-        str = "0"
-        Return str
+        Return "0"
     End Function
     <AjaxPro.AjaxMethod()> _
             Public Function StoreSubGrid(ByVal tabno As Integer, ByVal tid As String, ByVal TP As String, ByVal ColName As String, ByVal ColValue As String, ByVal nodeno As String) As String
@@ -80,9 +76,7 @@ Partial Class Table_Editdatasheet
             SubGridTD.Rows.Add(dr)
             SubGridTD.AcceptChanges()
         End If
-        Dim str As String
-        str = ""
-        Return str
+        Return ""
     End Function
     ' Save Data: the sheet's cells (pairs of column name and value) into its row, then the sub-grid cells kept in SubGridTD.
     <AjaxPro.AjaxMethod()> _
