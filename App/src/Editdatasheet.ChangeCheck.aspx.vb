@@ -38,7 +38,7 @@ Partial Public Class Table_Editdatasheet
 
         varChange = "Not Changed"
 
-        For i = 0 To CInt(Arr.Count - 1)
+        For i = 0 To Arr.Count - 1
             ' Each entry is a pair of column name and value. Hashtable keys are case-sensitive, so
             ' stored column names must be upper case to match.
             varTable = Arr(i)(0).ToString().ToUpper().Trim()
