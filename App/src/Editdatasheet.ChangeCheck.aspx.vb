@@ -11,7 +11,7 @@ Partial Public Class Table_Editdatasheet
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         oTable = New BrateZo.PseudoTables(Provider, Connection)
 
-        Dim varTable, varCol As String
+        Dim ColName, ColValue As String
         Dim dt As DataTable
         Dim table As New Hashtable
         Dim idx As Integer
@@ -41,17 +41,17 @@ Partial Public Class Table_Editdatasheet
         For i = 0 To Arr.Count - 1
             ' Each entry is a pair of column name and value. Hashtable keys are case-sensitive, so
             ' stored column names must be upper case to match.
-            varTable = Arr(i)(0).ToString().ToUpper().Trim()
-            varCol = Arr(i)(1).ToString().ToUpper().Trim()
+            ColName = Arr(i)(0).ToString().ToUpper().Trim()
+            ColValue = Arr(i)(1).ToString().ToUpper().Trim()
 
-            If table.ContainsKey(varTable) Then
-                If varTable.IndexOf("VALUE") <> "-1" AndAlso varCol <> "" Then
+            If table.ContainsKey(ColName) Then
+                If ColName.IndexOf("VALUE") <> "-1" AndAlso ColValue <> "" Then
                     ' Columns named with VALUE compare as numbers, so "5.50" becomes "5.5" on both
                     ' sides. Non-numeric input makes CDbl throw.
-                    varCol = CDbl(varCol)
-                    If TypeOf table(varTable) Is Decimal Then table(varTable) = CDbl(table(varTable))
+                    ColValue = CDbl(ColValue)
+                    If TypeOf table(ColName) Is Decimal Then table(ColName) = CDbl(table(ColName))
                 End If
-                If String.Compare(CStr(table(varTable)).ToUpper().Trim(), varCol, False) <> 0 Then
+                If String.Compare(CStr(table(ColName)).ToUpper().Trim(), ColValue, False) <> 0 Then
                     varChange = "Changed"
                     Exit For
                 End If
