@@ -207,7 +207,7 @@ Partial Public Class Table_Editdatasheet
 
         Dim retstr As String = ""
         Dim strreturn As String
-        Dim ColMin As Integer
+        Dim MaxLen As Integer
 
         Dim DateStr As String = ""
 
@@ -222,7 +222,7 @@ Partial Public Class Table_Editdatasheet
 
             retstr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
             ColumnFormat = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
-            ColMin = CInt(IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen")))
+            MaxLen = CInt(IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen")))
         Finally
             dr.Dispose()
         End Try
@@ -230,9 +230,9 @@ Partial Public Class Table_Editdatasheet
         If CtrlText = "" And retstr = "Y" Then
             strreturn = "Error: Mandatory Error !!!"
 
-        ElseIf CtrlText.Length > ColMin Then
+        ElseIf CtrlText.Length > MaxLen Then
 
-            strreturn = "Error: Entry exceeds maximum length of " & ColMin & "characters -entry truncated."
+            strreturn = "Error: Entry exceeds maximum length of " & MaxLen & "characters -entry truncated."
 
         ElseIf ColumnFormat <> "" And CtrlText <> "" Then
 
