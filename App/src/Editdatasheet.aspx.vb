@@ -205,7 +205,7 @@ Partial Public Class Table_Editdatasheet
     <AjaxPro.AjaxMethod()> _
         Public Function Column_Validation(ByVal tabNo As Integer, ByVal ColumnName As String, ByVal CtrlText As String) As String
 
-        Dim retstr As String = ""
+        Dim MandatoryFlag As String = ""
         Dim strreturn As String
         Dim MaxLen As Integer
 
@@ -220,14 +220,14 @@ Partial Public Class Table_Editdatasheet
         Try
             dr.Read()
 
-            retstr = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
+            MandatoryFlag = IIf(IsDBNull(dr("Column_Mandatory")), "", dr("Column_Mandatory"))
             ColumnFormat = IIf(IsDBNull(dr("Valid_Format")), "", dr("Valid_Format"))
             MaxLen = CInt(IIf(IsDBNull(dr("Column_MaxLen")), Integer.MaxValue, dr("Column_MaxLen")))
         Finally
             dr.Dispose()
         End Try
 
-        If CtrlText = "" And retstr = "Y" Then
+        If CtrlText = "" And MandatoryFlag = "Y" Then
             strreturn = "Error: Mandatory Error !!!"
 
         ElseIf CtrlText.Length > MaxLen Then
