@@ -316,34 +316,34 @@ Partial Public Class Table_Editdatasheet
         Dim flag As Boolean = False
         Dim strRegex As String
         Dim i, m, indx, indx2 As Integer
-        Dim txt2 As String
+        Dim PatternText As String
 
         indx = format.IndexOf("#")
         indx2 = format.LastIndexOf("#")
-        txt2 = "^"
+        PatternText = "^"
 
         If format.Length > 0 Then
             For i = 0 To format.Length - 1
                 Select Case format.Chars(i).ToString
                     Case "A"
-                        txt2 = txt2 & "[A-Z]"
+                        PatternText = PatternText & "[A-Z]"
                     Case "N"
-                        txt2 = txt2 & "[0-9]"
+                        PatternText = PatternText & "[0-9]"
                     Case "#"
                         If indx = 0 Then
-                            txt2 = txt2 & "([0-9]*[.]?[0-9]+)"
+                            PatternText = PatternText & "([0-9]*[.]?[0-9]+)"
 
                             'this is because only # used
                             Exit For
                         Else
 
-                            txt2 = txt2 & "[0-9]" & "{" & "0," & indx2 - indx + 1 & "}"
+                            PatternText = PatternText & "[0-9]" & "{" & "0," & indx2 - indx + 1 & "}"
                             i = i + indx2 - indx
                         End If
                     Case "-"
-                        txt2 = txt2 & "[-]{0,1}"
+                        PatternText = PatternText & "[-]{0,1}"
                     Case " ", ".", "/"
-                        txt2 = txt2 & Regex.Escape(format.Chars(i).ToString)
+                        PatternText = PatternText & Regex.Escape(format.Chars(i).ToString)
                     Case """"
                         strRegex = "("
                         For m = i + 1 To format.Length - 1
@@ -353,15 +353,15 @@ Partial Public Class Table_Editdatasheet
                             strRegex = strRegex & format.Chars(m).ToString
                         Next
                         strRegex += ")?"
-                        txt2 = txt2 & strRegex
+                        PatternText = PatternText & strRegex
                         i = m
                 End Select
             Next
-            txt2 = txt2 & "$"
+            PatternText = PatternText & "$"
         End If
 
 
-        Dim Pattern As Regex = New Regex(txt2, RegexOptions.IgnoreCase)
+        Dim Pattern As Regex = New Regex(PatternText, RegexOptions.IgnoreCase)
 
         If format.IndexOf("#") > -1 And format.IndexOf(",") > -1 Then
             flag = Pattern.IsMatch(txt.Replace(",", "").ToString)
