@@ -238,7 +238,7 @@ Partial Public Class Table_Editdatasheet
 
             If ColumnFormat IsNot System.DBNull.Value Then
 
-                If Trim(ColumnFormat.ToString) = "MM/DD/YY" Or _
+                If Trim(ColumnFormat) = "MM/DD/YY" Or _
                     Trim(ColumnFormat) = "MM/DD/YYYY" Or _
                     Trim(ColumnFormat) = "DD/MM/YY" Or _
                     Trim(ColumnFormat) = "DD/MM/YYYY" Or _
@@ -256,36 +256,36 @@ Partial Public Class Table_Editdatasheet
                         strreturn = "Error: Entry is not a valid date."
                     Else
 
-                        If Trim(ColumnFormat.ToString) = "MM/DD/YY" Then
+                        If Trim(ColumnFormat) = "MM/DD/YY" Then
                             DateStr = Format((tempDate), "MM/dd/yy")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "MM/DD/YYYY" Then
+                        If Trim(ColumnFormat) = "MM/DD/YYYY" Then
                             DateStr = Format((tempDate), "MM/dd/yyyy")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "DD/MM/YY" Then
+                        If Trim(ColumnFormat) = "DD/MM/YY" Then
                             DateStr = Format((tempDate), "dd/MM/yy")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "DD/MM/YYYY" Then
+                        If Trim(ColumnFormat) = "DD/MM/YYYY" Then
                             DateStr = Format((tempDate), "dd/MM/yyyy")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "HH:MM" Then
+                        If Trim(ColumnFormat) = "HH:MM" Then
                             DateStr = Format(CDate(CtrlText), "HH:mm")
                         End If
 
 
-                        If Trim(ColumnFormat.ToString) = "HH:MM:SS" Then
+                        If Trim(ColumnFormat) = "HH:MM:SS" Then
                             DateStr = Format(CDate(CtrlText), "HH:mm:ss")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "DD MMM YY" Then
+                        If Trim(ColumnFormat) = "DD MMM YY" Then
                             DateStr = Format((tempDate), "dd MMM yy")
                         End If
 
-                        If Trim(ColumnFormat.ToString) = "DD MMM YYYY" Then
+                        If Trim(ColumnFormat) = "DD MMM YYYY" Then
                             DateStr = Format((tempDate), "dd MMM yyyy")
                         End If
 
@@ -364,10 +364,10 @@ Partial Public Class Table_Editdatasheet
         Dim Pattern As Regex = New Regex(PatternText, RegexOptions.IgnoreCase)
 
         If format.IndexOf("#") > -1 And format.IndexOf(",") > -1 Then
-            flag = Pattern.IsMatch(txt.Replace(",", "").ToString)
+            flag = Pattern.IsMatch(txt.Replace(",", ""))
 
         Else
-            flag = Pattern.IsMatch(txt.ToString)
+            flag = Pattern.IsMatch(txt)
 
         End If
 
@@ -382,39 +382,39 @@ Partial Public Class Table_Editdatasheet
 
             Case "MM/DD/YY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|1[012])[/](0?[1-9]|[12][0-9]|3[01])[/][0-9][0-9]$", RegexOptions.IgnoreCase)
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
             Case "MM/DD/YYYY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|1[012])[/](0?[1-9]|[12][0-9]|3[01])[/](19|20)[0-9][0-9]$")
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
             Case "DD/MM/YY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[/](0?[1-9]|1[012])[/][0-9][0-9]$")
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
             Case "DD/MM/YYYY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[/](0?[1-9]|1[012])[/](19|20)[0-9][0-9]$")
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
             Case "HH:MM"
                 Dim Pattern As Regex = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9])$")
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
             Case "HH:MM:SS"
                 Dim Pattern As Regex = New Regex("^((?:0?[0-9]|1[0-9]|2[0-3]):[0-5][0-9]:[0-5][0-9])$")
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
             Case "DD MMM YY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[- /.](0?[1-9]|1[012]|jan|feb|mar|apr|may|jun|jul|aug|sep|oct|nov|dec)[- /.][0-9][0-9]\b", RegexOptions.IgnoreCase)
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
             Case "DD MMM YYYY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|[12][0-9]|3[01])[- /.](0?[1-9]|1[012]|jan|feb|mar|apr|may|jun|jul|aug|sep|oct|nov|dec)[- /.](19|20)[0-9][0-9]\b", RegexOptions.IgnoreCase)
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
             Case "MM DDD YY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|1[012])[- /.](0?[1-9]|[12][0-9]|3[01]|sun|mon|tue|wed|thu|fri|sat)[- /.][0-9][0-9]\b", RegexOptions.IgnoreCase)
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
             Case "MM DDD YYYY"
                 Dim Pattern As Regex = New Regex("^(0?[1-9]|1[012])[- /.](0?[1-9]|[12][0-9]|3[01]|sun|mon|tue|wed|thu|fri|sat)[- /.](19|20)[0-9][0-9]\b", RegexOptions.IgnoreCase)
-                flag = Pattern.IsMatch(txt.ToString)
+                flag = Pattern.IsMatch(txt)
 
         End Select
         Return flag
