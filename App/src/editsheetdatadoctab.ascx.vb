@@ -250,8 +250,7 @@ Partial Public Class Controls_EditSheetDataDocTab
 
         Dim ms As MemoryStream = New MemoryStream(data)
 
-        Dim DataToSave As Byte() = ms.ToArray()
-        Return DataToSave
+        Return ms.ToArray()
 
     End Function
 
@@ -270,11 +269,9 @@ Partial Public Class Controls_EditSheetDataDocTab
     Protected Sub GridTab_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles GridTab.ItemDataBound
         Dim ttip As DataGridItem
         Dim docproperty, docread As HtmlImage
-        Dim ToolTip1 As String
         If ((e.Item.ItemType = ListItemType.SelectedItem) Or (e.Item.ItemType = ListItemType.AlternatingItem Or e.Item.ItemType = ListItemType.Item)) Then
             ttip = e.Item
-            ToolTip1 = _ObjDatadoc.GET_DOC_SYNOPSIS_TAB(CInt(e.Item.Cells(0).Text))
-            e.Item.ToolTip = ToolTip1
+            e.Item.ToolTip = _ObjDatadoc.GET_DOC_SYNOPSIS_TAB(CInt(e.Item.Cells(0).Text))
 
             If Session("rowcnt") Is Nothing Then
                 Session.Add("rowcnt", 1)
