@@ -130,7 +130,7 @@ Partial Public Class Controls_EditSheetDataDocTab
             PnlImage.Visible = False
             _oSelectedItem = _oMenu.SelectedItem
 
-            _oSelectedValue = _oMenu.SelectedValue.ToString()
+            _oSelectedValue = _oMenu.SelectedValue
             _ObjDatadoc = New DocumentData(Provider, Connection)
             _oResults = _ObjDatadoc.GET_DOCUMENT_FOR_DATA(CStr(TabNo), TabID, TimePeriod, _oSelectedValue)
             Dim my As Color
