@@ -155,8 +155,7 @@ Partial Class Document_ListDoumentClassTemplate
     'populate shared dataset variables
     Private Sub NodeIAcessList()
         XMLDoc = New ControlsXMLDocument(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
-        Dim SharedNodes As DataTable = XMLDoc.XMLGridDataString(Session("UserID"), Nothing)
-        SharedValues.SharedNodeIAcess = SharedNodes
+        SharedValues.SharedNodeIAcess = XMLDoc.XMLGridDataString(Session("UserID"), Nothing)
 
 
     End Sub
