@@ -140,7 +140,7 @@ Partial Class Document_ListDoumentClassTemplate
 
     Protected Sub drpForNode_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles drpForNode.SelectedIndexChanged
         ' A value of -1 lists templates for all nodes.
-        If drpForNode.SelectedValue.ToString = "-1" Then
+        If drpForNode.SelectedValue = "-1" Then
             BindMMNodeClassAll()
         Else
             BindMMNodeForNode()
