@@ -1215,12 +1215,12 @@ Partial Public Class Graph_MMNodalGraph
     Protected Sub ddDisplayType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddDisplayType.SelectedIndexChanged
         Dim type As Integer
         Dim strDisplayType As String
-        Dim q As String
+        Dim GraphId As String
         Dim tabNo As Integer
         Dim MetaGroup As Integer
 
-        q = Request.QueryString("ID")
-        arrGraphId = q.Split("_"c)
+        GraphId = Request.QueryString("ID")
+        arrGraphId = GraphId.Split("_"c)
         tabNo = arrGraphId(2)
         MetaGroup = arrGraphId(1)
         strDisplayType = ""
@@ -1261,7 +1261,7 @@ Partial Public Class Graph_MMNodalGraph
         Dim tbclass As String
         Dim tbvalue As DataTable
         Dim destfile As String
-        Dim q As String
+        Dim GraphId As String
         Dim tblid As String
         Dim colcount As Integer
         Dim CounterRow As Integer
@@ -1294,8 +1294,8 @@ Partial Public Class Graph_MMNodalGraph
         tbclass = ""
         destfile = ""
         colcount = 0
-        q = Request.QueryString("ID")
-        arrGraphId = q.Split("_"c)
+        GraphId = Request.QueryString("ID")
+        arrGraphId = GraphId.Split("_"c)
         tabNo = arrGraphId(2)
         MetaGroup = arrGraphId(1)
         strCurTP = ""
