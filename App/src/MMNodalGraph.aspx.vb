@@ -802,7 +802,7 @@ Partial Public Class Graph_MMNodalGraph
     ''' "WW-yyyy". "I" and any unknown code come back unchanged.
     ''' </summary>
     Private Function GetTimePeriod(ByVal strTimePeriod As String) As String
-        Dim intWeekofMonth As Integer = CInt(Truncate(System.DateTime.Now.DayOfYear / 7))
+        Dim intWeekOfYear As Integer = CInt(Truncate(System.DateTime.Now.DayOfYear / 7))
         Dim intMonth As Integer
         Select Case strTimePeriod
             Case "I"
@@ -833,12 +833,12 @@ Partial Public Class Graph_MMNodalGraph
                 ' so week 8, written as "08-" plus the year. Day 49 gives exactly 7. Days 365 and
                 ' 366 give 53.
                 Dim temp As Integer = CInt(Truncate(System.DateTime.Now.DayOfYear / 7))
-                intWeekofMonth = CInt(IIf(System.DateTime.Now.DayOfYear / 7 > temp, temp + 1, temp))
+                intWeekOfYear = CInt(IIf(System.DateTime.Now.DayOfYear / 7 > temp, temp + 1, temp))
 
-                If intWeekofMonth < 10 Then
-                    strTimePeriod = "0" + CStr(intWeekofMonth) + "-" + CStr(System.DateTime.Now.Year)
+                If intWeekOfYear < 10 Then
+                    strTimePeriod = "0" + CStr(intWeekOfYear) + "-" + CStr(System.DateTime.Now.Year)
                 Else
-                    strTimePeriod = CStr(intWeekofMonth) + "-" + CStr(System.DateTime.Now.Year)
+                    strTimePeriod = CStr(intWeekOfYear) + "-" + CStr(System.DateTime.Now.Year)
                 End If
         End Select
         GetTimePeriod = strTimePeriod
