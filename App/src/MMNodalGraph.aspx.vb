@@ -832,8 +832,8 @@ Partial Public Class Graph_MMNodalGraph
                 ' The week is the day of the year divided by 7 and rounded up. Day 50 gives 7.14,
                 ' so week 8, written as "08-" plus the year. Day 49 gives exactly 7. Days 365 and
                 ' 366 give 53.
-                Dim temp As Integer = CInt(Truncate(System.DateTime.Now.DayOfYear / 7))
-                intWeekOfYear = CInt(IIf(System.DateTime.Now.DayOfYear / 7 > temp, temp + 1, temp))
+                Dim WholeWeeks As Integer = CInt(Truncate(System.DateTime.Now.DayOfYear / 7))
+                intWeekOfYear = CInt(IIf(System.DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks))
 
                 If intWeekOfYear < 10 Then
                     strTimePeriod = "0" + CStr(intWeekOfYear) + "-" + CStr(System.DateTime.Now.Year)
