@@ -35,14 +35,14 @@ Public Class Nodal_Display_MyData
         Dim ScriptManager As ClientScriptManager = Page.ClientScript
 
         If Not IsNothing(Request.QueryString("DtM")) Then
-            If Request.QueryString("DtM").ToString = "MIN" Then
+            If Request.QueryString("DtM") = "MIN" Then
                 If Not ScriptManager.IsStartupScriptRegistered(Me.GetType(), _
                   "MinimizeWindowNodal") Then
                     ScriptManager.RegisterStartupScript(Me.GetType(), _
                         "MinimizeWindowNodal", _
                         "MinimizeWindowNodal('TDTable0','TDTable','TDTable2');", True)
                 End If
-            ElseIf Request.QueryString("DtM").ToString = "MAX" Then
+            ElseIf Request.QueryString("DtM") = "MAX" Then
                 If Not ScriptManager.IsStartupScriptRegistered(Me.GetType(), _
                   "FullWindowNodal") Then
                     ScriptManager.RegisterStartupScript(Me.GetType(), _
@@ -71,14 +71,14 @@ Public Class Nodal_Display_MyData
         If Page.IsPostBack = False Then
 
             If Not IsNothing(Request.QueryString("DtTV")) Then
-                drpTableTypes.SelectedValue = Request.QueryString("DtTV").ToString
+                drpTableTypes.SelectedValue = Request.QueryString("DtTV")
                 BindGrid_ComboSelectIndexChanged()
             Else
                 drpTableTypes.SelectedValue = "-1"
             End If
 
             If Not IsNothing(Request.QueryString("DtAV")) Then
-                drpTableAccess.SelectedValue = Request.QueryString("DtAV").ToString
+                drpTableAccess.SelectedValue = Request.QueryString("DtAV")
                 BindGrid_ComboSelectIndexChanged()
             Else
                 drpTableAccess.SelectedValue = "1"
