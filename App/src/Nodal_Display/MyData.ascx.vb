@@ -321,8 +321,7 @@ Public Class Nodal_Display_MyData
                     CType(e.Item.Controls(5).Controls(1), ImageButton).ToolTip = "Click to view the watch."
                 End If
 
-                Dim DtStr As String = OTables.GET_TABLE_SYNOPSIS_TAB(e.Item.DataItem(1))
-                e.Item.ToolTip = DtStr
+                e.Item.ToolTip = OTables.GET_TABLE_SYNOPSIS_TAB(e.Item.DataItem(1))
 
                 If OCommon.GRANTS_DISPLAY_LOCK_CONDITION(e.Item.DataItem(1), "T", UserID) Then
                     If OCommon.GRANTS_DISPLAY_REDLOCK(e.Item.DataItem(1), "T", UserID) Then
