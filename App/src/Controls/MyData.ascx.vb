@@ -29,11 +29,11 @@ Partial Class Controls_MyData
         Dim ajaxmgr As ClientScriptManager = Page.ClientScript
 
         If Not IsNothing(Request.QueryString("DtM")) Then
-            If Request.QueryString("DtM").ToString() = "MIN" Then
+            If Request.QueryString("DtM") = "MIN" Then
                 If Not ajaxmgr.IsStartupScriptRegistered(Me.GetType(), "MinimizeWindow") Then
                     ajaxmgr.RegisterStartupScript(Me.GetType(), "MinimizeWindow", "javascript:MinimizeWindow('TDTable0','TDTable','TDTable2');", True)
                 End If
-            ElseIf Request.QueryString("DtM").ToString() = "MAX" Then
+            ElseIf Request.QueryString("DtM") = "MAX" Then
                 Response.Redirect("./FavouritesNodes/MyInformation.aspx?FEV=INFH")
             End If
         End If
@@ -63,7 +63,7 @@ Partial Class Controls_MyData
             'check if it has come from expansion screens
             If Not IsNothing(Request.QueryString("DtTV")) Then
 
-                drpTableTypes.SelectedValue = Request.QueryString("DtTV").ToString()
+                drpTableTypes.SelectedValue = Request.QueryString("DtTV")
                 BindGrid_ComboSelectIndexChanged()
 
             Else
@@ -72,7 +72,7 @@ Partial Class Controls_MyData
 
             If Not IsNothing(Request.QueryString("DtAV")) Then
 
-                drpTableAccess.SelectedValue = Request.QueryString("DtAV").ToString()
+                drpTableAccess.SelectedValue = Request.QueryString("DtAV")
                 BindGrid_ComboSelectIndexChanged()
 
             Else
