@@ -26,12 +26,12 @@ Partial Class Controls_MyData
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
-        Dim ajaxmgr As ClientScriptManager = Page.ClientScript
+        Dim cs As ClientScriptManager = Page.ClientScript
 
         If Not IsNothing(Request.QueryString("DtM")) Then
             If Request.QueryString("DtM") = "MIN" Then
-                If Not ajaxmgr.IsStartupScriptRegistered(Me.GetType(), "MinimizeWindow") Then
-                    ajaxmgr.RegisterStartupScript(Me.GetType(), "MinimizeWindow", "javascript:MinimizeWindow('TDTable0','TDTable','TDTable2');", True)
+                If Not cs.IsStartupScriptRegistered(Me.GetType(), "MinimizeWindow") Then
+                    cs.RegisterStartupScript(Me.GetType(), "MinimizeWindow", "javascript:MinimizeWindow('TDTable0','TDTable','TDTable2');", True)
                 End If
             ElseIf Request.QueryString("DtM") = "MAX" Then
                 Response.Redirect("./FavouritesNodes/MyInformation.aspx?FEV=INFH")
