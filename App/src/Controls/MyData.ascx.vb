@@ -431,9 +431,7 @@ Partial Class Controls_MyData
                     CType(e.Item.Controls(5).Controls(1), ImageButton).ToolTip = "Click to view the watch."
                 End If
 
-                Dim strtooltip As String
-                strtooltip = OTables.GET_TABLE_SYNOPSIS_TAB(e.Item.DataItem(1))
-                e.Item.ToolTip = strtooltip
+                e.Item.ToolTip = OTables.GET_TABLE_SYNOPSIS_TAB(e.Item.DataItem(1))
 
                 If OCommon.GRANTS_DISPLAY_LOCK_CONDITION(e.Item.DataItem(1), "T", UserID) = True Then
 
