@@ -230,8 +230,8 @@ Partial Class Controls_MyData
 
     Private Sub DELETE_TABLE(ByVal REFNUMBER As Integer)
 
-        Dim TabNo As Integer
-        TabNo = OTables.DELETE_MMTABLEDEF(REFNUMBER)
+        Dim iStatus As Integer
+        iStatus = OTables.DELETE_MMTABLEDEF(REFNUMBER)
 
     End Sub
 
