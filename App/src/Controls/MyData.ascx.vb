@@ -55,7 +55,7 @@ Partial Class Controls_MyData
         If Not Page.IsPostBack Then
 
             If Request.QueryString("FEV") = "INF" Then
-                TablesIFebControl(Request.QueryString("Nodal_id"), UserID)
+                TablesIFevControl(Request.QueryString("Nodal_id"), UserID)
             Else
                 TablesIControl()
             End If
@@ -91,7 +91,7 @@ Partial Class Controls_MyData
 
     End Sub
 
-    Public Sub TablesIFebControl(ByVal nodid As Integer, ByVal UserID As Integer)
+    Public Sub TablesIFevControl(ByVal nodid As Integer, ByVal UserID As Integer)
 
         Dtable = OTables.GetAllFevTableThatIControl(nodid, UserID)
         GrdDataTable.DataSource = Dtable
@@ -104,7 +104,7 @@ Partial Class Controls_MyData
 
         If Request.QueryString("FEV") = "INF" Then
 
-            TablesIFebControl(Request.QueryString("Nodal_id"), UserID)
+            TablesIFevControl(Request.QueryString("Nodal_id"), UserID)
 
         Else
 
