@@ -113,10 +113,10 @@ Public Class navigationbar
 
                 ' Passing False skips ending the response, so the rest of the page lifecycle still
                 ' runs before the redirect is sent.
-                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID).ToString, False)
+                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID), False)
 
             Else
-                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID).ToString, False)
+                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID), False)
             End If
         End If
 
@@ -131,10 +131,10 @@ Public Class navigationbar
 
             If CurrentPage.Contains("home.aspx") = False And CurrentPage.Contains("NodalDisplay.aspx") = False Then
 
-                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID).ToString, False)
+                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID), False)
 
             Else
-                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID).ToString, False)
+                Response.Redirect(Request.ApplicationPath & "/" & oUser.GetMyView(UserID), False)
             End If
         End If
 
