@@ -625,7 +625,7 @@ Partial Class Document_DocumentRejectionApproval
         Dim DocNo As Integer
         Dim CmtNo As Integer
         Dim CmtPageTaskSection, CmtType, CmtComment, CmtStatus, CmtResponseBy, CmtResponse As Object
-        Dim DocVBlb As String
+        Dim strUserId As String
         Dim Version As String
         Dim StatusDate As Object
         CmtPageTaskSection = Nothing
@@ -647,13 +647,13 @@ Partial Class Document_DocumentRejectionApproval
 
                 If rowsDocRvwCmnt("RECORD_STATUS").ToString = "D" Then
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtNo = CType(Mid(rowsDocRvwCmnt("NUMBER").ToString, rowsDocRvwCmnt("NUMBER").ToString.LastIndexOf("-") + 2), Integer)
-                    objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, DocVBlb, Version, CmtNo, False)
+                    objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, strUserId, Version, CmtNo, False)
                 ElseIf rowsDocRvwCmnt("RECORD_STATUS").ToString = "M" Then
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtNo = CType(Mid(rowsDocRvwCmnt("NUMBER").ToString, rowsDocRvwCmnt("NUMBER").ToString.LastIndexOf("-") + 2), Integer)
                     CmtPageTaskSection = rowsDocRvwCmnt("PAGE_SECTION")
@@ -663,14 +663,14 @@ Partial Class Document_DocumentRejectionApproval
                         CmtStatus = rowsDocRvwCmnt("STATUS")
                         StatusDate = Now
                         CmtResponse = rowsDocRvwCmnt("STATUS_RESPONSE")
-                        CmtResponseBy = DocVBlb
+                        CmtResponseBy = strUserId
                     Else
                         CmtStatus = "P"
                     End If
                     objDocument.UPDATE_MMDOCREVIEWCOMMENT(TransactionList, DocNo, UserId, Version, CmtNo, CmtType, CmtPageTaskSection, CmtComment, CmtStatus, StatusDate, CmtResponseBy, CmtResponse, False)
                 ElseIf rowsDocRvwCmnt("RECORD_STATUS").ToString = "A" Then
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtPageTaskSection = rowsDocRvwCmnt("PAGE_SECTION")
                     CmtType = rowsDocRvwCmnt("TYPE")
@@ -751,7 +751,7 @@ Partial Class Document_DocumentRejectionApproval
         Dim DocNo As Integer
         Dim CmtNo As Integer
         Dim CmtPageTaskSection, CmtType, CmtComment, CmtStatus, CmtResponseBy, CmtResponse As Object
-        Dim DocVBlb As String
+        Dim strUserId As String
         Dim Version As String
         Dim CmtUserId As Integer
         Dim StatusDate As Object
@@ -780,19 +780,19 @@ Partial Class Document_DocumentRejectionApproval
                 If rowsDocRvwCmnt("RECORD_STATUS").ToString = "D" Then
 
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtNo = CType(Mid(rowsDocRvwCmnt("NUMBER").ToString, rowsDocRvwCmnt("NUMBER").ToString.LastIndexOf("-") + 2), Integer)
                     RowCount = RowCount + 1
                     If RowCount < TotalRowsCount Then
-                        objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, DocVBlb, Version, CmtNo, False)
+                        objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, strUserId, Version, CmtNo, False)
                     Else
-                        objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, DocVBlb, Version, CmtNo, True)
+                        objDocument.DELETE_MMDOCREVIEWCOMMNET(TransactionList, DocNo, strUserId, Version, CmtNo, True)
                     End If
                 ElseIf rowsDocRvwCmnt("RECORD_STATUS").ToString = "M" Then
 
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtNo = CType(Mid(rowsDocRvwCmnt("NUMBER").ToString, rowsDocRvwCmnt("NUMBER").ToString.LastIndexOf("-") + 2), Integer)
                     CmtPageTaskSection = rowsDocRvwCmnt("PAGE_SECTION")
@@ -803,7 +803,7 @@ Partial Class Document_DocumentRejectionApproval
                         CmtUserId = CType(rowsDocRvwCmnt("USER_ID"), Integer)
                         StatusDate = Now
                         CmtResponse = rowsDocRvwCmnt("STATUS_RESPONSE")
-                        CmtResponseBy = DocVBlb
+                        CmtResponseBy = strUserId
                     Else
                         CmtUserId = UserId
                     End If
@@ -816,7 +816,7 @@ Partial Class Document_DocumentRejectionApproval
                 ElseIf rowsDocRvwCmnt("RECORD_STATUS").ToString = "A" Then
 
                     DocNo = ParamDocNo
-                    DocVBlb = UserId
+                    strUserId = UserId
                     Version = lblDocumentVersion.Text
                     CmtPageTaskSection = rowsDocRvwCmnt("PAGE_SECTION")
                     CmtType = rowsDocRvwCmnt("TYPE")
