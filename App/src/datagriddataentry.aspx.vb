@@ -1008,7 +1008,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     Function dataLookup(ByVal strValidColumn As String, ByVal strVDisplay As String, ByVal strVTableNo As Integer, ByVal RowId As Integer) As String
         Dim StrColList, strDisplay, strTp, StrTextCode, StrTextVal As String
         Dim strArAllo As System.Array
-        Dim s1 As String
+        Dim LookupTP As String
 
         Dim dt As DataTable
         Dim j, l, m As Integer
@@ -1021,7 +1021,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         StrColList = strValidColumn & "," & strVDisplay
         strArAllo = StrColList.Split(",")
         oDgDe = New Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
-        s1 = oDgDe.TP_MMTABLEDEF(strVTableNo)
+        LookupTP = oDgDe.TP_MMTABLEDEF(strVTableNo)
         For j = 0 To strArAllo.Length - 1
             If strDisplay = "" Then
                 strDisplay = oDgDe.COL_MMDATA(strVTableNo, strArAllo(j))
@@ -1034,7 +1034,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Next
         Dim Dg_TP As String
         Dg_TP = SharedValues.SharedDgDe.Rows(RowId)("TAB_TIMEPERIOD")
-        dt = oDgDe.LOOKUP_LIST(Dg_TP, strTimePeriod, s1, strVTableNo, strDisplay)
+        dt = oDgDe.LOOKUP_LIST(Dg_TP, strTimePeriod, LookupTP, strVTableNo, strDisplay)
 
         For l = 0 To dt.Rows.Count - 1
             If l = 0 Then
