@@ -557,7 +557,7 @@ Partial Public Class DataGridDataEntry_DataSummary
         hdnTimePeriod.Value = strTimePeriod
         Dim WeeknValue As Integer = CInt(Math.Truncate(Date.Now.DayOfYear / 7))
         Dim monthnvalue As Integer
-        Dim strWeekValue As Integer
+        Dim WholeWeeks As Integer
 
 
         If strTimePeriod = "I" Then
@@ -589,8 +589,8 @@ Partial Public Class DataGridDataEntry_DataSummary
                 txtTimePeriod.Text = "Q4" & "-" & Date.Now.Year
             End If
         ElseIf strTimePeriod = "W" Then
-            strWeekValue = CInt(Math.Truncate(Date.Now.DayOfYear / 7))
-            WeeknValue = IIf((Date.Now.DayOfYear / 7) > strWeekValue, strWeekValue + 1, strWeekValue)
+            WholeWeeks = CInt(Math.Truncate(Date.Now.DayOfYear / 7))
+            WeeknValue = IIf((Date.Now.DayOfYear / 7) > WholeWeeks, WholeWeeks + 1, WholeWeeks)
             If WeeknValue < 10 Then
                 txtTimePeriod.Text = "0" & WeeknValue & "-" & Date.Now.Year
             Else
