@@ -764,9 +764,9 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 txtTimePeriod.Text = "Q4" & "-" & DateTime.Now.Year
             End If
         ElseIf strTimePeriod = "W" Then
-            Dim WTM As Integer
-            WTM = Math.Truncate(DateTime.Now.DayOfYear / 7)
-            ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WTM, WTM + 1, WTM)
+            Dim WholeWeeks As Integer
+            WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
+            ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
             If ltIndex < 10 Then
                 txtTimePeriod.Text = "0" & ltIndex & "-" & DateTime.Now.Year
             Else
@@ -1254,7 +1254,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim StrCheck As String = ""
         Dim Sdate As DateTime = Nothing
         Dim Tp As String = ""
-        Dim WTM As Integer
+        Dim WholeWeeks As Integer
         Dim ltIndex As Integer
 
         'Udated for ajax not to send cell value after split.
@@ -1523,8 +1523,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                                     End If
                                 Case "W"
                                     Tp = Now.DayOfWeek & "-" & Now.Year
-                                    WTM = Math.Truncate(DateTime.Now.DayOfYear / 7)
-                                    ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WTM, WTM + 1, WTM)
+                                    WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
+                                    ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
                                     If ltIndex < 10 Then
                                         Tp = "0" & ltIndex & "-" & DateTime.Now.Year
                                     Else
@@ -1579,7 +1579,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim Tp As String
         Dim strTimeP As String
         strTimeP = oDgDe.TP_MMTABLEDEF(TabNo)
-        Dim WTM As Integer
+        Dim WholeWeeks As Integer
         Dim ltIndex As Integer
         Select Case strTimeP
             Case "I"
@@ -1592,8 +1592,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 End If
             Case "W"
                 Tp = Now.DayOfWeek & "-" & Now.Year
-                WTM = Math.Truncate(DateTime.Now.DayOfYear / 7)
-                ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WTM, WTM + 1, WTM)
+                WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
+                ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
                 If ltIndex < 10 Then
                     Tp = "0" & ltIndex & "-" & DateTime.Now.Year
                 Else
