@@ -736,8 +736,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
     Sub GetTimePeriod(ByVal Table_No As Integer)
         strTimePeriod = oPseduoTable.GetTimePeriod(Table_No)
         hdnTimePeriod.Value = strTimePeriod
-        Dim ltIndex As Integer
-        ltIndex = Math.Truncate(DateTime.Now.DayOfYear / 7)
+        Dim WeekNo As Integer
+        WeekNo = Math.Truncate(DateTime.Now.DayOfYear / 7)
         If strTimePeriod = "I" Then
             lblTimePeriod.Visible = False
             txtTimePeriod.Style.Item("display") = "None"
@@ -766,11 +766,11 @@ Public Class DataGridDataEntry_DataGridDataEntry
         ElseIf strTimePeriod = "W" Then
             Dim WholeWeeks As Integer
             WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
-            ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
-            If ltIndex < 10 Then
-                txtTimePeriod.Text = "0" & ltIndex & "-" & DateTime.Now.Year
+            WeekNo = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
+            If WeekNo < 10 Then
+                txtTimePeriod.Text = "0" & WeekNo & "-" & DateTime.Now.Year
             Else
-                txtTimePeriod.Text = ltIndex & "-" & DateTime.Now.Year
+                txtTimePeriod.Text = WeekNo & "-" & DateTime.Now.Year
             End If
 
         End If
@@ -1255,7 +1255,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim Sdate As DateTime = Nothing
         Dim Tp As String = ""
         Dim WholeWeeks As Integer
-        Dim ltIndex As Integer
+        Dim WeekNo As Integer
 
         'Udated for ajax not to send cell value after split.
         StrArray = strCellVal.Split("|")
@@ -1524,11 +1524,11 @@ Public Class DataGridDataEntry_DataGridDataEntry
                                 Case "W"
                                     Tp = Now.DayOfWeek & "-" & Now.Year
                                     WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
-                                    ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
-                                    If ltIndex < 10 Then
-                                        Tp = "0" & ltIndex & "-" & DateTime.Now.Year
+                                    WeekNo = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
+                                    If WeekNo < 10 Then
+                                        Tp = "0" & WeekNo & "-" & DateTime.Now.Year
                                     Else
-                                        Tp = ltIndex & "-" & DateTime.Now.Year
+                                        Tp = WeekNo & "-" & DateTime.Now.Year
                                     End If
                                 Case "Q"
                                     If Now.Month > 0 And Now.Month <= 3 Then
@@ -1580,7 +1580,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Dim strTimeP As String
         strTimeP = oDgDe.TP_MMTABLEDEF(TabNo)
         Dim WholeWeeks As Integer
-        Dim ltIndex As Integer
+        Dim WeekNo As Integer
         Select Case strTimeP
             Case "I"
                 Tp = "I"
@@ -1593,11 +1593,11 @@ Public Class DataGridDataEntry_DataGridDataEntry
             Case "W"
                 Tp = Now.DayOfWeek & "-" & Now.Year
                 WholeWeeks = Math.Truncate(DateTime.Now.DayOfYear / 7)
-                ltIndex = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
-                If ltIndex < 10 Then
-                    Tp = "0" & ltIndex & "-" & DateTime.Now.Year
+                WeekNo = IIf(DateTime.Now.DayOfYear / 7 > WholeWeeks, WholeWeeks + 1, WholeWeeks)
+                If WeekNo < 10 Then
+                    Tp = "0" & WeekNo & "-" & DateTime.Now.Year
                 Else
-                    Tp = ltIndex & "-" & DateTime.Now.Year
+                    Tp = WeekNo & "-" & DateTime.Now.Year
                 End If
             Case "Q"
                 If Now.Month > 0 And Now.Month <= 3 Then
