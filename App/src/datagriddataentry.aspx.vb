@@ -752,15 +752,15 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 txtTimePeriod.Text = System.DateTime.Now.Month & "-" & System.DateTime.Now.Year
             End If
         ElseIf strTimePeriod = "Q" Then
-            Dim intQ As Integer
-            intQ = System.DateTime.Now.Month
-            If intQ > 0 And intQ <= 3 Then
+            Dim intMonth As Integer
+            intMonth = System.DateTime.Now.Month
+            If intMonth > 0 And intMonth <= 3 Then
                 txtTimePeriod.Text = "Q1" & "-" & DateTime.Now.Year
-            ElseIf intQ > 3 And intQ <= 6 Then
+            ElseIf intMonth > 3 And intMonth <= 6 Then
                 txtTimePeriod.Text = "Q2" & "-" & DateTime.Now.Year
-            ElseIf intQ > 6 And intQ <= 9 Then
+            ElseIf intMonth > 6 And intMonth <= 9 Then
                 txtTimePeriod.Text = "Q3" & "-" & DateTime.Now.Year
-            ElseIf intQ > 9 And intQ <= 12 Then
+            ElseIf intMonth > 9 And intMonth <= 12 Then
                 txtTimePeriod.Text = "Q4" & "-" & DateTime.Now.Year
             End If
         ElseIf strTimePeriod = "W" Then
