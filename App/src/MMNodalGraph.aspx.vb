@@ -976,7 +976,7 @@ Partial Public Class Graph_MMNodalGraph
             cal = cinfo.Calendar
             calWeekRule = cinfo.DateTimeFormat.CalendarWeekRule
             firstDayofWeek = cinfo.DateTimeFormat.FirstDayOfWeek
-            WKOfCurYR = cal.GetWeekOfYear(DateTime.Now, calWeekRule, firstDayofWeek).ToString
+            WKOfCurYR = cal.GetWeekOfYear(DateTime.Now, calWeekRule, firstDayofWeek)
 
             If WKOfCurYR < 10 Then
                 CurTP = "'0" + CStr(WKOfCurYR) + "-" + CStr(CurYear) + "'"
@@ -1062,7 +1062,7 @@ Partial Public Class Graph_MMNodalGraph
             cal = cinfo.Calendar
             calWeekRule = cinfo.DateTimeFormat.CalendarWeekRule
             firstDayofWeek = cinfo.DateTimeFormat.FirstDayOfWeek
-            WKOfCurYR = cal.GetWeekOfYear(DateTime.Now, calWeekRule, firstDayofWeek).ToString
+            WKOfCurYR = cal.GetWeekOfYear(DateTime.Now, calWeekRule, firstDayofWeek)
 
             If WKOfCurYR < 10 Then
                 CurTP = "'0" + CStr(WKOfCurYR) + "-" + CStr(CurYear) + "'"
