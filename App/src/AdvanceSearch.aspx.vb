@@ -217,7 +217,7 @@ Partial Class Searches_AdvanceSearch
 
 
         Dim StopWords() As String
-        Dim str1 As String
+        Dim AfterQuote As String
 
         ' Thirteen entries, the last one empty. Consecutive spaces split into empty strings, and
         ' the empty entry drops them. Comparison is exact and case-sensitive.
@@ -228,10 +228,10 @@ Partial Class Searches_AdvanceSearch
         While SearchString.Length > 0
             pos = (SearchString.IndexOf(""""))
             If pos <> -1 Then
-                ' Example: for "ab cd" ef, pos is 0, str1 is ab cd" ef, PosSec is 5 and the phrase
+                ' Example: for "ab cd" ef, pos is 0, AfterQuote is ab cd" ef, PosSec is 5 and the phrase
                 ' is ab cd.
-                str1 = SearchString.Substring(pos + 1, SearchString.Length - (pos + 1))
-                PosSec = str1.IndexOf("""")
+                AfterQuote = SearchString.Substring(pos + 1, SearchString.Length - (pos + 1))
+                PosSec = AfterQuote.IndexOf("""")
                 If PosSec <> -1 Then
                     PhraseArrayList.Add(SearchString.Substring(pos + 1, PosSec))
                 Else
