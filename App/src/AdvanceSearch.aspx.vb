@@ -951,17 +951,17 @@ Partial Class Searches_AdvanceSearch
 
             FDate = hdnFDate.Value
             SDate = hdnSDate.Value
-            Dim m_strAccessFDateList As Array
-            Dim m_strAccessSDateList As Array
+            Dim FDateParts As Array
+            Dim SDateParts As Array
 
             ' The hidden date fields are split on "/" and their first two parts change places, so
             ' a/b/c is passed on as b/a/c. A non-empty value needs at least three parts, or the
             ' index lookup throws and Page_Error redirects.
-            m_strAccessFDateList = FDate.Split("/")
-            m_strAccessSDateList = SDate.Split("/")
+            FDateParts = FDate.Split("/")
+            SDateParts = SDate.Split("/")
 
-            If FDate <> "" Then FDate = m_strAccessFDateList(1) & "/" & m_strAccessFDateList(0) & "/" & m_strAccessFDateList(2)
-            If SDate <> "" Then SDate = m_strAccessSDateList(1) & "/" & m_strAccessSDateList(0) & "/" & m_strAccessSDateList(2)
+            If FDate <> "" Then FDate = FDateParts(1) & "/" & FDateParts(0) & "/" & FDateParts(2)
+            If SDate <> "" Then SDate = SDateParts(1) & "/" & SDateParts(0) & "/" & SDateParts(2)
 
             ' Each word is worth 1 point and each phrase 3, the same weights Cal_WordPoint and
             ' Cal_PharasePoint give per match. With 2 words and 1 phrase the total is 5, so an
