@@ -968,7 +968,7 @@ Partial Class Searches_AdvanceSearch
             ' item matching one word and the phrase scores 4 and shows as 80%.
             TotalPoint = WordArrayList.Count + (PhraseArrayList.Count * 3)
             If TotalPoint > 0 Then
-                Dim m_dtAccessTableList As DataTable
+                Dim AccessTableList As DataTable
                 Dim k As Integer
 
                 ' NodeNumList must be filled before MakeNodeList and Sel_TableList read it.
@@ -978,10 +978,10 @@ Partial Class Searches_AdvanceSearch
 
                 ' tablist starts with the tables reachable from the accessible nodes. Table data
                 ' is only searched within tablist.
-                m_dtAccessTableList = objSearch.Sel_TableList(NodeNumList)
+                AccessTableList = objSearch.Sel_TableList(NodeNumList)
 
-                For k = 0 To m_dtAccessTableList.Rows.Count - 1
-                    tablist.Add(m_dtAccessTableList.Rows(k).Item(0))
+                For k = 0 To AccessTableList.Rows.Count - 1
+                    tablist.Add(AccessTableList.Rows(k).Item(0))
                 Next k
 
                 ' AddTypelist must run before the point calculations, which read TypeList,
