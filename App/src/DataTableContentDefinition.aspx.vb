@@ -14,7 +14,7 @@ Partial Class Table_DataTableContentDefinition
 
     Protected TableNo As Integer
     Dim con As String, UserID As Integer, Provider As String
-    Dim oPseduoTable As BrateZo.PseudoTables
+    Dim oPseudoTable As BrateZo.PseudoTables
     Dim Dtable, oldDtable As DataTable
     Dim oAudit As MM_AUDIT.Audit
     Dim ds As DataSet
@@ -31,7 +31,7 @@ Partial Class Table_DataTableContentDefinition
         UserID = Page.User.Identity.Name
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         con = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
-        oPseduoTable = New BrateZo.PseudoTables(Provider, con)
+        oPseudoTable = New BrateZo.PseudoTables(Provider, con)
         oAudit = New MM_AUDIT.Audit(Provider, con)
         TableNo = IIf(Not Request.Params("RefNo") Is Nothing, CInt(Request.Params("RefNo").ToString), "")
 
@@ -61,8 +61,8 @@ Partial Class Table_DataTableContentDefinition
 
     Private Function GetTableDescription(ByVal Table_No As Integer) As String
 
-        oPseduoTable = New BrateZo.PseudoTables(Provider, con)
-        Return oPseduoTable.GetTableDescription(Table_No)
+        oPseudoTable = New BrateZo.PseudoTables(Provider, con)
+        Return oPseudoTable.GetTableDescription(Table_No)
 
     End Function
 
@@ -72,7 +72,7 @@ Partial Class Table_DataTableContentDefinition
         Dim match As Boolean = False
         Dim OldTable As New DataTable
 
-        Dtable = oPseduoTable.GetAllFromColumns(Table_No)
+        Dtable = oPseudoTable.GetAllFromColumns(Table_No)
         OldTable.Columns.Add("ColName", GetType(String))
 
         SharedValues.SharedAllColsForTableArrList = New ArrayList
@@ -102,7 +102,7 @@ Partial Class Table_DataTableContentDefinition
 
     'To fill Valid Table dropdown.
     Private Sub FillValidTable()
-        Dtable = oPseduoTable.GetTblNAme(CStr(UserID), TableNo)
+        Dtable = oPseudoTable.GetTblNAme(CStr(UserID), TableNo)
 
         Dim dr As DataRow
         dr = Dtable.NewRow
@@ -125,9 +125,9 @@ Partial Class Table_DataTableContentDefinition
         t = New DataTable
         TempAry = New AjaxPro.JavaScriptArray
 
-        oPseduoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oPseudoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
 
-        t = oPseduoTable.GetColNAme(Table_No)
+        t = oPseudoTable.GetColNAme(Table_No)
         For count = 0 To t.Rows.Count - 1
             TempAry.Insert(TempAry.Count, t.Rows(count)("COLUMN_NAME").ToString)
         Next
@@ -138,9 +138,9 @@ Partial Class Table_DataTableContentDefinition
         'To fill Meta for up and down link.
         Dim Dr As DataRow
         Dim vFilter As String = ""
-        Dtable = oPseduoTable.FillDDMetaUpLink(Table_No, UserID)
+        Dtable = oPseudoTable.FillDDMetaUpLink(Table_No, UserID)
 
-        Dim Timeperiod As String = oPseduoTable.TimePeriodOfTable(Table_No)
+        Dim Timeperiod As String = oPseudoTable.TimePeriodOfTable(Table_No)
 
         If Timeperiod = "Y" Then
             vFilter = "TIME_PERIOD IN('Y','I')"
@@ -180,9 +180,9 @@ Partial Class Table_DataTableContentDefinition
         'To fill Meta for up and down link.
         Dim Dr As DataRow
         Dim vFilter As String = ""
-        Dtable = oPseduoTable.FillDDMetaUpLink(Table_No, UserID)
+        Dtable = oPseudoTable.FillDDMetaUpLink(Table_No, UserID)
 
-        Dim Timeperiod As String = oPseduoTable.TimePeriodOfTable(Table_No)
+        Dim Timeperiod As String = oPseudoTable.TimePeriodOfTable(Table_No)
 
         If Timeperiod = "Y" Then
             vFilter = "TIME_PERIOD IN('Y','I')"
@@ -222,7 +222,7 @@ Partial Class Table_DataTableContentDefinition
         'To fill drpID1.
         Dim Trans_Dtable As New DataTable
         Dim Dr As DataRow
-        Dtable = oPseduoTable.FillDDMetaUpLinkID(Table_No)
+        Dtable = oPseudoTable.FillDDMetaUpLinkID(Table_No)
         Trans_Dtable.Columns.Add("ColName", GetType(String))
         For i As Integer = 0 To Dtable.Columns.Count - 1
             Dr = Trans_Dtable.NewRow
@@ -246,7 +246,7 @@ Partial Class Table_DataTableContentDefinition
         'To fill drpID3.
         Dim Trans_Dtable As New DataTable
         Dim Dr As DataRow
-        Dtable = oPseduoTable.FillDDMetaUpLinkID(Table_No)
+        Dtable = oPseudoTable.FillDDMetaUpLinkID(Table_No)
 
         Trans_Dtable.Columns.Add("ColName", GetType(String))
         For i As Integer = 0 To Dtable.Columns.Count - 1
@@ -270,7 +270,7 @@ Partial Class Table_DataTableContentDefinition
         'To fill drpID2.
         Dim Trans_Dtable As New DataTable
         Dim DR As DataRow
-        Dtable = oPseduoTable.FillDDMetaUpLinkID(Table_No)
+        Dtable = oPseudoTable.FillDDMetaUpLinkID(Table_No)
         Trans_Dtable.Columns.Add("ColName", GetType(String))
         For i As Integer = 0 To Dtable.Columns.Count - 1
             DR = Trans_Dtable.NewRow
@@ -290,7 +290,7 @@ Partial Class Table_DataTableContentDefinition
     End Sub
 
     Private Sub ExternalDataCon(ByVal Table_No As Integer)
-        Dim Dt As DataTable = oPseduoTable.GetExternalConType(Table_No)
+        Dim Dt As DataTable = oPseudoTable.GetExternalConType(Table_No)
         If Dt.Rows.Count > 0 Then
             If Not IsDBNull(Dt.Rows(0)(0)) Then hdnParam.Value = Dt.Rows(0)(0)
             If Not IsDBNull(Dt.Rows(0)(1)) Then hdnSelect.Value = Dt.Rows(0)(1)
@@ -326,22 +326,22 @@ Partial Class Table_DataTableContentDefinition
         intTable_No = Table_No
 
         TempAry = New AjaxPro.JavaScriptArray
-        oPseduoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oPseudoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
 
         For count As Integer = 0 To SharedValues.TempNewTblDef.Rows.Count - 1
             If (SharedValues.TempNewTblDef.Rows(count)("META_NAME").ToString() = metaname) And (SharedValues.TempNewTblDef.Rows(count)("COLUMN_NAME").ToString() <> COL_NAME) Then
                 Exist = False
                 TempColName = SharedValues.TempNewTblDef.Rows(count)("COLUMN_NAME")
-                tempTableName = oPseduoTable.GetTableDescription(Table_No)
+                tempTableName = oPseudoTable.GetTableDescription(Table_No)
             End If
         Next
 
         If Exist = True Then
-            DtMetaExist = oPseduoTable.MetaNameExist(metaname)
+            DtMetaExist = oPseudoTable.MetaNameExist(metaname)
             If DtMetaExist.Rows.Count > 0 Then
                 Exist = False
                 TempColName = DtMetaExist.Rows(0)(0).ToString
-                tempTableName = oPseduoTable.GetTableDescription(DtMetaExist.Rows(0)(1))
+                tempTableName = oPseudoTable.GetTableDescription(DtMetaExist.Rows(0)(1))
             End If
         End If
 
@@ -362,7 +362,7 @@ Partial Class Table_DataTableContentDefinition
         Dim Calc As String = ""
         Dim DataFilter As String
 
-        ds = oPseduoTable.All_Record_MMCOLUMNDEF(TableNo)
+        ds = oPseudoTable.All_Record_MMCOLUMNDEF(TableNo)
 
         Dt = New DataTable
 
@@ -406,7 +406,7 @@ Partial Class Table_DataTableContentDefinition
                 DataFilter = IIf(Not IsDBNull(SharedValues.TempNewTblDef.Rows(i)("COLUMN_FILTER")), SharedValues.TempNewTblDef.Rows(i)("COLUMN_FILTER"), Nothing)
 
                 If SharedValues.TempNewTblDef.Rows(i)("Status") = "D" Then
-                    oPseduoTable.DELETE_MMCOLUMNDEF(TableNo, ColName)
+                    oPseudoTable.DELETE_MMCOLUMNDEF(TableNo, ColName)
                     LogNo = oAudit.INSERT_AUDIT(UserID, Now, "T", TableNo, "Column " & ColName & " removed from table definition", "", "", "", "D")
                 End If
 
@@ -479,7 +479,7 @@ Partial Class Table_DataTableContentDefinition
                             End If
                         End If
                     Next
-                    LogNo = oPseduoTable.UPDATE_MMCOLUMNDEF(TableNo, RowId, ColName, ColDesc, ColLabel, MaxLen, Calc, MetaName, MetaDesc, MetaGroup, MetaSpread, MetaUpLink,
+                    LogNo = oPseudoTable.UPDATE_MMCOLUMNDEF(TableNo, RowId, ColName, ColDesc, ColLabel, MaxLen, Calc, MetaName, MetaDesc, MetaGroup, MetaSpread, MetaUpLink,
                                                             MetaUpId, MetaDownLink, MetaDownId, Format, EntryList, ColLink, ValTable, ValColumn, ValDisplay,
                                                             ShowType, ShowX, Mandatory, DataFilter, vbNullString)
 
@@ -488,7 +488,7 @@ Partial Class Table_DataTableContentDefinition
                 End If
 
                 If SharedValues.TempNewTblDef.Rows(i)("Status") = "A" Then
-                    oPseduoTable.INSERT_MMCOLUMNDEF(TableNo, RowId, ColDesc, ColLabel, MaxLen, Calc, MetaName, MetaDesc, MetaGroup, MetaSpread, MetaUpLink, MetaUpId,
+                    oPseudoTable.INSERT_MMCOLUMNDEF(TableNo, RowId, ColDesc, ColLabel, MaxLen, Calc, MetaName, MetaDesc, MetaGroup, MetaSpread, MetaUpLink, MetaUpId,
                                                     MetaDownLink, MetaDownId, Format, EntryList, ColLink, ValTable, ValColumn, ValDisplay, ShowType, ShowX,
                                                     Mandatory, DataFilter, vbNullString)
 
@@ -501,7 +501,7 @@ Partial Class Table_DataTableContentDefinition
 
         '************************CODE TO SEE IF THERE ARE ANY DELETED COLUMNS***************
 
-        ds = oPseduoTable.All_Record_MMCOLUMNDEF(TableNo)
+        ds = oPseudoTable.All_Record_MMCOLUMNDEF(TableNo)
         TempTable = ds.Tables(0).Copy()
         TempTable.Columns.Add("RowId", GetType(System.String))
         TempTable.Columns.Add("Status", GetType(System.String))
@@ -755,7 +755,7 @@ Partial Class Table_DataTableContentDefinition
 
     Private Sub LoadAllColumnsDefinitionForTable(ByVal Table_No As Integer)
 
-        ds = oPseduoTable.All_Record_MMCOLUMNDEF(TableNo)
+        ds = oPseudoTable.All_Record_MMCOLUMNDEF(TableNo)
 
         SharedValues.TempNewTblDef = New DataTable
 
@@ -847,7 +847,7 @@ Partial Class Table_DataTableContentDefinition
         TempStr.Insert(TempStr.Count, Dr("COLUMN_LIST").ToString)
         TempStr.Insert(TempStr.Count, Dr("LINK_COLUMN").ToString)
 
-        oPseduoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oPseudoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
 
         Dim TempTableNo As Integer
         For iCount As Integer = 0 To SharedValues.TempNewTblDef.Rows.Count - 1
@@ -859,7 +859,7 @@ Partial Class Table_DataTableContentDefinition
                 End If
 
                 If TempTableNo > 0 Then
-                    Dtable = oPseduoTable.GetColNAme(TempTableNo)
+                    Dtable = oPseudoTable.GetColNAme(TempTableNo)
                     For i As Integer = 0 To Dtable.Rows.Count - 1
                         TempStr.Insert(TempStr.Count, Dtable.Rows(i)("COLUMN_NAME").ToString)
                     Next
@@ -960,12 +960,12 @@ Partial Class Table_DataTableContentDefinition
         t = New DataTable
         TempAry = New AjaxPro.JavaScriptArray
 
-        oPseduoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
+        oPseudoTable = New BrateZo.PseudoTables(System.Configuration.ConfigurationManager.AppSettings("Provider"), System.Configuration.ConfigurationManager.AppSettings("ConnectionString"))
         For i As Integer = 0 To SharedValues.TempNewTblDef.Rows.Count - 1
             If SharedValues.TempNewTblDef.Rows(i)("COLUMN_NAME") = colname Then
                 TblNo = SharedValues.TempNewTblDef.Rows(i)("VALID_TABLE")
                 If TblNo > 0 Then
-                    t = oPseduoTable.GetColNAme(TblNo)
+                    t = oPseudoTable.GetColNAme(TblNo)
                     For cnt = 0 To t.Rows.Count - 1
                         TempAry.Insert(TempAry.Count, t.Rows(cnt)("COLUMN_DESC").ToString)
                     Next

@@ -29,7 +29,7 @@ Public Class Table_TableLayoutDefinition
     Private UserID As Integer
     Private Provider As String
     Private connection As String
-    Private oPseduoTable As PseudoTables
+    Private oPseudoTable As PseudoTables
     Private DtCol As DataTable
     Private _refreshState As Boolean
     Private _isRefresh As Boolean
@@ -45,7 +45,7 @@ Public Class Table_TableLayoutDefinition
         UserID = CInt(Page.User.Identity.Name)
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         connection = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
-        oPseduoTable = New PseudoTables(Provider, connection)
+        oPseudoTable = New PseudoTables(Provider, connection)
 
         If Request.QueryString("Layout") = "1" Then
             TableNo = CInt(IIf(Request.QueryString("TabNo") Is Nothing, "", CInt(Request.QueryString("TabNo").ToString())))
@@ -54,7 +54,7 @@ Public Class Table_TableLayoutDefinition
         End If
 
         If Request.QueryString("Layout") = "1" And Request.QueryString("newgroup") = "1" Then
-            DtCol = oPseduoTable.SelGroupNameTableLayout(TableNo)
+            DtCol = oPseudoTable.SelGroupNameTableLayout(TableNo)
             If SharedValues.SharedGroupNamedt Is Nothing Then
                 SharedValues.SharedGroupNamedt = New DataTable
             End If
@@ -71,11 +71,11 @@ Public Class Table_TableLayoutDefinition
 
             hdnDisplayRow.Value = Request.QueryString("SelectedRow")
             LoadTableLAyout(TableNo)
-            lblTableDescription.Text = "Table Layout Definition : " & TableNo & " (" & oPseduoTable.GetTableDescription(TableNo) & ")"
+            lblTableDescription.Text = "Table Layout Definition : " & TableNo & " (" & oPseudoTable.GetTableDescription(TableNo) & ")"
         Else
             If Request.QueryString("Layout") = "1" Then
                 If Not Page.IsPostBack Then
-                    DtCol = oPseduoTable.SelGroupNameTableLayout(TableNo)
+                    DtCol = oPseudoTable.SelGroupNameTableLayout(TableNo)
                     If SharedValues.SharedGroupNamedt Is Nothing Then
                         SharedValues.SharedGroupNamedt = New DataTable
                     End If
@@ -92,7 +92,7 @@ Public Class Table_TableLayoutDefinition
 
                     hdnDisplayRow.Value = Request.QueryString("SelectedRow")
                     LoadTableLAyout(TableNo)
-                    lblTableDescription.Text = "Table Layout Definition : " & TableNo & " (" & oPseduoTable.GetTableDescription(TableNo) & ")"
+                    lblTableDescription.Text = "Table Layout Definition : " & TableNo & " (" & oPseudoTable.GetTableDescription(TableNo) & ")"
                 End If
 
             Else
@@ -128,7 +128,7 @@ Public Class Table_TableLayoutDefinition
         Dim arSem As ArrayList
         Dim a As Integer
 
-        dttable = oPseduoTable.GetAllColumnsDefinitionForTable(Table_No)
+        dttable = oPseudoTable.GetAllColumnsDefinitionForTable(Table_No)
         dttable.Columns.Add("existCol")
 
         For i As Integer = 0 To dttable.Rows.Count - 1
@@ -166,7 +166,7 @@ Public Class Table_TableLayoutDefinition
 
         Dim dttable As New DataTable
         Dim exist As Boolean = False
-        dttable = oPseduoTable.GetLoadTableLayout(Table_No)
+        dttable = oPseudoTable.GetLoadTableLayout(Table_No)
         If SharedValues.SharedTableLayoutdt.Rows.Count = 0 Then
             SharedValues.SharedTableLayoutdt = dttable.Copy
         End If
@@ -209,20 +209,20 @@ Public Class Table_TableLayoutDefinition
 
             If intCounter = grdTableLayout.Items.Count - 1 Then
                 If strGroupNameId = "" Then
-                    oPseduoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, True)
+                    oPseudoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, True)
                 Else
-                    oPseduoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, False)
-                    oPseduoTable.Insert_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, strGroupName, strGroupNameId, strPromptOrder, True)
+                    oPseudoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, False)
+                    oPseudoTable.Insert_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, strGroupName, strGroupNameId, strPromptOrder, True)
                 End If
             Else
-                oPseduoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, False)
+                oPseudoTable.DELETE_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, False)
                 If strGroupNameId <> "" Then
-                    oPseduoTable.Insert_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, strGroupName, strGroupNameId, strPromptOrder, False)
+                    oPseudoTable.Insert_MMTABLELAYOUT(vSeqArray, TableNo, strColumnName, strGroupName, strGroupNameId, strPromptOrder, False)
                 End If
             End If
         Next
 
-        If oPseduoTable.ExecuteTransactionsForDocApproveReview(vSeqArray) = -1 Then
+        If oPseudoTable.ExecuteTransactionsForDocApproveReview(vSeqArray) = -1 Then
             lblError.Text = "Error while processing your request"
             lblError.Visible = True
         End If

@@ -14,7 +14,7 @@ Public Class Table_Calculation
     Dim TempCols As DataTable
     Dim AvailColumns As DataTable
     Dim DFieldsTable As DataTable
-    Dim oPseduoTable As PseudoTables
+    Dim oPseudoTable As PseudoTables
     Dim OperatorsTable As DataTable
     Dim Drow As DataRow
     Dim TableNo As Integer
@@ -46,7 +46,7 @@ Public Class Table_Calculation
         ' A non-numeric TableNo throws here, and Page_Error turns that into a redirect.
         TableNo = Request.QueryString.Get("TableNo")
 
-        oPseduoTable = New PseudoTables(Connection.Provider, Connection.Strings)
+        oPseudoTable = New PseudoTables(Connection.Provider, Connection.Strings)
 
         ' Binding happens only on the first load. After that the repeater's rows come back from
         ' view state.
@@ -54,7 +54,7 @@ Public Class Table_Calculation
 
             TempCols = SharedValues.TempNewTblDef
 
-            AvailColumns = oPseduoTable.GetAllFromColumns(TableNo)
+            AvailColumns = oPseudoTable.GetAllFromColumns(TableNo)
 
             ' This walks the column schema of the result, not its rows, so a table with no data
             ' rows still lists its columns.

@@ -33,7 +33,7 @@ Partial Class test_WebForm1
     Private UserID As Integer
     Private Provider As String
     Private connection As String
-    Private oPseduoTable As PseudoTables
+    Private oPseudoTable As PseudoTables
     Private oDgDe As Data_Grid_Data_Entry
     Private DtCol As DataTable
     Dim XMLDoc As New ControlsXMLDocument(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
@@ -46,7 +46,7 @@ Partial Class test_WebForm1
         UserID = Page.User.Identity.Name
         Provider = System.Configuration.ConfigurationManager.AppSettings("Provider")
         connection = System.Configuration.ConfigurationManager.AppSettings("ConnectionString")
-        oPseduoTable = New PseudoTables(Provider, connection)
+        oPseudoTable = New PseudoTables(Provider, connection)
         oDgDe = New Data_Grid_Data_Entry(Provider, connection)
 
         TableNo = 39

@@ -67,7 +67,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     Private UserID As Integer
     Dim Provider As String
     Dim connection As String
-    Dim oPseduoTable As PseudoTables
+    Dim oPseudoTable As PseudoTables
     Dim oDgDe As Data_Grid_Data_Entry
     Dim oRowcalc As RowCalculation
     Dim DtCol As DataTable
@@ -97,7 +97,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
             'Pseduotable Object
             Provider = ConfigurationManager.AppSettings("Provider")
             connection = ConfigurationManager.AppSettings("ConnectionString")
-            oPseduoTable = New PseudoTables(Provider, connection)
+            oPseudoTable = New PseudoTables(Provider, connection)
             oRowcalc = New RowCalculation(Provider, connection)
             oDgDe = New Data_Grid_Data_Entry(Provider, connection)
 
@@ -114,8 +114,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
             intNodeno = oDgDe.NODENO_MMTABLEDEF(TableNo)
             hdnNodeNo.Value = intNodeno
 
-            Me.Title = "Lanmetec - " & oPseduoTable.GetTableDescription(TableNo) & "  Data Grid "
-            lblWindowTitle.Text = oPseduoTable.GetTableDescription(TableNo) & " -- Data Maintenance"
+            Me.Title = "Lanmetec - " & oPseudoTable.GetTableDescription(TableNo) & "  Data Grid "
+            lblWindowTitle.Text = oPseudoTable.GetTableDescription(TableNo) & " -- Data Maintenance"
 
             'If Request Form Data Entry Screen Open with Bookmark and click time period back button in browser then  display selected node in Data Node DropDowm
             If Request.QueryString("NodeNo") <> "" Then
@@ -734,7 +734,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
     End Function
 
     Sub GetTimePeriod(ByVal Table_No As Integer)
-        strTimePeriod = oPseduoTable.GetTimePeriod(Table_No)
+        strTimePeriod = oPseudoTable.GetTimePeriod(Table_No)
         hdnTimePeriod.Value = strTimePeriod
         Dim WeekNo As Integer
         WeekNo = Math.Truncate(DateTime.Now.DayOfYear / 7)
@@ -1327,8 +1327,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 'Creating validation for entry if value blank then it raise no record in 
                 Dim PseduoDt As DataTable
                 oDgDe = New Data_Grid_Data_Entry(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
-                oPseduoTable = New PseudoTables(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
-                PseduoDt = oPseduoTable.Select_Column_MMTableDef(Table_No)
+                oPseudoTable = New PseudoTables(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
+                PseduoDt = oPseudoTable.Select_Column_MMTableDef(Table_No)
                 If Not IsNothing(PseduoDt) Then
                     If PseduoDt.Rows.Count > 0 Then
                         DefaultReview = CType(IIf(IsDBNull(PseduoDt.Rows(0)("DEFAULT_REVIEW")), 0, PseduoDt.Rows(0)("DEFAULT_REVIEW")), Integer)

@@ -20,7 +20,7 @@ Partial Public Class DataGridDataEntry_DataSummary
     Dim Provider As String
     Dim connection As String
     Dim XMLDoc As New ZenleVan.ControlsXMLDocument(ConfigurationManager.AppSettings("Provider"), ConfigurationManager.AppSettings("ConnectionString"))
-    Dim oPseduoTable As BrateZo.PseudoTables
+    Dim oPseudoTable As BrateZo.PseudoTables
     Dim oDgDe As Data_Grid_Data_Entry
     Dim DtCol As DataTable
     Dim strTimePeriod As String
@@ -53,7 +53,7 @@ Partial Public Class DataGridDataEntry_DataSummary
             Provider = ConfigurationManager.AppSettings("Provider")
             connection = ConfigurationManager.AppSettings("ConnectionString")
 
-            oPseduoTable = New BrateZo.PseudoTables(Provider, connection)
+            oPseudoTable = New BrateZo.PseudoTables(Provider, connection)
             oDgDe = New BrateZo.Data_Grid_Data_Entry(Provider, connection)
 
             Dim NodeHt As New Hashtable
@@ -72,8 +72,8 @@ Partial Public Class DataGridDataEntry_DataSummary
             EditType = oDgDe.EDIT_TYPE_MMTABLEDEF(TableNo)
             hdnIntEditType.Value = EditType
 
-            Title = "Lanmetec - " & oPseduoTable.GetTableDescription(TableNo) & " Filter Data Summary"
-            lblWindowTitle.Text = oPseduoTable.GetTableDescription(TableNo) & " Filter"
+            Title = "Lanmetec - " & oPseudoTable.GetTableDescription(TableNo) & " Filter Data Summary"
+            lblWindowTitle.Text = oPseudoTable.GetTableDescription(TableNo) & " Filter"
 
             GetTimePeriod(TableNo)
             LoadGrid(TableNo)
@@ -553,7 +553,7 @@ Partial Public Class DataGridDataEntry_DataSummary
     ' ****************GET TIME PERIOD****************
     Public Sub GetTimePeriod(ByVal Table_No As Integer)
 
-        strTimePeriod = oPseduoTable.GetTimePeriod(Table_No)
+        strTimePeriod = oPseudoTable.GetTimePeriod(Table_No)
         hdnTimePeriod.Value = strTimePeriod
         Dim WeeknValue As Integer = CInt(Math.Truncate(Date.Now.DayOfYear / 7))
         Dim monthnvalue As Integer

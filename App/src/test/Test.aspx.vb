@@ -20,7 +20,7 @@ Partial Public Class test_Test
     Private UserID As Integer
     Private Provider As String
     Private connection As String
-    Private oPseduoTable As PseudoTables
+    Private oPseudoTable As PseudoTables
     Private oDgDe As Data_Grid_Data_Entry
     Private DtCol As System.Data.DataTable
 
@@ -33,10 +33,10 @@ Partial Public Class test_Test
         UserID = CInt(Page.User.Identity.Name)
         Provider = ConfigurationManager.AppSettings("Provider")
         connection = ConfigurationManager.AppSettings("ConnectionString")
-        oPseduoTable = New PseudoTables(Provider, connection)
+        oPseudoTable = New PseudoTables(Provider, connection)
         oDgDe = New Data_Grid_Data_Entry(Provider, connection)
         txtTimePeriod.Attributes.Add("onChange", "return ValidTimePeriod();")
-        lblWindowTitle.Text = oPseduoTable.GetTableDescription(TableNo) + " -- Data Maintenance"
+        lblWindowTitle.Text = oPseudoTable.GetTableDescription(TableNo) + " -- Data Maintenance"
 
         If Request.QueryString("NodeNo") <> "" Then
             ' The query value must match an item in the list.
