@@ -229,7 +229,8 @@ Partial Public Class MMService
                         Else
                             Dim ftp As FtpClient = New FtpClient(server, user, pass, 21)
                             ftp.GetFile(FilePath & "MMUpdater\" & fnam, fnam)
-                            SetPerms3.SetPermissions(FilePath & "MMUpdater\" & fnam, "Users", "Full Control")
+                            ' The site renames the file when an administrator accepts or rejects the update (Updater.aspx).
+                            SetPerms3.SetPermissions(FilePath & "MMUpdater\" & fnam, "Users", "Read & Delete")
                         End If
                     End If
                 End If

@@ -95,7 +95,7 @@ Module SetPerms3
 
 
         'Set strPerm to set the permissions, It can be "Full Control","Modify",
-        'Read & Execute","List Folder Contents","Read","Write"
+        'Read & Execute","List Folder Contents","Read","Read & Delete","Write"
 
         'Set strPath to the path of any file
 
@@ -154,6 +154,11 @@ Module SetPerms3
             Case "Read"
 
                 intAccessPermissions = GENERIC_READ
+
+            Case "Read & Delete"
+
+                ' Reading, and renaming or deleting the file, but not writing to it.
+                intAccessPermissions = GENERIC_READ Or DELETE
 
             Case "Write"
 
