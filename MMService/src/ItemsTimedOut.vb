@@ -35,22 +35,20 @@ Public Module ItemsTimedOut
     Private NEXT_VISIT_DATE As Date
     Private VISIT_FREQ_DAYS As Integer
     ''' <summary>
-    ''' Queue of statements for one batch; each sub starts a new list and runs it as one
+    ''' Queue of statements for one data row; each row starts a new list and runs it as one
     ''' transaction.
     ''' </summary>
     Private TransForItem As ArrayList
 
    
     Public Sub AssignItemMMData()
-        Dim intCount As Integer = 0
         Dim intReturn As Integer
         MMDataDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMDATA(), DataTable)
         If Not MMDataDT Is Nothing Then
-            ' Delete and insert calls below add to this queue; nothing reaches the database until
-            ' EXECUTE_TRANS runs.
-            TransForItem = New ArrayList
             For Each MMDataDR As DataRow In MMDataDT.Rows
-                intCount += 1
+                ' Delete and insert calls below add to this queue; nothing reaches the database
+                ' until EXECUTE_TRANS runs.
+                TransForItem = New ArrayList
                 ' A null marker becomes "", so only the exact value "Y" counts as done.
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
                 ' If the column is null, the start is treated as never reached, so the row raises
@@ -76,9 +74,10 @@ Public Module ItemsTimedOut
                             End If
                             If Not UserDT Is Nothing Then
                                 ALERT_TYPE = "Q"
-                                ' Execution happens only while handling the last row of MMDataDT;
-                                ' for earlier rows the statement is queued with False.
-                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
+                                ' An inactive owner's alert is only deleted, at once; for an
+                                ' active owner the delete is queued with False and runs with the
+                                ' insert below.
+                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" Then
                                     ' The key is TABLENO^TIMEPERIOD^ID, e.g. TABLENO 3, TIMEPERIOD
                                     ' W, ID 17 gives "3^W^17". ALERT_TYPE holds this sub's alert
                                     ' type, set just above for this row.
@@ -88,21 +87,16 @@ Public Module ItemsTimedOut
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, False)
                                 End If
                                 ' The existing alert is removed first, so an active owner ends up
-                                ' with one alert for this key per batch, not a duplicate.
+                                ' with one alert for this key per run, not a duplicate.
                                 If UserDT.Rows(0)("USER_ACTIVE") = "Y" Then
                                     ALERT_TYPE = "Q"
                                     ' TABLENO goes through Integer here, while the delete key
                                     ' above uses the raw column value.
                                     ALERT_REF = CStr(CType(MMDataDR("TABLENO"), Integer)) & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID")
                                     ALERT_DESC = "Allocated data task should have started on" & MMDataDR("SCHEDULED_START") & " according to event table " & TableDR("TABLE_NAME") & ". ID is " & MMDataDR("ID") & " and name of " & MMDataDR("NAME") & "."
-                                    ' The last row both queues its insert and runs the whole queue
-                                    ' in one transaction.
-                                    If intCount = MMDataDT.Rows.Count Then
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
-                                        intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
-                                    Else
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, False)
-                                    End If
+                                    ' The insert runs the row's queue in one transaction.
+                                    Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
+                                    intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                     If Not IsDBNull(UserDT.Rows(0)("EMAIL")) Then
                                         ' Several addresses may be stored separated by ";", e.g.
                                         ' "a;b" gives two recipients; a trailing ";" adds an empty
@@ -111,9 +105,8 @@ Public Module ItemsTimedOut
                                         Dim MailBCC As New ArrayList
                                         MailSubject = ALERT_DESC
                                         MailMessage = ALERT_DESC
-                                        ' Mail is sent at once and does not wait for the
-                                        ' transaction, so an email can go out even if the batch
-                                        ' later fails to save.
+                                        ' Mail is sent whatever the transaction above returned,
+                                        ' so an email can go out even if the alert failed to save.
                                         Call objMail.SendMailToMultipleReceipent(MM_ReadServiceSetting.Service_SMPT_HOST, MM_ReadServiceSetting.Service_AdminMailID, MailTo, Nothing, MailSubject, MailMessage, MailBCC, 25)
                                     End If
                                 End If
@@ -129,13 +122,11 @@ Public Module ItemsTimedOut
     ''' Same flow as AssignItemMMData, keyed on SCHEDULED_FINISH and describing a late completion.
     ''' </summary>
     Public Sub CompleteItemMMData()
-        Dim intCount As Integer = 0
         Dim intReturn As Integer
         MMDataDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMDATA(), DataTable)
         If Not MMDataDT Is Nothing Then
-            TransForItem = New ArrayList
             For Each MMDataDR As DataRow In MMDataDT.Rows
-                intCount += 1
+                TransForItem = New ArrayList
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
                 ' A null finish date is treated as never reached, as with the start date.
                 If Not IsDBNull(MMDataDR("SCHEDULED_FINISH")) Then SCHEDULED_FINISH = MMDataDR("SCHEDULED_FINISH") Else SCHEDULED_FINISH = Date.MaxValue
@@ -153,7 +144,7 @@ Public Module ItemsTimedOut
                             End If
                             If Not UserDT Is Nothing Then
                                 ALERT_TYPE = "Q"
-                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
+                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" Then
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, True)
                                     intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                 Else
@@ -163,12 +154,8 @@ Public Module ItemsTimedOut
                                     ALERT_TYPE = "Q"
                                     ALERT_REF = CStr(CType(MMDataDR("TABLENO"), Integer)) & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID")
                                     ALERT_DESC = "Allocated data task should have been completed on " & MMDataDR("SCHEDULED_FINISH") & " according to event table " & TableDR("TABLE_NAME") & ". ID is " & MMDataDR("ID") & " and name of " & MMDataDR("NAME") & "."
-                                    If intCount = MMDataDT.Rows.Count Then
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
-                                        intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
-                                    Else
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, False)
-                                    End If
+                                    Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
+                                    intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                     If Not IsDBNull(UserDT.Rows(0)("EMAIL")) Then
                                         Dim MailTo() As String = UserDT.Rows(0)("EMAIL").ToString().Split(";")
                                         Dim MailBCC As New ArrayList
@@ -194,13 +181,11 @@ Public Module ItemsTimedOut
     ''' ahead and that have a positive visit frequency.
     ''' </summary>
     Public Sub RevisitedItemMMData()
-        Dim intCount As Integer = 0
         Dim intReturn As Integer
         MMDataDT = CType(objTables.SERVICE_DATA_ITEM_SEL_MMDATA(), DataTable)
         If Not MMDataDT Is Nothing Then
-            TransForItem = New ArrayList
             For Each MMDataDR As DataRow In MMDataDT.Rows
-                intCount += 1
+                TransForItem = New ArrayList
                 DONE_MARKER = IIf(Not IsDBNull(MMDataDR("DONE_MARKER")), MMDataDR("DONE_MARKER"), "")
                 ' A null NEXT_VISIT_DATE becomes Date.MinValue; the "now is before" test then
                 ' fails, so no alert is raised.
@@ -223,24 +208,20 @@ Public Module ItemsTimedOut
                             End If
                             If Not UserDT Is Nothing Then
                                 ALERT_TYPE = "O"
-                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" And intCount = MMDataDT.Rows.Count Then
+                                If UserDT.Rows(0)("USER_ACTIVE") <> "Y" Then
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, True)
                                     intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                 Else
                                     Call objTables.SERVICE_DATA_ITEM_DEL_MMALERT(TransForItem, MMDataDR("TABLENO") & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID"), CType(TableDR("TABLE_OWNER"), Integer), ALERT_TYPE, False)
                                 End If
-                                ' Owners whose TIME_PERIOD is "I" get no review alert, though an
-                                ' existing alert for the key is still removed above.
+                                ' Owners whose TIME_PERIOD is "I" get no review alert, and the
+                                ' delete queued above for them is not run.
                                 If UserDT.Rows(0)("USER_ACTIVE") = "Y" And UserDT.Rows(0)("TIME_PERIOD") <> "I" Then
                                     ALERT_TYPE = "O"
                                     ALERT_REF = CStr(CType(MMDataDR("TABLENO"), Integer)) & "^" & MMDataDR("TIMEPERIOD") & "^" & MMDataDR("ID")
                                     ALERT_DESC = "Data needs reviewing for " & TableDR("TABLE_NAME") & ". ID is " & MMDataDR("ID") & " and name of " & MMDataDR("NAME") & "."
-                                    If intCount = MMDataDT.Rows.Count Then
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
-                                        intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
-                                    Else
-                                        Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, False)
-                                    End If
+                                    Call objTables.SERVICE_DATA_ITEM_INS_MMALERT(TransForItem, CType(TableDR("TABLE_OWNER"), Integer), ALERT_REF, ALERT_DESC, "", ALERT_TYPE, True)
+                                    intReturn = CType(objTables.SERVICE_DATA_ITEM_EXECUTE_TRANS(TransForItem), Integer)
                                     If Not IsDBNull(UserDT.Rows(0)("EMAIL")) Then
                                         ' These settings are written to the shared objMail and
                                         ' stay set for later sends from the other subs in the same
