@@ -104,8 +104,8 @@ Partial Public Class Admin_ConfigSMTP
         MMDBRegKey.SetValue("DB_PROVIDER", "SqlServer")
         MMDBRegKey.SetValue("DB_SERVER", "192.168.1.31")
         MMDBRegKey.SetValue("DB_DATABASE", "Melvaza")
-        MMDBRegKey.SetValue("DB_USERNAME", "sa")
-        MMDBRegKey.SetValue("DB_PASSWORD", "<db-password>")
+        MMDBRegKey.SetValue("DB_USERNAME", "")
+        MMDBRegKey.SetValue("DB_PASSWORD", "")
     End Sub
     Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Error
         Response.Redirect("../External/Exception.aspx")
