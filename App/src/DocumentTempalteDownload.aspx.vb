@@ -266,6 +266,9 @@ Partial Class Document_DocumentTempalteDownload
 
         Dim dt As DataTable
         objDocument = New Document(Provider, Connection)
+        ' A reviewer's copy goes to that reviewer and to the one who sent the document for review (DOC_STATUS_BY).
+        dt = objDocument.GetDocumentDetailForDoc(DOC_NO)
+        If USER_ID <> User.Identity.Name AndAlso (dt.Rows.Count = 0 OrElse dt.Rows(0).Item("DOC_STATUS_BY").ToString <> User.Identity.Name) Then Exit Sub
         dt = objDocument.SELECT_DOC_REVIEW_BLOB(DOC_NO, VERSION, USER_ID)
 
         If Not dt Is Nothing Then

@@ -35,6 +35,9 @@ Public Class Document_UploadedDocumentReview
             strVersion = Request.Params("VERSION")
         End If
         If IsPostBack = False Then
+            ' A reviewer sees his own copy; the one who sent the document for review (DOC_STATUS_BY) sees every reviewer's.
+            Dim DocumentDT As DataTable = objDocument.GetDocumentDetailForDoc(intDocNo)
+            If strUserID <> User.Identity.Name AndAlso (DocumentDT.Rows.Count = 0 OrElse DocumentDT.Rows(0).Item("DOC_STATUS_BY").ToString <> User.Identity.Name) Then Exit Sub
             DtReviewdata = objDocument.SELECT_DOC_REVIEW_BLOB(intDocNo, strVersion, strUserID)
             If DtReviewdata IsNot Nothing AndAlso DtReviewdata.Rows.Count > 0 Then
                 GrdDocReviewBlob.DataSource = DtReviewdata

@@ -167,6 +167,10 @@ Public Class WebDocumentTests
         Assert.Contains(Tag & "dot.gif", Web.Html)
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DownloadFor=Y&VERSION=1.1&USER_ID=" & reviewerId)
         Assert.Equal(IO.File.ReadAllBytes(image), Web.Bytes)
+        Dim other As New Site(CStr(NewUser("RO")))   ' neither the reviewer nor the author: no copy listed or downloaded
+        Assert.DoesNotContain(Tag & "dot.gif", other.Get("Document/UploadedDocumentReview.aspx?DOC_NO=" & no & "&USER_ID=" & reviewerId & "&VERSION=1.1"))
+        other.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DownloadFor=Y&VERSION=1.1&USER_ID=" & reviewerId)
+        Assert.NotEqual(IO.File.ReadAllBytes(image), other.Bytes)
     End Sub
 
     <Fact>
