@@ -39,6 +39,8 @@ Partial Public Class Common_Grant
         If Not Request.QueryString("GrantRef") Is Nothing Then
             GrantRef = Request.Params("GrantRef")
             GrantType = Request.QueryString("GrantType") ''***** we need the document code  
+            ' Only who is offered the grant lock on the item (its owner, an administrator, an 'A' grantee) grants on it.
+            If Not ocomfunction.GRANTS_DISPLAY_LOCK_CONDITION(GrantRef, GrantType, UserId) Then Throw New Exception("No right to grant access on " & GrantRef)
 
             txtuid.Value = UserId
             txtgref.Value = GrantRef
@@ -204,6 +206,8 @@ Partial Public Class Common_Grant
         connection = ConfigurationManager.AppSettings("ConnectionString")
         Provider = ConfigurationManager.AppSettings("Provider")
         ocomfunction = New CommonFunctions(Provider, connection)
+        UserId = System.Web.HttpContext.Current.User.Identity.Name
+        If Not ocomfunction.GRANTS_DISPLAY_LOCK_CONDITION(GrantRef, GrantType, UserId) Then Throw New Exception("No right to grant access on " & GrantRef)
         ouser = New User(Provider, connection)
         dtable = ouser.GetActiveUsers_Exclude_CurLogin(UserId)
 
@@ -290,6 +294,7 @@ Partial Public Class Common_Grant
         Provider = ConfigurationManager.AppSettings("Provider")
         ocomfunction = New CommonFunctions(Provider, connection)
         ouser = New User(Provider, connection)
+        If Not ocomfunction.GRANTS_DISPLAY_LOCK_CONDITION(gref, gtype, System.Web.HttpContext.Current.User.Identity.Name) Then Throw New Exception("No right to grant access on " & gref)
         Dim r, draw, draw1, draw2, draw3, dr As DataRow
         Dim rindex As Integer
         If SharedValues.TempMMGrant.Rows.Count > 0 Then
@@ -386,7 +391,7 @@ Partial Public Class Common_Grant
         Try
             If SharedValues.TempMMGrant.Rows.Count > 0 Then
                 For i As Integer = 0 To SharedValues.TempMMGrant.Rows.Count - 1
-                    If SharedValues.TempMMGrant.Rows(i)("Grant_Code").ToString.Trim = usercode Then
+                    If SharedValues.TempMMGrant.Rows(i)("Grant_Code").ToString.Trim = usercode AndAlso ocomfunction.GRANTS_DISPLAY_LOCK_CONDITION(SharedValues.TempMMGrant.Rows(i)("Grant_Ref"), SharedValues.TempMMGrant.Rows(i)("Grant_Type"), System.Web.HttpContext.Current.User.Identity.Name) Then
                         SharedValues.TempMMGrant.Rows(i)("Status") = "D"
                     End If
                 Next
@@ -441,6 +446,7 @@ Partial Public Class Common_Grant
         Provider = ConfigurationManager.AppSettings("Provider")
         ouser = New User(Provider, connection)
         ocomfunction = New CommonFunctions(Provider, connection)
+        If Not ocomfunction.GRANTS_DISPLAY_LOCK_CONDITION(gref, gtype, System.Web.HttpContext.Current.User.Identity.Name) Then Throw New Exception("No right to grant access on " & gref)
         Dim newrowadd As DataRow
         Dim dtemp1 As New DataTable
         newrowadd = SharedValues.TempMMGrant.NewRow

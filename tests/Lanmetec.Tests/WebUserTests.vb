@@ -220,6 +220,13 @@ Public Class WebUserTests
         grid("DeleteValueTempTable", """usercode"":""D" & Tag & """")
         web.Post(Form(C & "btnSave", "Save"))
         Assert.Equal({"U G" & Tag & " D N"}, grants())
+        Dim other As New Site(CStr(NewUser("O")))   ' a user with no right on the node neither reads nor changes its grants
+        Assert.Contains("""value"":null", Ajax(other, "Common_Grant", "DrawControl", "{""GrantRef"":""" & node & """,""GrantType"":""N"",""UserId"":""" & owner & """}"))
+        web.Get(page)
+        Ajax(other, "Common_Grant", "DeleteValueTempTable", "{""usercode"":""G" & Tag & """}")
+        Ajax(other, "Common_Grant", "DrawAjaxGrid", "{""gref"":""" & node & """,""gtype"":""N"",""id"":""O" & Tag & """,""gset"":""U"",""uname"":""O"",""Level"":""A"",""flow"":""Y"",""uid"":""" & owner & """}")
+        web.Post(Form(C & "btnSave", "Save"))
+        Assert.Equal({"U G" & Tag & " D N"}, grants())
     End Sub
 
     <Fact>
