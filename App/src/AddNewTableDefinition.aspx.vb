@@ -272,15 +272,15 @@ Partial Class Table_AddNewTableDefinition
             If Dtable.Rows(0).Item("DATA_CONNECT_TYPE") = "O" Then
                 drpType.SelectedValue = "O"
                 hdnTxtButton.Value = "O"
-                sMessage = "External ODBC set to " & Dtable.Rows(0).Item("TABLE_NAME")
+                sMessage = "External ODBC set to " & Server.HtmlEncode(Dtable.Rows(0).Item("TABLE_NAME").ToString)
             ElseIf Dtable.Rows(0).Item("DATA_CONNECT_TYPE") = "P" Then
                 hdnTxtButton.Value = "P"
                 drpType.SelectedValue = "P"
-                sMessage = "External Project set to " & Dtable.Rows(0).Item("TABLE_NAME")
+                sMessage = "External Project set to " & Server.HtmlEncode(Dtable.Rows(0).Item("TABLE_NAME").ToString)
             ElseIf Dtable.Rows(0).Item("DATA_CONNECT_TYPE") = "S" Then
                 drpType.SelectedValue = "S"
                 hdnTxtButton.Value = "S"
-                sMessage = "External Excel set to " & Dtable.Rows(0).Item("TABLE_NAME")
+                sMessage = "External Excel set to " & Server.HtmlEncode(Dtable.Rows(0).Item("TABLE_NAME").ToString)
             Else
                 drpType.SelectedValue = "Null"
             End If

@@ -131,6 +131,14 @@ Public Class WebTableTests
     End Sub
 
     <Fact>
+    Public Sub AnOdbcTable_ShowsItsNameAsWritten()
+        Dim t = New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef("Tab <b>" & Tag, "syn", "Y", "N", Node, 3, "O", Nothing, Nothing, Nothing, Nothing,
+            Nothing, "I", Nothing, "Y", Now, User, User, 0, Nothing, Nothing)
+        Web.Get("Table/AddNewTableDefinition.aspx?RefNo=" & t)
+        Assert.Contains("External ODBC set to Tab &lt;b&gt;" & Tag, Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub ColumnDefinition_TakesColumnsFromTheBrowser_AndSavesThem()
         Dim t = NewTable(0)
         Web.Get("Table/DataTableContentDefinition.aspx?RefNo=" & t)
