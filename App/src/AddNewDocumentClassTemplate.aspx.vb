@@ -116,7 +116,7 @@ Partial Class Document_AddNewDocumentClassTemplate
             drpDocClass.SelectedValue = oData.Rows(0)("DOC_CLASS").ToString
             lblDocClass.Text = oData.Rows(0)("ClassDesc").ToString
             txtDocumentRef.Text = oData.Rows(0)("REF_FMT").ToString
-            lblDocumentTemplate.Text = oData.Rows(0)("TEMPLATE_NAME").ToString
+            lblDocumentTemplate.Text = Server.HtmlEncode(oData.Rows(0)("TEMPLATE_NAME").ToString)
         End If
     End Sub
     Private Function InsertUpdateNodeClassData() As Integer
@@ -135,7 +135,7 @@ Partial Class Document_AddNewDocumentClassTemplate
                 ' With no new upload, the stored template bytes are reloaded so the update writes
                 ' them back. If the label is empty, Template stays Nothing.
                 If lblDocumentTemplate.Text.Length > 0 Then
-                    TemplateName = lblDocumentTemplate.Text
+                    TemplateName = Server.HtmlDecode(lblDocumentTemplate.Text)
                     oData = oDocClassTemplate.DCT_GetNodeClassForNode(drpNode.SelectedValue, drpDocClass.SelectedValue.ToString)
                     If oData IsNot Nothing AndAlso oData.Rows.Count > 0 Then
                         If Not IsDBNull(oData.Rows(0)("TEMPLATE")) Then

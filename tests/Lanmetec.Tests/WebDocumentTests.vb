@@ -231,6 +231,18 @@ Public Class WebDocumentTests
     End Sub
 
     <Fact>
+    Public Sub ClassTemplate_ShowsTheUploadedFileNameAsWritten_AndKeepsItOnASave()
+        Dim node = NewNode(), cls = NewClass(), name = Tag & "<b>tpl.txt"
+        Web.Get("Document/AddNewDocumentClassTemplate.aspx")
+        Web.Post(Form("drpNode", CStr(node), "drpDocClass", cls, "txtDocumentRef", "T" & Tag & "-???", "btnSave", "Save"),
+                 files:=New Dictionary(Of String, String) From {{C & "FileUpd", TextFile("<b>tpl.txt", "template")}})
+        Web.Get("Document/AddNewDocumentClassTemplate.aspx?NodeNum=" & node & "&DocClass=" & cls)
+        Assert.Contains(">" & Tag & "&lt;b&gt;tpl.txt<", Web.Html)
+        Web.Post(Form("btnSave", "Save"))
+        Assert.Equal(name, QueryText("SELECT TEMPLATE_NAME FROM MMNODECLASS WHERE NODE_NUM = @p0", node))
+    End Sub
+
+    <Fact>
     Public Sub MyDocuments_ListsTheDocumentCheckedOutToMeAndChecksItIn()
         Dim ref = "M" & Tag, no = CreateAndCheckIn(NewNode(), NewClass(), ref, TextFile("e.txt", "mine"))
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DOC_CHECK_OUT=Y&CallerPage=Home")
