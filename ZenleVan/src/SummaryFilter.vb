@@ -146,7 +146,7 @@ Public Class SummaryFilter
                         writer.AddAttribute("Id", "Div" & n.Next)
                         writer.AddAttribute("onmouseover", "javascript:Closeit();")
                         writer.RenderBeginTag(HtmlTextWriterTag.Div)
-                        writer.Write("" & Dtable.Rows(i).Item("column_label").ToString & "&nbsp;")
+                        writer.Write("" & HttpUtility.HtmlEncode(Dtable.Rows(i).Item("column_label").ToString) & "&nbsp;")
 
                         writer.RenderEndTag()
                         writer.AddAttribute("style", "width:256px;float:right;")
@@ -315,7 +315,7 @@ Public Class SummaryFilter
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
 
-            writer.Write("" & list(i) & "")
+            writer.Write("" & HttpUtility.HtmlEncode(list(i)) & "")
 
             writer.RenderEndTag()
         Next
@@ -368,7 +368,7 @@ Public Class SummaryFilter
 
                 End If
             Next
-            writer.Write("" & str & "")
+            writer.Write("" & HttpUtility.HtmlEncode(str) & "")
 
             writer.RenderEndTag()
         Next
