@@ -142,6 +142,18 @@ Public Class WebMiscTests
     End Sub
 
     <Fact>
+    Public Sub AuditEnquiry_OfDocumentClasses_ListsTheirEventsNotTheNodeTypes()
+        Dim audit As New MM_AUDIT.Audit(P, Cn)
+        audit.INSERT_AUDIT(1, Now, "C", "D1", "class " & Tag, "", "", "", "C")
+        audit.INSERT_AUDIT(1, Now, "X", "PRJ", "node type " & Tag, "", "", "", "A")
+        Web.Get("Admin/AuditEnq.aspx")
+        Dim type = Text.RegularExpressions.Regex.Match(Web.Html, "value=""([^""]*)"">Document Classes<").Groups(1).Value
+        Web.Post(New Dictionary(Of String, String) From {{C & "drpStype", type}, {C & "txtSearchTerm", Tag}, {C & "btnenquiry", "Enquiry"}})
+        Assert.Contains(">class " & Tag & "<", Web.Html)
+        Assert.DoesNotContain(">node type " & Tag & "<", Web.Html)
+    End Sub
+
+    <Fact>
     Public Sub ConfigSMTP_SavesTheSettingsToTheRegistryForAdministratorsOnly()
         Query("INSERT INTO MMALERTS (USER_ID, ALERT_TYPE, ALERT_REF, ALERT_DESC) VALUES (1, 'X', 'SMTP1', @p0)", Tag)
         Dim file = IO.Path.Combine(If(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), ""), "LocalMachine/software/valrivan/lanmetec/smtp/values.xml")

@@ -149,7 +149,7 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control10() As ListItem
             Dim __ctrl As New ListItem()
-            __ctrl.Value = "X"
+            __ctrl.Value = "C"
             __ctrl.Text = "Document Classes"
             Return __ctrl
         End Function

@@ -25,7 +25,7 @@
                                 <asp:ListItem Value="U">User Changes</asp:ListItem>
                                 <asp:ListItem Value="L">Login Attempts</asp:ListItem>
                                 <asp:ListItem Value="R">Data Records</asp:ListItem>
-                                <asp:ListItem Value="X">Document Classes</asp:ListItem>
+                                <asp:ListItem Value="C">Document Classes</asp:ListItem>
                                 <asp:ListItem Value="X">Node types</asp:ListItem>
                                 <asp:ListItem Value="Y">Node Class Templates</asp:ListItem>
                                 <asp:ListItem Value="S">SMTP Settings</asp:ListItem>
