@@ -31,6 +31,17 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
+    Public Sub RowCalculation_TakesAStoredTextAsTextNotAsScript()
+        Dim db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
+        Dim t = New Random().Next(100000, 900000)
+        Dim sql = Sub(s As String) db.ExecuteNonQuery(New DataRequest(P) With {.RequestCommand = s, .RequestCommandType = CommandType.Text})
+        sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'NAME','VALUE1 & TIMEPERIOD','')")
+        sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1) VALUES(" & t & ",'Q12024','A','1')")
+        Call New BrateZo.RowCalculation(P, Cn).Start_RowCalculation(t, "A", "Q12024", "VALUE1", "5", "")
+        Assert.Equal("5Q12024", db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT NAME FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)(0))
+    End Sub
+
+    <Fact>
     Public Sub Parse_AcceptsIntOfOneDigitAndDayOfToday()
         Assert.Equal("True", New BrateZo.Calculation().Parse("INT(5)", New ArrayList))
         Assert.Equal("True", New BrateZo.Calculation().Parse("DAY(TODAY) + 1", New ArrayList))
