@@ -50,155 +50,155 @@ Partial Public Class PseudoTables : Implements IDisposable
         End If
         'Search Fields
         If HashValues.Contains("TIMEPERIOD") Then
-            MyRequest.AddParameter("TIMEPERIOD", HashValues.Item("TIMEPERIOD"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("TIMEPERIOD", HashValues.Item("TIMEPERIOD"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ID") Then
-            MyRequest.AddParameter("ID", HashValues.Item("ID"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ID", HashValues.Item("ID"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("NAME") Then
-            MyRequest.AddParameter("NAME", HashValues.Item("NAME"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("NAME", HashValues.Item("NAME"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ADDRESS1") Then
-            MyRequest.AddParameter("ADDRESS1", HashValues.Item("ADDRESS1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ADDRESS1", HashValues.Item("ADDRESS1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ADDRESS2") Then
-            MyRequest.AddParameter("ADDRESS2", HashValues.Item("ADDRESS2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ADDRESS2", HashValues.Item("ADDRESS2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ADDRESS3") Then
-            MyRequest.AddParameter("ADDRESS3", HashValues.Item("ADDRESS3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ADDRESS3", HashValues.Item("ADDRESS3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ADDRESS4") Then
-            MyRequest.AddParameter("ADDRESS4", HashValues.Item("ADDRESS4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ADDRESS4", HashValues.Item("ADDRESS4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("ADDRESS5") Then
-            MyRequest.AddParameter("ADDRESS5", HashValues.Item("ADDRESS5"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ADDRESS5", HashValues.Item("ADDRESS5"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("COUNTRY1") Then
-            MyRequest.AddParameter("COUNTRY1", HashValues.Item("COUNTRY1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("COUNTRY1", HashValues.Item("COUNTRY1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("COUNTRY2") Then
-            MyRequest.AddParameter("COUNTRY2", HashValues.Item("COUNTRY2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("COUNTRY2", HashValues.Item("COUNTRY2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("COUNTRY3") Then
-            MyRequest.AddParameter("COUNTRY3", HashValues.Item("COUNTRY3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("COUNTRY3", HashValues.Item("COUNTRY3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("URL1") Then
-            MyRequest.AddParameter("URL1", HashValues.Item("URL1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("URL1", HashValues.Item("URL1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("URL2") Then
-            MyRequest.AddParameter("URL2", HashValues.Item("URL2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("URL2", HashValues.Item("URL2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("URL3") Then
-            MyRequest.AddParameter("URL3", HashValues.Item("URL3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("URL3", HashValues.Item("URL3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("URL4") Then
-            MyRequest.AddParameter("URL4", HashValues.Item("URL4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("URL4", HashValues.Item("URL4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("EMAIL1") Then
-            MyRequest.AddParameter("EMAIL1", HashValues.Item("EMAIL1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("EMAIL1", HashValues.Item("EMAIL1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("EMAIL2") Then
-            MyRequest.AddParameter("EMAIL2", HashValues.Item("EMAIL2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("EMAIL2", HashValues.Item("EMAIL2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("EMAIL3") Then
-            MyRequest.AddParameter("EMAIL3", HashValues.Item("EMAIL3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("EMAIL3", HashValues.Item("EMAIL3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("EMAIL4") Then
-            MyRequest.AddParameter("EMAIL4", HashValues.Item("EMAIL4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("EMAIL4", HashValues.Item("EMAIL4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("FAX1") Then
-            MyRequest.AddParameter("FAX1", HashValues.Item("FAX1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("FAX1", HashValues.Item("FAX1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("FAX2") Then
-            MyRequest.AddParameter("FAX2", HashValues.Item("FAX2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("FAX2", HashValues.Item("FAX2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("PHONE1") Then
-            MyRequest.AddParameter("PHONE1", HashValues.Item("PHONE1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("PHONE1", HashValues.Item("PHONE1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("PHONE2") Then
-            MyRequest.AddParameter("PHONE2", HashValues.Item("PHONE2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("PHONE2", HashValues.Item("PHONE2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("PHONE3") Then
-            MyRequest.AddParameter("PHONE3", HashValues.Item("PHONE3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("PHONE3", HashValues.Item("PHONE3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("PHONE4") Then
-            MyRequest.AddParameter("PHONE4", HashValues.Item("PHONE4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("PHONE4", HashValues.Item("PHONE4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("PHONE5") Then
-            MyRequest.AddParameter("PHONE5", HashValues.Item("PHONE5"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("PHONE5", HashValues.Item("PHONE5"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("MOBILE1") Then
-            MyRequest.AddParameter("MOBILE1", HashValues.Item("MOBILE1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("MOBILE1", HashValues.Item("MOBILE1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("MOBILE2") Then
-            MyRequest.AddParameter("MOBILE2", HashValues.Item("MOBILE2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("MOBILE2", HashValues.Item("MOBILE2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("VERSION1") Then
-            MyRequest.AddParameter("VERSION1", HashValues.Item("VERSION1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VERSION1", HashValues.Item("VERSION1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("VERSION2") Then
-            MyRequest.AddParameter("VERSION2", HashValues.Item("VERSION2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VERSION2", HashValues.Item("VERSION2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("VERSION3") Then
-            MyRequest.AddParameter("VERSION3", HashValues.Item("VERSION3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VERSION3", HashValues.Item("VERSION3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("VERSION4") Then
-            MyRequest.AddParameter("VERSION4", HashValues.Item("VERSION4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VERSION4", HashValues.Item("VERSION4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("VERSION5") Then
-            MyRequest.AddParameter("VERSION5", HashValues.Item("VERSION5"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VERSION5", HashValues.Item("VERSION5"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("STATUS1") Then
-            MyRequest.AddParameter("STATUS1", HashValues.Item("STATUS1"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("STATUS1", HashValues.Item("STATUS1"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("STATUS2") Then
-            MyRequest.AddParameter("STATUS2", HashValues.Item("STATUS2"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("STATUS2", HashValues.Item("STATUS2"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("STATUS3") Then
-            MyRequest.AddParameter("STATUS3", HashValues.Item("STATUS3"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("STATUS3", HashValues.Item("STATUS3"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("STATUS4") Then
-            MyRequest.AddParameter("STATUS4", HashValues.Item("STATUS4"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("STATUS4", HashValues.Item("STATUS4"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("STATUS5") Then
-            MyRequest.AddParameter("STATUS5", HashValues.Item("STATUS5"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("STATUS5", HashValues.Item("STATUS5"), DataRequest.datatype.varchar)
         End If
 
         ' NOTES1 to NOTES5 are the only keys sent with the text type.
@@ -481,11 +481,11 @@ Partial Public Class PseudoTables : Implements IDisposable
         End If
 
         If HashValues.Contains("VISIT_FREQ_DAYS") Then
-            MyRequest.AddParameter("VISIT_FREQ_DAYS", HashValues.Item("VISIT_FREQ_DAYS"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("VISIT_FREQ_DAYS", HashValues.Item("VISIT_FREQ_DAYS"), DataRequest.datatype.int)
         End If
 
         If HashValues.Contains("ASSIGNED_USER_ID") Then
-            MyRequest.AddParameter("ASSIGNED_USER_ID", HashValues.Item("ASSIGNED_USER_ID"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("ASSIGNED_USER_ID", HashValues.Item("ASSIGNED_USER_ID"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("NEXT_VISIT_DATE") Then
@@ -507,11 +507,11 @@ Partial Public Class PseudoTables : Implements IDisposable
         ' UPDATE_TIMEPERIOD and UPDATE_ID are separate keys from TIMEPERIOD and ID. Supplying one
         ' pair never fills the other.
         If HashValues.Contains("UPDATE_TIMEPERIOD") Then
-            MyRequest.AddParameter("UPDATE_TIMEPERIOD", HashValues.Item("UPDATE_TIMEPERIOD"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("UPDATE_TIMEPERIOD", HashValues.Item("UPDATE_TIMEPERIOD"), DataRequest.datatype.varchar)
         End If
 
         If HashValues.Contains("UPDATE_ID") Then
-            MyRequest.AddParameter("UPDATE_ID", HashValues.Item("UPDATE_ID"), DataRequest.datatype.date_)
+            MyRequest.AddParameter("UPDATE_ID", HashValues.Item("UPDATE_ID"), DataRequest.datatype.varchar)
         End If
 
         ' _Helper is declared As Object, so ExecuteNonQuery is bound at run time. If the helper
