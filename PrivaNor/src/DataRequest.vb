@@ -17,7 +17,7 @@ Public NotInheritable Class DataRequest
     Private Parameters As New Collection    ' The command parameters. !Important This object is a Collection of Parameter objects!
     Private Dataset As DataSet              ' The dataset/datareader or other object that will contain the command result.
     Private Exception As Exception          ' The reason for the failuer or the query.
-    Private Value As VariantType            ' The value or result of the command if applicable.
+    Private Value As Object                 ' The value or result of the command if applicable.
 
     Public Enum datatype
         _Integer
@@ -138,11 +138,11 @@ Public NotInheritable Class DataRequest
         End Set
     End Property
 
-    Public Property RequestValue() As VariantType
+    Public Property RequestValue() As Object
         Get
             RequestValue = Value
         End Get
-        Set(ByVal Value As VariantType)
+        Set(ByVal Value As Object)
             Me.Value = Value
         End Set
     End Property
