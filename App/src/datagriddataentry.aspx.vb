@@ -1974,7 +1974,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
         Try
             Dim result As String = ""
             result = Expression
-            For j As Integer = 0 To ArAllOperands.Count - 1
+            For j As Integer = ArAllOperands.Count - 1 To 0 Step -1 ' VALUE10 and up before VALUE1, DATE10 before DATE1
                 ' Check if operand exists in the Expression
                 If Expression.Contains(ArAllOperands(j)) Then
                     strValue = ArAllOperands(j)

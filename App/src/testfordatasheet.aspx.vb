@@ -376,7 +376,7 @@ Partial Public Class Table_TestforDatasheet
         Try
             Dim oldexpression As String = ""
             oldexpression = Expression
-            For i As Integer = 0 To ArAllOperands.Count - 1
+            For i As Integer = ArAllOperands.Count - 1 To 0 Step -1 ' VALUE10 and up before VALUE1, DATE10 before DATE1
                 If Expression.Contains(ArAllOperands.Item(i)) = True Then
                     strOperand = ArAllOperands.Item(i)
                     NewOperand = IIf(IsDBNull(TempTable.Rows(0).Item(strOperand)), 0, TempTable.Rows(0).Item(strOperand))

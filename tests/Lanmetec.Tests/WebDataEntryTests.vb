@@ -75,6 +75,17 @@ Public Class WebDataEntryTests
     End Sub
 
     <Fact>
+    Public Sub Calculation_FromVALUE10_TakesVALUE10_InTheGridAndTheNewRowDatasheet()
+        Col(T, "VALUE10", "Tax") : Col(T, "VALUE11", "Gross", "VALUE10 + 1")
+        Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
+        Assert.Matches("VALUE11#3\b", Grid("MakeEditPage", "tableno", T, "Id", "", "Tp", "I", "NodeNo", CStr(Node), "UserId", CStr(User),
+            "ColName", "VALUE10", "ColValue", "2", "ColumnData", "|Kiwi|5|3||2|", "ColumnNames", ",NAME,VALUE1,VALUE2,VALUE3,VALUE10"))
+        Web.Get("Table/TestforDatasheet.aspx?TableNo=" & T)
+        Assert.Matches("VALUE11#3\b", Ajax("Table_TestforDatasheet", "MakeEditPage", "tableno", T, "Id", "", "Tp", "", "NodeNo", CStr(Node),
+            "UserId", CStr(User), "ColName", "VALUE10", "ColValue", "2"))
+    End Sub
+
+    <Fact>
     Public Sub Download_GivesTheRowsOfTheGridAndOfTheSummaryAsCsv()
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Web.Get("DataGridDataEntry/DownLoadData.aspx?TabNo=" & T)
