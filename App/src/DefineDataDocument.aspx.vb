@@ -195,7 +195,7 @@ Partial Public Class Document_DefineDataDocument
             Case "8"
                 CheckValidDocumentType = IIf(InStr("vsd", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "9"
-                CheckValidDocumentType = ""
+                CheckValidDocumentType = True
             Case "10"
                 CheckValidDocumentType = IIf(InStr("txt,css", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "11"

@@ -159,7 +159,7 @@ Public Class Document_DocumentCheckIn
             Case "8" 'MS Visio
                 Return IIf(InStr("vsd,vss,vst,vdx,vsx,vtx", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "9" 'Elect
-                Return ""
+                Return True
             Case "10" 'other files
                 Return IIf(InStr("txt,css,text,rtf,cvs,csv,prn", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "11" 'XMLdata 

@@ -843,7 +843,7 @@ Partial Class Document_DocumentProperties
             Case "8" 'Visio
                 CheckValidDocumentType = IIf(InStr("vsd", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "9" 'Outlook 
-                CheckValidDocumentType = ""
+                CheckValidDocumentType = True
             Case "10" ' Text File Html or Txt or CSS
                 CheckValidDocumentType = IIf(InStr("txt,css", FileExtension, CompareMethod.Text) <> 0, True, False)
             Case "11" ' XML 

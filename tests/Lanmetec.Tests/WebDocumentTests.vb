@@ -92,6 +92,14 @@ Public Class WebDocumentTests
         Assert.Equal(IO.File.ReadAllBytes(file), CType(Doc.GET_DOC_BLOB(no).Rows(0)("DOC_BLOB"), Byte()))
     End Sub
     <Fact>
+    Public Sub CheckIn_OfADocumentOfTypeMindMap_StoresItsFile()
+        Doc.INSERT_MMDOCUMENTCLASS("N" & Tag, "Maps " & Tag, "Y", Now, "1", "9")
+        Dim file = TextFile("map.txt", "mind map " & Tag), no = CreateAndCheckIn(NewNode(), "N" & Tag, "N" & Tag, file)
+        Assert.Equal("I", Doc.Select_Document_Status(no))
+        Assert.Equal(IO.File.ReadAllBytes(file), CType(Doc.GET_DOC_BLOB(no).Rows(0)("DOC_BLOB"), Byte()))
+    End Sub
+
+    <Fact>
     Public Sub CheckOutAndCheckInAgain_KeepsTheOldVersionInHistoryForDownload()
         Dim node = NewNode(), first = TextFile("a.txt", "version one " & Tag), second = TextFile("b.txt", "version two " & Tag)
         Dim no = CreateAndCheckIn(node, NewClass(), "H" & Tag, first)
