@@ -887,8 +887,8 @@ Partial Public Class Graph_MMNodalGraph
                 ddTimePeriod.Visible = True
                 lblTimePeriod.Visible = True
                 J = System.DateTime.Now.Year
-                ' Lists weeks 01 to 52, zero-padded the same way as GetTimePeriod.
-                For L = 1 To 52
+                ' Lists weeks 01 to 53, zero-padded the same way as GetTimePeriod.
+                For L = 1 To 53
                     If L < 10 Then
                         ddTimePeriod.Items.Add("0" + CStr(L) + "-" + CStr(J))
                     Else
