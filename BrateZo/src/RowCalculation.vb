@@ -202,8 +202,8 @@ Public Class RowCalculation
                 If Expression.Contains(CStr(ArAllOperands.Item(i))) Then
                     Operand = CStr(ArAllOperands.Item(i))
                     OperandValue = GetOperandValue(TableNo, Id, TimePeriod, Operand)
-                    'a stored value that is no number or date goes in as a quoted text, not as script
-                    If Not IsNumeric(OperandValue) And Not IsDate(OperandValue) Then OperandValue = """" & OperandValue.Replace("""", """""") & """"
+                    'a stored value that is no number or date goes in as a quoted text, not as script; an empty one as before
+                    If OperandValue <> "" And Not IsNumeric(OperandValue) And Not IsDate(OperandValue) Then OperandValue = """" & OperandValue.Replace("""", """""") & """"
 
                     Expression = Expression.Replace(Operand, OperandValue)
                 End If
