@@ -1979,6 +1979,8 @@ Public Class DataGridDataEntry_DataGridDataEntry
                 If Expression.Contains(ArAllOperands(j)) Then
                     strValue = ArAllOperands(j)
                     strFoundVariable = IIf(IsDBNull(TempTable.Rows(0).Item(strValue)), 0, TempTable.Rows(0).Item(strValue))
+                    'a value that is no number or date goes in as a quoted text, not as script
+                    If result.IndexOf("VALUE") <> -1 And strFoundVariable <> "" And Not IsNumeric(strFoundVariable) And Not IsDate(strFoundVariable) Then strFoundVariable = """" & strFoundVariable.Replace("""", """""") & """"
                     Expression = Expression.Replace(strValue, strFoundVariable)
                 End If
 
