@@ -162,7 +162,7 @@ Public Property TableNo() As Integer
                     ' nested in it. Each row's top offset is therefore measured from the header,
                     ' not from the panel.
                     writer.RenderBeginTag(HtmlTextWriterTag.Div)
-                    writer.Write("&nbsp;" & Group_Name & "")
+                    writer.Write("&nbsp;" & System.Web.HttpUtility.HtmlEncode(Group_Name) & "")
                     ' Both columns start below the 25px header. Each input helper then adds its
                     ' own height to the side chosen by the same odd/even rule: dropdown 35, text
                     ' area 70, text, date, checkbox and value boxes 30, visit stepper 20.
@@ -221,7 +221,7 @@ Public Property TableNo() As Integer
                                 writer.AddAttribute("style", "vertical-align:top;width:130px;float:left;text-align:right;")
                                 writer.AddAttribute("Id", "Div" & r.Next)
                                 writer.RenderBeginTag(HtmlTextWriterTag.Div)
-                                writer.Write("" & dt.Rows(m)("column_label").ToString() & "&nbsp;")
+                                writer.Write("" & System.Web.HttpUtility.HtmlEncode(dt.Rows(m)("column_label").ToString()) & "&nbsp;")
                                 writer.RenderEndTag()
 
                                 writer.AddAttribute("style", "width:256px;float:right;")
@@ -480,7 +480,7 @@ Public Property TableNo() As Integer
 
                         writer.AddAttribute("style", "vertical-align:top;width:130px;float:left; text-align:right;")
                         writer.RenderBeginTag(HtmlTextWriterTag.Div)
-                        writer.Write("" & DTforCol.Rows(m)("column_label").ToString() & "&nbsp;")
+                        writer.Write("" & System.Web.HttpUtility.HtmlEncode(DTforCol.Rows(m)("column_label").ToString()) & "&nbsp;")
                         writer.RenderEndTag()
 
                         writer.AddAttribute("Id", "Div" & r.Next)
@@ -795,7 +795,7 @@ Public Property TableNo() As Integer
                 End If
 
             Next
-            writer.Write("" & valuelist & "")
+            writer.Write("" & System.Web.HttpUtility.HtmlEncode(valuelist) & "")
 
             writer.RenderEndTag()
 

@@ -214,13 +214,15 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub SummaryFilterLookup_ShowsTheLookupTextAsWritten()
+    Public Sub SummaryFilterAndDisplayLayoutLookup_ShowTheLookupTextAsWritten()
         Dim colours = NewTable("Colours " & Tag, "I")
         Row(colours, "I", "c1", "<b>Red</b>", 0, 0, 0)
         Col(T, "STATUS2", "Colour", validTable:=colours)
         Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
-        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
-        Assert.Equal("<b>red</b>", B.Script("return arguments[0].options[1].text", B.Find("STATUS2")))
+        For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T}
+            B.Open(page)
+            Assert.Equal("<b>red</b>", B.Script("return arguments[0].options[1].text", B.Find("STATUS2")))
+        Next
     End Sub
 
     <Fact>
