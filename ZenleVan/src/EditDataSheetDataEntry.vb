@@ -1523,15 +1523,15 @@ Public Property NODE_NO() As Integer
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "Q" Then
             SpTP_MainTab = TP_MainTab.Split("-")
             ' Weeks are grouped thirteen to a quarter, so week 20 falls in 14–26 and gives "Q2-"
-            ' plus the year. A week number outside 1–52 matches no range and leaves the result
-            ' empty. A non-numeric prefix makes CInt throw.
+            ' plus the year; week 53 (days 365 and 366) falls in Q4. A week number outside 1–53
+            ' matches no range and leaves the result empty. A non-numeric prefix makes CInt throw.
             If CInt(SpTP_MainTab(0)) >= 1 And CInt(SpTP_MainTab(0)) <= 13 Then
                 StrTPeriod = "Q1-" & SpTP_MainTab(1)
             ElseIf CInt(SpTP_MainTab(0)) >= 14 And CInt(SpTP_MainTab(0)) <= 26 Then
                 StrTPeriod = "Q2-" & SpTP_MainTab(1)
             ElseIf CInt(SpTP_MainTab(0)) >= 27 And CInt(SpTP_MainTab(0)) <= 39 Then
                 StrTPeriod = "Q3-" & SpTP_MainTab(1)
-            ElseIf CInt(SpTP_MainTab(0)) >= 40 And CInt(SpTP_MainTab(0)) <= 52 Then
+            ElseIf CInt(SpTP_MainTab(0)) >= 40 And CInt(SpTP_MainTab(0)) <= 53 Then
                 StrTPeriod = "Q4-" & SpTP_MainTab(1)
             End If
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "M" Then

@@ -42,6 +42,11 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
+    Public Sub SubGridPeriod_OfWeek53_IsTheFourthQuarter()
+        Assert.Equal("Q4-2026", New ZenleVan.EditDataSheetDataEntry().TP_MMSUBGRID("53-2026", "W", "Q"))
+    End Sub
+
+    <Fact>
     Public Sub Parse_AcceptsIntOfOneDigitAndDayOfToday()
         Assert.Equal("True", New BrateZo.Calculation().Parse("INT(5)", New ArrayList))
         Assert.Equal("True", New BrateZo.Calculation().Parse("DAY(TODAY) + 1", New ArrayList))

@@ -130,15 +130,15 @@ Partial Public Class test_Test
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "Q" Then
             ' Week periods are "WW-YYYY"; CInt throws if the week part is not numeric.
             PeriodParts = TP_MainTab.Split("-")
-            ' Quarters are fixed 13-week blocks, e.g. week 27 gives "Q3-YYYY"; week 53 or above
-            ' matches no block and yields an empty string.
+            ' Quarters are fixed 13-week blocks, e.g. week 27 gives "Q3-YYYY", and week 53 (days 365
+            ' and 366) falls in Q4; week 54 or above matches no block and yields an empty string.
             If CInt(PeriodParts(0)) >= 1 And CInt(PeriodParts(0)) <= 13 Then
                 TimePeriod = "Q1-" & PeriodParts(1)
             ElseIf CInt(PeriodParts(0)) >= 14 And CInt(PeriodParts(0)) <= 26 Then
                 TimePeriod = "Q2-" & PeriodParts(1)
             ElseIf CInt(PeriodParts(0)) >= 27 And CInt(PeriodParts(0)) <= 39 Then
                 TimePeriod = "Q3-" & PeriodParts(1)
-            ElseIf CInt(PeriodParts(0)) >= 40 And CInt(PeriodParts(0)) <= 52 Then
+            ElseIf CInt(PeriodParts(0)) >= 40 And CInt(PeriodParts(0)) <= 53 Then
                 TimePeriod = "Q4-" & PeriodParts(1)
             End If
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "M" Then
