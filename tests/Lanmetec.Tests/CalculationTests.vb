@@ -8,6 +8,11 @@ Public Class CalculationTests
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
+    Private ReadOnly Db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
+
+    Private Sub Sql(s As String)
+        Db.ExecuteNonQuery(New DataRequest(P) With {.RequestCommand = s, .RequestCommandType = CommandType.Text})
+    End Sub
 
     <Fact>
     Public Sub Parse_AcceptsAFormulaOfKnownColumnsAndNamesAMissingBracket()
@@ -19,26 +24,22 @@ Public Class CalculationTests
 
     <Fact>
     Public Sub RowCalculation_WritesTheColumnsComputedFromTheChangedValue()
-        Dim db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
         Dim t = New Random().Next(100000, 900000)
-        Dim sql = Sub(s As String) db.ExecuteNonQuery(New DataRequest(P) With {.RequestCommand = s, .RequestCommandType = CommandType.Text})
-        sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE3','VALUE1 * 2 + VALUE2','')")
-        sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE4','VALUE10 + VALUE1','')")
-        sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1,VALUE2,VALUE10) VALUES(" & t & ",'032024','A','1','4','7')")
+        Sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE3','VALUE1 * 2 + VALUE2','')")
+        Sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'VALUE4','VALUE10 + VALUE1','')")
+        Sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1,VALUE2,VALUE10) VALUES(" & t & ",'032024','A','1','4','7')")
         Call New BrateZo.RowCalculation(P, Cn).Start_RowCalculation(t, "A", "032024", "VALUE1", "5", "")
-        Dim row = db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT VALUE1, VALUE3, VALUE4 FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)
+        Dim row = Db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT VALUE1, VALUE3, VALUE4 FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)
         Assert.Equal({5D, 14D, 12D}, {row(0), row(1), row(2)})
     End Sub
 
     <Fact>
     Public Sub RowCalculation_TakesAStoredTextAsTextNotAsScript()
-        Dim db As New ValtaNix.SQLDataHelper With {.ConnectionString = Cn}
         Dim t = New Random().Next(100000, 900000)
-        Dim sql = Sub(s As String) db.ExecuteNonQuery(New DataRequest(P) With {.RequestCommand = s, .RequestCommandType = CommandType.Text})
-        sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'NAME','VALUE1 & TIMEPERIOD','')")
-        sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1) VALUES(" & t & ",'Q12024','A','1')")
+        Sql("INSERT INTO MMCOLUMNDEF(TABLENO,COLUMN_NAME,COLUMN_CALC,VALID_FORMAT) VALUES(" & t & ",'NAME','VALUE1 & TIMEPERIOD','')")
+        Sql("INSERT INTO MMDATA(TABLENO,TIMEPERIOD,ID,VALUE1) VALUES(" & t & ",'Q12024','A','1')")
         Call New BrateZo.RowCalculation(P, Cn).Start_RowCalculation(t, "A", "Q12024", "VALUE1", "5", "")
-        Assert.Equal("5Q12024", db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT NAME FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)(0))
+        Assert.Equal("5Q12024", Db.ExecuteDataTable(New DataRequest(P) With {.RequestCommand = "SELECT NAME FROM MMDATA WHERE TABLENO=" & t, .RequestCommandType = CommandType.Text}).Rows(0)(0))
     End Sub
 
     <Fact>
