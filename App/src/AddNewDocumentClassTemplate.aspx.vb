@@ -175,7 +175,7 @@ Partial Class Document_AddNewDocumentClassTemplate
             InsertUpdateNodeClassData = iRet
 
         Catch ex As Exception
-
+            InsertUpdateNodeClassData = -1
         End Try
     End Function
     '**************************Invalid Character= \,*,/,<,>,",;,|,:

@@ -248,6 +248,10 @@ Public Class WebDocumentTests
         Assert.Contains(">" & Tag & "&lt;b&gt;tpl.txt<", Web.Html)
         Web.Post(Form("btnSave", "Save"))
         Assert.Equal(name, QueryText("SELECT TEMPLATE_NAME FROM MMNODECLASS WHERE NODE_NUM = @p0", node))
+        Dim noNodes As New Site(CStr(NewUser("NN")))
+        noNodes.Get("Document/AddNewDocumentClassTemplate.aspx?NodeNum=" & node & "&DocClass=" & cls)
+        noNodes.Post(Form("btnSave", "Save"))
+        Assert.Contains("Error occured while processing your request", noNodes.Html)
     End Sub
 
     <Fact>
