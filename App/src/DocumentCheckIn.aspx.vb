@@ -471,6 +471,7 @@ Public Class Document_DocumentCheckIn
 #Region "Checking In for Approval"
     Private Sub Action_SubmitForApproval()
         Call Action_CheckIn()
+        If Len(lblError.Text) > 0 Then Exit Sub
         Dim RESULTID As Integer = 0
         AuditDocumentDT = ObjDocument.GetDocumentDetailForDoc(ParamDocNo)
         RESULTID = oaudit.INSERT_AUDIT(UserID, Now(), "D", ParamDocNo, "Document " & ParamDocNo & " (Ref: " & Request.QueryString("DOC_REF") & ") checked in for Approval.  Version = " & DOC_VERSION, "", "", DOC_VERSION, "S")
@@ -483,6 +484,7 @@ Public Class Document_DocumentCheckIn
 #Region "Checking In for Review"
     Private Sub Action_SubmitForReview()
         Call Action_CheckIn()
+        If Len(lblError.Text) > 0 Then Exit Sub
         Dim RESULTID As Integer = 0
         AuditDocumentDT = ObjDocument.GetDocumentDetailForDoc(ParamDocNo)
         RESULTID = oaudit.INSERT_AUDIT(UserID, Now(), "D", ParamDocNo, "Document " & ParamDocNo & " (Ref: " & Request.QueryString("DOC_REF") & ") checked in for Review.  Version = " & DOC_VERSION, "", "", DOC_VERSION, "S")

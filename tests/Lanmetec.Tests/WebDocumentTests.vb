@@ -117,6 +117,10 @@ Public Class WebDocumentTests
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
         Assert.Equal(IO.File.ReadAllBytes(second), Web.Bytes)
+        Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DOC_CHECK_OUT=Y&CallerPage=DocProp")
+        Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        Web.Post(Form("txtDocumentVersion", "1.1", "drpNextAction", "3", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
+        Assert.Contains("Document version 1.1 already exists", Web.Html)
     End Sub
 
     <Fact>
