@@ -272,7 +272,7 @@ Public Class Search
         SearchWord = Replace(SearchWord, "'", "''")
         Dim request As New DataRequest(_Provider)
         Dim sqlStr As String = "SELECT DOC_CLASS, CLASS_DESC, TABLENO"
-        sqlStr += " FROM MMTABLEDOCCLASS WHERE CLASS_DESC LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & TableDocClassList & ")"
+        sqlStr += " FROM MMTABLEDOCCLASS WHERE DOC_CLASS LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & TableDocClassList & ")"
         sqlStr += "OR (CLASS_DESC LIKE '%" & SearchWord & "%' AND DOC_CLASS in(" & TableDocClassList & "))"
         request.RequestCommand = sqlStr
         request.RequestCommandType = CommandType.Text

@@ -90,7 +90,7 @@ Public Class WebMiscTests
     End Sub
 
     <Fact>
-    Public Sub SpecificItemSearch_FindsUsersAndNodeTypes()
+    Public Sub SpecificItemSearch_FindsUsersNodeTypesAndTableDocClasses()
         Dim user = NewUser("C")
         Web.Get("Searches/SpecificItemSearch.aspx?Type=Users&q=" & Tag)
         Assert.Contains("AddNewUser.aspx?uid=" & user & "' class='searchLink' >User(" & user & ")Name" & Tag, Web.Html)
@@ -99,6 +99,12 @@ Public Class WebMiscTests
         Assert.Contains(">NODE TYPE(" & Tag & ")- Kind " & Tag & "<", Web.Html)
         Web.Get("Searches/SpecificItemSearch.aspx?Type=NodeType&q=none" & Tag)
         Assert.Contains("ERROR: No items matching search criteria", Web.Html)
+        Dim tables = New BrateZo.PseudoTables(P, Cn), t = tables.Insert_MMTableDef("Tab", "syn", "Y", "N", NewNode("N"), 3, Nothing, Nothing, Nothing, Nothing,
+            Nothing, Nothing, "I", Nothing, "Y", Now, 1, 1, 0, Nothing, Nothing)
+        tables.INS_UPD_MMTABLEDOCCLASS(t, Tag, "Invoices", "Y", "", "N", 1)
+        Web.Get("Table/ListDataTableDocClass.aspx?TABLENO=" & t)   ' the table's classes, searched by their code
+        Web.Get("Searches/SpecificItemSearch.aspx?Type=TableDocClass&q=" & Tag)
+        Assert.Contains("TABLENO=" & t & "&DOCCLASS=" & Tag & "' class='searchLink' >Documant Class(" & Tag & ")Invoices", Web.Html)
     End Sub
 
     <Fact>
