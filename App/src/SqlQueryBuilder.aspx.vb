@@ -45,7 +45,7 @@ Public Class SqlQueryBuilder
                 strDriver = CStr(objRegistrySubKey.GetValue("Driver"))
 
                 Dim builder As New System.Data.Common.DbConnectionStringBuilder() ' OleDb's own builder is not implemented on Mono
-                If strDriver = "C:\WINDOWS\SYSTEM\odbcjt32.dll" Or strDriver = "C:\WINDOWS\System32\odbcjt32.dll" Then
+                If UCase(strDriver) = "C:\WINDOWS\SYSTEM\ODBCJT32.DLL" Or UCase(strDriver) = "C:\WINDOWS\SYSTEM32\ODBCJT32.DLL" Then
                     builder("Provider") = "Microsoft.Jet.OLEDB.4.0"
                     builder("Data Source") = strDatabase & ".mdb"
                     eConnectionString.Value = builder.ConnectionString

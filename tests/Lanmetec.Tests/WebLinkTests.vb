@@ -100,11 +100,16 @@ Public Class WebLinkTests
     End Sub
 
     <Fact>
-    Public Sub QueryBuilder_UnknownDsnOrNone()
+    Public Sub QueryBuilder_UnknownDsnOrNone_OrAnAccessDsn()
         Web.Get("Table/SqlQueryBuilder.aspx?DSN=None" & Tag)
         Assert.Contains("id=""eConnectionString"" type=""text"" value=""""", Web.Html)
         Web.Get("Table/SqlQueryBuilder.aspx")
         Assert.Contains("Initial Catalog=Northwind;Data Source=.", Web.Html)
+        Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\Mdb" & Tag)   ' as Windows' ODBC administrator writes an Access DSN
+            key.SetValue("Driver", "C:\WINDOWS\system32\odbcjt32.dll")
+        End Using
+        Web.Get("Table/SqlQueryBuilder.aspx?DSN=Mdb" & Tag & "&Database=Plans")
+        Assert.Contains("value=""Provider=Microsoft.Jet.OLEDB.4.0;Data Source=Plans.mdb""", Web.Html)
     End Sub
 
     <Fact>
