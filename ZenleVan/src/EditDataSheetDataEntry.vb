@@ -907,6 +907,9 @@ Public Property NODE_NO() As Integer
         Dim ColCount As Integer
         Dim width As Integer
         Tabindex = Tabindex + 1
+        If PPrompts = True Then
+            writer.AddAttribute("Disabled", "True")
+        End If
 
         If Num Mod 2 = 0 Then
             Me.RDiv_Height = Me.RDiv_Height + 35

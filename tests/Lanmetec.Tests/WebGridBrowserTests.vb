@@ -202,8 +202,10 @@ Public Class WebGridBrowserTests
                 Assert.Equal("|Blue|Red", B.Script("return [].map.call(arguments[0].options, function (o) { return o.value; }).join('|')", B.Find(c)))
             Next
         Next
+        Sql("UPDATE MMCOLUMNDEF SET LINK_COLUMN = 'NAME' WHERE TABLENO = @p0 AND COLUMN_NAME = 'STATUS3'", T)
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=" & Period & "&NodeNo=" & Node)
         Assert.Equal("Red,Blue", B.Find("STATUS2").GetAttribute("value") & "," & B.Find("STATUS3").GetAttribute("value"))
+        Assert.Equal({True, False}, {B.Find("STATUS2").Enabled, B.Find("STATUS3").Enabled})
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
         B.Find("STATUS2").SendKeys("red")
         B.Find("btnFilter").Click()
