@@ -194,6 +194,11 @@ Public Class WebNodesTests
         Assert.Contains("""error"":{", Ajax("Nodes_DDNode", "AjaxJoinParents", "{""NodeFrom"":""NodeX"",""NodeTo"":""Node" & a & """}"))
         Web.Get("Nodes/DDNode.aspx?nodeid=" & b)
         Assert.Contains("id=""Node" & k & """", Web.Html)
+        Dim p1 = Nodes.CREATENODEANDRELATION(k, "X" & Tag, "PRJ", User, User, Now), p2 = Nodes.CREATENODEANDRELATION(k, "Y" & Tag, "PRJ", User, User, Now)
+        Dim d = Nodes.CREATENODEANDRELATION(p1, "D" & Tag, "PRJ", User, User, Now)
+        dd("AjaxJoinParents", d, p2)
+        Web.Get("Nodes/DDNode.aspx?nodeid=" & k)
+        Assert.Single(Text.RegularExpressions.Regex.Matches(Web.Html, "elements\.Node" & d & "\.moveTo\("))
     End Sub
 
     <Fact>

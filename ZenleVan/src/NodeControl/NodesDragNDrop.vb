@@ -648,6 +648,11 @@ Start:
             newrow("LType") = "P"
             TempTable.Rows.Add(newrow)
             CheckPos = CheckExistanceInArray(Dtrow("NODE_TO"))
+            ' A descendant reached again through a second parent keeps its link but is not shifted,
+            ' listed or walked twice.
+            If CheckPos <> -1 AndAlso TempPositionList.Contains(PositionList(CheckPos)) Then
+                Continue For
+            End If
             If CheckPos <> -1 Then
                 ' This entry is the same array held in PositionList, so the shift applies there
                 ' too. Setting base index 0 puts the whole subtree on one base.
