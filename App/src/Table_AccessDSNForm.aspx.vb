@@ -112,7 +112,7 @@ Public Class Table_AccessDSNForm
             Dim DNamekey As RegistryKey
             Dim newkey As RegistryKey
 
-            SVrMapeddbpath = FileUpd.Value
+            SVrMapeddbpath = setMapnetworkPathForAccessDB(FileUpd.Value)
             drive = ""
             If Directory.Exists("C:\WINDOWS") = True Then
                 drive = "C:\WINDOWS"

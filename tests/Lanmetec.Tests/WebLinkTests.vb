@@ -114,9 +114,21 @@ Public Class WebLinkTests
 
     <Fact>
     Public Sub AccessDsn_IsWrittenAndReported()
-        Wizard("DACCESS")
-        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Mdb" & Tag}, {"txtserver", "Plans"}, {"btnok", "OK"}})
-        Assert.Contains("Data source name sucessfully created", Web.Html)
+        Dim Mdb = IO.Path.Combine(IO.Directory.GetLogicalDrives()(0), "Mdb" & Tag & ".mdb")   ' the chosen file, found on a drive of the server
+        Dim Key = IO.Path.Combine(If(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), ""), "LocalMachine/software/odbc/odbc.ini/mdb" & Tag.ToLower() & "/values.xml")
+        IO.File.WriteAllText(Mdb, "")
+        Try
+            Wizard("DACCESS")
+            Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Mdb" & Tag}, {"txtserver", "Plans"}, {"btnok", "OK"}}, , New Dictionary(Of String, String) From {{"FileUpd", Mdb}})
+            Assert.Contains("Data source name sucessfully created", Web.Html)
+            For i = 1 To 40
+                If IO.File.Exists(Key) AndAlso IO.File.ReadAllText(Key).Contains("DBQ") Then Exit For
+                Threading.Thread.Sleep(250)
+            Next
+            Assert.Contains(">" & Mdb & "<", IO.File.ReadAllText(Key))
+        Finally
+            IO.File.Delete(Mdb)
+        End Try
     End Sub
 
     <Fact>
