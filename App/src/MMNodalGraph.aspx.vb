@@ -330,10 +330,10 @@ Partial Public Class Graph_MMNodalGraph
 
                             ' The physical path and the URL in destfile must name the same file.
                             ' With colcount 0, UserID 42 and tabNo 7, the name is
-                            ' StaChart0427.xml. The page sits in Graph, so "../" reaches the
+                            ' StaChart0_42_7.xml. The page sits in Graph, so "../" reaches the
                             ' application root.
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\StaChart" & colcount.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/StaChart" & colcount.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\StaChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/StaChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
                             ' Becomes the div id, for example Sta_3_12 for meta group 3 and table
                             ' 12.
                             tbclass = "Sta_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo
@@ -411,9 +411,9 @@ Partial Public Class Graph_MMNodalGraph
 
                             ' j is part of the name, so each column's pie gets its own file. For
                             ' example, colcount 0, j 2, UserID 42 and tabNo 7 give
-                            ' PieChart02427.xml.
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\PieChart" & colcount.ToString & j.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/PieChart" & colcount.ToString & j.ToString & UserID & tabNo & ".xml"
+                            ' PieChart0_2_42_7.xml.
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\PieChart" & colcount.ToString & "_" & j.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/PieChart" & colcount.ToString & "_" & j.ToString & "_" & UserID & "_" & tabNo & ".xml"
 
                             ' The id carries meta group, table, column position and row count, so
                             ' each pie div gets its own id.
@@ -514,8 +514,8 @@ Partial Public Class Graph_MMNodalGraph
                             Next
                             strbhtml_T.Append("</chart>")
 
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\BarChart" & colcount.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/BarChart" & colcount.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\BarChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/BarChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
 
                             tbclass = "Bar_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo
 
@@ -707,8 +707,8 @@ Partial Public Class Graph_MMNodalGraph
                             Next
                             strbhtml_T.Append("</chart>")
 
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\LineChart" & colcount.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/LineChart" & colcount.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\LineChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/LineChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
 
                             tbclass = "Line_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo
 
@@ -1417,8 +1417,8 @@ Partial Public Class Graph_MMNodalGraph
                             Next
                             strbhtml_T.Append("</chart>")
 
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\StaChart" & colcount.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/StaChart" & colcount.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\StaChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/StaChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
                             tbclass = "Sta_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo
 
                             If File.Exists(strChartFileName) = True Then
@@ -1491,8 +1491,8 @@ Partial Public Class Graph_MMNodalGraph
                             Next
                             strbhtml_T.Append("</graph>")
 
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\PieChart" & colcount.ToString & j.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/PieChart" & colcount.ToString & j.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\PieChart" & colcount.ToString & "_" & j.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/PieChart" & colcount.ToString & "_" & j.ToString & "_" & UserID & "_" & tabNo & ".xml"
 
                             tbclass = "Pie_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo & "_" & j & "_" & dt_tpdef.Rows.Count
 
@@ -1583,8 +1583,8 @@ Partial Public Class Graph_MMNodalGraph
                             strbhtml_T.Append("</chart>")
 
 
-                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\BarChart" & colcount.ToString & UserID & tabNo & ".xml"
-                            destfile = "../Controls/XMLReport/BarChart" & colcount.ToString & UserID & tabNo & ".xml"
+                            strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\BarChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
+                            destfile = "../Controls/XMLReport/BarChart" & colcount.ToString & "_" & UserID & "_" & tabNo & ".xml"
                             tbclass = "Bar_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo
 
                             If File.Exists(strChartFileName) = True Then
@@ -1762,8 +1762,8 @@ Partial Public Class Graph_MMNodalGraph
 
                                 ' num is part of the name, so each node's line chart gets its own
                                 ' file.
-                                strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\LineChart" & colcount.ToString & UserID & tabNo & num & ".xml"
-                                destfile = "../Controls/XMLReport/LineChart" & colcount.ToString & UserID & tabNo & num & ".xml"
+                                strChartFileName = System.AppDomain.CurrentDomain.BaseDirectory + "Controls\XMLReport\LineChart" & colcount.ToString & "_" & UserID & "_" & tabNo & "_" & num & ".xml"
+                                destfile = "../Controls/XMLReport/LineChart" & colcount.ToString & "_" & UserID & "_" & tabNo & "_" & num & ".xml"
 
                                 tbclass = "Line_" & tbdefmm1.Rows(i).Item(1) & "_" & tabNo & "_" & num & "_" & ArrayNodeNo.Count
 

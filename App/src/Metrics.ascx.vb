@@ -319,10 +319,10 @@ Public Class Controls_Metrics
 
                         XMLDataFile.Append("</chart>")
                         ' The name joins TimePeriod_No, which is always 0 here, then the user id
-                        ' and the table number, e.g. user 12 and table 3 give StaChart0123.xml.
+                        ' and the table number, e.g. user 12 and table 3 give StaChart0_12_3.xml.
                         ' AppPath must build the same name as a relative URL.
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\StaChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/StaChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
                         DivId = "Sta_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         ' When the file already exists, a failed delete or write is ignored and
                         ' the div below is still emitted. When the file is new, a failed write
@@ -406,8 +406,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</graph>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
-                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & j.ToString & UserID & GroupTableNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\PieChart" & TimePeriod_No.ToString & "_" & j.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/PieChart" & TimePeriod_No.ToString & "_" & j.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
                         ' The id ends with the row count of the whole query result, not the count
                         ' of the filtered rows.
                         DivId = "Pie_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo) & "_" & CStr(j) & "_" & CStr(dtChartData.Rows.Count)
@@ -502,8 +502,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\BarChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/BarChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
                         DivId = "Bar_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
 
                         If IO.File.Exists(FileName) Then
@@ -694,8 +694,8 @@ Public Class Controls_Metrics
                             End If
                         Next
                         XMLDataFile.Append("</chart>")
-                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
-                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & UserID & GroupTableNo & ".xml"
+                        FileName = AppDomain.CurrentDomain.BaseDirectory & "Controls\XMLReport\LineChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
+                        AppPath = "Controls/XMLReport/LineChart" & TimePeriod_No.ToString & "_" & UserID & "_" & GroupTableNo & ".xml"
                         DivId = "Line_" & dtGroupBy_No.Rows(m)(1) & "_" & CStr(GroupTableNo)
                         If IO.File.Exists(FileName) Then
                             Try

@@ -117,7 +117,7 @@ Public Class WebMiscTests
         Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE) VALUES (@p0, 'VALUE1', 'Sales', 1, 1), (@p0, 'VALUE2', 'Costs', 1, 1)", t)
         Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1, VALUE2) VALUES (@p0, @p1, 'NODE_NO1', @p2, 120, 80), (@p0, @p1, 'NODE_NO2', @p3, 60, 90)",
               t, "Q" & ((Now.Month - 1) \ 3 + 1) & "-" & Now.Year, a, b)
-        Dim chart = "Controls/XMLReport/StaChart0" & user & t & ".xml"
+        Dim chart = "Controls/XMLReport/StaChart0_" & user & "_" & t & ".xml"   ' user 1 with table 23 and user 12 with table 3 apart
         Assert.Contains("value=""" & chart & """", own.Get("home.aspx"))
         Dim xml = IO.File.ReadAllText(IO.Path.Combine(SiteFolder(), chart))
         Assert.Contains("toolText=""B" & Tag & """", xml)
@@ -125,7 +125,7 @@ Public Class WebMiscTests
         own.Get("Graph/MMNodalGraph.aspx?ID=Sta_1_" & t & "&Nodal_ID=" & a)
         Assert.Contains("dataURL=../" & chart, own.Html)
         own.Post(New Dictionary(Of String, String) From {{C & "ddDisplayType", "2"}}, C & "ddDisplayType")
-        Assert.Contains("dataURL=../Controls/XMLReport/PieChart01" & user & t & ".xml", own.Html)
+        Assert.Contains("dataURL=../Controls/XMLReport/PieChart0_1_" & user & "_" & t & ".xml", own.Html)
     End Sub
 
     <Fact>
