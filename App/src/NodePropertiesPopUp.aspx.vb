@@ -281,7 +281,7 @@ Public Class Nodes_NodePropertiesPopUp
 
     Private Sub TransformParents()
         SharedValues.TempAvailableParent = New DataTable
-        SharedValues.TempAvailableParent = SharedValues.TempNodesTable
+        SharedValues.TempAvailableParent = SharedValues.TempNodesTable.Copy()
         For Each ParentDR As DataRow In SharedValues.TempParentTable.Rows
             RemoveNodesFromTable(SharedValues.TempAvailableParent, CInt(ParentDR.Item("Node_Num")))
         Next
@@ -295,7 +295,7 @@ Public Class Nodes_NodePropertiesPopUp
 
     Private Sub TransformChilds()
         SharedValues.TempAvailableChild = New DataTable
-        SharedValues.TempAvailableChild = SharedValues.TempNodesTable
+        SharedValues.TempAvailableChild = SharedValues.TempNodesTable.Copy()
         Dim TC As DataRowCollection
         For Each ParentDr As DataRow In SharedValues.TempParentTable.Rows
             RemoveNodesFromTable(SharedValues.TempAvailableChild, CInt(ParentDr.Item("Node_Num")))
@@ -578,7 +578,7 @@ Public Class Nodes_NodePropertiesPopUp
         Parent.DropDownScriptAttributes = "JavaScript:AjaxParentControlChange(this.value);"
         Parent.ButtonScriptAttributes = "JavaScript:AjaxParentControlDelete(this.name);return false;"
         Parent.ChildDataSource = SharedValues.TempParentTable
-        Parent.ParentDataSource = SharedValues.TempNodesTable
+        Parent.ParentDataSource = SharedValues.TempAvailableParent
         Parent.DataBind()
         TempParent.Controls.Add(Parent)
 
@@ -597,7 +597,7 @@ Public Class Nodes_NodePropertiesPopUp
         Child.DropDownScriptAttributes = "JavaScript:AjaxChildControlChange(this.value);"
         Child.ButtonScriptAttributes = "JavaScript:AjaxChildControlDelete(this.name);return false;"
         Child.ChildDataSource = SharedValues.TempChildTable
-        Child.ParentDataSource = SharedValues.TempNodesTable
+        Child.ParentDataSource = SharedValues.TempAvailableChild
         Child.DataBind()
         TempChild.Controls.Add(Child)
 

@@ -277,7 +277,7 @@ Partial Class Nodes_NodesProperties
 
     Private Sub TransformParents()
         SharedValues.TempAvailableParent = New DataTable
-        SharedValues.TempAvailableParent = SharedValues.TempNodesTable
+        SharedValues.TempAvailableParent = SharedValues.TempNodesTable.Copy()
         For Each ParentRow As DataRow In SharedValues.TempParentTable.Rows
             RemoveNodesFromTable(SharedValues.TempAvailableParent, CInt(ParentRow("Node_Num")))
         Next
@@ -291,7 +291,7 @@ Partial Class Nodes_NodesProperties
 
     Private Sub TransformChilds()
         SharedValues.TempAvailableChild = New DataTable
-        SharedValues.TempAvailableChild = SharedValues.TempNodesTable
+        SharedValues.TempAvailableChild = SharedValues.TempNodesTable.Copy()
         For Each ParentRow As DataRow In SharedValues.TempParentTable.Rows
             RemoveNodesFromTable(SharedValues.TempAvailableChild, CInt(ParentRow("Node_Num")))
             CommonNodes = New CommonFunctions(Connection.Provider, Connection.Strings)
@@ -560,7 +560,7 @@ Partial Class Nodes_NodesProperties
         PC.DropDownScriptAttributes = "JavaScript:AjaxParentControlChange(this.value);"
         PC.ButtonScriptAttributes = "JavaScript:AjaxParentControlDelete(this.name);return false;"
         PC.ChildDataSource = SharedValues.TempParentTable
-        PC.ParentDataSource = SharedValues.TempNodesTable
+        PC.ParentDataSource = SharedValues.TempAvailableParent
         PC.DataBind()
         ParentStringPanel.Controls.Add(PC)
 
@@ -579,7 +579,7 @@ Partial Class Nodes_NodesProperties
         CC.DropDownScriptAttributes = "JavaScript:AjaxChildControlChange(this.value);"
         CC.ButtonScriptAttributes = "JavaScript:AjaxChildControlDelete(this.name);return false;"
         CC.ChildDataSource = SharedValues.TempChildTable
-        CC.ParentDataSource = SharedValues.TempNodesTable
+        CC.ParentDataSource = SharedValues.TempAvailableChild
         CC.DataBind()
         ChildStringPanel.Controls.Add(CC)
 

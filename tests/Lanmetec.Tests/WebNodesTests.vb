@@ -160,9 +160,12 @@ Public Class WebNodesTests
     <Fact>
     Public Sub NodesProperties_SavesTheEditAlertsTheNewOwnerAndDeletes()
         Dim type = NewType(), p = NewNode("P"), n = Nodes.CREATENODEANDRELATION(p, "N" & Tag, type, User, User, Now), owner = NewUser("owner", "C")
+        Dim q = Nodes.CREATENODEANDRELATION(p, "Q" & Tag, type, User, User, Now), k = NewNode("K")   ' P's other child: N may take it as a parent, not as a child
         Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
         Assert.Contains("value=""N" & Tag & """", Web.Html)
         Assert.Contains("value=""P" & Tag & """", Web.Html)
+        Assert.Contains("value=""" & q & """>Q" & Tag, Web.Html.Remove(Web.Html.IndexOf("PanelSibling")))
+        Assert.DoesNotContain("value=""" & p & """>", Text.RegularExpressions.Regex.Unescape(Ajax("Nodes_NodesProperties", "ChildControlChange", "{""Value"":""" & k & """}")))   ' redrawn, no list offers P
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Ed" & Tag}, {C & "drpStatus", "H"}, {C & "drpOwner", CStr(owner)},
                  {C & "txtSynopsis", "new synopsis"}, {C & "btnSave", "Save"}}, , Gif())
         Assert.EndsWith("/home.aspx", Web.Url)
@@ -174,7 +177,7 @@ Public Class WebNodesTests
         Assert.DoesNotContain("BtnDelete", Web.Html)
         Web.Get("Nodes/NodesProperties.aspx?nodeid=" & n)
         Web.Post(New Dictionary(Of String, String) From {{C & "BtnDelete", "Delete"}}, , Gif())
-        Assert.Empty(Children(p))
+        Assert.Equal({"Q" & Tag}, Children(p))
     End Sub
 
     <Fact>
@@ -327,13 +330,18 @@ Public Class WebNodesTests
 
     <Fact>
     Public Sub NodePropertiesPopUp_SavesTheEditAndTheChildChosen()
-        Dim type = NewType(), n = NewNode("N"), k = NewNode("K")
+        Dim type = NewType(), p = NewNode("P"), n = Nodes.CREATENODEANDRELATION(p, "N" & Tag, type, User, User, Now), k = NewNode("K")
+        Dim q = Nodes.CREATENODEANDRELATION(p, "Q" & Tag, type, User, User, Now)
         Web.Get("Nodes/NodePropertiesPopUp.aspx?NodeID=" & n)
         Assert.Contains("value=""N" & Tag & """", Web.Html)
-        Assert.Contains("K" & Tag, Ajax("Nodes_NodePropertiesPopUp", "ChildControlChange", "{""Value"":""" & k & """}"))
+        Dim html = Text.RegularExpressions.Regex.Unescape(Ajax("Nodes_NodePropertiesPopUp", "ChildControlChange", "{""Value"":""" & k & """}"))
+        Assert.Contains("K" & Tag, html)
+        Assert.DoesNotContain("value=""" & p & """>", html)   ' redrawn, no list offers P
+        Ajax("Nodes_NodePropertiesPopUp", "ParentControlChange", "{""Value"":""" & q & """}")   ' P's other child taken as a parent
         Web.Post(New Dictionary(Of String, String) From {{C & "txtDescription", "Ed" & Tag}, {C & "drpNodeType", type}, {C & "btnSave", "Save"}}, , Gif())
         Assert.Equal({"Ed" & Tag, type}, Query("SELECT NODE_DESC, NODE_TYPE FROM MMNODES WHERE NODE_NUM = @p0", n).Rows(0).ItemArray)
         Assert.Equal({"K" & Tag}, Children(n))
+        Assert.Equal({"Ed" & Tag}, Children(q))
     End Sub
 
     <Fact>
