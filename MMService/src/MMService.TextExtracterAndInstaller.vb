@@ -87,9 +87,7 @@ Partial Public Class MMService
                             FILE_BLOB = DB_BLOB.Rows(0).Item(1)
                             For iCount = 0 To FILE_BLOB.Length - 1
                                 w.Write(FILE_BLOB(iCount))
-                                ' Adds the count of decimal digits of each byte value, not 1 per
-                                ' byte. For example, bytes 7, 42 and 255 add 1 + 2 + 3 = 6.
-                                DocSize = DocSize + FILE_BLOB(iCount).ToString().Length
+                                DocSize = DocSize + 1
                             Next
                             StoreSize = DocSize
                             w.Close()
@@ -185,7 +183,7 @@ Partial Public Class MMService
                         FILE_BLOB = DB_BLOB.Rows(0).Item(1)
                         Dim iCount1 As Integer
                         For iCount1 = 0 To FILE_BLOB.Length - 1
-                            DocSize = DocSize + FILE_BLOB(iCount1).ToString().Length
+                            DocSize = DocSize + 1
                         Next
                         StoreSize = DocSize
                     End If

@@ -299,12 +299,14 @@ Public Class ServiceTests
     <Fact>
     Public Sub TextExtracter_StoresTheTextAndSynopsisOfADocument()
         IO.Directory.CreateDirectory(Environment.SystemDirectory & "\Lanmetec\Temp")
-        Dim No = NewDoc("I", NewUser())
+        Dim No = NewDoc("I", NewUser()), Image = NewDoc("I", NewUser("i"))
         Exec("UPDATE MMDOCUMENT SET SYNOPSIS = NULL WHERE DOC_NO = @p0", No)
+        Exec("UPDATE MMDOCUMENT SET DOC_TYPE = 4 WHERE DOC_NO = @p0", Image)   ' a type whose text is not extracted
         Run(Svc, "TextExtracter")
         Assert.Equal("Plain text of the spec", Exec("SELECT DOC_TEXT FROM MMDOCTEXT WHERE DOC_NO = @p0", No))
         Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
+        Assert.All({No, Image}, Sub(D) Assert.Equal("22", Exec("SELECT DOC_SIZE FROM MMDOCUMENT WHERE DOC_NO = @p0", D)))   ' its bytes
     End Sub
     ' A text longer than 101 characters keeps its last character in the synopsis; a name submitted with '/' is
     ' extracted in the temp folder.
