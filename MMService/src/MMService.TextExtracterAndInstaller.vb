@@ -56,7 +56,9 @@ Partial Public Class MMService
                 impt = dtContImportType.Rows(row).Item(3).ToString()
                 NAME = ObjDocument.GetSubmittedFileName(dtContImportType.Rows(row).Item(0))
 
-                If Not DB_BLOB Is Nothing Then
+                ' A document with no blob, or a null one, is not extracted and is marked processed
+                ' with "0" below; a check-in of a file queues it again.
+                If Not DB_BLOB Is Nothing AndAlso DB_BLOB.Rows.Count > 0 AndAlso Not IsDBNull(DB_BLOB.Rows(0).Item(1)) Then
 
                     ' Prefixes a timestamp, with "/" removed and ":" turned into "_", to the part
                     ' of the name after the last backslash or slash. Mid is 1-based and
@@ -97,8 +99,6 @@ Partial Public Class MMService
                             w.Close()
                             f.Close()
                             f.Dispose()
-                            ' A document with no blob is still marked processed with "0" below; a
-                            ' check-in of a file queues it again.
                             EventLog.WriteEntry("Exception on reading document blob in TextExtracter procedure :" & ex.Message & " in Lanmetec Service")
                         End Try
 

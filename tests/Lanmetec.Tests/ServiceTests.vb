@@ -299,14 +299,18 @@ Public Class ServiceTests
     <Fact>
     Public Sub TextExtracter_StoresTheTextAndSynopsisOfADocument()
         IO.Directory.CreateDirectory(Environment.SystemDirectory & "\Lanmetec\Temp")
-        Dim No = NewDoc("I", NewUser()), Image = NewDoc("I", NewUser("i"))
+        Dim No = NewDoc("I", NewUser()), Image = NewDoc("I", NewUser("i")), NoFile = NewDoc("I", NewUser("n")), NoImage = NewDoc("I", NewUser("m"))
         Exec("UPDATE MMDOCUMENT SET SYNOPSIS = NULL WHERE DOC_NO = @p0", No)
-        Exec("UPDATE MMDOCUMENT SET DOC_TYPE = 4 WHERE DOC_NO = @p0", Image)   ' a type whose text is not extracted
+        Exec("UPDATE MMDOCUMENT SET DOC_TYPE = 4 WHERE DOC_NO IN (@p0, @p1)", Image, NoImage)   ' a type whose text is not extracted
+        Exec("DELETE FROM MMDOCBLOB WHERE DOC_NO = @p0", NoFile)                 ' saved without a file
+        Exec("UPDATE MMDOCBLOB SET DOC_BLOB = NULL WHERE DOC_NO = @p0", NoImage)   ' a null file
         Run(Svc, "TextExtracter")
         Assert.Equal("Plain text of the spec", Exec("SELECT DOC_TEXT FROM MMDOCTEXT WHERE DOC_NO = @p0", No))
         Assert.Equal("Plain text of the spec", Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.Equal("Y", Exec("SELECT DOCPROCESSED FROM MMDOCUMENT WHERE DOC_NO = @p0", No))
         Assert.All({No, Image}, Sub(D) Assert.Equal("22", Exec("SELECT DOC_SIZE FROM MMDOCUMENT WHERE DOC_NO = @p0", D)))   ' its bytes
+        Assert.All({NoFile, NoImage}, Sub(D) Assert.Equal("0", Exec("SELECT DOC_SIZE FROM MMDOCUMENT WHERE DOC_NO = @p0 AND DOCPROCESSED = 'Y'", D)))
+        Assert.IsType(Of DBNull)(Exec("SELECT SYNOPSIS FROM MMDOCUMENT WHERE DOC_NO = @p0", NoFile))   ' no text of an empty temp file
     End Sub
     ' A text longer than 101 characters keeps its last character in the synopsis; a name submitted with '/' is
     ' extracted in the temp folder.
