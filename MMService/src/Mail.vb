@@ -12,8 +12,7 @@ Public Class Mail
    Private _tempfolder As String
    Private _mailSent As Boolean
    ''' <summary>
-   ''' MailSent starts True and only the multi-recipient send changes it, so it reads True until
-   ''' that send fails.
+   ''' MailSent starts True; each send sets it True when sent and False when it fails.
    ''' </summary>
    Sub New()
       _mailSent = True
@@ -101,7 +100,7 @@ Public Class Mail
    End Sub
    ''' <summary>
    ''' Sends one HTML message. Subject, body and AttachmentList must not be Nothing; any
-   ''' exception ends the send without changing MailSent.
+   ''' exception ends the send and sets MailSent to False.
    ''' </summary>
    Public Sub SendEmailMessageToSingle(ByVal SMTPHost As String, ByVal MailFrom As String, ByVal MailTo As String, ByVal MailSubject As String, ByVal MailMessage As String, ByVal AttachmentList As ArrayList)
       Try
@@ -125,12 +124,14 @@ Public Class Mail
          Next
 
          smtpMail.Send(Message)
+         Me._mailSent = True
          Finally
             Message.Dispose()
             smtpMail.Dispose()
          End Try
 
       Catch ex As Exception
+         Me._mailSent = False
       End Try
    End Sub
    ''' <summary>
