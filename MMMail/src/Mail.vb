@@ -135,7 +135,7 @@ FAIL_SEND:
     End Sub
     ''' <summary>
     ''' AttachmentList must not be Nothing, since the delete passes on both the success and failure
-    ''' paths read its Count. MailSent is not updated by this method.
+    ''' paths read its Count. MailSent is set True when sent and False when the send fails.
     ''' </summary>
     Public Sub SendEmailMessageToSingle(ByVal SMTPHost As String, ByVal MailFrom As String, ByVal MailTo As String, ByVal MailSubject As String, ByVal MailMessage As String, ByVal AttachmentList As ArrayList, Optional ByVal SMTPPort As Integer = 25)
 
@@ -166,6 +166,7 @@ FAIL_SEND:
                 Next i
 
                 mlClientEMail.Send(mlMessageEmail)
+                _mailSent = True
             Finally
                 mlMessageEmail.Dispose()
                 mlClientEMail.Dispose()
@@ -186,6 +187,7 @@ NEXT_SEND:
         Catch ex As Exception
 FAIL_SEND:
 20:         Thread.Sleep(1000)
+            _mailSent = False
             Dim i As Integer
             For i = 0 To AttachmentList.Count - 1
                 If (File.Exists(AttachmentList(i))) Then
