@@ -224,11 +224,15 @@ Partial Public Class PseudoTables
         TransactionList.Add(objRequest1)
     End Sub
     '--------------------------------------------------------------------------------------
-    Public Function SERVICE_DEL_MMDATA(ByVal Table_No As Integer) As Integer
+    Public Function SERVICE_DEL_MMDATA(ByVal Table_No As Integer, Optional ByRef TransactionList As ArrayList = Nothing) As Integer
         Dim objRequest As New DataRequest(_Provider)
         objRequest.RequestCommand = "SVR_DEL_MMDATA"
         objRequest.RequestCommandType = CommandType.StoredProcedure
         objRequest.AddParameter("TABLENO", Table_No, DataRequest.datatype.datatypeNumeric)
+        If Not TransactionList Is Nothing Then
+            TransactionList.Add(objRequest)
+            Return 0
+        End If
         Return _Helper.ExecuteNonQuery(objRequest)
     End Function
     '--------------------------------------------------------------------------------------

@@ -356,9 +356,10 @@ Partial Public Class MMService
                                     Next iNodeIndex
                                 Next S2
 
-                                ' Existing summary data for the table is removed before the new
-                                ' summary inserts are queued in TransForItem.
-                                objTables.SERVICE_DEL_MMDATA(TableList.Rows(k).Item(0))
+                                ' The delete of the table's existing summary rows is queued in
+                                ' TransForItem before the new summary inserts, so it is committed or
+                                ' rolled back with them.
+                                objTables.SERVICE_DEL_MMDATA(TableList.Rows(k).Item(0), TransForItem)
 
                                 'Writes back data from Array to Table
                                 For iNodeIndex = 0 To NodesDT.Rows.Count - 1
