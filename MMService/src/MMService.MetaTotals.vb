@@ -250,8 +250,8 @@ Partial Public Class MMService
                                             strName = CStr(DataArray(iColCount))
                                             strType1 = ""
                                             ' The non-date value is used as its own key, compared
-                                            ' as text.
-                                            strXKey = MMDataDT.Rows(S1).Item(DataArray(iColCount))
+                                            ' as text; a null value gives an empty key.
+                                            strXKey = MMDataDT.Rows(S1).Item(DataArray(iColCount)).ToString
                                             strCheckKey = strtp & "*" & strXKey & "*" & strName & "*" & strType1
                                             If XAxisHashTable.Contains(strCheckKey) = False Then
                                                 XAxisHashTable.Add(strCheckKey, strCheckKey)

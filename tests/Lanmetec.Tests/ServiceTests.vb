@@ -223,9 +223,12 @@ Public Class ServiceTests
         Assert.Equal("Data needs reviewing for " & Tag & ". ID is 7 and name of Item.", Alert(Owner, "O"))
     End Sub
 
+    ' The first table is totalled by NAME, left NULL in its row as a refresh leaves a column it doesn't link.
     <Fact>
     Public Sub RecalculationMetaTotals_WritesTheTotalsOfEveryTable()
-        Dim Owner = NewUser("o"), Node = NewNode(Owner)
+        Dim Owner = NewUser("o"), Node = NewNode(Owner), Named = NewTable(Owner, Node)
+        Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, SHOW_X) VALUES (@p0, 'VALUE1', 'AMT', 'NAME')", Named)
+        Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, 'I', '1', @p1, '2')", Named, Node)
         Dim Tables = {NewTable(Owner, Node), NewTable(Owner, Node)}
         For Each T In Tables
             Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME) VALUES (@p0, 'VALUE1', 'AMT')", T)
