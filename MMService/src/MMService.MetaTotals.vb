@@ -374,9 +374,9 @@ Partial Public Class MMService
                                             CreateStr = ""
                                             For iCount = 0 To ColArray.Count - 1
                                                 If strColHeader = "" Then
-                                                    strColHeader = ColumnList.Rows(iCount).Item(0)
+                                                    strColHeader = ColArray(iCount)
                                                 Else
-                                                    strColHeader = strColHeader & "," & ColumnList.Rows(iCount).Item(0)
+                                                    strColHeader = strColHeader & "," & ColArray(iCount)
                                                 End If
                                                 If CreateStr = "" Then
                                                     ' Each total is written as a quoted literal, so an

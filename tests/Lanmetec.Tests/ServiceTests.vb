@@ -231,7 +231,7 @@ Public Class ServiceTests
         Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, 'I', '1', @p1, '2')", Named, Node)
         Dim Tables = {NewTable(Owner, Node), NewTable(Owner, Node)}
         For Each T In Tables
-            Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME) VALUES (@p0, 'VALUE1', 'AMT')", T)
+            Exec("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME) VALUES (@p0, 'VALUE1', 'AMT'), (@p0, 'USER_ID1', 'WHO')", T)   ' a user column is not totalled
             Exec("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE1) VALUES (@p0, 'I', '1', @p1, '2'), (@p0, 'I', '2', @p1, '3')", T, Node)
         Next
         Run(Svc, "RecalculationMetaTotals")
