@@ -186,6 +186,7 @@ Public Class NodeDbTests
         Dim bases = Column(Common.SELECT_MMNODES_BASE(CStr(cat)), "NODE_NUM")
         Assert.Contains(CStr(a), bases)
         Assert.DoesNotContain(CStr(root), bases)
+        Common.GRANT_DELETE_MMGRANT("A,U", "ALL", "N", CStr(b))   ' else every later test's user sees b
     End Sub
 
     <Fact>
