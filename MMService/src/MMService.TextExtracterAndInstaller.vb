@@ -89,8 +89,8 @@ Partial Public Class MMService
                             FILE_BLOB = DB_BLOB.Rows(0).Item(1)
                             For iCount = 0 To FILE_BLOB.Length - 1
                                 w.Write(FILE_BLOB(iCount))
-                                DocSize = DocSize + 1
                             Next
+                            DocSize = FILE_BLOB.Length
                             StoreSize = DocSize
                             w.Close()
                             f.Close()
@@ -181,10 +181,7 @@ Partial Public Class MMService
                         'LIKE IMAGE OR VIDEO OR AUDIO DOCS 
                         '============================================================================
                         FILE_BLOB = DB_BLOB.Rows(0).Item(1)
-                        Dim iCount1 As Integer
-                        For iCount1 = 0 To FILE_BLOB.Length - 1
-                            DocSize = DocSize + 1
-                        Next
+                        DocSize = FILE_BLOB.Length
                         StoreSize = DocSize
                     End If
                 End If
