@@ -448,6 +448,7 @@ Public Class Search
                 retStr = retStr & ItemList(i)
             End If
         Next
+        If retStr = "" Then retStr = "0"
         Return retStr
     End Function
 

@@ -87,6 +87,9 @@ Public Class WebMiscTests
         Assert.Contains("searches.aspx?q=" & Tag, Web.Url)
         Assert.Contains(">One " & Tag & "<", Web.Html)
         Assert.Contains(">Two " & Tag & "<", Web.Html)
+        Dim none As New Site(CStr(NewUser("C")))   ' a user who sees no node finds nothing, and no query of the search fails
+        Assert.Contains("ERROR: No items matching search criteria", none.Get("searches/searches.aspx?q=" & Tag))
+        Assert.DoesNotContain(IO.Directory.GetFiles(IO.Path.Combine(SiteFolder(), "Exceptions")), Function(f) IO.File.ReadAllText(f).Contains(Tag))
     End Sub
 
     <Fact>
