@@ -64,7 +64,7 @@ Public Class ReRowCalculationUpTree
                         Dim TableNoRef = CType(CStr(DtMetaRef.Rows(0)(0)), Integer)
                         Dim ColumnNameRef = CType(DtMetaRef.Rows(0)(1), String)
                         Dim IdRefValue As String = GetOperandValue(TableNo, ID, Meta_Link_up_ID)
-                        Dim TimePeriodRef As String = CalcTimePeriod_Tree(TableNo, TableNoRef)
+                        Dim TimePeriodRef As String = CalcTimePeriod_Tree(TableNo, TableNoRef, GetOperandValue(TableNo, ID, "TIMEPERIOD"))
 
                         If IsNothing(IdRefValue) Or IdRefValue = "" Then
 
@@ -397,7 +397,7 @@ Public Class ReRowCalculationUpTree
         End Try
     End Function
 
-    Private Function CalcTimePeriod_Tree(ByVal Table_Main As String, ByVal Table_Ref As String) As String
+    Private Function CalcTimePeriod_Tree(ByVal Table_Main As String, ByVal Table_Ref As String, ByVal TP_Main As String) As String
 
         Dim TimePeriod_Main As String
         Dim TimePeriod_Ref As String
@@ -415,7 +415,7 @@ Public Class ReRowCalculationUpTree
                 If TimePeriod_Main = "Y" Then
 
                     If TimePeriod_Ref = "Y" Then
-                        mainvalue = TimePeriod_Main
+                        mainvalue = TP_Main
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "I" Then
                         mainvalue = "I"
@@ -426,10 +426,10 @@ Public Class ReRowCalculationUpTree
 
                 ElseIf TimePeriod_Main = "Q" Then
                     If TimePeriod_Ref = "Y" Then
-                        mainvalue = Split(TimePeriod_Main, "-")(1)
+                        mainvalue = Split(TP_Main, "-")(1)
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "Q" Then
-                        mainvalue = TimePeriod_Main
+                        mainvalue = TP_Main
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "I" Then
                         mainvalue = "I"
@@ -440,22 +440,22 @@ Public Class ReRowCalculationUpTree
 
                 ElseIf TimePeriod_Main = "M" Then
                     If TimePeriod_Ref = "Y" Then
-                        Return Split(TimePeriod_Main, "-")(1)
+                        Return Split(TP_Main, "-")(1)
                     ElseIf TimePeriod_Ref = "Q" Then
-                        refvalue = Split(TimePeriod_Main, "-")(1)
-                        If TimePeriod_Main.Contains("01-") Or TimePeriod_Main.Contains("02-") Or TimePeriod_Main.Contains("03-") Then
+                        refvalue = Split(TP_Main, "-")(1)
+                        If TP_Main.Contains("01-") Or TP_Main.Contains("02-") Or TP_Main.Contains("03-") Then
                             Return ("Q1" & "-" & refvalue)
-                        ElseIf TimePeriod_Main.Contains("04-") Or TimePeriod_Main.Contains("05-") Or TimePeriod_Main.Contains("06-") Then
+                        ElseIf TP_Main.Contains("04-") Or TP_Main.Contains("05-") Or TP_Main.Contains("06-") Then
                             Return "Q2" & "-" & refvalue
-                        ElseIf TimePeriod_Main.Contains("07-") Or TimePeriod_Main.Contains("08-") Or TimePeriod_Main.Contains("09-") Then
+                        ElseIf TP_Main.Contains("07-") Or TP_Main.Contains("08-") Or TP_Main.Contains("09-") Then
                             Return "Q3" & "-" & refvalue
-                        ElseIf TimePeriod_Main.Contains("10-") Or TimePeriod_Main.Contains("11-") Or TimePeriod_Main.Contains("12-") Then
+                        ElseIf TP_Main.Contains("10-") Or TP_Main.Contains("11-") Or TP_Main.Contains("12-") Then
                             Return "Q4" & "-" & refvalue
                         Else
                             Return mainvalue
                         End If
                     ElseIf TimePeriod_Ref = "M" Then
-                        mainvalue = TimePeriod_Main
+                        mainvalue = TP_Main
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "I" Then
                         mainvalue = "I"
@@ -467,11 +467,11 @@ Public Class ReRowCalculationUpTree
 
                 ElseIf TimePeriod_Main = "W" Then
                     If TimePeriod_Ref = "Y" Then
-                        mainvalue = Split(TimePeriod_Main, "-")(1)
+                        mainvalue = Split(TP_Main, "-")(1)
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "Q" Then
 
-                        refvalue = Split(TimePeriod_Main, "-")(1)
+                        refvalue = Split(TP_Main, "-")(1)
 
                         If CInt(refvalue) > 0 Then
                             If CInt(refvalue) <= 12 Then
@@ -491,8 +491,8 @@ Public Class ReRowCalculationUpTree
                             GoTo last1
                         End If
                     ElseIf TimePeriod_Ref = "M" Then
-                        refvalue = Split(TimePeriod_Main, "-")(1)
-                        Dim TP As String = TimePeriod_Main.Substring(0, TimePeriod_Main.IndexOf("-"))
+                        refvalue = Split(TP_Main, "-")(1)
+                        Dim TP As String = TP_Main.Substring(0, TP_Main.IndexOf("-"))
                         Dim WeekDate As Date
                         Dim strDate As String = "01/01/" & refvalue
                         WeekDate = CDate(strDate)
@@ -502,7 +502,7 @@ Public Class ReRowCalculationUpTree
                         mainvalue = CStr(Month) + "-" + refvalue
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "W" Then
-                        mainvalue = TimePeriod_Main
+                        mainvalue = TP_Main
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "I" Then
                         mainvalue = "I"

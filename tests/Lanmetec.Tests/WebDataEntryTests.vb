@@ -129,6 +129,14 @@ Public Class WebDataEntryTests
         Ajax("Table_Editdatasheet", "RowCalulation", "tabno", T, "tid", "r1", "TP", "I", "ColName", "VALUE2", "ColValue", "10")
         Assert.Equal("Apple,1.00,10.00,12.00;Pear,3.00,1.00,7.00", Rows())
         Assert.Contains("Not Changed", Ajax("Table_Editdatasheet", "CheckDataChangeinDataSheet", "TABLENO", T, "TIMEPERIOD", "I", "ID", "r1", "Arr", "[[""VALUE2"",""10""]]"))
+        Dim q = NewTable("Q" & Tag), y = NewTable("Y" & Tag)   ' a quarter's VALUE3 flows up into VALUE5 of its year's row, named by its NAME
+        Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = IF(TABLENO = @p0, 'Q', 'Y') WHERE TABLENO IN (@p0, @p1)", q, y)
+        Col(q, "VALUE1", "Qty") : Col(q, "VALUE3", "Total", "VALUE1 * 2")
+        Sql("UPDATE MMCOLUMNDEF SET META_LINK_UP = @p1, META_LINK_UP_ID = 'NAME' WHERE TABLENO = @p0 AND COLUMN_NAME = 'VALUE3'", q, "UP" & Tag)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME) VALUES (@p0, 'VALUE5', @p1)", y, "UP" & Tag)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@p0, 'Q1-2024', 'q1', '7', 1)", q)
+        Ajax("Table_Editdatasheet", "RowCalulation", "tabno", q, "tid", "q1", "TP", "Q1-2024", "ColName", "VALUE1", "ColValue", "5")
+        Assert.Equal("10.00", QueryText("SELECT VALUE5 FROM MMDATA WHERE TABLENO = @p0 AND ID = '7' AND TIMEPERIOD = '2024'", y))
     End Sub
 
     <Fact>
