@@ -472,18 +472,19 @@ Public Class ReRowCalculationUpTree
                     ElseIf TimePeriod_Ref = "Q" Then
 
                         refvalue = Split(TP_Main, "-")(1)
+                        Dim Week As Integer = CInt(Split(TP_Main, "-")(0))
 
-                        If CInt(refvalue) > 0 Then
-                            If CInt(refvalue) <= 12 Then
+                        If Week > 0 Then
+                            If Week <= 12 Then
                                 mainvalue = "Q1" & "-" & refvalue
                                 Return mainvalue
-                            ElseIf CInt(refvalue) <= 25 And CInt(refvalue) >= 12 Then
+                            ElseIf Week <= 25 And Week >= 12 Then
                                 mainvalue = "Q2" & "-" & refvalue
                                 Return mainvalue
-                            ElseIf CInt(refvalue) <= 38 And CInt(refvalue) >= 25 Then
+                            ElseIf Week <= 38 And Week >= 25 Then
                                 mainvalue = "Q3" & "-" & refvalue
                                 Return mainvalue
-                            ElseIf CInt(refvalue) >= 38 Then
+                            ElseIf Week >= 38 Then
                                 mainvalue = "Q4" & "-" & refvalue
                                 Return mainvalue
                             End If

@@ -137,6 +137,10 @@ Public Class WebDataEntryTests
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@p0, 'Q1-2024', 'q1', '7', 1)", q)
         Ajax("Table_Editdatasheet", "RowCalulation", "tabno", q, "tid", "q1", "TP", "Q1-2024", "ColName", "VALUE1", "ColValue", "5")
         Assert.Equal("10.00", QueryText("SELECT VALUE5 FROM MMDATA WHERE TABLENO = @p0 AND ID = '7' AND TIMEPERIOD = '2024'", y))
+        Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = IF(TABLENO = @p0, 'W', 'Q') WHERE TABLENO IN (@p0, @p1)", q, y)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@p0, '05-2024', 'w5', '7', 1)", q)
+        Ajax("Table_Editdatasheet", "RowCalulation", "tabno", q, "tid", "w5", "TP", "05-2024", "ColName", "VALUE1", "ColValue", "5")
+        Assert.Equal("10.00", QueryText("SELECT VALUE5 FROM MMDATA WHERE TABLENO = @p0 AND ID = '7' AND TIMEPERIOD = 'Q1-2024'", y))
     End Sub
 
     <Fact>
