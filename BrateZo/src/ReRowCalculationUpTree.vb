@@ -500,7 +500,7 @@ Public Class ReRowCalculationUpTree
                         Dim NoofDays As Integer = CInt(TP) * 7
                         WeekDate = WeekDate.AddDays(NoofDays)
                         Dim Month As Integer = WeekDate.Month
-                        mainvalue = CStr(Month) + "-" + refvalue
+                        mainvalue = Format(Month, "00") + "-" + refvalue
                         Return mainvalue
                     ElseIf TimePeriod_Ref = "W" Then
                         mainvalue = TP_Main

@@ -141,6 +141,9 @@ Public Class WebDataEntryTests
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1) VALUES (@p0, '05-2024', 'w5', '7', 1)", q)
         Ajax("Table_Editdatasheet", "RowCalulation", "tabno", q, "tid", "w5", "TP", "05-2024", "ColName", "VALUE1", "ColValue", "5")
         Assert.Equal("10.00", QueryText("SELECT VALUE5 FROM MMDATA WHERE TABLENO = @p0 AND ID = '7' AND TIMEPERIOD = 'Q1-2024'", y))
+        Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = 'M' WHERE TABLENO = @p0", y)   ' week 5 of 2024 ends in February
+        Ajax("Table_Editdatasheet", "RowCalulation", "tabno", q, "tid", "w5", "TP", "05-2024", "ColName", "VALUE1", "ColValue", "6")
+        Assert.Equal("12.00", QueryText("SELECT VALUE5 FROM MMDATA WHERE TABLENO = @p0 AND ID = '7' AND TIMEPERIOD = '02-2024'", y))
     End Sub
 
     <Fact>
