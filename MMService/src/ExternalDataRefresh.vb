@@ -79,6 +79,7 @@ Module ExternalDataRefresh
         Dim RefType As String
         If MMTable.Rows.Count > 0 Then
             For Each MMRow In MMTable.Rows
+                Try
                 count = 0
                 err = 0
                 ConnStr = CStr(MMRow("DATA_CONNECT_PARAM"))
@@ -294,6 +295,9 @@ Module ExternalDataRefresh
                     End If
 
                 End If
+                Catch ex As Exception
+                    ExArrlist.Insert(count, "Refresh of table " & MMRow("TABLE_NAME").ToString & " fails: " & ex.Message)
+                End Try
             Next
             If ExArrlist.Count > 0 Then
                 ExArrlist.Insert(count, "Error in Connection to Data Source")
