@@ -123,7 +123,7 @@ Module WatchedNode
                             ' The alert is addressed to the watcher, and one is
                             ' inserted for each watcher row.
                             objDocument.SERVICE_WATCH_DOC_INS_MMALERT(TransForWatchNode, CType(WatchDR.Item("USER_ID"), Integer), ALERT_REF, ALERT_DESC, ALERT_VERSION, "N")
-                            objDocument.SERVICE_WATCH_DOC_UPD_MMDOC(TransForWatchNode, CType(NodeStatusDR.Item("NODE_NUM"), Integer))
+                            objDocument.SERVICE_WATCH_NODE_UPD_NODESTAT(TransForWatchNode, CType(NodeStatusDR.Item("NODE_NUM"), Integer))
                             retCode = objDocument.SERVICE_WATCH_DOC_EXECUTE_TRANS(TransForWatchNode)
                         End If
                     Next

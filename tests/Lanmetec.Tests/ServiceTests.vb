@@ -479,6 +479,9 @@ Public Class ServiceTests
         Exec("INSERT INTO MMNODESTATUS (NODE_NUM, STATUS_DATE, STATUS, STATUS_BY) VALUES (@p0, NOW(), 'On track', @p1)", Node, W1)
         Run(Svc, "WatchedNodes")
         Assert.Equal({1L, 1L}, {Alerts(W1, "N"), Alerts(W2, "N")})
+        Exec("INSERT INTO MMNODESTATUS (NODE_NUM, STATUS_DATE, STATUS, STATUS_BY) VALUES (@p0, NOW() + INTERVAL 1 SECOND, 'Late', @p1)", Node, W1)
+        GetType(MM_Service.MMService).Assembly.GetType("MM_Service.WatchedNode").GetMethod("WatchedNodes").Invoke(Nothing, Nothing)   ' the module's copy
+        Assert.Equal(0L, Exec("SELECT COUNT(*) FROM MMNODESTATUS WHERE NODE_NUM = @p0 AND VIEWED = 'N'", Node))
     End Sub
 
     <Fact>
