@@ -224,7 +224,7 @@ Partial Public Class MMService
                 If fnam.IndexOf("Lanmetec") <> -1 Then
                     vers = Mid(fnam, 12, Len(fnam) - 15)
 
-                    If vers > Version Then
+                    If New System.Version(vers) > New System.Version(Version) Then
                         If System.IO.File.Exists(FilePath & "MMupdater\" & fnam) = True Or System.IO.File.Exists(FilePath & "MMupdater\" & Mid(fnam, 1, Len(fnam) - 4) & ".rmsi") = True Or System.IO.File.Exists(FilePath & "MMupdater\" & Mid(fnam, 1, Len(fnam) - 4) & ".ms2") = True Or System.IO.File.Exists(FilePath & "MMupdater\" & "Runupdate.msi") = True Then
                         Else
                             Dim ftp As FtpClient = New FtpClient(server, user, pass, 21)
