@@ -53,7 +53,7 @@ Public Class Table_ODBCLinkForm
 
         tblid = Request.QueryString.Get("Table")
 
-        If Not (tblid = 0) Then
+        If Not (tblid = 0) And Not IsPostBack Then
             'to display existing filter query
             PopulateExistingData(tblid)
 
@@ -114,7 +114,7 @@ Public Class Table_ODBCLinkForm
             Next
 
 
-            drpDataSource.SelectedValue = hdnDsnName.Value
+            drpDataSource.SelectedValue = IIf(IsPostBack, Me.ViewState("temp"), hdnDsnName.Value)
 
 
             drpDataSource.Enabled = True

@@ -82,11 +82,11 @@ Public Class WebLinkTests
     End Sub
 
     ''' <summary>Creates a system DSN "SQL Server" on the wizard's page; gives its name.</summary>
-    Private Function NewDsn() As String
+    Private Function NewDsn(Optional Suffix As String = "") As String
         Wizard("DSQL")
-        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Dsn" & Tag}, {"txtDSNDesc", "lanmetec"}, {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
+        Web.Post(New Dictionary(Of String, String) From {{"txtDSNname", "Dsn" & Tag & Suffix}, {"txtDSNDesc", "lanmetec"}, {"txtserver", "127.0.0.1"}, {"btnok", "OK"}})
         Assert.Contains("DSN create successfully!!!", Web.Html)
-        Return "Dsn" & Tag
+        Return "Dsn" & Tag & Suffix
     End Function
 
     <Fact>
@@ -141,6 +141,13 @@ Public Class WebLinkTests
         Assert.Contains("""value"":""False""", Odbc("ODBCTestConnection", "DSN=None" & Tag))
         ' the catalog list is SQL Server's (sqlsrv32.dll): nothing for another driver
         Assert.Contains("""value"":""""", Ajax("Table_ODBCLinkForm", "ODBCCatalogConnection", "{""conn"":""DSN=" & Dsn & ";UID=lanmetec;PWD=lanmetec""}"))
+        ' the DSN list refreshed on a table's stored link keeps the DSN and user name chosen since, not the stored ones
+        Dim Other = NewDsn("B"), T = Exec("INSERT INTO MMTABLEDEF (TABLE_NAME, NODE_NO, TIME_PERIOD, ACTIVE, DATA_CONNECT_PARAM) VALUES (@p0, 1, 'I', 'Y', @p1); " &
+            "SELECT MAX(TABLENO) FROM MMTABLEDEF", Tag, "DSN=" & Dsn & ";UID=lanmetec")
+        Web.Get("Table/ODBCLinkForm.aspx?Table=" & T)
+        Web.Post(New Dictionary(Of String, String) From {{"drpDataSource", Other}, {"txtUserName", "user" & Tag}}, "btnRefresh")
+        Assert.Contains("<option selected=""selected"" value=""" & Other & """>", Web.Html)
+        Assert.Contains("value=""user" & Tag & """", Web.Html)
     End Sub
 
     Private Function Workbook() As String
