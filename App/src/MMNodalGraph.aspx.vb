@@ -250,7 +250,7 @@ Partial Public Class Graph_MMNodalGraph
                                     End If
                                 End If
 
-                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(tbvalue.Rows(j).Item(0)) & """ />" & vbNewLine)
+                                strbhtml_T.Append("<category label=""" & colname1 & """ toolText=""" & obj_Matrix.NodeDesc(graphrowmm(j).Item(0)) & """ />" & vbNewLine)
 
                             Next
 

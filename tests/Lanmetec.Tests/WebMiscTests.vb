@@ -129,6 +129,15 @@ Public Class WebMiscTests
         Assert.Contains("dataURL=../" & chart, own.Html)
         own.Post(New Dictionary(Of String, String) From {{C & "ddDisplayType", "2"}}, C & "ddDisplayType")
         Assert.Contains("dataURL=../Controls/XMLReport/PieChart0_1_" & user & "_" & t & ".xml", own.Html)
+        ' a second group on a date axis (its weekly rows, as the meta totals write them): each week named by its own node
+        Query("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, META_NAME, META_GROUP, SHOW_TYPE, SHOW_X) VALUES (@p0, 'VALUE3', 'Units', 2, 1, 'DATE_X')", t)
+        Query("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NODE_NO, VALUE3) SELECT @p0, @p1, CONCAT('*META*', n, '*DATE_X', k, '=2026-', k, '01'), n, 5 " &
+              "FROM (SELECT @p2 n UNION SELECT @p3) x, (SELECT 'M' k UNION SELECT 'W') y", t, "Q" & ((Now.Month - 1) \ 3 + 1) & "-" & Now.Year, a, b)
+        own.Get("home.aspx")
+        own.Get("Graph/MMNodalGraph.aspx?ID=Sta_2_" & t & "&Nodal_ID=" & a)
+        xml = IO.File.ReadAllText(IO.Path.Combine(SiteFolder(), chart))
+        Assert.Contains("<category label=""2026-W01"" toolText=""A" & Tag & """ />", xml)
+        Assert.Contains("<category label=""2026-W01"" toolText=""B" & Tag & """ />", xml)
     End Sub
 
     <Fact>
