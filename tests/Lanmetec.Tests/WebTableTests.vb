@@ -223,8 +223,10 @@ Public Class WebTableTests
         Web.Get("Table/TableLayoutDefinition.aspx?Layout=1&TabNo=" & t & "&newgroup=1")
         Web.Post(New Dictionary(Of String, String) From {{"btnLayoutSave", "Save"}})
         Assert.Equal("NAME,Head,1;VALUE1,Body,2", QueryText("SELECT COLUMN_NAME, GROUP_NAME, GROUP_ORDER FROM MMTABLELAYOUT WHERE TABLENO = " & t & " ORDER BY 1"))
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN) VALUES (@p0, 'PHONE3', 'Phone', 'Phone', 10)", t)
         Web.Get("Table/DisplayLayout.aspx?TableNo=" & t)
         Assert.Matches("Head.*NAME.*Body.*VALUE1", Regex.Replace(Web.Html, "\s+", " "))
+        Assert.Contains("id=""PHONE3""", Web.Html)
     End Sub
 
     <Fact>
