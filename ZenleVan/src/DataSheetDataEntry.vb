@@ -687,11 +687,11 @@ Public Class DataSheetDataEntry
         writer.RenderEndTag()
         ' Column 0 is the option value; columns 1 onward, joined by "     |     ", form the
         ' visible text. Example: ("7","North","East") gives value 7 and text "North     |
-        ' East". With a single column the text stays empty.
+        ' East". With a single column the text is the value.
         For y As Integer = 0 To LookUpDT.Rows.Count - 1
             writer.AddAttribute("value", "" & LookUpDT.Rows(y)(0).ToString() & "")
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
-
+            str = LookUpDT.Rows(y)(0).ToString()
             For z As Integer = 1 To LookUpDT.Columns.Count - 1
 
                 If z = 1 Then

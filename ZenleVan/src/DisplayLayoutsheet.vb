@@ -785,7 +785,8 @@ Public Property TableNo() As Integer
 
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
 
-            ' With a single column this loop does not run and every option's text is empty.
+            ' With a single column this loop does not run and the option shows its value.
+            valuelist = LookUpDT.Rows(i)(0).ToString()
             For j = 1 To LookUpDT.Columns.Count - 1
 
                 If j = 1 Then

@@ -953,7 +953,7 @@ Public Property NODE_NO() As Integer
                 writer.AddAttribute("Selected", "true")
             End If
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
-
+            ColString = LookUpDT.Rows(Ind)(0).ToString
             For ColIndex As Integer = 1 To LookUpDT.Columns.Count - 1
                 If ColIndex = 1 Then
                     ColString = LookUpDT.Rows(Ind)(ColIndex).ToString

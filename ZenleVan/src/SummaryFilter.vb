@@ -360,6 +360,7 @@ Public Class SummaryFilter
         For i = 0 To LookUpDT.Rows.Count - 1
             writer.AddAttribute("value", "" & LookUpDT.Rows(i).Item(0).ToString & "")
             writer.RenderBeginTag(HtmlTextWriterTag.Option)
+            str = LookUpDT.Rows(i).Item(0).ToString
             For j = 1 To LookUpDT.Columns.Count - 1
                 If j = 1 Then
                     str = (LookUpDT.Rows(i).Item(j).ToString)

@@ -225,6 +225,12 @@ Public Class WebGridBrowserTests
             B.Open(page)
             Assert.Equal("<b>red</b>", B.Script("return arguments[0].options[1].text", B.Find("STATUS2")))
         Next
+        Sql("UPDATE MMCOLUMNDEF SET VALID_DISPLAY = NULL WHERE TABLENO = @p0", T)
+        For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T,
+                          "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=" & Period & "&NodeNo=" & Node}
+            B.Open(page)
+            Assert.Equal("<b>Red</b>", B.Script("return arguments[0].options[1].text", B.Find("STATUS2")))
+        Next
     End Sub
 
     <Fact>
