@@ -1738,8 +1738,8 @@ Public Property NODE_NO() As Integer
     ''' <summary>
     ''' Builds the sub-grid body as text. Rows are separated by "|" and cells by "#", the first cell
     ''' is the node description, and the last row is "TOTALS" with per-column sums. Each row's
-    ''' NODE_NO, TAB_ID and TAB_TPERIOD are also appended to strnodeno, strid and strTperiod in row
-    ''' order. CtrlSubGrid indexes those lists by row position.
+    ''' NODE_NO, TAB_ID and TAB_TPERIOD are also listed in strnodeno, strid and strTperiod in row
+    ''' order, afresh for each grid. CtrlSubGrid indexes those lists by row position.
     ''' </summary>
     Function getTableString(ByVal DataTab As DataTable, ByVal NodeTab As DataTable) As String
 
@@ -1750,10 +1750,12 @@ Public Property NODE_NO() As Integer
         ' leading columns become cells, so the query must return its value columns ahead of three
         ' trailing columns.
         Dim TotalArray(DataTab.Columns.Count - 4) As Integer
+        strnodeno = ""
+        strid = ""
+        strTperiod = ""
         For i As Integer = 0 To DataTab.Rows.Count - 1
 
-            ' strnodeno starts as Nothing, and VB treats Nothing as equal to "", so the first row
-            ' starts the list without a leading "#".
+            ' strnodeno starts empty, so the first row starts the list without a leading "#".
             If strnodeno = "" Then
                 strnodeno = DataTab.Rows(i)("NODE_NO")
             Else

@@ -4,14 +4,15 @@ Imports Xunit
 
 ' The datasheets (Table/Editdatasheet.aspx, the new row's Table/TestforDatasheet.aspx) in a real browser. Each test
 ' signs in as its own user, owner of a node and of a data table (NAME, VALUE1, VALUE2, VALUE3 = VALUE1 * 2 + VALUE2)
-' holding the row Apple 1 2 4, and of a second table whose VALUE1 (Apple's VALUE2 links down to it) holds 4 on the node.
+' holding the row Apple 1 2 4, and of a second table whose VALUE1 (Apple's VALUE2 links down to it) holds 4 on the node,
+' and a third whose VALUE1 (Apple's VALUE1 links down to it) holds 6.
 Public Class WebDatasheetBrowserTests
     Implements IDisposable
     Private Const P As String = "SqlServer"
     Private Shared ReadOnly Cn As String = If(Environment.GetEnvironmentVariable("LANMETEC_DB"),
         "Server=127.0.0.1;Database=lanmetec;User ID=lanmetec;Password=lanmetec")
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
-    Private ReadOnly Node As Integer, T As Integer, Child As Integer, B As Browser
+    Private ReadOnly Node As Integer, T As Integer, Child As Integer, Shelf As Integer, B As Browser
 
     Public Sub New()
         Sql("INSERT INTO MMUSER (USER_CODE, USER_NAME, USER_ACTIVE, USER_TYPE) VALUES (@p0, @p0, 'Y', 'C')", "DS" & Tag)
@@ -19,14 +20,16 @@ Public Class WebDatasheetBrowserTests
         Node = New MM_Nodes.Nodes(P, Cn).INSERT_MMNODES_GET_IDENTITY("Node" & Tag, "PRJ", "syn", "A", Now, user, user, Nothing, Nothing)
         Dim table = Function(name As String) New BrateZo.PseudoTables(P, Cn).Insert_MMTableDef(name, "syn", "Y", "N", Node, 3, Nothing, Nothing,
             Nothing, Nothing, Nothing, Nothing, "I", Nothing, "Y", Now, user, user, 0, Nothing, Nothing)
-        T = table("Stock " & Tag) : Child = table("Shop " & Tag)
-        For Each c In {"NAME,,", "VALUE1,,", "VALUE2,,M" & Tag, "VALUE3,VALUE1 * 2 + VALUE2,"}.Select(Function(s) s.Split(","c))
+        T = table("Stock " & Tag) : Child = table("Shop " & Tag) : Shelf = table("Shelf " & Tag)
+        For Each c In {"NAME,,", "VALUE1,,N" & Tag, "VALUE2,,M" & Tag, "VALUE3,VALUE1 * 2 + VALUE2,"}.Select(Function(s) s.Split(","c))
             Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, COLUMN_CALC, VALID_FORMAT, META_LINK_DOWN) " &
                 "VALUES (@p0, @p1, @p1, @p1, 10, @p2, '', @p3)", T, c(0), c(1), c(2))
         Next
         Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, 'VALUE1', 'Qty', 'Qty', 10, @p1)", Child, "M" & Tag)
+        Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, 'VALUE1', 'Qty', 'Qty', 10, @p1)", Shelf, "N" & Tag)
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, NODE_NO) VALUES (@p0, 'I', 'r1', 'Apple', 1, 2, 4, @p1)", T, Node)
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'c1', 4, @p1)", Child, Node)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'd1', 6, @p1)", Shelf, Node)
         B = New Browser(CStr(user))
     End Sub
 
@@ -43,7 +46,7 @@ Public Class WebDatasheetBrowserTests
     Public Sub SaveData_StoresTheEditedCellAndSubGridCell()
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
         TypeAndLeave("NAME", "Apricot")
-        TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")
+        TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")   ' the second sub-grid's cell names its own row
         B.ClickAndWait(B.Find("btnSave"))
         Assert.Equal("Apricot", B.Find("NAME").GetAttribute("value"))
         Assert.Equal("Apricot,1.00,2.00,4.00", QueryText("SELECT NAME, VALUE1, VALUE2, VALUE3 FROM MMDATA WHERE TABLENO = " & T))
