@@ -1519,7 +1519,7 @@ Public Property NODE_NO() As Integer
             End If
         ElseIf TPType_MainTab = "M" And TPType_DownTab = "M" Then
             StrTPeriod = TP_MainTab
-        ElseIf TPType_MainTab = "Y" And TPType_DownTab = "I" Then
+        ElseIf TPType_MainTab = "M" And TPType_DownTab = "I" Then
             StrTPeriod = "I"
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "Y" Then
             StrTPeriod = TP_MainTab.Substring(3, 4)

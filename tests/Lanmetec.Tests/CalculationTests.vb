@@ -43,8 +43,9 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub SubGridPeriod_OfWeek53_IsTheFourthQuarter()
+    Public Sub SubGridPeriod_OfWeek53_IsTheFourthQuarter_AndOfAMonth_IsInstantForAnInstantTable()
         Assert.Equal("Q4-2026", New ZenleVan.EditDataSheetDataEntry().TP_MMSUBGRID("53-2026", "W", "Q"))
+        Assert.Equal("I", New ZenleVan.EditDataSheetDataEntry().TP_MMSUBGRID("05-2026", "M", "I"))
     End Sub
 
     <Fact>

@@ -123,7 +123,7 @@ Partial Public Class test_Test
             End If
         ElseIf TPType_MainTab = "M" And TPType_DownTab = "M" Then
             TimePeriod = TP_MainTab
-        ElseIf TPType_MainTab = "Y" And TPType_DownTab = "I" Then
+        ElseIf TPType_MainTab = "M" And TPType_DownTab = "I" Then
             TimePeriod = "I"
         ElseIf TPType_MainTab = "W" And TPType_DownTab = "Y" Then
             TimePeriod = TP_MainTab.Substring(3, 4)
