@@ -21,11 +21,11 @@ Partial Public Class PseudoTables
             If VTPeriod = "Y" Then
                 sqlselect += " AND TIMEPERIOD='" & Row_TP & "'"
             ElseIf VTPeriod = "Q" Then
-                sqlselect += " AND TIMEPERIOD LIKE 'Q?-" & Row_TP & "'"
+                sqlselect += " AND TIMEPERIOD LIKE 'Q_-" & Row_TP & "'"
             ElseIf VTPeriod = "M" Then
-                sqlselect += " AND TIMEPERIOD LIKE '??-" & Row_TP & "'"
+                sqlselect += " AND TIMEPERIOD LIKE '__-" & Row_TP & "'"
             ElseIf VTPeriod = "W" Then
-                sqlselect += " AND TIMEPERIOD LIKE '??-" & Row_TP & "'"
+                sqlselect += " AND TIMEPERIOD LIKE '__-" & Row_TP & "'"
             End If
         ElseIf TimePeriod = "Q" Then
             Dim pieces As Array = Row_TP.Split("-")

@@ -189,7 +189,7 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub LookupLists_OfAnIndefiniteValidTable_HoldItsValues_OnTheSummaryFilterAndDatasheets_AndShowAllClearsTheFilter()
+    Public Sub LookupLists_OfAnIndefiniteValidTable_HoldItsValues_OnTheSummaryFilterAndDatasheets_AndShowAllClearsTheFilter_AndOfAQuarterlyOneTheYearsRows()
         Dim colours = NewTable("Colours " & Tag, "I")
         Row(colours, "I", "c1", "Red", 0, 0, 0) : Row(colours, "I", "c2", "Blue", 0, 0, 0)
         Col(T, "STATUS2", "Colour", validTable:=colours) : Col(T, "STATUS3", "Shade", validTable:=colours)
@@ -212,6 +212,11 @@ Public Class WebGridBrowserTests
         Assert.Equal(2, Grid().Split(";"c).Length)
         B.Find("btnShowAll").Click()
         Assert.Equal(3, Grid().Split(";"c).Length)
+        ' a yearly table (as the table page stores it) lists the rows of its year of a quarterly lookup table
+        Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = 'Y' WHERE TABLENO = @p0", T) : Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = 'Q' WHERE TABLENO = @p0", colours)
+        Sql("UPDATE MMDATA SET TIMEPERIOD = @p1 WHERE TABLENO = @p0", T, CStr(Now.Year)) : Sql("UPDATE MMDATA SET TIMEPERIOD = @p1 WHERE TABLENO = @p0", colours, "Q2-" & Now.Year)
+        B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r2&TimePeriod=" & Now.Year & "&NodeNo=" & Node)
+        Assert.Equal("|Blue|Red", B.Script("return [].map.call(arguments[0].options, function (o) { return o.value; }).join('|')", B.Find("STATUS2")))
         Assert.Empty(B.Errors)
     End Sub
 
