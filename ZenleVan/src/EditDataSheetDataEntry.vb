@@ -1749,7 +1749,7 @@ Public Property NODE_NO() As Integer
         ' VB array bounds are inclusive, so this array holds Columns.Count - 3 totals. Only the
         ' leading columns become cells, so the query must return its value columns ahead of three
         ' trailing columns.
-        Dim TotalArray(DataTab.Columns.Count - 4) As Integer
+        Dim TotalArray(DataTab.Columns.Count - 4) As Double
         strnodeno = ""
         strid = ""
         strTperiod = ""
@@ -1787,9 +1787,8 @@ Public Property NODE_NO() As Integer
 
                     cellvalue = DataTab.Rows(i)(j)
                     strTable.Append("#" & cellvalue)
-                    ' The cell string is converted to Double for the addition, and the sum is
-                    ' rounded back into the Integer total with banker's rounding. A running total
-                    ' of 2 plus "3.5" is stored as 6. A non-numeric cell throws here.
+                    ' The cell string is converted to Double for the addition, so a running total
+                    ' of 2 plus "3.5" is 5.5. A non-numeric cell throws here.
                     TotalArray(j) += cellvalue
 
                 Else

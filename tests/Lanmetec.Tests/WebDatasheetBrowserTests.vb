@@ -5,7 +5,7 @@ Imports Xunit
 ' The datasheets (Table/Editdatasheet.aspx, the new row's Table/TestforDatasheet.aspx) in a real browser. Each test
 ' signs in as its own user, owner of a node and of a data table (NAME, VALUE1, VALUE2, VALUE3 = VALUE1 * 2 + VALUE2)
 ' holding the row Apple 1 2 4, and of a second table whose VALUE1 (Apple's VALUE2 links down to it) holds 4 on the node,
-' and a third whose VALUE1 (Apple's VALUE1 links down to it) holds 6.
+' and a third whose VALUE1 (Apple's VALUE1 links down to it) holds 6.5.
 Public Class WebDatasheetBrowserTests
     Implements IDisposable
     Private Const P As String = "SqlServer"
@@ -29,7 +29,7 @@ Public Class WebDatasheetBrowserTests
         Sql("INSERT INTO MMCOLUMNDEF (TABLENO, COLUMN_NAME, COLUMN_DESC, COLUMN_LABEL, COLUMN_MAXLEN, META_NAME) VALUES (@p0, 'VALUE1', 'Qty', 'Qty', 10, @p1)", Shelf, "N" & Tag)
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, NAME, VALUE1, VALUE2, VALUE3, NODE_NO) VALUES (@p0, 'I', 'r1', 'Apple', 1, 2, 4, @p1)", T, Node)
         Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'c1', 4, @p1)", Child, Node)
-        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'd1', 6, @p1)", Shelf, Node)
+        Sql("INSERT INTO MMDATA (TABLENO, TIMEPERIOD, ID, VALUE1, NODE_NO) VALUES (@p0, 'I', 'd1', 6.5, @p1)", Shelf, Node)
         B = New Browser(CStr(user))
     End Sub
 
@@ -45,6 +45,7 @@ Public Class WebDatasheetBrowserTests
     <Fact>
     Public Sub SaveData_StoresTheEditedCellAndSubGridCell()
         B.Open("Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node)
+        Assert.Contains("TOTALS 6.5", B.Find("GDivVALUE1").Text)
         TypeAndLeave("NAME", "Apricot")
         TypeAndLeave(Child & "|c1|I|VALUE1|" & Node, "9")   ' the second sub-grid's cell names its own row
         B.ClickAndWait(B.Find("btnSave"))
