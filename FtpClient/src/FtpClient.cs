@@ -266,6 +266,9 @@ public class FtpClient
 		catch(Exception e)
 		{
 			Console.Write(e.Message);
+		}
+		finally
+		{
 			Connected=false;
 		}
 		return fileName;
@@ -303,6 +306,9 @@ public class FtpClient
 		catch(Exception e)
 		{
 			Console.WriteLine(e.Message);
+		}
+		finally
+		{
 			Connected=false;
 		}
 	}		
