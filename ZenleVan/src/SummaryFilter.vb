@@ -474,12 +474,12 @@ Public Class SummaryFilter
         writer.AddAttribute("style", "width:" & (Col_Maxlen * 4) & "px;height:20px;")
         writer.AddAttribute("Class", "gTextField")
         writer.AddAttribute("Type", "checkbox")
-
-        writer.RenderBeginTag(HtmlTextWriterTag.Input)
         If SummaryFilter.Contains(Col_Name) Then
 
-            writer.WriteEncodedText(Convert.ToString(SummaryFilter(Col_Name)))
+            If Convert.ToString(SummaryFilter(Col_Name)) = "Y" Then writer.AddAttribute("checked", "true")
         End If
+
+        writer.RenderBeginTag(HtmlTextWriterTag.Input)
         writer.RenderEndTag()
         Return writer
     End Function

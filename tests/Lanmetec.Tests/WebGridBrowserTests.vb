@@ -147,11 +147,11 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub DatesAndFlag_StayAsTyped_AfterNewRowAndTwoSaves_AndTheFilterFindsADate()
+    Public Sub DatesAndFlag_StayAsTyped_AfterNewRowAndTwoSaves_AndTheFilterFindsADateAndFlag_AndShowsThemAgain()
         Dim D = NewTable("Dates " & Tag, "M")
         Col(D, "NAME", "Name") : Col(D, "DATE1", "Due", format:="DD/MM/YYYY") : Col(D, "DATE2", "Paid", format:="MM/DD/YYYY")
         Col(D, "DATE3", "Seen") : Col(D, "FLAGS1", "Done")
-        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0 AND COLUMN_NAME = 'DATE1'", D)
+        Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0 AND COLUMN_NAME IN ('DATE1', 'FLAGS1')", D)
         B.Open("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & D & "&NodeNo=" & Node)
         B.Find("btnNewRow").Click()
         TypeRow(GridRow(""), "01/12/2026", "01/12/2026", "09/12/2026", "N", "A")
@@ -169,8 +169,11 @@ Public Class WebGridBrowserTests
         B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & D)
         B.Script("window.__prompt = '15/12/2026'")   ' the date picked through the box's calendar
         B.Driver.FindElement(OpenQA.Selenium.By.CssSelector("img[onclick*='aspnetForm.DATE1,']")).Click()
+        B.Find("FLAGS1").Click()
         B.Find("btnFilter").Click()
         Assert.Equal("|Due|Paid|Seen|Done|Name;|15/12/2026|12/22/2026|22/12/2026|Yes|B", Grid())
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & D)   ' the filter kept shows in its boxes
+        Assert.Equal("15/12/2026,True", B.Find("DATE1").GetAttribute("value") & "," & B.Find("FLAGS1").Selected)
     End Sub
 
     <Fact>
