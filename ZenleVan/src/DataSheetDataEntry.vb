@@ -901,6 +901,7 @@ Public Class DataSheetDataEntry
         ' repeat them. Only the middle input gets a TABINDEX.
         writer.AddAttribute("id", "btnless")
         writer.AddAttribute("name", "btnless")
+        writer.AddAttribute("Type", "button")
 
         ' The stepper and its input are enabled only when the table's time period is "I" and
         ' the column is not protected. The same test is repeated for each of the three
@@ -936,6 +937,7 @@ Public Class DataSheetDataEntry
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
+        writer.AddAttribute("Type", "button")
         If timeperiod.Trim() <> "I" Or PPrompts = "True" Then
             writer.AddAttribute("disabled", "true")
         End If

@@ -956,6 +956,7 @@ Public Property TableNo() As Integer
 
         writer.AddAttribute("id", "btnless")
         writer.AddAttribute("name", "btnless")
+        writer.AddAttribute("Type", "button")
 
         ' All three parts are disabled unless the trimmed time period is "I" and the column is not
         ' protected.
@@ -991,6 +992,7 @@ Public Property TableNo() As Integer
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
+        writer.AddAttribute("Type", "button")
         If Not timeperiod.Trim() = "I" Or PPrompts = True Then
             writer.AddAttribute("disabled", "true")
         End If

@@ -1245,6 +1245,7 @@ Public Property NODE_NO() As Integer
         ' button ids.
         writer.AddAttribute("id", "btnless")
         writer.AddAttribute("name", "btnless")
+        writer.AddAttribute("Type", "button")
 
         ' The arrow buttons and the box are enabled only when the table's period type is "I" and
         ' the field is not protected.
@@ -1280,6 +1281,7 @@ Public Property NODE_NO() As Integer
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
+        writer.AddAttribute("Type", "button")
         If timeperiod.Trim <> "I" Or True = PPrompts Then
             writer.AddAttribute("disabled", "true")
         End If

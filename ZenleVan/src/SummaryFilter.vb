@@ -521,6 +521,7 @@ Public Class SummaryFilter
         End If
         writer.AddAttribute("id", "btnless")
         writer.AddAttribute("name", "btnless")
+        writer.AddAttribute("Type", "button")
         writer.AddAttribute("style", "width:20px;height:18px;vertical-align:top;")
         writer.AddAttribute("Class", "gButton")
         writer.AddAttribute("onclick", "javascript:SubstractValue1();")
@@ -547,6 +548,7 @@ Public Class SummaryFilter
 
         writer.AddAttribute("id", "btngreater")
         writer.AddAttribute("name", "btngreater")
+        writer.AddAttribute("Type", "button")
         If timeperiod.Trim <> "I" Then
             writer.AddAttribute("disabled", "true")
         End If

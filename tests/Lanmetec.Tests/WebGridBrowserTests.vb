@@ -242,14 +242,18 @@ Public Class WebGridBrowserTests
     End Sub
 
     <Fact>
-    Public Sub DateBoxes_OfTheSummaryFilterAndDatasheets_TakeAChange_WithNoScriptError()
-        Col(T, "DATE1", "Due")
+    Public Sub DateBoxes_OfTheSummaryFilterAndDatasheets_TakeAChange_WithNoScriptError_AndVisitDaysStayAsSet()
+        Col(T, "DATE1", "Due") : Col(T, "VISIT_FREQ_DAYS", "Visit")
         Sql("UPDATE MMCOLUMNDEF SET COLUMN_FILTER = 'Y' WHERE TABLENO = @p0", T)
+        Sql("UPDATE MMTABLEDEF SET TIME_PERIOD = 'I', DEFAULT_REVIEW = 7 WHERE TABLENO = @p0", T) : Sql("UPDATE MMDATA SET TIMEPERIOD = 'I', VISIT_FREQ_DAYS = VALUE1 WHERE TABLENO = @p0", T)
         For Each page In {"DataGridDataEntry/DataSummary.aspx?TabNo=" & T, "Table/TestforDatasheet.aspx?TableNo=" & T, "Table/DisplayLayout.aspx?TableNo=" & T,
-                          "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=" & Period & "&NodeNo=" & Node}
+                          "Table/Editdatasheet.aspx?TableNo=" & T & "&ID=r1&TimePeriod=I&NodeNo=" & Node}
             B.Open(page)
             B.Find("DATE1").SendKeys("05/12/2026" & Keys.Tab)
         Next
+        B.Open("Table/DisplayLayout.aspx?TableNo=" & T)
+        B.Find("NAME").SendKeys(Keys.Enter)   ' steps no visit days
+        Assert.Equal("7", B.Find("VISIT_FREQ_DAYS").GetAttribute("value"))
         Assert.Empty(B.Errors)
     End Sub
 
