@@ -540,7 +540,11 @@ Public Class SummaryFilter
         writer.AddAttribute("style", "width:20px;height:15px;")
         writer.AddAttribute("Class", "gTextField")
         writer.AddAttribute("onChange", "Javascript:ValidateVisitdays(this);")
-        writer.AddAttribute("value", "0")
+        If SummaryFilter.Contains(Col_Name) Then
+            writer.AddAttribute("value", "" & SummaryFilter(Col_Name) & "")
+        Else
+            writer.AddAttribute("value", "0")
+        End If
         writer.RenderBeginTag(HtmlTextWriterTag.Input)
 
         writer.RenderEndTag()

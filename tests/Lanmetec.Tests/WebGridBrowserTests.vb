@@ -254,6 +254,11 @@ Public Class WebGridBrowserTests
         B.Open("Table/DisplayLayout.aspx?TableNo=" & T)
         B.Find("NAME").SendKeys(Keys.Enter)   ' steps no visit days
         Assert.Equal("7", B.Find("VISIT_FREQ_DAYS").GetAttribute("value"))
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)
+        B.Find("btngreater").Click()
+        B.Find("btnFilter").Click()
+        B.Open("DataGridDataEntry/DataSummary.aspx?TabNo=" & T)   ' the filter kept shows in its box
+        Assert.Equal("1;2", B.Find("VISIT_FREQ_DAYS").GetAttribute("value") & ";" & Grid().Split(";"c).Length)
         Assert.Empty(B.Errors)
     End Sub
 
