@@ -461,7 +461,8 @@ Public Class Document_DocumentCheckIn
 
             End If
         Catch ex As Exception
-
+            lblError.Text = ex.Message
+            lblError.Visible = True
         End Try
     End Sub
 

@@ -23,9 +23,9 @@ Public Class Site
     End Function
 
     ''' <summary>Posts the current page's form with its inputs, these fields set, and the button or event target named;
-    ''' with files (input name -> local file), as multipart/form-data.</summary>
+    ''' with files (input name -> local file, sent under fileName where given), as multipart/form-data.</summary>
     Public Function Post(ByVal fields As IDictionary(Of String, String), Optional ByVal eventTarget As String = "",
-                         Optional ByVal files As IDictionary(Of String, String) = Nothing) As String
+                         Optional ByVal files As IDictionary(Of String, String) = Nothing, Optional ByVal fileName As String = Nothing) As String
         Dim form As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
             Dim name = Attr(m.Value, "name"), type = Attr(m.Value, "type").ToLower()
@@ -44,18 +44,18 @@ Public Class Site
         Next
         Dim action = Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
         Dim target = New Uri(New Uri(Url), WebUtility.HtmlDecode(action)).ToString()
-        If files IsNot Nothing Then Return Send("POST", target, Nothing, Multipart(form, files))
+        If files IsNot Nothing Then Return Send("POST", target, Nothing, Multipart(form, files, fileName))
         Dim body = String.Join("&", form.Select(Function(kv) WebUtility.UrlEncode(kv.Key) & "=" & WebUtility.UrlEncode(kv.Value)))
         Return Send("POST", target, body)
     End Function
 
-    Private Shared Function Multipart(ByVal form As Dictionary(Of String, String), ByVal files As IDictionary(Of String, String)) As Byte()
+    Private Shared Function Multipart(ByVal form As Dictionary(Of String, String), ByVal files As IDictionary(Of String, String), ByVal fileName As String) As Byte()
         Dim ms As New IO.MemoryStream, w = Sub(t As String) ms.Write(Text.Encoding.UTF8.GetBytes(t), 0, Text.Encoding.UTF8.GetByteCount(t))
         For Each kv In form
             w("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & kv.Key & """" & vbCrLf & vbCrLf & kv.Value & vbCrLf)
         Next
         For Each f In files
-            w("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """; filename=""" & IO.Path.GetFileName(f.Value) & """" & vbCrLf &
+            w("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """; filename=""" & If(fileName, IO.Path.GetFileName(f.Value)) & """" & vbCrLf &
               "Content-Type: " & Web.MimeMapping.GetMimeMapping(f.Value) & vbCrLf & vbCrLf)
             Dim data = IO.File.ReadAllBytes(f.Value)
             ms.Write(data, 0, data.Length)

@@ -130,6 +130,9 @@ Public Class WebDocumentTests
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&DocPropDownload=Y")
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
         Web.Get("Document/DocumentCheckIn.aspx?DOC_NO=" & no & "&CallerPage=DocProp")
+        ' leaving checked out a file whose name is too long for this machine's file system shows the error
+        Web.Post(Form("txtDocumentVersion", "1.2", "drpNextAction", "2", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}}, fileName:=New String(ChrW(&H6587), 90) & ".txt")
+        Assert.Contains("is too long", Web.Html)
         Web.Post(Form("txtDocumentVersion", "1.2", "drpNextAction", "1", "btnSubmit", "Submit"), files:=New Dictionary(Of String, String) From {{C & "FileUpd", second}})
         Web.Get("Document/DocumentTempalteDownload.aspx?DOC_NO=" & no & "&VERSION=1.1&DOCPROPDOCHIST=Y")
         Assert.Equal(IO.File.ReadAllBytes(first), Web.Bytes)
