@@ -952,7 +952,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
                     Count = 1
                 End If
             Next
-            If Left(ColFormat, 1) = "#" Or Left(ColFormat, 1) = "N" Or Left(ColFormat, 1) = "0" Or Right(ColFormat, 1) = "#" Or Right(ColFormat, 1) = "N" Or Right(ColFormat, 1) = "0" Then
+            If Str <> "" And (Left(ColFormat, 1) = "#" Or Left(ColFormat, 1) = "N" Or Left(ColFormat, 1) = "0" Or Right(ColFormat, 1) = "#" Or Right(ColFormat, 1) = "N" Or Right(ColFormat, 1) = "0") Then
                 Str = Str
                 ColVal = Str
                 Str = Math.Round(ColVal, intPoints)
@@ -960,7 +960,7 @@ Public Class DataGridDataEntry_DataGridDataEntry
             End If
             '***** Applied changes for not to show day and code information
             If (Str = "0") = False And (ColNames.Contains("DATE") = True) = False Then
-                MyTempTable.Rows(0)(ColNames) = Str
+                MyTempTable.Rows(0)(ColNames) = IIf(Str = "", DBNull.Value, Str)
                 MyTempTable.AcceptChanges()
 
                 If NewColString = "" Then

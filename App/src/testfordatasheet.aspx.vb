@@ -329,7 +329,7 @@ Partial Public Class Table_TestforDatasheet
 
                 Update_Calc_return_Value = ExpressionCalculation(tableno, Id, Tp, vColumnCalc, ArAllOperands, TempTab)
                 If Update_Calc_return_Value <> "0" And ColumnName.Contains("DATE") = False Then
-                    TempTab.Rows(0).Item(ColumnName) = Update_Calc_return_Value
+                    TempTab.Rows(0).Item(ColumnName) = IIf(Update_Calc_return_Value = "", DBNull.Value, Update_Calc_return_Value)
                     TempTab.AcceptChanges()
                     If returnListText = "" Then
                         returnListText = ColumnName & "#" & Update_Calc_return_Value
