@@ -307,7 +307,7 @@ Partial Public Class Table_TestforDatasheet
         TempTab.Rows(0)("TIMEPERIOD") = Tp
         TempTab.Rows(0)("ID") = Id
 
-        TempTab.Rows(0).Item(ColName) = ColValue
+        TempTab.Rows(0).Item(ColName) = IIf(ColValue = "", DBNull.Value, ColValue)
 
         TempTab.AcceptChanges()
 

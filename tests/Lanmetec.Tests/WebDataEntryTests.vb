@@ -86,6 +86,9 @@ Public Class WebDataEntryTests
         Web.Get("Table/TestforDatasheet.aspx?TableNo=" & T)
         Assert.Matches("VALUE11#3##VALUE12#(##|"")", Ajax("Table_TestforDatasheet", "MakeEditPage", "tableno", T, "Id", "", "Tp", "", "NodeNo", CStr(Node),
             "UserId", CStr(User), "ColName", "VALUE10", "ColValue", "2"))
+        ' a cell emptied again is worked out as empty
+        Assert.Matches("VALUE11#1##VALUE12#""", Ajax("Table_TestforDatasheet", "MakeEditPage", "tableno", T, "Id", "", "Tp", "", "NodeNo", CStr(Node),
+            "UserId", CStr(User), "ColName", "VALUE10", "ColValue", ""))
     End Sub
 
     <Fact>
