@@ -79,7 +79,7 @@ Public Class ScriptControlClass
             Case "MOD" : Return Operators.ModObject(A, B)
             Case "\" : Return Operators.IntDivideObject(A, B)
             Case "*" : Return Operators.MultiplyObject(A, B)
-            Case "/" : Return Operators.DivideObject(A, B)
+            Case "/" : If Operators.ConditionalCompareObjectEqual(B, 0, False) Then Throw New DivideByZeroException() Else Return Operators.DivideObject(A, B)
             Case Else : Return Operators.ExponentObject(A, B)
         End Select
     End Function

@@ -78,7 +78,7 @@ Public Class WebDataEntryTests
     Public Sub Calculation_FromVALUE10_TakesVALUE10_InTheGridAndTheNewRowDatasheet()
         Col(T, "VALUE10", "Tax") : Col(T, "VALUE11", "Gross", "VALUE10 + 1")
         ' a calculation that can't be worked out while a cell it takes is empty leaves its own cell empty, and the row's others are worked out
-        Col(T, "VALUE4", "Packs") : Col(T, "VALUE12", "Each", "VALUE10 \ VALUE4")
+        Col(T, "VALUE4", "Packs") : Col(T, "VALUE12", "Each", "VALUE10 / VALUE4")
         Sql("UPDATE MMCOLUMNDEF SET VALID_FORMAT = '####.00' WHERE TABLENO = @p0 AND COLUMN_NAME = 'VALUE12'", T)
         Web.Get("DataGridDataEntry/DataGridDataEntry.aspx?TabNo=" & T & "&NodeNo=" & Node)
         Assert.Matches("VALUE11#3##VALUE12#(##|"")", Grid("MakeEditPage", "tableno", T, "Id", "", "Tp", "I", "NodeNo", CStr(Node), "UserId", CStr(User),
