@@ -118,6 +118,7 @@ Partial Public Class MMService
     Dim ExArrlist As ArrayList
 
     Protected ServiceTimer As Timers.Timer
+    Dim CycleLock As Object = New Object
 
 #End Region
 
@@ -308,7 +309,9 @@ Partial Public Class MMService
     Protected Overrides Sub OnStart(ByVal args() As String)
         Call SetServiceProperties()
         ServiceTimer.Enabled = True
-        Call StartMMServiceComponents()
+        SyncLock CycleLock
+            Call StartMMServiceComponents()
+        End SyncLock
     End Sub 'OnStart
 
 
@@ -316,10 +319,15 @@ Partial Public Class MMService
     Protected Overrides Sub OnStop()
         ServiceTimer.Enabled = False
     End Sub 'OnStop
-    ' OnTimer is called at specified interval
+    ' OnTimer is called at specified interval; a tick that comes while a cycle still runs is skipped
     Protected Sub OnTimer(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         ' Put logic to be executed under service into this method
-        Call StartMMServiceComponents()
+        If Not Threading.Monitor.TryEnter(CycleLock) Then Exit Sub
+        Try
+            Call StartMMServiceComponents()
+        Finally
+            Threading.Monitor.Exit(CycleLock)
+        End Try
     End Sub 'OnTimer
 
 
@@ -330,7 +338,9 @@ Partial Public Class MMService
     'If service is resaumed, this function is called
     Protected Overrides Sub OnContinue()
         ServiceTimer.Enabled = True
-        Call StartMMServiceComponents()
+        SyncLock CycleLock
+            Call StartMMServiceComponents()
+        End SyncLock
     End Sub
 
     Sub New()

@@ -123,6 +123,28 @@ Public Class ServiceTests
         Assert.StartsWith("New Version 2 of document submitted.", Alert(Watcher, "D"))
     End Sub
 
+    ' An interval (SLEEP_TIME 0.01 s) shorter than the cycle that OnStart runs: no tick runs a cycle beside it, so each
+    ' watcher is mailed once.
+    <Fact>
+    Public Sub OnStart_RunsNoCycleBesideOneStillRunning()
+        Dim Watchers = {NewUser("w1"), NewUser("w2"), NewUser("w3")}, S As New MM_Service.MMService
+        For Each W In Watchers
+            Exec("INSERT INTO MMWATCHES (USER_ID, WATCH_TYPE, ITEM_NO, STATUS_TO_SEND) VALUES (@p0, 'D', @p1, 'V')", W, NewDoc("I", W))
+        Next
+        Dim Reg = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ValriVan\Lanmetec"), Clock = Stopwatch.StartNew()
+        Reg.SetValue("SLEEP_TIME", "0.01")
+        Try
+            GetType(MM_Service.MMService).GetMethod("OnStart", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(S, {New String() {}})
+        Finally
+            Reg.SetValue("SLEEP_TIME", "60")
+            Run(S, "OnStop")
+        End Try
+        Threading.Thread.Sleep(Clock.Elapsed)   ' a tick's cycle that began before OnStop ends
+        Assert.True(Mailed(Tag & "w3@example.com", "New version of document available: " & Tag))
+        Dim Log = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.run/smtp.log"))
+        Assert.Equal({1, 1, 1}, {"w1", "w2", "w3"}.Select(Function(W) Log.Split({"To: " & Tag & W & "@"}, StringSplitOptions.None).Length - 1))
+    End Sub
+
     ' A document at Stage with the review rows that DocumentReviewApproval writes (user, review, approve, next action),
     ' one cycle to announce them, the Approve of each user asked at Stage as DocumentRejectionApproval writes it, and the next cycle.
     Private Function Answered(Stage As String, Author As Integer, ParamArray Rows As Object()()) As Integer
